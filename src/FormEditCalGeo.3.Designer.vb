@@ -1,0 +1,4 @@
+Partial Class FormEditCalGeo
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,50 @@
+Partial Class FormProyeccion_puntos
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents salir As System.Windows.Forms.Button
+    Friend WithEvents nomplanta As System.Windows.Forms.Label
+    Friend WithEvents dialogopuntos As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents dialogoplanta As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents nompuntos As System.Windows.Forms.Label
+    Friend WithEvents eligeplanta As System.Windows.Forms.Button
+    Friend WithEvents eligepuntos As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents formatoeje As System.Windows.Forms.ComboBox
+    Friend WithEvents grupo1 As System.Windows.Forms.GroupBox
+    Friend WithEvents grupo2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Datagrid1 As System.Windows.Forms.DataGridView
+    Friend WithEvents grupo3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents nomgen As System.Windows.Forms.Label
+    Friend WithEvents eligegen As System.Windows.Forms.Button
+    Friend WithEvents dialogogen As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents calcular As System.Windows.Forms.Button
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents opciontabsal As System.Windows.Forms.RadioButton
+    Friend WithEvents opcioncomasal As System.Windows.Forms.RadioButton
+    Friend WithEvents opcionespasal As System.Windows.Forms.RadioButton
+    Friend WithEvents Progres As System.Windows.Forms.ProgressBar
+    Friend WithEvents generar As System.Windows.Forms.Button
+    Friend WithEvents nomalzado As System.Windows.Forms.Label
+    Friend WithEvents eligealzado As System.Windows.Forms.Button
+    Friend WithEvents Checkalzado As System.Windows.Forms.CheckBox
+    Friend WithEvents Checkplanta As System.Windows.Forms.CheckBox
+    Friend WithEvents dialogoorigenalza As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Colum1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colum4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents difZ As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum7 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum8 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum9 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents acimut As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents radio As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents param As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents tipo As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents graficplan As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,55 @@
+Partial Class formentraalzaman
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Datagrid1 As System.Windows.Forms.DataGridView
+    Friend WithEvents Grupo2 As System.Windows.Forms.GroupBox
+    Friend WithEvents cancelar As System.Windows.Forms.Button
+    Friend WithEvents insertar As System.Windows.Forms.Button
+    Friend WithEvents Textkv As System.Windows.Forms.TextBox
+    Friend WithEvents Textcota As System.Windows.Forms.TextBox
+    Friend WithEvents TextLongi As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents dialogoalza As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents dialogoguarda As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Textpsale As System.Windows.Forms.TextBox
+    Friend WithEvents Textlongitud As System.Windows.Forms.TextBox
+    Friend WithEvents oppsale As System.Windows.Forms.RadioButton
+    Friend WithEvents oplongitud As System.Windows.Forms.RadioButton
+    Friend WithEvents opkv As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Colum2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum7 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum8 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum9 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Colum3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Comentario As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ventaalza As System.Windows.Forms.PictureBox
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents zoomventana As System.Windows.Forms.Button
+    Friend WithEvents zoomdespla As System.Windows.Forms.Button
+    Friend WithEvents zoommenos As System.Windows.Forms.Button
+    Friend WithEvents zoomtot As System.Windows.Forms.Button
+    Friend WithEvents zoommas As System.Windows.Forms.Button
+    Friend WithEvents grupo3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents nombrefich As System.Windows.Forms.Label
+    Friend WithEvents grupo5 As System.Windows.Forms.GroupBox
+    Friend WithEvents grupo4 As System.Windows.Forms.GroupBox
+    Friend WithEvents oppkentra As System.Windows.Forms.RadioButton
+    Friend WithEvents oplonentra As System.Windows.Forms.RadioButton
+    Friend WithEvents TextPk As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents VentaFondo As System.Windows.Forms.PictureBox
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolFichero As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents NuevoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GuardarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

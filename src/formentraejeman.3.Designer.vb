@@ -1,0 +1,4 @@
+Partial Class formentraejeman
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,50 @@
+Partial Class Formlistreplan
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents salir As System.Windows.Forms.Button
+    Friend WithEvents aceptar As System.Windows.Forms.Button
+    Friend WithEvents grupsalida As System.Windows.Forms.GroupBox
+    Friend WithEvents nomgen As System.Windows.Forms.Label
+    Friend WithEvents eligegen As System.Windows.Forms.Button
+    Friend WithEvents dialogoorigenplan As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents dialogogen As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents grupconvertir As System.Windows.Forms.GroupBox
+    Friend WithEvents nomseccion As System.Windows.Forms.Label
+    Friend WithEvents nomalzado As System.Windows.Forms.Label
+    Friend WithEvents nomplanta As System.Windows.Forms.Label
+    Friend WithEvents eligeseccion As System.Windows.Forms.Button
+    Friend WithEvents eligealzado As System.Windows.Forms.Button
+    Friend WithEvents eligeplanta As System.Windows.Forms.Button
+    Friend WithEvents Checkseccion As System.Windows.Forms.CheckBox
+    Friend WithEvents Checkalzado As System.Windows.Forms.CheckBox
+    Friend WithEvents Checkplanta As System.Windows.Forms.CheckBox
+    Friend WithEvents formato As System.Windows.Forms.GroupBox
+    Friend WithEvents formatoini As System.Windows.Forms.ComboBox
+    Friend WithEvents gruplistado As System.Windows.Forms.GroupBox
+    Friend WithEvents formatofin As System.Windows.Forms.ComboBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents grupopciones As System.Windows.Forms.GroupBox
+    Friend WithEvents despla As System.Windows.Forms.TextBox
+    Friend WithEvents interpola As System.Windows.Forms.TextBox
+    Friend WithEvents grupseparadorsal As System.Windows.Forms.GroupBox
+    Friend WithEvents opciontabsal As System.Windows.Forms.RadioButton
+    Friend WithEvents opcioncomasal As System.Windows.Forms.RadioButton
+    Friend WithEvents opcionespasal As System.Windows.Forms.RadioButton
+    Friend WithEvents verfichsalida As System.Windows.Forms.Button
+    Friend WithEvents progres2 As System.Windows.Forms.ProgressBar
+    Friend WithEvents numpunto As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Checkdesplazada As System.Windows.Forms.CheckBox
+    Friend WithEvents Checkintervalo As System.Windows.Forms.CheckBox
+    Friend WithEvents Checksingulares As System.Windows.Forms.CheckBox
+    Friend WithEvents multiplo As System.Windows.Forms.CheckBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents PKfin As System.Windows.Forms.TextBox
+    Friend WithEvents PKini As System.Windows.Forms.TextBox
+    Friend WithEvents dialogoorigenalza As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents graficplan As System.Windows.Forms.Button
+End Class
