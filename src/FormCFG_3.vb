@@ -102,8 +102,8 @@ Public Class FormCFG_3
         If formatover = 1 Then
             AAboton = "boto-1"
             AAcarpeta = "carpeta-1"
-            AAcolorlineas = "colorlineas_1"
-            AAtipolineas = "tipolineas_1"
+            AAcolorlineas = "colorlineas-1"
+            AAtipolineas = "tipolineas-1"
         End If
 
         If formatover = 2 Then

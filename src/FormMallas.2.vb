@@ -1,22 +1,6 @@
 Partial Public Class FormMallas
     Inherits System.Windows.Forms.Form
 
-    Dim frase1 As String
-    Dim frase2 As String
-    Dim frase3 As String
-    Dim frase4 As String
-    Dim frase5 As String
-    Dim frase6 As String
-    Dim frase7 As String
-    Dim frase8 As String
-    Dim frase9 As String
-    Dim frase10 As String
-    Dim frase11 As String
-    Dim frase12 As String
-    Dim frase13 As String
-    Dim frase14 As String
-    Dim frase15 As String
-    Dim frase16 As String
 
     Private Sub FormMallas_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Only formatover values 1 and 2 pick image names. Any other value leaves AAboton and

@@ -1,8 +1,6 @@
 Partial Public Class FormgraficCartografia
     Inherits System.Windows.Forms.Form
 
-    Private matcapas() As String
-    Private totcapas As Integer
 
     Private Sub cargar_fondoGoogle()
 

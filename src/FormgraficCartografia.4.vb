@@ -1,7 +1,6 @@
 Partial Public Class FormgraficCartografia
     Inherits System.Windows.Forms.Form
 
-    Dim enseñafondo As Boolean
 
     ''' <summary>
     ''' Reads the display settings, picks the view window from Modul_variables.zoom, draws the

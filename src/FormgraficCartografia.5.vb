@@ -1,10 +1,6 @@
 Partial Public Class FormgraficCartografia
     Inherits System.Windows.Forms.Form
 
-    Dim cyy2mom As Double
-    Dim cxx3mom As Double
-    Dim cyy3mom As Double
-    Dim capturar As Boolean
 
     ''' <summary>
     ''' Fits the xmin..xmax, ymin..ymax extent into the picture box with a 20 px margin on every

@@ -5,9 +5,6 @@ Imports System.Drawing.Imaging
 Partial Public Class Formgraficpunt
     Inherits System.Windows.Forms.Form
 
-    Dim xstr As String
-    Dim pkstr, yendstr, xendstr, pkendstr, longitudstr As String
-    Dim azimutstr, radistr, radioiniciostr, parametrestr, azimutsalidastr, direccionstr As String
 
     ''' <summary>
     ''' Reads one exit spiral from the XML, one line at a time, until the line holding

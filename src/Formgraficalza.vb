@@ -173,11 +173,6 @@ Partial Public Class Formgraficalza
     Dim frase11 As String
     Dim frase12 As String
     Dim frase13 As String
-    Dim frase14 As String
-    Dim frase15 As String
-    Dim frase16 As String
-    Dim frase17 As String
-    Dim frase18 As String
     Dim frase19 As String
     Dim frase20 As String
     Dim frase21 As String

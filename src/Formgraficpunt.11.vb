@@ -8,8 +8,6 @@ Partial Public Class Formgraficpunt
     ''' so values read are joined to whatever the strings already held. Values stay as text and are
     ''' not parsed as numbers.
     ''' </summary>
-    Dim zstr As String
-    Dim zendstr As String
     ''' <summary>
     ''' Reads the alignment start coordinates in the newer layout. Tokens on each line are split on
     ''' runs of spaces and taken in the order Y, X, Z.

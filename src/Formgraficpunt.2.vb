@@ -1,29 +1,6 @@
 Partial Public Class Formgraficpunt
     Inherits System.Windows.Forms.Form
 
-    Private frase1 As String
-    Private frase2 As String
-    Private frase3 As String
-    Private frase4 As String
-    Private frase5 As String
-    Private frase6 As String
-    Private frase7 As String
-    Private frase8 As String
-    Private frase9 As String
-    Private frase10 As String
-    Private frase11 As String
-    Private frase12 As String
-    Private frase13 As String
-    Private frase14 As String
-    Private frase15 As String
-    Private frase16 As String
-    Private frase17 As String
-    Private frase18 As String
-    Private frase19 As String
-    Private frase20 As String
-    Private frase21 As String
-    Private frase22 As String
-    Private frase23 As String
 
     ''' <summary>
     ''' Clears llamarepregrafpunt and closes the numfichmedio file, the same steps salir_Click

@@ -22,7 +22,7 @@ Partial Public Class Formsecctunel
             AAcarpeta = "carpeta-1"
             AAlupamenos = "lupamenos-1"
             AAlupamas = "lupamas-1"
-            AAcentrar = "fletxa_centre_1"
+            AAcentrar = "fletxa_centre-1"
             AAarriba = "fletxa_adalt-1"
             AAabajo = "fletxa_abaix-1"
             AAizquierda = "fletxa_esquerra-1"

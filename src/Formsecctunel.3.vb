@@ -8,8 +8,6 @@ Partial Public Class Formsecctunel
     ' registro grid a corregir
 
     ' ver definicion codigo
-    Dim frase0, frase9, frase11, frase12, frase13, frase14, frase16, _
-    frase17, frase18, frase19, frase20, frase22, AAboton As String
 
     Private Sub renomSec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles renomSec.Click
         Dim cajtexto As Integer

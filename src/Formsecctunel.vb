@@ -43,17 +43,6 @@ Partial Public Class Formsecctunel
     ''' All three start as False, and the counters above start at 0, until code sets them.
     ''' </summary>
     Dim estado, cambios, principal As Boolean
-    Dim frase1 As String
-    Dim frase2 As String
-    Dim frase3 As String
-    Dim frase4 As String
-    Dim frase5 As String
-    Dim frase6 As String
-    Dim frase7 As String
-    Dim frase8 As String
-    Dim frase9 As String
-    Dim frase10, frase11, frase12, frase13, frase14, frase15, frase16, frase17 As String
-    Dim frase18, frase19, frase20, frase21, frase22, frase23 As String
     Dim AAboton As String
     Dim AAcarpeta, AAlupamenos, AAlupamas, AAcentrar, AAarriba, AAabajo, AAderecha, AAizquierda As String
 

@@ -6,7 +6,7 @@ Imports System.Drawing.Drawing2D
 ''' Members of a Module are shared by the whole program and reachable without qualification. Any
 ''' form can read or change them, so each holds whatever the last writer left.
 ''' </summary>
-Module Modul_variables
+Partial Module Modul_variables
 
     'VARIABLES PARA LA PROTECCION
     Public vendorCode As String = "YOUR_HASP_VENDOR_CODE"

@@ -1,5 +1,4 @@
-Module Modul_variables
-    Public palabra As String = ""
+Partial Module Modul_variables
     Public cadpal As String = ""
     Public esdouble As Double = 0
     Public esint As Integer = 0
@@ -7,18 +6,6 @@ Module Modul_variables
     Public puntcomacompleto As String = ""
     Public puntcomadecimal As String = ""
     Public miwait As Integer = 0
-    ''' <summary>
-    ''' Holds the MsgBox result as text, which is later compared with 6 and 7.
-    ''' </summary>
-    Public respuesta As String
-    Public nomantmenu As String = ""
-    ''' <summary>
-    ''' Starting folder of the file dialogs. Each file selection replaces it with solopath.
-    ''' </summary>
-    Public camino As String = "D:\"
-    Public solopath As String = ""
-    Public solonom As String = ""
-    Public accion As Integer = 0
     Public estado As Integer = 0
     Public ctrlconver As String = ""
     Public decidecaso As Integer = 0
@@ -84,21 +71,7 @@ Module Modul_variables
     Public contarrespuesta As Integer = 0
     Public nComil As Integer = 0
 
-    ''' <summary>
-    ''' Inputs of the element being calculated, filled by analizar_Click before each analiza_ call.
-    ''' aztraz is in radians, because analiza_recta passes it straight to Math.Sin and Math.Cos.
-    ''' analiza_clotoide overwrites aztraz, longitraz and pktraz while it runs.
-    ''' </summary>
-    Public pktraz, xtraz, ytraz, aztraz, longitraz, radiotraz, paramtraz, radioanttraz, paramanttraz, radiopostraz, parampostraz As Double
-    ''' <summary>
-    ''' Hold "recta", "arco" or "clotoide". analiza_clotoide matches these exact strings to pick its
-    ''' case.
-    ''' </summary>
-    Public trazoant, trazopos As String
-    ''' <summary>
-    ''' Outputs the analiza_ routines write for the form to show.
-    ''' </summary>
-    Public xsal, ysal, azsal, radiosal, paramsal As Double
+    Public radiosal, paramsal As Double
     Public primer_clot_ini, ult_clot_fin As Integer
     Public vecpk() As Double
     Public vecparam() As Double
@@ -109,3 +82,9 @@ Module Modul_variables
     Public vecy() As Double
     Public pk_lleva, az_lleva As Double
 End Module
+
+''' <summary>
+''' Element type of vars, which nothing fills or reads.
+''' </summary>
+Public Class Variable
+End Class

@@ -218,12 +218,6 @@ Partial Class formentraejeman
     Private secmentoselec As Integer = -1
     Private elemento As New Modul_variables.regisfondo
     Private Npixels As Integer = 20
-    Private capturar As Boolean = False
-    Private cxx2mom As Double
-    Private cyy2mom As Double
-    Private cxx3mom As Double
-    Private cyy3mom As Double
-    Private distanciamedida As Double
     Private enseñafondo As Boolean = False
     Private totcapas As Integer
     Private matcapas(2000) As String

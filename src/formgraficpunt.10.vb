@@ -8,7 +8,6 @@ Partial Public Class Formgraficpunt
     Inherits System.Windows.Forms.Form
 
     'parametres
-    Dim xcenstr, ycenstr As String
     ''' <summary>
     ''' Reads a HorizontalCircle element whose child tags sit at fixed indentation.
     ''' </summary>

@@ -143,25 +143,10 @@ Partial Public Class formgraficsec
     ''' String fields start as Nothing rather than an empty string until assigned, while numeric
     ''' fields start at 0 and Boolean ones at False.
     ''' </summary>
-    Private lineatxt As String
     Private codici As String
     Private codicd As String
-    Private pkstr As String
-    Private cotastr As String
-    Private longitudstr As String
-    Private pkinitramstr As String
-    Private cotainitramstr As String
-    Private pkfintramstr As String
-    Private cotafintramstr As String
-    Private pendientrastr As String
-    Private pendisalstr As String
-    Private kvstr As String
     Private ordenDstr As String
     Private ordenIstr As String
-    Private tipoIstr As String
-    Private tipoDstr As String
-    Private nombreIstr As String
-    Private nombreDstr As String
     'matriz trabajo secciones
     Private matsecD(100, 2) As Double
     ''' <summary>

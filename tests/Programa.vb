@@ -1,0 +1,29 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the program as its main form does: Form1iconos_Load runs, the licence check finds no key
+''' and opens formclave, which is cancelled. The jobs' tests start behind that check.
+''' </summary>
+Friend Module Programa
+    Public Menu As Form1iconos
+
+    Public Sub Arrancar()
+        If Menu IsNot Nothing Then Exit Sub
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If TypeOf f Is formclave Then
+                                       t.Stop()
+                                       DirectCast(f, formclave).cancelar.PerformClick()
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        ' The program's own default instance, the one its forms refer to.
+        Menu = Data_Convert.My.MyProject.Forms.Form1iconos
+        Menu.Show()
+        Application.DoEvents()
+        t.Stop()
+    End Sub
+End Module
