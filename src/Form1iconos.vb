@@ -345,6 +345,9 @@ error1:
         Server = "C"
         Disco = New System.Management.ManagementObject("win32_logicaldisk.deviceid=""" + Server + ":""")
         Num = System.Environment.MachineName.ToString
+        ' Where the runtime has no WMI (Mono throws NotImplementedException) the drive and the board
+        ' give no information, as a drive with no serial does, and the key is still computed.
+        Try
         Disco.Get()
 
         ' A drive with no serial number gets fixed text instead, so the key can still be computed.
@@ -376,6 +379,9 @@ error1:
 
             End Try
         Next
+        Catch ex As NotImplementedException
+            numero_serie_disco = "No Information Avalaible"
+        End Try
 
         cadena1 = ""
         cadena2 = ""

@@ -1,7 +1,7 @@
 Partial Public Class FormCFG
     Inherits System.Windows.Forms.Form
 
-    Private Sub aplicar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub aplicar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles aplicar.Click
         Dim longr, fp As Integer
 
         Dim registre As New regisconfig
@@ -290,34 +290,41 @@ Partial Public Class FormCFG
     ''' The form is hidden, not closed, so edits left in its controls are still there when it is
     ''' shown again. The shared settings and the file are left untouched.
     ''' </summary>
-    Private Sub cancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelar.Click
         Me.Hide()
     End Sub
 
-    Private Sub colfondo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' Closing the window from its frame runs the Cancel path.
+    ''' </summary>
+    Private Sub FormCFG_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        cancelar.PerformClick()
+    End Sub
+
+    Private Sub colfondo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colfondop.Click
         ' The dialog opens on the swatch's current colour. Cancelling leaves the swatch as it was,
         ' and only OK replaces it.
         ColorDialog1.Color = colfondop.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colfondop.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub coleje_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub coleje_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colejep.Click
         ColorDialog1.Color = colejep.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colejep.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub coltramo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub coltramo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles coltramop.Click
         ColorDialog1.Color = coltramop.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then coltramop.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub colrejilla_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colrejilla_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colrejillap.Click
         ColorDialog1.Color = colrejillap.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colrejillap.BackColor = ColorDialog1.Color
 
     End Sub
 
-    Private Sub coltextpkp_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub coltextpkp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles coltextpkp.Click
         ColorDialog1.Color = coltextpkp.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then coltextpkp.BackColor = ColorDialog1.Color
     End Sub
@@ -326,46 +333,46 @@ Partial Public Class FormCFG
     ''' This only resets the swatch colours on the form. Nothing reaches the file or the shared
     ''' settings until aplicar_Click runs.
     ''' </summary>
-    Private Sub restablecer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub restablecer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles restablecerp.Click
         colfondop.BackColor = Color.Black
         colejep.BackColor = Color.Lime
         coltramop.BackColor = Color.Magenta
         colrejillap.BackColor = Color.Gray
         coltextpkp.BackColor = Color.White
     End Sub
-    Private Sub colfondos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub colfondos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles colfondos.Click
         ColorDialog1.Color = colfondos.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colfondos.BackColor = ColorDialog1.Color
     End Sub
-    Private Sub colsuperficie_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub colsuperficie_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles colsuperficie.Click
         ColorDialog1.Color = colsuperficie.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colsuperficie.BackColor = ColorDialog1.Color
     End Sub
-    Private Sub colsuperficieselec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub colsuperficieselec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles colsuperficieselec.Click
         ColorDialog1.Color = colsuperficieselec.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colsuperficieselec.BackColor = ColorDialog1.Color
     End Sub
-    Private Sub colrasantes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub colrasantes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles colrasantes.Click
         ColorDialog1.Color = colrasantes.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colrasantes.BackColor = ColorDialog1.Color
     End Sub
-    Private Sub colejes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub colejes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles colejes.Click
         ColorDialog1.Color = colejes.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colejes.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub coltramos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub coltramos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles coltramos.Click
         ColorDialog1.Color = coltramos.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then coltramos.BackColor = ColorDialog1.Color
     End Sub
-    Private Sub colrejillas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub colrejillas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles colrejillas.Click
         ColorDialog1.Color = colrejillas.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colrejillas.BackColor = ColorDialog1.Color
     End Sub
     ''' <summary>
     ''' Like the profile reset, this changes only the swatches, and they are saved on apply.
     ''' </summary>
-    Private Sub restablecers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub restablecers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles restablecers.Click
         colfondos.BackColor = Color.Black
         colsuperficie.BackColor = Color.Yellow
         colsuperficieselec.BackColor = Color.Lime
@@ -375,32 +382,32 @@ Partial Public Class FormCFG
         colrejillas.BackColor = Color.Gray
     End Sub
 
-    Private Sub colfondoa_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colfondoa_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colfondoa.Click
         ColorDialog1.Color = colfondoa.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colfondoa.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub colpendientea_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colpendientea_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colpendientea.Click
         ColorDialog1.Color = colpendientea.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colpendientea.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub colrasantea_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colrasantea_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colrasantea.Click
         ColorDialog1.Color = colrasantea.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colrasantea.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub colverticea_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colverticea_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colverticea.Click
         ColorDialog1.Color = colverticea.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colverticea.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub colrejillaa_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colrejillaa_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colrejillaa.Click
         ColorDialog1.Color = colrejillaa.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colrejillaa.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub colLongia_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colLongia_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colLongia.Click
         ColorDialog1.Color = colLongia.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colLongia.BackColor = ColorDialog1.Color
     End Sub
@@ -409,7 +416,7 @@ Partial Public Class FormCFG
     ''' <summary>
     ''' The DarkOrange default here is the swatch saved in cd4 of record 14.
     ''' </summary>
-    Private Sub restablecera_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub restablecera_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles restablecera.Click
         colfondoa.BackColor = Color.Black
         colpendientea.BackColor = Color.Lime
         colrasantea.BackColor = Color.Red
@@ -418,41 +425,41 @@ Partial Public Class FormCFG
         colLongia.BackColor = Color.DarkOrange
     End Sub
 
-    Private Sub colfondopun_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colfondopun_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colfondopun.Click
         ColorDialog1.Color = colfondopun.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colfondopun.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub coltexNP_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub coltexNP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles coltexNP.Click
         ColorDialog1.Color = coltexNP.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then coltexNP.BackColor = ColorDialog1.Color
     End Sub
 
-    Private Sub coltexcota_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub coltexcota_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles coltexcota.Click
         ColorDialog1.Color = coltexcota.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then coltexcota.BackColor = ColorDialog1.Color
 
     End Sub
 
-    Private Sub coltexcodic_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub coltexcodic_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles coltexcodic.Click
         ColorDialog1.Color = coltexcodic.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then coltexcodic.BackColor = ColorDialog1.Color
 
     End Sub
 
-    Private Sub colpunt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colpunt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colpunt.Click
         ColorDialog1.Color = colpunt.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colpunt.BackColor = ColorDialog1.Color
 
     End Sub
 
-    Private Sub coliconopun_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub coliconopun_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles coliconopun.Click
         ColorDialog1.Color = coliconopun.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then coliconopun.BackColor = ColorDialog1.Color
 
     End Sub
 
-    Private Sub colrejillapun_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub colrejillapun_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colrejillapun.Click
         ColorDialog1.Color = colrejillapun.BackColor
         If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then colrejillapun.BackColor = ColorDialog1.Color
 
@@ -461,7 +468,7 @@ Partial Public Class FormCFG
     ''' <summary>
     ''' The point-view defaults are saved on apply, in records 16 and 17.
     ''' </summary>
-    Private Sub restablecerpun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub restablecerpun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles restablecerpun.Click
         colfondopun.BackColor = Color.Black
         coltexNP.BackColor = Color.Lime
         coltexcota.BackColor = Color.Red
@@ -475,7 +482,7 @@ Partial Public Class FormCFG
     ''' Checkpkp3 can only be set while Checkpkp2 is checked. Unchecking Checkpkp2 also clears
     ''' Checkpkp3, so dibupkp3 is never saved as 1 without dibupkp2.
     ''' </summary>
-    Private Sub Checkpkp2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Checkpkp2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Checkpkp2.CheckedChanged
         If Checkpkp2.Checked = True Then Checkpkp3.Enabled = True
         If Checkpkp2.Checked = False Then
             Checkpkp3.Enabled = False
@@ -484,56 +491,56 @@ Partial Public Class FormCFG
 
     End Sub
 
-    Private Sub aplicar_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub aplicar_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles aplicar.MouseLeave
         ' The resting image is looked up by the name in aaboton. If no resource has that name,
         ' GetObject returns Nothing and the button has no background image.
         aplicar.BackgroundImage = My.Resources.ResourceManager.GetObject(aaboton)
         aplicar.ForeColor = Color.White
     End Sub
 
-    Private Sub aplicar_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub aplicar_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles aplicar.MouseMove
         ' On hover, boto_2 and DarkRed are shown. The matching MouseLeave handler restores the
         ' resting image and white text.
         aplicar.BackgroundImage = My.Resources.boto_2
         aplicar.ForeColor = Color.DarkRed
     End Sub
 
-    Private Sub cancelar_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cancelar_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelar.MouseLeave
         cancelar.BackgroundImage = My.Resources.ResourceManager.GetObject(aaboton)
         cancelar.ForeColor = Color.White
     End Sub
 
-    Private Sub cancelar_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub cancelar_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cancelar.MouseMove
         cancelar.BackgroundImage = My.Resources.boto_2
         cancelar.ForeColor = Color.DarkRed
     End Sub
 
-    Private Sub restablecerp_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub restablecerp_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles restablecerp.MouseLeave
         restablecerp.BackgroundImage = My.Resources.ResourceManager.GetObject(aaboton)
         restablecerp.ForeColor = Color.White
     End Sub
 
-    Private Sub restablecerp_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub restablecerp_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles restablecerp.MouseMove
         restablecerp.BackgroundImage = My.Resources.boto_2
         restablecerp.ForeColor = Color.DarkRed
     End Sub
 
-    Private Sub restablecera_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub restablecera_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles restablecera.MouseLeave
         restablecera.BackgroundImage = My.Resources.ResourceManager.GetObject(aaboton)
         restablecera.ForeColor = Color.White
     End Sub
 
-    Private Sub restablecera_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub restablecera_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles restablecera.MouseMove
         restablecera.BackgroundImage = My.Resources.boto_2
         restablecera.ForeColor = Color.DarkRed
     End Sub
 
-    Private Sub restablecers_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub restablecers_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles restablecers.MouseLeave
         restablecers.BackgroundImage = My.Resources.ResourceManager.GetObject(aaboton)
         restablecers.ForeColor = Color.White
     End Sub
 
-    Private Sub restablecers_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub restablecers_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles restablecers.MouseMove
         restablecers.BackgroundImage = My.Resources.boto_2
         restablecers.ForeColor = Color.DarkRed
     End Sub
@@ -542,51 +549,51 @@ Partial Public Class FormCFG
     ''' Label hover feedback changes only the text colour: orange while the pointer is over it,
     ''' white on leave.
     ''' </summary>
-    Private Sub intervalop_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub intervalop_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles intervalop.MouseLeave
         intervalop.ForeColor = Color.White
     End Sub
 
-    Private Sub intervalop_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub intervalop_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intervalop.MouseMove
         intervalop.ForeColor = Color.Orange
     End Sub
 
-    Private Sub nfijop_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub nfijop_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nfijop.MouseLeave
         nfijop.ForeColor = Color.White
     End Sub
 
-    Private Sub nfijop_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub nfijop_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles nfijop.MouseMove
         nfijop.ForeColor = Color.Orange
     End Sub
 
-    Private Sub nfijoa_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub nfijoa_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nfijoa.MouseLeave
         nfijoa.ForeColor = Color.White
     End Sub
 
-    Private Sub nfijoa_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub nfijoa_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles nfijoa.MouseMove
         nfijoa.ForeColor = Color.Orange
     End Sub
 
-    Private Sub intervaloa_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub intervaloa_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles intervaloa.MouseLeave
         intervaloa.ForeColor = Color.White
     End Sub
 
-    Private Sub intervaloa_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub intervaloa_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intervaloa.MouseMove
         intervaloa.ForeColor = Color.Orange
     End Sub
 
-    Private Sub nfijos_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub nfijos_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nfijos.MouseLeave
         nfijos.ForeColor = Color.White
     End Sub
 
-    Private Sub nfijos_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub nfijos_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles nfijos.MouseMove
         nfijos.ForeColor = Color.Orange
     End Sub
 
-    Private Sub intervalos_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub intervalos_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles intervalos.MouseLeave
         intervalos.ForeColor = Color.White
     End Sub
 
-    Private Sub intervalos_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub intervalos_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intervalos.MouseMove
         intervalos.ForeColor = Color.Orange
     End Sub
 
@@ -598,12 +605,12 @@ Partial Public Class FormCFG
     End Sub
 
 
-    Private Sub restablecerpun_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub restablecerpun_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles restablecerpun.MouseLeave
         restablecerpun.BackgroundImage = My.Resources.ResourceManager.GetObject(aaboton)
         restablecerpun.ForeColor = Color.White
     End Sub
 
-    Private Sub restablecerpun_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub restablecerpun_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles restablecerpun.MouseMove
         restablecerpun.BackgroundImage = My.Resources.boto_2
         restablecerpun.ForeColor = Color.DarkRed
     End Sub
@@ -613,7 +620,7 @@ Partial Public Class FormCFG
     ''' only when the value actually changes, so the second handler's assignment stops the round
     ''' trip instead of looping.
     ''' </summary>
-    Private Sub checkgridpun_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub checkgridpun_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles checkgridpun.CheckedChanged
         If checkgridpun.Checked = True Then
             CheckGridp.Checked = True
         Else : CheckGridp.Checked = False
@@ -625,7 +632,7 @@ Partial Public Class FormCFG
     ''' This is the other half of the mirror. Changing either box sets both activagridp and
     ''' activagridpun to the same value on apply.
     ''' </summary>
-    Private Sub CheckGridp_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckGridp_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckGridp.CheckedChanged
         If CheckGridp.Checked = True Then
             checkgridpun.Checked = True
         Else : checkgridpun.Checked = False

@@ -40,7 +40,7 @@ Public Class FormCalGeo_7param
         grupo2.Text = leeretiqueta("Cal_7param", "grupo2")
         grupo3.Text = leeretiqueta("Cal_7param", "grupo3")
         grupo4.Text = leeretiqueta("Cal_7param", "grupo4")
-        Label14.Text = leeretiqueta("Cal_7param", " Label14")
+        Label14.Text = leeretiqueta("Cal_7param", "Label14")
 
         frase0 = leeretiqueta("Cal_7param", "frase0")
         frase1 = leeretiqueta("Cal_7param", "frase1")

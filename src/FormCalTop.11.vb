@@ -99,7 +99,7 @@ Partial Public Class FormCalTop
                     temperaturaJXL = ""
                     presionJXL = ""
                     ' The procesa_ routines receive the open file number shared with this loop.
-                    procesa_UnitsRecord_JXL(nfich0, distanciaJXL, campoUnit2, angulosJXL, campoUnit4, campoUnit5, ordenJXL, temperaturaJXL, presionJXL)
+                    FormDatosCDCI.procesa_UnitsRecord_JXL(nfich0, distanciaJXL, campoUnit2, angulosJXL, campoUnit4, campoUnit5, ordenJXL, temperaturaJXL, presionJXL)
                     unidadAngulos = angulosJXL
                     ' Units other than the values tested leave the previous setting in place.
                     ' unidadPresion is reset to mmHg on every UnitsRecord unless MilliBar is
@@ -119,7 +119,7 @@ Partial Public Class FormCalTop
                     temperat = ""
                     campoAtm = ""
                     Konstante = ""
-                    procesa_AtmosphereRecord_JXL(nfich0, presion, temperat, campoAtm, Konstante)
+                    FormDatosCDCI.procesa_AtmosphereRecord_JXL(nfich0, presion, temperat, campoAtm, Konstante)
                     If unidadPresion = "mmHg" Then
                         ' Pressure is kept in millibar. Dividing an mmHg reading by 0.750064
                         ' converts it, e.g. 760 mmHg / 0.750064 ≈ 1013.25 mBar. If no UnitsRecord

@@ -66,6 +66,16 @@ Partial Public Class FormCalTop
 
 
     End Sub
+    ' Semiejes A y B del elipsoide local de este formulario (como en FormEntra_ReduccionElip).
+    Private Sub rut_busca_valoresAB_elipsoide(ByVal TextElipso As String)
+        For ip As Integer = 1 To totmattablaelipsoides
+            If mattablaelipsoides(ip, 1) = TextElipso Then
+                facElipALocal = Val(mattablaelipsoides(ip, 2))
+                facElipBLocal = Val(mattablaelipsoides(ip, 3))
+                Exit For
+            End If
+        Next
+    End Sub
 #End Region
 
 #Region "Rutina de Transformacion - Volver al punto de origen"

@@ -171,4 +171,52 @@ Partial Public Class FormCalculaGeodesica
         Me.Cursor = Cursors.Default
     End Sub
 
+    ''' <summary>
+    ''' Reads the undulations of the geoid grid chosen in ComboGeoide at rows fila1, fila2 and
+    ''' columns columna1, columna2 (counted from 1), as FormCalTop and formconverpuntos do: NN11 and
+    ''' NN21 from fila1, NN12 and NN22 from fila2. EGM08 comes in files of 216 rows (EGM08_1.asc to
+    ''' EGM08_50.asc, each with a header line). A missing file is reported and sets finalizar.
+    ''' </summary>
+    Private Sub rut_obtener_ondulaciones(ByVal columna1 As Integer, ByVal columna2 As Integer, ByVal fila1 As Integer, ByVal fila2 As Integer,
+                                         ByRef NN11 As Double, ByRef NN21 As Double, ByRef NN12 As Double, ByRef NN22 As Double)
+        Dim archivo_geoide As String = ""
+        Dim banda, fila, idArchivo As Integer
+        Dim campos() As String
+
+        If Trim(ComboGeoide.Text) = "EGM96" Then archivo_geoide = "\Geoides\EGM96.asc"
+        If Trim(ComboGeoide.Text) = "EGM08" Then
+            archivo_geoide = "\Geoides\EGM08_1.asc"
+            If fila1 >= 216 Then
+                banda = Math.Min(fila1 \ 216, 49)
+                archivo_geoide = "\Geoides\EGM08_" & (banda + 1) & ".asc"
+                fila1 = fila1 - (216 * banda - 1)
+                fila2 = fila2 - (216 * banda - 1)
+            End If
+        End If
+
+        If archivo_geoide = "" OrElse Dir(direccionbase & archivo_geoide) = "" Then
+            mensaje(frase38 & "  " & Mid(archivo_geoide, 10) & "  " & frase39, "A", frase0, respuesta)
+            finalizar = True
+            Exit Sub
+        End If
+
+        idArchivo = FreeFile()
+        FileOpen(idArchivo, direccionbase & archivo_geoide, OpenMode.Input)
+        If Trim(ComboGeoide.Text) = "EGM08" Then LineInput(idArchivo)
+        Do Until EOF(idArchivo)
+            fila = fila + 1
+            campos = LineInput(idArchivo).Split(New Char() {" "c, ","c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
+            If fila = fila1 Then
+                NN11 = Val(campos(columna1 - 1))
+                NN21 = Val(campos(columna2 - 1))
+            End If
+            If fila = fila2 Then
+                NN12 = Val(campos(columna1 - 1))
+                NN22 = Val(campos(columna2 - 1))
+                Exit Do
+            End If
+        Loop
+        FileClose(idArchivo)
+    End Sub
+
 End Class

@@ -5,63 +5,63 @@ Partial Public Class FormCalculaGeodesica
     ''' The idle image is restored only while the button is enabled, so a disabled button keeps
     ''' whatever image it already has.
     ''' </summary>
-    Private Sub EditPais_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EditPais_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditPais.MouseLeave
         If EditPais.Enabled = True Then EditPais.BackgroundImage = My.Resources.Resources.ResourceManager.GetObject(AAedit)
     End Sub
 
     ''' <summary>
     ''' The hover image is set on every mouse move, not once on enter.
     ''' </summary>
-    Private Sub EditPais_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub EditPais_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles EditPais.MouseMove
         EditPais.BackgroundImage = My.Resources.Resources.llapis_2
     End Sub
 
-    Private Sub EditPaisArchi_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EditPaisArchi_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditPaisArchi.MouseLeave
         If EditPaisArchi.Enabled = True Then EditPaisArchi.BackgroundImage = My.Resources.Resources.ResourceManager.GetObject(AAedit)
     End Sub
 
-    Private Sub EditPaisArchi_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub EditPaisArchi_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles EditPaisArchi.MouseMove
         EditPaisArchi.BackgroundImage = My.Resources.Resources.llapis_2
     End Sub
 
-    Private Sub EditProyec_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EditProyec_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditProyec.MouseLeave
         If EditProyec.Enabled = True Then EditProyec.BackgroundImage = My.Resources.Resources.ResourceManager.GetObject(AAedit)
     End Sub
 
-    Private Sub EditProyec_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub EditProyec_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles EditProyec.MouseMove
         EditProyec.BackgroundImage = My.Resources.Resources.llapis_2
     End Sub
 
-    Private Sub EditProyecArchi_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EditProyecArchi_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditProyecArchi.MouseLeave
         If EditProyecArchi.Enabled = True Then EditProyecArchi.BackgroundImage = My.Resources.Resources.ResourceManager.GetObject(AAedit)
     End Sub
 
-    Private Sub EditProyecArchi_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub EditProyecArchi_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles EditProyecArchi.MouseMove
         EditProyecArchi.BackgroundImage = My.Resources.Resources.llapis_2
     End Sub
 
-    Private Sub calcula_Iz_De_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub calcula_Iz_De_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles calcula_Iz_De.MouseLeave
         calcula_Iz_De.BackgroundImage = My.Resources.Resources.ResourceManager.GetObject(AAderecha)
     End Sub
 
-    Private Sub calcula_Iz_De_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub calcula_Iz_De_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles calcula_Iz_De.MouseMove
         calcula_Iz_De.BackgroundImage = My.Resources.Resources.fletxa_dreta_2
     End Sub
 
-    Private Sub calcula_De_Iz_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub calcula_De_Iz_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles calcula_De_Iz.MouseLeave
         calcula_De_Iz.BackgroundImage = My.Resources.Resources.ResourceManager.GetObject(AAizquierda)
     End Sub
 
-    Private Sub calcula_De_Iz_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub calcula_De_Iz_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles calcula_De_Iz.MouseMove
         calcula_De_Iz.BackgroundImage = My.Resources.Resources.fletxa_esquerra_2
     End Sub
 
-    Private Sub salir_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub salir_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles salir.MouseLeave
         salir.BackgroundImage = My.Resources.Resources.ResourceManager.GetObject(AAboton)
         salir.ForeColor = Color.White
     End Sub
 
-    Private Sub salir_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub salir_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles salir.MouseMove
         salir.BackgroundImage = My.Resources.Resources.boto_2
         salir.ForeColor = Color.DarkRed
     End Sub
@@ -79,7 +79,7 @@ Partial Public Class FormCalculaGeodesica
         End If
     End Sub
 
-    Private Sub Combogrados1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Combogrados1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combogrados1.TextChanged
         Dim seguir As Boolean
         Dim vgradosseg As Double
         Dim densidad As String
@@ -139,7 +139,7 @@ Partial Public Class FormCalculaGeodesica
         combogrados1ant = Combogrados1.Text
     End Sub
 
-    Private Sub Combogrados2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Combogrados2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles combogrados2.TextChanged
         Dim seguir As Boolean
         Dim vgradosseg As Double
         Dim densidad As String
@@ -190,25 +190,25 @@ Partial Public Class FormCalculaGeodesica
         combogrados2ant = combogrados2.Text
     End Sub
 
-    Private Sub TextXecef1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextXecef1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextXecef1.KeyPress
         If e.KeyChar = Chr(13) Then
             TextYecef1.Focus()
         End If
     End Sub
 
-    Private Sub TextYecef1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextYecef1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextYecef1.KeyPress
         If e.KeyChar = Chr(13) Then
             TextZecef1.Focus()
         End If
     End Sub
 
-    Private Sub TextXecef2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextXecef2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextXecef2.KeyPress
         If e.KeyChar = Chr(13) Then
             TextYecef2.Focus()
         End If
     End Sub
 
-    Private Sub TextYecef2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextYecef2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextYecef2.KeyPress
         If e.KeyChar = Chr(13) Then
             TextZecef2.Focus()
         End If

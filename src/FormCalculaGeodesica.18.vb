@@ -443,7 +443,7 @@ Partial Public Class FormCalculaGeodesica
     ''' Enter moves focus through the visible boxes: degrees, then minutes and seconds as the format
     ''' shows them, then the hemisphere combo. Other keys pass through untouched.
     ''' </summary>
-    Private Sub textgradolon1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub textgradolon1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles textgradolon1.KeyPress
         If Combogrados1.Text = frase1 And e.KeyChar = Chr(13) Then : textminlon1.Focus() : End If
         If Combogrados1.Text = frase2 And e.KeyChar = Chr(13) Then : textminlon1.Focus() : End If
         If Combogrados1.Text = frase3 And e.KeyChar = Chr(13) Then : comboLon1.Focus() : End If
@@ -452,7 +452,7 @@ Partial Public Class FormCalculaGeodesica
     ''' <summary>
     ''' In frase3 this box is hidden, so no branch applies here.
     ''' </summary>
-    Private Sub textminlon1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub textminlon1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles textminlon1.KeyPress
         If Combogrados1.Text = frase1 Then
             If e.KeyChar = Chr(13) Then : textseglon1.Focus() : End If
         End If
@@ -461,20 +461,20 @@ Partial Public Class FormCalculaGeodesica
         End If
     End Sub
 
-    Private Sub textseglon1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub textseglon1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles textseglon1.KeyPress
         If e.KeyChar = Chr(13) Then : comboLon1.Focus() : End If
     End Sub
-    Private Sub comboLon1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub comboLon1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles comboLon1.KeyPress
         ' After the longitude hemisphere, Enter moves on to the latitude degrees.
         If e.KeyChar = Chr(13) Then : textgradolat1.Focus() : End If
     End Sub
-    Private Sub textgradolat1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub textgradolat1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles textgradolat1.KeyPress
         If Combogrados1.Text = frase1 And e.KeyChar = Chr(13) Then : textminlat1.Focus() : End If
         If Combogrados1.Text = frase2 And e.KeyChar = Chr(13) Then : textminlat1.Focus() : End If
         If Combogrados1.Text = frase3 And e.KeyChar = Chr(13) Then : comboLat1.Focus() : End If
     End Sub
 
-    Private Sub textminlat1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub textminlat1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles textminlat1.KeyPress
         If Combogrados1.Text = frase1 Then
             If e.KeyChar = Chr(13) Then : TextSeglat1.Focus() : End If
         End If
@@ -482,10 +482,10 @@ Partial Public Class FormCalculaGeodesica
             If e.KeyChar = Chr(13) Then : comboLat1.Focus() : End If
         End If
     End Sub
-    Private Sub TextSeglat1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextSeglat1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextSeglat1.KeyPress
         If e.KeyChar = Chr(13) Then : comboLat1.Focus() : End If
     End Sub
-    Private Sub comboLat1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub comboLat1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles comboLat1.KeyPress
         ' The latitude hemisphere leads on to TextHelip1.
         If e.KeyChar = Chr(13) Then : TextHelip1.Focus() : End If
     End Sub

@@ -333,7 +333,7 @@ Partial Public Class FormCalculaGeodesica
         End If
     End Sub
 
-    Private Sub textminlon2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub textminlon2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textminlon2.GotFocus
 
     End Sub
 

@@ -9,11 +9,11 @@ Partial Public Class FormCalculaGeodesica
     ''' Val reads only "." as the decimal point and stops at the first other character. So "12.5m"
     ''' shows "12.500", and blank or non-numeric text shows "0.000".
     ''' </summary>
-    Private Sub textZZ1p_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub textZZ1p_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textZZ1p.LostFocus
         palabra = Trim(textZZ1p.Text)
         textZZ1p.Text = Format(Val(palabra), "0.000")
     End Sub
-    Private Sub textZZ2p_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub textZZ2p_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textZZ2p.LostFocus
         palabra = Trim(textZZ2p.Text)
         textZZ2p.Text = Format(Val(palabra), "0.000")
     End Sub
@@ -58,7 +58,7 @@ Partial Public Class FormCalculaGeodesica
         matzonaUSO(19) = "W"
         matzonaUSO(20) = "X"
     End Sub
-    Private Sub ComboGeoide_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboGeoide_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboGeoide.TextChanged
         Call Cambios()
     End Sub
     ''' <summary>
@@ -66,7 +66,7 @@ Partial Public Class FormCalculaGeodesica
     ''' checked. The partner handler fires back once and stops there, because assigning an unchanged
     ''' Checked value raises no event. The other seven handlers follow the same pattern.
     ''' </summary>
-    Private Sub opH1g_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub opH1g_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles opH1g.CheckedChanged
         If opH1g.Checked = True Then
             opH1p.Checked = True
             TextHelip1.ReadOnly = False
@@ -82,7 +82,7 @@ Partial Public Class FormCalculaGeodesica
             textZ1p.BackColor = Color.LightGray
         End If
     End Sub
-    Private Sub opH1p_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub opH1p_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles opH1p.CheckedChanged
         If opH1p.Checked = True Then
             opH1g.Checked = True
             TextHelip1.ReadOnly = False
@@ -98,7 +98,7 @@ Partial Public Class FormCalculaGeodesica
             textZ1p.BackColor = Color.LightGray
         End If
     End Sub
-    Private Sub opZ1g_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub opZ1g_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles opZ1g.CheckedChanged
         If opZ1g.Checked = True Then
             opZ1p.Checked = True
             textZelip1.ReadOnly = False
@@ -114,7 +114,7 @@ Partial Public Class FormCalculaGeodesica
             textZZ1p.BackColor = Color.LightGray
         End If
     End Sub
-    Private Sub opZ1p_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub opZ1p_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles opZ1p.CheckedChanged
         If opZ1p.Checked = True Then
             opZ1g.Checked = True
             textZelip1.ReadOnly = False
@@ -130,7 +130,7 @@ Partial Public Class FormCalculaGeodesica
             textZZ1p.BackColor = Color.LightGray
         End If
     End Sub
-    Private Sub opH2g_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub opH2g_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles opH2g.CheckedChanged
         If opH2g.Checked = True Then
             opH2p.Checked = True
             textHelip2.ReadOnly = False
@@ -147,7 +147,7 @@ Partial Public Class FormCalculaGeodesica
         End If
 
     End Sub
-    Private Sub opH2p_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub opH2p_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles opH2p.CheckedChanged
         If opH2p.Checked = True Then
             opH2g.Checked = True
             textHelip2.ReadOnly = False
@@ -163,7 +163,7 @@ Partial Public Class FormCalculaGeodesica
             textZ2p.BackColor = Color.LightGray
         End If
     End Sub
-    Private Sub opZ2g_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub opZ2g_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles opZ2g.CheckedChanged
         If opZ2g.Checked = True Then
             opZ2p.Checked = True
             textZelip2.ReadOnly = False
@@ -179,7 +179,7 @@ Partial Public Class FormCalculaGeodesica
             textZZ2p.BackColor = Color.LightGray
         End If
     End Sub
-    Private Sub opZ2p_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub opZ2p_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles opZ2p.CheckedChanged
         If opZ2p.Checked = True Then
             opZ2g.Checked = True
             textZelip2.ReadOnly = False
@@ -242,10 +242,10 @@ Partial Public Class FormCalculaGeodesica
         Next iot
         texto = aux
     End Sub
-    Private Sub EditPais_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EditPais_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditPais.Click
         Call Creacion_de_Pais()
     End Sub
-    Private Sub EditProyec_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EditProyec_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditProyec.Click
         Call Editor_de_Proyeccion()
     End Sub
     Private Sub comprobacion_gradoLon1(ByRef ssaccion As String)
@@ -495,14 +495,14 @@ Partial Public Class FormCalculaGeodesica
             Next iot
         End If
     End Sub
-    Private Sub EditPaisArchi_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EditPaisArchi_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditPaisArchi.Click
         Call Creacion_de_Pais()
     End Sub
-    Private Sub EditProyecArchi_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EditProyecArchi_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditProyecArchi.Click
         Call Editor_de_Proyeccion()
     End Sub
 
-    Private Sub eligeentra_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub eligeentra_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles eligeentra.Click
         ' Check7Param sends the chosen file to the Ori set of fields instead of the main input
         ' set, so the two selections are kept apart.
         If Check7Param.Checked = False Then

@@ -7,7 +7,7 @@ Partial Public Class FormCalculaGeodesica
     ''' dialog, and tipodatosal, tipalin and vcadena3 carry the answers back, so they are set before
     ''' ShowDialog and copied right after it. Cancel keeps the earlier settings.
     ''' </summary>
-    Private Sub eligesal_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub eligesal_Click(sender As System.Object, e As System.EventArgs) Handles eligesal.Click
         If Check7Param.Checked = False Then
             'Elegimos archivo de salida
             dialogosal.Reset()
@@ -62,12 +62,12 @@ Partial Public Class FormCalculaGeodesica
         End If
     End Sub
 
-    Private Sub ComboPaisArchi_SelectedValueChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub ComboPaisArchi_SelectedValueChanged(sender As System.Object, e As System.EventArgs) Handles ComboPaisArchi.SelectedValueChanged
         ' An entry starting with "----" cannot stay selected; the choice falls back to index 0.
         If Mid(Trim(ComboPaisArchi.Text), 1, 4) = "----" Then ComboPaisArchi.SelectedIndex = 0
     End Sub
 
-    Private Sub checkDatumArchi_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub checkDatumArchi_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles checkDatumArchi.CheckedChanged
         If TabControl1.SelectedIndex = 1 Then
             If checkDatumArchi.Checked = True Then
                 CheckDatum.Checked = True
@@ -97,20 +97,20 @@ Partial Public Class FormCalculaGeodesica
 
     End Sub
 
-    Private Sub ComboPaisArchi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub ComboPaisArchi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboPaisArchi.SelectedIndexChanged
         If TabControl1.SelectedIndex = 1 Then ComboPais.SelectedIndex = ComboPaisArchi.SelectedIndex
     End Sub
-    Private Sub ComboDatumArchi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub ComboDatumArchi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboDatumArchi.SelectedIndexChanged
         If TabControl1.SelectedIndex = 1 Then ComboDatum.SelectedIndex = ComboDatumArchi.SelectedIndex
     End Sub
-    Private Sub ComboGeoideArchi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub ComboGeoideArchi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboGeoideArchi.SelectedIndexChanged
         If TabControl1.SelectedIndex = 1 Then ComboGeoide.SelectedIndex = ComboGeoideArchi.SelectedIndex
     End Sub
     ''' <summary>
     ''' In Local mode the sides cross, so combo1Archi drives Combo2. Mirroring only happens on tab
     ''' index 1, and with the datum on only when the mode text is exactly "Global" or "Local".
     ''' </summary>
-    Private Sub combo1Archi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub combo1Archi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles combo1Archi.SelectedIndexChanged
         If TabControl1.SelectedIndex = 1 And checkDatumArchi.Checked = True And comboModoArchi.Text = "Global" Then Combo1.SelectedIndex = combo1Archi.SelectedIndex
         If TabControl1.SelectedIndex = 1 And checkDatumArchi.Checked = True And comboModoArchi.Text = "Local" Then Combo2.SelectedIndex = combo1Archi.SelectedIndex
         If TabControl1.SelectedIndex = 1 And checkDatumArchi.Checked = False Then Combo1.SelectedIndex = combo1Archi.SelectedIndex
@@ -121,14 +121,14 @@ Partial Public Class FormCalculaGeodesica
     ''' <summary>
     ''' In Local mode combo2Archi drives Combo1, the mirror of combo1Archi_SelectedIndexChanged.
     ''' </summary>
-    Private Sub combo2Archi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub combo2Archi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles combo2Archi.SelectedIndexChanged
         If TabControl1.SelectedIndex = 1 And checkDatumArchi.Checked = True And comboModoArchi.Text = "Global" Then Combo2.SelectedIndex = combo2Archi.SelectedIndex
         If TabControl1.SelectedIndex = 1 And checkDatumArchi.Checked = True And comboModoArchi.Text = "Local" Then Combo1.SelectedIndex = combo2Archi.SelectedIndex
         If TabControl1.SelectedIndex = 1 And checkDatumArchi.Checked = False Then Combo2.SelectedIndex = combo2Archi.SelectedIndex
         nomfichsale.Text = ""
         cambios_7Param()
     End Sub
-    Private Sub comboModoArchi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub comboModoArchi_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles comboModoArchi.SelectedIndexChanged
         If TabControl1.SelectedIndex = 1 Then
             If comboModoArchi.Text = "Global" Then
                 If combo1Archi.Text = frase20 Then Combo1.Text = frase20

@@ -8,7 +8,7 @@ Partial Public Class FormCalculaGeodesica
     ''' through "de_iz". With it unticked, input and output both stay in the local system. Only
     ''' one mode reads the file in a run.
     ''' </summary>
-    Private Sub FFgenerar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FFgenerar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FFgenerar.Click
         Dim paramDirecto1, paramInverso1, paramDirecto2, paramInverso2, paramDirecto3, paramInverso3, parProy9, parProy8, parProy7, latGradG, latGradL, lonGradG, lonGradL, altG, altL, hEntrada, escalaUTM, escalaLocal, parProy1, parProy2, parProy3, latSalida, latDecimal, _
         parProy4, parProy5, parProy6, lonSalida, lonDecimal, latMinG, latMinL, lonMinG, lonMinL, parProy10, parProy11, parProy12, parProy13, parProy14, parProy15, paramDirecto4, paramInverso4, paramDirecto5, paramInverso5, paramDirecto6, paramInverso6, paramDirecto7, paramInverso7, latSegG, latSegL, lonSegG, lonSegL As Double
         Dim convGradUTM, convGradLocal, convMinUTM, convMinLocal, convSegUTM, convSegLocal, xUTM, xLocal, xEcefG, xEcefL, xEntrada, yUTM, yLocal, yEcefG, yEcefL, yEntrada, hUTM, zEcefG, zEcefL, zOrtoG, zOrtoL, zUTM As Double

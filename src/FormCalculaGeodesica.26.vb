@@ -3,33 +3,33 @@ Partial Public Class FormCalculaGeodesica
 
 #Region "opciones controles"
 
-    Private Sub FFgenerar_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FFgenerar_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles FFgenerar.MouseLeave
         ' AAboton holds the resource name of the normal image that is put back when the pointer
         ' leaves.
         FFgenerar.BackgroundImage = My.Resources.ResourceManager.GetObject(AAboton)
         FFgenerar.ForeColor = Drawing.Color.White
     End Sub
-    Private Sub FFgenerar_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FFgenerar_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FFgenerar.MouseMove
         FFgenerar.BackgroundImage = My.Resources.boto_2
         FFgenerar.ForeColor = Drawing.Color.DarkRed
     End Sub
 
-    Private Sub eligeentra_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub eligeentra_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles eligeentra.MouseLeave
         eligeentra.BackgroundImage = My.Resources.ResourceManager.GetObject(AAcarpeta)
     End Sub
-    Private Sub eligeentra_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub eligeentra_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles eligeentra.MouseMove
         eligeentra.BackgroundImage = My.Resources.carpeta_2
     End Sub
-    Private Sub eligesal_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub eligesal_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles eligesal.MouseLeave
         eligesal.BackgroundImage = My.Resources.ResourceManager.GetObject(AAcarpeta)
     End Sub
-    Private Sub eligesal_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub eligesal_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles eligesal.MouseMove
         eligesal.BackgroundImage = My.Resources.carpeta_2
     End Sub
 
 #End Region
 
-    Private Sub ComboElipso1Archi_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboElipso1Archi_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboElipso1Archi.SelectedValueChanged
 
         ' The selection is copied only while tab 1 is active, so changes made on other tabs are
         ' not mirrored.
@@ -38,7 +38,7 @@ Partial Public Class FormCalculaGeodesica
         End If
 
     End Sub
-    Private Sub ComboElipso2Archi_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboElipso2Archi_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboElipso2Archi.SelectedValueChanged
 
         If TabControl1.SelectedIndex = 1 Then
             ComboElipso2.Text = ComboElipso2Archi.Text
@@ -49,7 +49,7 @@ Partial Public Class FormCalculaGeodesica
 
 #Region "MENU PRINCIPAL PAÍSES-DATUM"
 
-    Private Sub menuPais_añadir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub menuPais_añadir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuPais_añadir.Click
 
         Dim regEnt As New Modul_variables.regisCalGeo
         vcadena1 = frase27
@@ -63,7 +63,7 @@ Partial Public Class FormCalculaGeodesica
         ' Assumes the new entry was appended and is now the last item in the combo.
         ComboPais.SelectedIndex = ComboPais.Items.Count - 1
     End Sub
-    Private Sub menuPais_copiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub menuPais_copiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuPais_copiar.Click
         Dim regEnt As New Modul_variables.regisCalGeo
         Dim i3 As Integer
         Dim valFichero As Integer
@@ -184,7 +184,7 @@ Partial Public Class FormCalculaGeodesica
         mensaje(frase11 + npai + frase12, "A", "Atención", respuesta)
         ComboPais.SelectedIndex = ComboPais.Items.Count - 1
     End Sub
-    Private Sub menuPais_eliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub menuPais_eliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuPais_eliminar.Click
         Dim idd As Integer
         Dim regEnt As New Modul_variables.regisCalGeo
         idd = ComboPais.SelectedIndex
@@ -303,7 +303,7 @@ Partial Public Class FormCalculaGeodesica
     End Sub
 
 
-    Private Sub Check7Param_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Check7Param_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check7Param.CheckedChanged
 
         ' Any chosen file names are cleared on every toggle.
         nomfichentra.Text = ""

@@ -6,7 +6,7 @@ Partial Public Class FormCalculaGeodesica
     ''' names agree. It can write a reordered copy of the destination, then runs the seven-parameter
     ''' calculation in both directions and shows the results.
     ''' </summary>
-    Private Sub Calcular_7param_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Calcular_7param_Click(sender As System.Object, e As System.EventArgs) Handles Calcular_7param.Click
 
         Dim i, j As Integer
         Dim f As Integer

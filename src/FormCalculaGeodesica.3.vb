@@ -73,7 +73,7 @@ Partial Public Class FormCalculaGeodesica
         grupGeodesicas2.Text = leeretiqueta("Cal_geodesica", "grupGeodesicas2")
         grupGeocentricas1.Text = leeretiqueta("Cal_geodesica", "grupGeocentricas1")
         CheckDatum.Text = leeretiqueta("Cal_geodesica", "CheckDatum")
-        Label2.Text = leeretiqueta("Cal_geodesica", " Label2")
+        Label2.Text = leeretiqueta("Cal_geodesica", "Label2")
         Label3.Text = leeretiqueta("Cal_geodesica", "Label3")
         LabelDatum.Text = leeretiqueta("Cal_geodesica", "LabelDatum")
         Label5.Text = leeretiqueta("Cal_geodesica", "Label5")
@@ -124,7 +124,7 @@ Partial Public Class FormCalculaGeodesica
 
 
         menuPais_añadir.Text = leeretiqueta("Cal_geodesica", "menuPais_añadir")
-        menuPais_copiar.Text = leeretiqueta("Cal_geodesica", " menuPais_copiar")
+        menuPais_copiar.Text = leeretiqueta("Cal_geodesica", "menuPais_copiar")
         menuPais_eliminar.Text = leeretiqueta("Cal_geodesica", "menuPais_eliminar")
 
         frase0 = leeretiqueta("Cal_geodesica", "frase0")
@@ -182,7 +182,7 @@ Partial Public Class FormCalculaGeodesica
 
         cargar_tabla()
 
-        cargar_tabla_elipsoides()
+        FormEditCalGeo.cargar_tabla_elipsoides()
 
         ElipsoPais = ""
 
@@ -394,7 +394,7 @@ Partial Public Class FormCalculaGeodesica
 
     End Sub
 
-    Private Sub salir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub salir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles salir.Click
         Dim c9 As Integer
         Dim z1 As Integer
         Dim z3 As Integer
@@ -462,7 +462,7 @@ Partial Public Class FormCalculaGeodesica
         salir.PerformClick()
     End Sub
 
-    Private Sub TabControl1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabControl1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.Click
         ' With tipomenu 1 the second tab is refused: a message is shown and the first tab is
         ' selected again.
         If (TabControl1.SelectedIndex = 1) And (tipomenu = 1) Then
@@ -472,7 +472,7 @@ Partial Public Class FormCalculaGeodesica
 
     End Sub
 
-    Private Sub CheckDatum_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckDatum_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckDatum.CheckedChanged
         Dim dato As String
         Dim proyec As String
 

@@ -414,14 +414,14 @@ NEXT1:
 
     End Sub
 
-    Private Sub Calcular_7param_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Calcular_7param_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Calcular_7param.MouseLeave
         ' AAboton names the normal button image. ResourceManager.GetObject returns Nothing for an
         ' unknown name, which leaves the button with no image.
         Calcular_7param.BackgroundImage = My.Resources.ResourceManager.GetObject(AAboton)
         Calcular_7param.ForeColor = Color.White
     End Sub
 
-    Private Sub Calcular_7param_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Calcular_7param_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Calcular_7param.MouseMove
         ' MouseMove fires on every movement, so this reassigns the hover image repeatedly while
         ' the pointer stays over the button.
         Calcular_7param.BackgroundImage = My.Resources.boto_2

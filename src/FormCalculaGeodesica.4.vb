@@ -7,7 +7,7 @@ Partial Public Class FormCalculaGeodesica
 
 #Region "Cambios en Combos"
     '************    COMBOS grupo1****************
-    Private Sub Combo1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Combo1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo1.TextChanged
         ' The flag is true only while Cambios runs from this handler, so Cambios can tell that the
         ' change came from Combo1.
         cambiocombo1 = True
@@ -53,7 +53,7 @@ Partial Public Class FormCalculaGeodesica
 
     End Sub
     '************    COMBOS grupo2****************
-    Private Sub Combo2_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Combo2_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo2.SelectedValueChanged
 
         ' The flag is true only while Cambios runs from this handler, so Cambios can tell that the
         ' change came from Combo2.
@@ -94,7 +94,7 @@ Partial Public Class FormCalculaGeodesica
 
     End Sub
 
-    Private Sub ComboPais_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboPais_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboPais.SelectedValueChanged
         ' Entries starting with "----" are separators, so selecting one falls back to the first
         ' entry.
         If Mid(Trim(ComboPais.Text), 1, 4) = "----" Then
@@ -172,7 +172,7 @@ Partial Public Class FormCalculaGeodesica
         Huso1.ForeColor = Color.Black
 
     End Sub
-    Private Sub ComboProyec_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboProyec_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboProyec.SelectedValueChanged
 
         Dim pais As String = Trim(ComboPais.Text)
         Dim proyeccion As String = Trim(ComboProyec.Text)
@@ -181,7 +181,7 @@ Partial Public Class FormCalculaGeodesica
         actualizar_Datum(pais, proyeccion)
     End Sub
 
-    Private Sub ComboDatum_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboDatum_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboDatum.SelectedValueChanged
         Dim pais, proyeccion, Datumnuevo, hemisferio As String
         Dim longref As Double
         pais = Trim(ComboPais.Text)
@@ -301,7 +301,7 @@ Partial Public Class FormCalculaGeodesica
             Next
         End If
     End Sub
-    Private Sub ComboElipso1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboElipso1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboElipso1.SelectedValueChanged
         ' The semi-axes come from columns 2 and 3 of the first row whose name matches. Val reads a
         ' period as the decimal separator in any culture and returns 0 for text that is not a
         ' number. If no row matches, the previous values stay.
@@ -314,7 +314,7 @@ Partial Public Class FormCalculaGeodesica
         Next
     End Sub
 
-    Private Sub ComboElipso2_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboElipso2_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboElipso2.SelectedValueChanged
         ' The same lookup as for the source ellipsoid, but it fills the local semi-axes.
         For k As Integer = 1 To totmattablaelipsoides
             If mattablaelipsoides(k, 1) = ComboElipso2.Text Then

@@ -110,7 +110,7 @@ bu1:                carini = Mid(salida, posicion, 1)
         FileClose(IntFileNum)
         FileClose(IntFileNume)
     End Sub
-    Private Sub calcula_Iz_De_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub calcula_Iz_De_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles calcula_Iz_De.Click
         Dim gradolon2 As Double
 
         If Combo1.Text = frase19 Then
@@ -138,7 +138,7 @@ bu1:                carini = Mid(salida, posicion, 1)
         DireccionConversion = "iz_de"
         Calcular(DireccionConversion)
     End Sub
-    Private Sub calcula_De_Iz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub calcula_De_Iz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles calcula_De_Iz.Click
         Dim gradolon2 As Double
 
         frase19 = "Geodésicas"

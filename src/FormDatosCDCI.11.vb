@@ -96,7 +96,7 @@ Partial Public Class FormDatosCDCI
     ''' Reads from the current file position up to the line holding &lt;/UnitsRecord&gt;, leaving
     ''' the file just past it. Without that line it reads to end of file.
     ''' </summary>
-    Private Sub procesa_UnitsRecord_JXL(ByVal numfichACU As Integer, ByRef Udistanciastr As String, ByRef Ualturastr As String, ByRef Uangulosstr As String, ByRef Uacimutformstr As String, ByRef Ulatlonstr As String, ByRef Uordencoorstr As String, ByRef Utemperaturastr As String, ByRef Upresionstr As String)
+    Friend Shared Sub procesa_UnitsRecord_JXL(ByVal numfichACU As Integer, ByRef Udistanciastr As String, ByRef Ualturastr As String, ByRef Uangulosstr As String, ByRef Uacimutformstr As String, ByRef Ulatlonstr As String, ByRef Uordencoorstr As String, ByRef Utemperaturastr As String, ByRef Upresionstr As String)
         Dim linea As String
         Dim i As Integer
         Do Until EOF(numfichACU)
@@ -196,7 +196,7 @@ siguiente01:
     ''' Same line-by-line scan as procesa_UnitsRecord_JXL, ending at &lt;/AtmosphereRecord&gt;.
     ''' Values are returned as raw text with no numeric conversion.
     ''' </summary>
-    Private Sub procesa_AtmosphereRecord_JXL(ByVal numfichACU As Integer, ByRef Lpresionstr As String, ByRef Ltemperaturastr As String, ByRef Lppmstr As String, ByRef Lkrefraccionstr As String)
+    Friend Shared Sub procesa_AtmosphereRecord_JXL(ByVal numfichACU As Integer, ByRef Lpresionstr As String, ByRef Ltemperaturastr As String, ByRef Lppmstr As String, ByRef Lkrefraccionstr As String)
         Dim linea As String
         Dim i As Integer
         Do Until EOF(numfichACU)

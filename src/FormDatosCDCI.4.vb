@@ -543,7 +543,7 @@ Partial Public Class FormDatosCDCI
 
     End Sub
 
-    Private Sub GridPunt_DoubleClick(sender As Object, e As MouseEventArgs)
+    Private Sub GridPunt_DoubleClick(sender As Object, e As MouseEventArgs) Handles GridPunt.MouseDoubleClick
         'asienta fila y columna del doble click
         Dim fila, columna, cuenta As Integer
         Dim cadena As String

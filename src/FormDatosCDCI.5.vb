@@ -282,7 +282,7 @@ Partial Public Class FormDatosCDCI
     ''' length and pushes every later column right. "a" right-aligns with leading spaces and "d"
     ''' left-aligns with trailing spaces.
     ''' </summary>
-    Private Sub espaciar(ByRef cadena As String, ByVal num As Integer, ByVal tipo As String, ByVal rutpun As String)
+    Private Sub espaciar(ByRef cadena As String, ByVal num As Integer, Optional ByVal tipo As String = "d", Optional ByVal rutpun As String = " ")
 
         If tipo = "a" Then ' ajusta por la derecha 
             Do While Len(cadena) < num ' rellena con espacios por la izda para cuadrar columnas

@@ -62,7 +62,7 @@ Partial Public Class FormEditCalGeo
         LabelHemi1.Text = leeretiqueta("edit_CalGeo", "LabelHemi1")
         Label24.Text = leeretiqueta("edit_CalGeo", "Label24")
         Label20.Text = leeretiqueta("edit_CalGeo", "Label20")
-        Label22.Text = leeretiqueta("edit_CalGeo", " Label22")
+        Label22.Text = leeretiqueta("edit_CalGeo", "Label22")
         Label17.Text = leeretiqueta("edit_CalGeo", "Label17")
         Label18.Text = leeretiqueta("edit_CalGeo", "Label18")
         Label16.Text = leeretiqueta("edit_CalGeo", "Label16")

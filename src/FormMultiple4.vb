@@ -2,7 +2,7 @@ Public Class FormMultiple4
     Dim frase0$, frase1$, frase2$, frase3$, frase4$, frase5$, frase6$, frase7$, frase8$, frase9$, frase10$, frase11$, frase12$, frase13$, matlista$(13), AAboton$
 
     Private Sub FormMultiple4_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim i%, ncd%, nfd%, registro As New regisconfig, balor As Color
+        Dim i%, ncd%, nfd% : Dim registro As New regisconfig, balor As Color
 
         ' formatover picks the button skin used both at load and whenever the pointer leaves a
         ' button.

@@ -44,6 +44,7 @@ Partial Public Class FormProyeccion_puntos
         separador = separaIN
         canti = 0
         totpuntos = 0
+        alistpun.Clear()
         Do Until EOF(numfichentra1)    'Se repetirá hasta el final del fichero.
             canti = canti + 1
             Progres.Value = canti

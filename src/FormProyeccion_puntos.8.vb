@@ -19,6 +19,8 @@ Partial Public Class FormProyeccion_puntos
             Dim recordalza As regismedioplanta
             Dim cota, cota1, cota2 As Double
             Dim p, pkant, aux, r, azantsal, xc, yc As Double
+            Dim ajuste_kp, ajuste_kf, azi As Double
+            Dim pkt As Double
             nombre_eje = ""
             ejes = ""
             pathxml = Trim(nomplantatot)
@@ -108,9 +110,7 @@ lee_unidades:
                 Dim eximplan As Boolean
                 Dim pkstrtot As String
                 Dim pktot, radiotot As Double
-                Dim ajuste_kp, ajuste_kf, azi As Double
                 Dim tipoanterior As Integer
-                Dim pkt As Double
                 pkstrtot = ""
                 Do While Not EOF(vfree)
                     lineatxt = LineInput(vfree) 'lee la siguiente línea

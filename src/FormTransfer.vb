@@ -1030,26 +1030,27 @@ Public Class FormTransfer
         End If
     End Sub
     ''' <summary>
-    ''' Returns the text after the last backslash: "C:\Data\a.txt" gives "a.txt" and "C:\" gives "".
-    ''' With no backslash, carpeta is left unchanged, so callers clear it first.
+    ''' Returns the text after the last backslash (or the system's separator, as in the PC paths
+    ''' the system lists): "C:\Data\a.txt" gives "a.txt" and "C:\" gives "". With no separator,
+    ''' carpeta is left unchanged, so callers clear it first.
     ''' </summary>
     Private Sub extraer_carpeta(ByVal ruta As String, ByRef carpeta As String)
         Dim x As Integer
         For x = Len(ruta) To 1 Step -1
-            If Mid(ruta, x, 1) = "\" Then
+            If Mid(ruta, x, 1) = "\" Or Mid(ruta, x, 1) = IO.Path.DirectorySeparatorChar Then
                 carpeta = Mid(ruta, x + 1, Len(ruta) - x)
                 Exit Sub
             End If
         Next
     End Sub
     ''' <summary>
-    ''' Returns the text up to and including the last backslash. With no backslash, path is left
-    ''' unchanged.
+    ''' Returns the text up to and including the last backslash (or system separator). With none,
+    ''' path is left unchanged.
     ''' </summary>
     Private Sub extraer_path(ByVal ruta As String, ByRef path As String)
         Dim x As Integer
         For x = Len(ruta) To 1 Step -1
-            If Mid(ruta, x, 1) = "\" Then
+            If Mid(ruta, x, 1) = "\" Or Mid(ruta, x, 1) = IO.Path.DirectorySeparatorChar Then
                 path = Mid(ruta, 1, x)
                 Exit Sub
             End If
@@ -1089,11 +1090,12 @@ Public Class FormTransfer
         TreeView2.SelectedNode.Expand()
     End Sub
     ''' <summary>
-    ''' Counts only direct folders and files, hidden ones included. A path containing a dot gives 0.
+    ''' Counts only direct folders and files, hidden ones included. A blank path (no PC path saved
+    ''' yet) or one containing a dot gives 0.
     ''' </summary>
     Private Sub rut_comprobarnumficherocarpetas(ByVal rutaraiz2 As String, ByRef n As Integer)
         n = 0
-        If InStr(rutaraiz2, ".", CompareMethod.Text) = 0 Then
+        If InStr(rutaraiz2, ".", CompareMethod.Text) = 0 And Trim(rutaraiz2) <> "" Then
             For Each sDirectorio As String In My.Computer.FileSystem.GetDirectories(rutaraiz2)
                 n = n + 1
             Next

@@ -58,7 +58,7 @@ Public Class FormactivaEjeRegre
         ' the same bytes.
         largo = Len(registro)
         Dim Afloat As Integer = FreeFile()
-        FileOpen(Afloat, direccionbase & "\dataconvert.cfg", OpenMode.Random, Access:=OpenAccess.ReadWrite, Shared:=OpenShare.Default, RecordLength:=largo)
+        FileOpen(Afloat, direccionbase & "\dataconvert.cfg", OpenMode.Random, Access:=OpenAccess.ReadWrite, Share:=OpenShare.Default, RecordLength:=largo)
         ' Record 50 is read and later written back in place; other records are untouched.
         FileGet(Afloat, registro, 50)
         Dim registroajust As Integer

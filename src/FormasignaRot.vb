@@ -471,6 +471,22 @@ L3:             'lectura de caracteres
         End If
     End Sub
 
+    Private Sub llenar_grid()
+        Dim fila As Integer, col As Integer
+        ' One grid row per matgrid row (0 to 200): pk, rotation and the H and V offsets of rows 0
+        ' to registro, the rest blank.
+        grid1.RowCount = 201
+        For fila = 0 To 200
+            For col = 0 To 3
+                If fila <= registro Then
+                    grid1.Item(col, fila).Value = Format(Val(matgrid(fila, col + 1)), "0.000")
+                Else
+                    grid1.Item(col, fila).Value = ""
+                End If
+            Next col
+        Next fila
+    End Sub
+
     Private Sub actualizar_ListAsign()
         Dim aux, aux1, filenombre As String
         filenombre = carpetaselec.Text + "\*.rot"

@@ -257,6 +257,26 @@ deni:
         End If
     End Sub
 
+    Private Sub llenar_grid()
+        Dim fila As Integer
+        ' One grid row per matgrid row (0 to 200): start and end chainage, template and layer
+        ' string of rows 0 to registro, the rest blank.
+        grid1.RowCount = 201
+        For fila = 0 To 200
+            If fila <= registro Then
+                grid1.Item(0, fila).Value = Format(Val(matgrid(fila, 1)), "0.000")
+                grid1.Item(1, fila).Value = Format(Val(matgrid(fila, 2)), "0.000")
+                grid1.Item(2, fila).Value = matgrid(fila, 3)
+                grid1.Item(3, fila).Value = matgrid(fila, 4)
+            Else
+                grid1.Item(0, fila).Value = ""
+                grid1.Item(1, fila).Value = ""
+                grid1.Item(2, fila).Value = ""
+                grid1.Item(3, fila).Value = ""
+            End If
+        Next fila
+    End Sub
+
     Private Sub actualizar_combo()
         Dim pathname, aux As String
         pathname = Dir(Trim(carpetaselec.Text & "\*.sec"), FileAttribute.Normal)

@@ -244,7 +244,7 @@ Partial Public Class Formdxf_eje_puntproyec
         Panel1.Focus()
     End Sub
 
-    Private Sub Checkpkp2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Checkpkp2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Checkpkp2.CheckedChanged
         Select Case Checkpkp2.Checked
             Case True : Checkpkp3.Enabled = True
             Case False : Checkpkp3.Enabled = False : Checkpkp3.Checked = False

@@ -98,7 +98,7 @@ Partial Public Class Formgraficpunt
                 ' 3-pixel offset. Example: Height 403, e.Y 100, increy 0, escala 2, ymin 50 gives
                 ' (403-100-3)/2+50 = 200.
                 coordenaday = ((ventapunt.Height - e.Y - 3) - increy) / escala + ymin 'niega el valor de la y
-                Application.DoEvents() ' necesaria cuando acciona proceso intensivo porque sino dejaria de dibujar el raton
+                System.Windows.Forms.Application.DoEvents() ' necesaria cuando acciona proceso intensivo porque sino dejaria de dibujar el raton
                 cxx3 = coordenadax
                 cyy3 = coordenaday
                 ' The pan offset is in map units: grab point minus current point. A grab at x 500
@@ -139,7 +139,7 @@ Partial Public Class Formgraficpunt
                 coordenaday = ((ventapunt.Height - e.Y - 3) - increy) / escala + ymin 'niega la y
             End If
             textcoory.Text = "Coor.Y: " & Format(coordenaday, "##0.00")
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         End If
         If accion = 2010 Then
             mipluma = New Pen(Color.Blue, 1)

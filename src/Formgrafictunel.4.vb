@@ -627,7 +627,7 @@ Partial Public Class Formgrafictunel
         numfichmedio = FreeFile()
         ' The record length is taken from regmediosecctu, so every record in intermediate.mtu has
         ' the size of that structure.
-        FileOpen(numfichmedio, direccionbase & "\intermedio.mtu", OpenMode:=OpenMode.Random, Access:=OpenAccess.ReadWrite, RecordLength:=longiregistro1)
+        FileOpen(numfichmedio, direccionbase & "\intermedio.mtu", Mode:=OpenMode.Random, Access:=OpenAccess.ReadWrite, RecordLength:=longiregistro1)
         ' Record 1 holds a header with setupk = 9. Records 2 and 3 are never written here.
         ' totmedio starts at 3, so section data always begins at record 4.
         regmediosecctu.setupk = 9

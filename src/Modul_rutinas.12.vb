@@ -2,7 +2,6 @@ Imports Microsoft.VisualBasic.FileIO.FileSystem
 Imports System.Math
 Imports System.Drawing.Color
 Imports System.Convert
-Imports System.String
 Imports System.Reflection
 
 

@@ -3,7 +3,6 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing.Text
 Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
-Imports System.String
 Imports System.Object
 Imports System.IO.Ports
 Imports System.Drawing.Printing

@@ -129,7 +129,7 @@ Partial Public Class FormEditCalGeo
 
 #Region "Cargar tabla"
 
-    Private Sub cargar_tabla_elipsoides()
+    Friend Shared Sub cargar_tabla_elipsoides()
 
         Dim architxt As Integer
         Dim i As Integer

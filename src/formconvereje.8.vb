@@ -42,6 +42,7 @@ Partial Public Class formconvereje
         Dim medioalzado, numfichmomento, Numfichxml As Integer
         Dim codinisec, codfinsec, codpos, longil, pknumfich, codilocali, codr, limsecord, aa, xx As Integer
         Dim tipant, tipoant, numerror, numpk, totlista, totord, codfin, varnum As Integer
+        Dim totpt As Integer ' puntos de la seccion en curso
         Dim pkactu, ppkant, pkfin, xactu, yactu, azactu, distan, redondeo, param, longit As Double
         Dim tipo, tipoactu, tiposig As Double
         Dim distanant, distansig, distanactu, paramactu, longitactu As Double

@@ -160,6 +160,18 @@ GoControl_1:
 						campoini(N) = " "
 					Next N
 				Loop Until EOF(numfichasc)
+				' The lines kept in matcadena are shown for review, as the points graphic does; cancelling
+				' there stops the conversion.
+				If numlincha <> 0 Then
+					posi = numlincha
+					Dim formerrores As New Formerrores_pun_2
+					formerrores.ShowDialog()
+					If vcadena1 = "cancelar" Then
+						FileClose(numfichasc)
+						finalizar = True
+						Exit Sub
+					End If
+				End If
 			End If
 			If tipoformatoASC = "gps" Then
 				vcadena1 = nomasctot

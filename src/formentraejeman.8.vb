@@ -1,4 +1,3 @@
-Imports System.Windows.Forms.DataGridViewCellStyle
 Imports System.Drawing.Drawing2D
 Imports System.Security.AccessControl
 

@@ -302,6 +302,117 @@ Partial Public Class formgraficplan
         Me.Close()
     End Sub
 
+    Private Sub SalirToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalirToolStripMenuItem.Click
+        rut_salir()
+    End Sub
+
+    Private Sub ToolPrimerPerfil_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolPrimerPerfil.Click
+        Panel1.Focus()
+        zoom = 7
+        ToolComboPK.SelectedIndex = 0
+    End Sub
+
+    Private Sub ToolMenosPerfil_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolMenosPerfil.Click
+        Panel1.Focus()
+        zoom = 7
+        If ToolComboPK.SelectedIndex > 0 Then ToolComboPK.SelectedIndex = ToolComboPK.SelectedIndex - 1
+    End Sub
+
+    Private Sub ToolMasPerfil_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolMasPerfil.Click
+        Panel1.Focus()
+        zoom = 7
+        If ToolComboPK.SelectedIndex < ToolComboPK.Items.Count - 1 Then ToolComboPK.SelectedIndex = ToolComboPK.SelectedIndex + 1
+    End Sub
+
+    Private Sub ToolUltimoPerfil_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolUltimoPerfil.Click
+        Panel1.Focus()
+        zoom = 7
+        ToolComboPK.SelectedIndex = ToolComboPK.Items.Count - 1
+    End Sub
+
+    Private Sub ToolZoomMenos_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolZoomMenos.Click
+        Panel1.Focus()
+        zoom = 2
+        dibuja_planta()
+    End Sub
+
+    Private Sub ToolZoomMas_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolZoomMas.Click
+        Panel1.Focus()
+        zoom = 1
+        dibuja_planta()
+    End Sub
+
+    Private Sub ToolZoomTot_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolZoomTot.Click
+        Panel1.Focus()
+        accion = 0
+        ventaplan.Cursor = Cursors.Default
+        zoom = 0
+        dibuja_planta()
+    End Sub
+
+    Private Sub ToolZoomVentana_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolZoomVentana.Click
+        Panel1.Focus()
+        zoom = 3
+        accionmom = 1010
+        ventaplan.Cursor = Cursors.Cross
+    End Sub
+
+    Private Sub ToolConfig_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolConfig.Click
+        Dim nuevoform As New FormCFG
+        Panel1.Focus()
+        vcadena4 = "planta"
+        nuevoform.ShowDialog()
+        dibuja_planta()
+    End Sub
+
+    Private Sub ToolMedir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolMedir.Click
+        Panel1.Focus()
+        accionmom = 1012
+        ventaplan.Cursor = Cursors.Cross
+        ToolProceso1.Text = "Señalar primer punto"
+        ToolText1.Visible = True
+        ToolInfo1.Visible = True
+        ToolInfo1.Text = ""
+        ToolText2.Visible = True
+        ToolInfo2.Visible = True
+        ToolInfo2.Text = ""
+        ToolText3.Visible = True
+        ToolInfo3.Visible = True
+        ToolInfo3.Text = ""
+        ToolText4.Visible = True
+        ToolInfo4.Visible = True
+        ToolInfo4.Text = ""
+    End Sub
+
+    ''' <summary>
+    ''' The element whose start chainage (rounded as in the list) is the chosen one fills the data
+    ''' grid with its start and, from the next record, its end; actualiza_lista_datos redraws.
+    ''' </summary>
+    Private Sub ToolComboPK_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolComboPK.SelectedIndexChanged
+        Dim i As Integer
+        For i = 4 To totmedio - 1
+            FileGet(numfichmedio, regmedioplan, i)
+            If Math.Round(regmedioplan.ppk, 6) = ToolComboPK.SelectedItem Then
+                dtipo = regmedioplan.ptipo
+                dpk = regmedioplan.ppk
+                daz = regmedioplan.paz
+                dxx = regmedioplan.pxx
+                dyy = regmedioplan.pyy
+                dlongi = regmedioplan.plongi
+                dradio = regmedioplan.pradio
+                dparam = regmedioplan.pparam
+                FileGet(numfichmedio, regmedioplan, i + 1)
+                dpkfin = regmedioplan.ppk
+                dazfin = regmedioplan.paz
+                dxxfin = regmedioplan.pxx
+                dyyfin = regmedioplan.pyy
+                actualiza_lista_datos()
+                TrackBar1.Value = ToolComboPK.SelectedIndex
+                Exit For
+            End If
+        Next
+    End Sub
+
     Private Sub rut_localizarsecmento_cartografia(ByVal coorXpun As Double, ByVal coorYpun As Double, ByRef secmentoselec As Integer)
         Dim no, mo As Double
         Dim analesal, longsegmento As Double, acenta As Integer

@@ -223,8 +223,9 @@ Public Class formregistro
             ' FreeFile returns a file number not in use, and FileClose releases it.
             malu = FreeFile()
             ' OpenMode.Output creates the file or overwrites an earlier one. It writes the same
-            ' lines as the mail body, one per PrintLine.
-            FileOpen(malu, "c:\registro.txt", OpenMode.Output)
+            ' lines as the mail body, one per PrintLine. It goes beside the program (as Data.clv):
+            ' a drive root such as c:\ exists only on Windows.
+            FileOpen(malu, direccionbase & "\registro.txt", OpenMode.Output)
             PrintLine(malu, txtmensaje1)
             PrintLine(malu, txtempresa)
             PrintLine(malu, txtobra)
