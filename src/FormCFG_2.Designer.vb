@@ -59,7 +59,7 @@ Partial Class FormCFG_2
         Me.TabControl1.Location = New System.Drawing.Point(20, 16)
         Me.TabControl1.Name = "TabControl1"
         Me.TabControl1.SelectedIndex = 0
-        Me.TabControl1.Size = New System.Drawing.Size(360, 236)
+        Me.TabControl1.Size = New System.Drawing.Size(360, 262)
         Me.TabControl1.TabIndex = 0
         '
         'Ejes
@@ -70,7 +70,7 @@ Partial Class FormCFG_2
         Me.Ejes.Location = New System.Drawing.Point(4, 22)
         Me.Ejes.Name = "Ejes"
         Me.Ejes.Padding = New System.Windows.Forms.Padding(3)
-        Me.Ejes.Size = New System.Drawing.Size(352, 210)
+        Me.Ejes.Size = New System.Drawing.Size(352, 236)
         Me.Ejes.TabIndex = 0
         Me.Ejes.Text = "Ejes"
         '
@@ -81,7 +81,7 @@ Partial Class FormCFG_2
         Me.DatosCDCI.Location = New System.Drawing.Point(4, 22)
         Me.DatosCDCI.Name = "DatosCDCI"
         Me.DatosCDCI.Padding = New System.Windows.Forms.Padding(3)
-        Me.DatosCDCI.Size = New System.Drawing.Size(352, 210)
+        Me.DatosCDCI.Size = New System.Drawing.Size(352, 236)
         Me.DatosCDCI.TabIndex = 1
         Me.DatosCDCI.Text = "Datos CD/CI"
         '
@@ -289,7 +289,7 @@ Partial Class FormCFG_2
         Me.aplicar.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.aplicar.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.aplicar.ForeColor = System.Drawing.Color.White
-        Me.aplicar.Location = New System.Drawing.Point(158, 262)
+        Me.aplicar.Location = New System.Drawing.Point(158, 290)
         Me.aplicar.Name = "aplicar"
         Me.aplicar.Size = New System.Drawing.Size(90, 23)
         Me.aplicar.TabIndex = 1
@@ -307,7 +307,7 @@ Partial Class FormCFG_2
         Me.cancelar.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.cancelar.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cancelar.ForeColor = System.Drawing.Color.White
-        Me.cancelar.Location = New System.Drawing.Point(268, 262)
+        Me.cancelar.Location = New System.Drawing.Point(268, 290)
         Me.cancelar.Name = "cancelar"
         Me.cancelar.Size = New System.Drawing.Size(90, 23)
         Me.cancelar.TabIndex = 2
@@ -320,7 +320,7 @@ Partial Class FormCFG_2
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.Color.SteelBlue
         Me.CancelButton = Me.cancelar
-        Me.ClientSize = New System.Drawing.Size(400, 300)
+        Me.ClientSize = New System.Drawing.Size(400, 328)
         Me.Controls.Add(Me.cancelar)
         Me.Controls.Add(Me.aplicar)
         Me.Controls.Add(Me.TabControl1)

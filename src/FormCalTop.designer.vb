@@ -1564,7 +1564,7 @@ Partial Class FormCalTop
         Me.gridCoordenadas.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle11
         Me.gridCoordenadas.ColumnHeadersHeight = 22
         Me.gridCoordenadas.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.DisableResizing
-        Me.gridCoordenadas.ColumnHeadersVisible = False
+        Me.gridCoordenadas.ColumnHeadersVisible = True
         Me.gridCoordenadas.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn3, Me.Column39, Me.separador, Me.DataGridViewTextBoxColumn4})
         DataGridViewCellStyle12.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle12.BackColor = System.Drawing.SystemColors.Window
@@ -1591,11 +1591,11 @@ Partial Class FormCalTop
         Me.gridCoordenadas.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
         DataGridViewCellStyle14.BackColor = System.Drawing.Color.White
         Me.gridCoordenadas.RowsDefaultCellStyle = DataGridViewCellStyle14
-        Me.gridCoordenadas.RowTemplate.Height = 14
+        Me.gridCoordenadas.RowTemplate.Height = 18
         Me.gridCoordenadas.RowTemplate.ReadOnly = True
         Me.gridCoordenadas.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.gridCoordenadas.ShowCellToolTips = False
-        Me.gridCoordenadas.Size = New System.Drawing.Size(313, 46)
+        Me.gridCoordenadas.Size = New System.Drawing.Size(313, 64)
         Me.gridCoordenadas.TabIndex = 169
         '
         'DataGridViewTextBoxColumn3

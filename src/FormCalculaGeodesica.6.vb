@@ -183,9 +183,7 @@ Partial Public Class FormCalculaGeodesica
         For indi = 1 To totmattabla
             loca = Trim(mattabla(indi, 1))
             proye = Trim(mattabla(indi, 3))
-            ' Compares the datum text against the zone column alone, without the "/datum" suffix
-            ' used elsewhere.
-            auxdato = Trim(mattabla(indi, 5))
+            auxdato = Trim(mattabla(indi, 5)) & "/" & Trim(mattabla(indi, 18))
             If loca = paisaux And proye = proyecaux And auxdato = datumsele Then
                 ElipsoPais = Trim(mattabla(indi, 4))
                 Exit For

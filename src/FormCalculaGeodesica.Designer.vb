@@ -240,8 +240,8 @@ Partial Class FormCalculaGeodesica
         '
         'TabControl1
         '
-        Me.TabControl1.Controls.Add(Me.Page2)
         Me.TabControl1.Controls.Add(Me.Page1)
+        Me.TabControl1.Controls.Add(Me.Page2)
         Me.TabControl1.Location = New System.Drawing.Point(10, 8)
         Me.TabControl1.Size = New System.Drawing.Size(750, 568)
         Me.TabControl1.TabIndex = 1
@@ -358,7 +358,6 @@ Partial Class FormCalculaGeodesica
         Me.ComboGeoide.TabIndex = 9
         Me.ComboGeoide.ForeColor = System.Drawing.Color.Blue
         Me.ComboGeoide.FormattingEnabled = True
-        Me.ComboGeoide.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ComboGeoide.Name = "ComboGeoide"
         '
         'LabelDatum
@@ -435,7 +434,6 @@ Partial Class FormCalculaGeodesica
         Me.Combo1.TabIndex = 11
         Me.Combo1.ForeColor = System.Drawing.Color.Blue
         Me.Combo1.FormattingEnabled = True
-        Me.Combo1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.Combo1.Name = "Combo1"
         '
         'CheckDatum
@@ -471,6 +469,7 @@ Partial Class FormCalculaGeodesica
         '
         Me.EditProyec.Location = New System.Drawing.Point(436, 47)
         Me.EditProyec.Size = New System.Drawing.Size(28, 28)
+        Me.EditProyec.Text = "..."
         Me.EditProyec.TabIndex = 7
         Me.EditProyec.BackColor = System.Drawing.Color.Transparent
         Me.EditProyec.BackgroundImage = Global.Data_Convert.My.Resources.Resources.llapis_1
@@ -489,6 +488,7 @@ Partial Class FormCalculaGeodesica
         '
         Me.EditPais.Location = New System.Drawing.Point(436, 17)
         Me.EditPais.Size = New System.Drawing.Size(28, 28)
+        Me.EditPais.Text = "..."
         Me.EditPais.TabIndex = 5
         Me.EditPais.BackColor = System.Drawing.Color.Transparent
         Me.EditPais.BackgroundImage = Global.Data_Convert.My.Resources.Resources.llapis_1
@@ -543,7 +543,7 @@ Partial Class FormCalculaGeodesica
         Me.grupGeocentricas2.Controls.Add(Me.TextXecef2)
         Me.grupGeocentricas2.Controls.Add(Me.Label13)
         Me.grupGeocentricas2.Location = New System.Drawing.Point(400, 334)
-        Me.grupGeocentricas2.Size = New System.Drawing.Size(330, 200)
+        Me.grupGeocentricas2.Size = New System.Drawing.Size(328, 200)
         Me.grupGeocentricas2.Text = " Geocéntricas : "
         Me.grupGeocentricas2.TabIndex = 23
         Me.grupGeocentricas2.ForeColor = System.Drawing.Color.White
@@ -614,7 +614,7 @@ Partial Class FormCalculaGeodesica
         Me.grupGeocentricas1.Controls.Add(Me.TextXecef1)
         Me.grupGeocentricas1.Controls.Add(Me.Label4)
         Me.grupGeocentricas1.Location = New System.Drawing.Point(24, 334)
-        Me.grupGeocentricas1.Size = New System.Drawing.Size(330, 200)
+        Me.grupGeocentricas1.Size = New System.Drawing.Size(328, 200)
         Me.grupGeocentricas1.Text = " Geocéntricas : "
         Me.grupGeocentricas1.TabIndex = 19
         Me.grupGeocentricas1.ForeColor = System.Drawing.Color.White
@@ -675,8 +675,9 @@ Partial Class FormCalculaGeodesica
         '
         'calcula_Iz_De
         '
-        Me.calcula_Iz_De.Location = New System.Drawing.Point(352, 390)
-        Me.calcula_Iz_De.Size = New System.Drawing.Size(42, 32)
+        Me.calcula_Iz_De.Location = New System.Drawing.Point(356, 390)
+        Me.calcula_Iz_De.Size = New System.Drawing.Size(40, 32)
+        Me.calcula_Iz_De.Text = ">>"
         Me.calcula_Iz_De.TabIndex = 15
         Me.calcula_Iz_De.BackColor = System.Drawing.Color.Transparent
         Me.calcula_Iz_De.BackgroundImage = Global.Data_Convert.My.Resources.Resources.fletxa_dreta_1
@@ -693,8 +694,9 @@ Partial Class FormCalculaGeodesica
         '
         'calcula_De_Iz
         '
-        Me.calcula_De_Iz.Location = New System.Drawing.Point(352, 435)
-        Me.calcula_De_Iz.Size = New System.Drawing.Size(42, 32)
+        Me.calcula_De_Iz.Location = New System.Drawing.Point(356, 435)
+        Me.calcula_De_Iz.Size = New System.Drawing.Size(40, 32)
+        Me.calcula_De_Iz.Text = "<<"
         Me.calcula_De_Iz.TabIndex = 16
         Me.calcula_De_Iz.BackColor = System.Drawing.Color.Transparent
         Me.calcula_De_Iz.BackgroundImage = Global.Data_Convert.My.Resources.Resources.fletxa_esquerra_1
@@ -740,7 +742,7 @@ Partial Class FormCalculaGeodesica
         Me.grupGeodesicas1.Controls.Add(Me.Combogrados1)
         Me.grupGeodesicas1.Controls.Add(Me.Label20)
         Me.grupGeodesicas1.Location = New System.Drawing.Point(24, 334)
-        Me.grupGeodesicas1.Size = New System.Drawing.Size(330, 200)
+        Me.grupGeodesicas1.Size = New System.Drawing.Size(328, 200)
         Me.grupGeodesicas1.Text = " Geodésicas : "
         Me.grupGeodesicas1.TabIndex = 27
         Me.grupGeodesicas1.ForeColor = System.Drawing.Color.White
@@ -781,7 +783,6 @@ Partial Class FormCalculaGeodesica
         Me.Combogrados1.TabIndex = 28
         Me.Combogrados1.ForeColor = System.Drawing.Color.Blue
         Me.Combogrados1.FormattingEnabled = True
-        Me.Combogrados1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.Combogrados1.Name = "Combogrados1"
         '
         'grupGeodesicas2
@@ -815,7 +816,7 @@ Partial Class FormCalculaGeodesica
         Me.grupGeodesicas2.Controls.Add(Me.combogrados2)
         Me.grupGeodesicas2.Controls.Add(Me.Label24)
         Me.grupGeodesicas2.Location = New System.Drawing.Point(400, 334)
-        Me.grupGeodesicas2.Size = New System.Drawing.Size(330, 200)
+        Me.grupGeodesicas2.Size = New System.Drawing.Size(328, 200)
         Me.grupGeodesicas2.Text = " Geodésicas : "
         Me.grupGeodesicas2.TabIndex = 42
         Me.grupGeodesicas2.ForeColor = System.Drawing.Color.White
@@ -961,7 +962,6 @@ Partial Class FormCalculaGeodesica
         Me.combogrados2.TabIndex = 43
         Me.combogrados2.ForeColor = System.Drawing.Color.Blue
         Me.combogrados2.FormattingEnabled = True
-        Me.combogrados2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.combogrados2.Name = "combogrados2"
         '
         'textHelip2
@@ -1145,7 +1145,7 @@ Partial Class FormCalculaGeodesica
         Me.grupProyectadas1.Controls.Add(Me.Huso1)
         Me.grupProyectadas1.Controls.Add(Me.LabelHuso1)
         Me.grupProyectadas1.Location = New System.Drawing.Point(24, 334)
-        Me.grupProyectadas1.Size = New System.Drawing.Size(330, 200)
+        Me.grupProyectadas1.Size = New System.Drawing.Size(328, 200)
         Me.grupProyectadas1.Text = " Proyectadas : "
         Me.grupProyectadas1.TabIndex = 57
         Me.grupProyectadas1.ForeColor = System.Drawing.Color.White
@@ -1266,7 +1266,7 @@ Partial Class FormCalculaGeodesica
         Me.grupProyectadas2.Controls.Add(Me.textX2p)
         Me.grupProyectadas2.Controls.Add(Me.Label36)
         Me.grupProyectadas2.Location = New System.Drawing.Point(400, 334)
-        Me.grupProyectadas2.Size = New System.Drawing.Size(330, 200)
+        Me.grupProyectadas2.Size = New System.Drawing.Size(328, 200)
         Me.grupProyectadas2.Text = " Proyectadas : "
         Me.grupProyectadas2.TabIndex = 71
         Me.grupProyectadas2.ForeColor = System.Drawing.Color.White
@@ -2004,6 +2004,7 @@ Partial Class FormCalculaGeodesica
         '
         Me.eligeentra.Location = New System.Drawing.Point(655, 47)
         Me.eligeentra.Size = New System.Drawing.Size(31, 28)
+        Me.eligeentra.Text = "..."
         Me.eligeentra.TabIndex = 96
         Me.eligeentra.BackColor = System.Drawing.Color.Transparent
         Me.eligeentra.BackgroundImage = Global.Data_Convert.My.Resources.Resources.carpeta_1
@@ -2167,6 +2168,7 @@ Partial Class FormCalculaGeodesica
         '
         Me.eligesal.Location = New System.Drawing.Point(655, 117)
         Me.eligesal.Size = New System.Drawing.Size(31, 28)
+        Me.eligesal.Text = "..."
         Me.eligesal.TabIndex = 99
         Me.eligesal.BackColor = System.Drawing.Color.Transparent
         Me.eligesal.BackgroundImage = Global.Data_Convert.My.Resources.Resources.carpeta_1
@@ -2425,6 +2427,7 @@ Partial Class FormCalculaGeodesica
         '
         Me.EditProyecArchi.Location = New System.Drawing.Point(436, 47)
         Me.EditProyecArchi.Size = New System.Drawing.Size(28, 28)
+        Me.EditProyecArchi.Text = "..."
         Me.EditProyecArchi.TabIndex = 88
         Me.EditProyecArchi.BackColor = System.Drawing.Color.Transparent
         Me.EditProyecArchi.BackgroundImage = Global.Data_Convert.My.Resources.Resources.llapis_1
@@ -2443,6 +2446,7 @@ Partial Class FormCalculaGeodesica
         '
         Me.EditPaisArchi.Location = New System.Drawing.Point(436, 17)
         Me.EditPaisArchi.Size = New System.Drawing.Size(28, 28)
+        Me.EditPaisArchi.Text = "..."
         Me.EditPaisArchi.TabIndex = 86
         Me.EditPaisArchi.BackColor = System.Drawing.Color.Transparent
         Me.EditPaisArchi.BackgroundImage = Global.Data_Convert.My.Resources.Resources.llapis_1
@@ -2460,7 +2464,7 @@ Partial Class FormCalculaGeodesica
         'FormCalculaGeodesica
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.Color.SteelBlue
         Me.ClientSize = New System.Drawing.Size(770, 615)
         Me.Controls.Add(Me.TabControl1)

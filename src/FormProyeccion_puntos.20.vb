@@ -493,7 +493,7 @@ eliminar_lineas_sobrantes_pkini_final_anteriores:
                         totejealza = totejealza + 1
                         elementoalza.mapk = regalza.apk
                         elementoalza.macota = regalza.acota
-                        elementoalza.makv = regalza.akv
+                        elementoalza.makv = If(regalza.alongi <> 0, regalza.alongi / ((regalza.apensale - regalza.apenentra) / 100), 0)
                         elementoalza.malongi = regalza.alongi
                         elementoalza.mapenentra = regalza.apenentra
                         elementoalza.mapensale = regalza.apensale

@@ -224,8 +224,8 @@ Public Class FormRinex
 
 
         ' The quotes keep paths with spaces, such as Program Files, as one argument. The full
-        ' command is "<folder>convertToRinex" @"<base>\ParamFile.txt".
-        vfile = DosComilles & vruta & "convertToRinex" & DosComilles
+        ' command is "<folder>convertToRinex.exe" @"<base>\ParamFile.txt".
+        vfile = DosComilles & vruta & "convertToRinex.exe" & DosComilles
         vfilecom = direccionbase & "\ParamFile.txt"
 
         vparam = DosComilles & vfilecom & DosComilles

@@ -103,6 +103,8 @@ Partial Class FormSelec_Path
         Me.eligecarpeta.Name = "eligecarpeta"
         Me.eligecarpeta.Size = New System.Drawing.Size(31, 28)
         Me.eligecarpeta.TabIndex = 24
+        Me.eligecarpeta.Text = "..."
+        Me.eligecarpeta.ForeColor = System.Drawing.Color.White
         Me.eligecarpeta.UseVisualStyleBackColor = False
         '
         'FormSelec_Path

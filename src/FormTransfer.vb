@@ -1008,8 +1008,9 @@ Public Class FormTransfer
         End If
     End Sub
     ''' <summary>
-    ''' Collapses each run of backslashes into one, so "C:\\Data\\\Sub" becomes "C:\Data\Sub". Empty
-    ''' input gives an empty result.
+    ''' Collapses each run of backslashes into one, so "C:\\Data\\\Sub" becomes "C:\Data\Sub"; a backslash
+    ''' after the system's separator goes too, so the root "/" joined by FullPath, "/\Data", gives
+    ''' "/Data". Empty input gives an empty result.
     ''' </summary>
     Private Sub rut_quitadobleseparador(ByVal sscompleto As String, ByRef sslimpio As String)
         Dim i As Integer
@@ -1021,8 +1022,8 @@ Public Class FormTransfer
             sslimpio = ""
             For i = 1 To Len(sscompleto)
                 ' And binds tighter than Or. A character is kept when it is not a backslash, or
-                ' when it is a backslash that does not follow another.
-                If Mid(sscompleto, i, 1) = "\" And sdespues <> "\" Or Mid(sscompleto, i, 1) <> "\" Then
+                ' when it is a backslash that does not follow another separator.
+                If Mid(sscompleto, i, 1) = "\" And sdespues <> "\" And sdespues <> IO.Path.DirectorySeparatorChar Or Mid(sscompleto, i, 1) <> "\" Then
                     sslimpio = sslimpio & Mid(sscompleto, i, 1)
                     sdespues = Mid(sscompleto, i, 1)
                 End If
@@ -1086,7 +1087,7 @@ Public Class FormTransfer
                 TreeView2.SelectedNode.Nodes(subnodo - 1).Remove()
             Next
         End If
-        Call cargarSubcarpetas_2(TreeView2.SelectedNode.FullPath, TreeView2.SelectedNode)
+        Call cargarSubcarpetas_2(TreeView2.SelectedNode.Tag, TreeView2.SelectedNode)
         TreeView2.SelectedNode.Expand()
     End Sub
     ''' <summary>

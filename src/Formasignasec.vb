@@ -79,6 +79,8 @@ Partial Public Class Formasignasec
         frase3 = leeretiqueta("Asign_sec", "frase3")
         frase4 = leeretiqueta("Asign_sec", "frase4")
         frase5 = leeretiqueta("Asign_sec", "frase5")
+        frase6 = leeretiqueta("Asign_sec", "frase6")
+        frase7 = leeretiqueta("Asign_sec", "frase7")
         frase8 = leeretiqueta("Asign_sec", "frase8")
         frase9 = leeretiqueta("Asign_sec", "frase9")
         frase10 = leeretiqueta("Asign_sec", "frase10")
@@ -1430,7 +1432,8 @@ sigue1:
         ' as a single row.
         If Ver <> 2 Then
             registro = -1
-            FileGet(j, reg, 4)
+            ' An empty assignment has no record 4; reading past the end fails on Mono.
+            If totmedio > 3 Then FileGet(j, reg, 4)
             pk1Aña = reg.setupk : plantilla1 = Trim(reg.setuplantilla) : capa0 = Trim(reg.setucapas)
             ' With only one data record this loop never runs, so registro stays -1 and no row is
             ' shown. For an empty file the same happens.

@@ -619,6 +619,7 @@ Partial Public Class Formgrafictunel
         Dim conjunto As String
         Dim vinicial As Integer
         Dim numpun As Integer
+        Dim plantillanueva As Boolean
 
         Dim numfich As Integer = FreeFile()
         FileOpen(numfich, nomseccion2tot, OpenMode.Input)
@@ -761,8 +762,12 @@ siguecar2:  Loop Until contbarra > longituni
         repregraf.proceso.Text = frase7
         ToolComboPK.Items.Clear()
         posimat = 0
+        totmatplanstr = 0
         ' localpk is filled from index 1: (record number, PK, elevation, point count). Combo item
-        ' i and the TrackBar value i correspond to localpk(i + 1).
+        ' i and the TrackBar value i correspond to localpk(i + 1). The stations and, once per
+        ' template name, the template's elements also go into matlistpk, matlistplantilla and
+        ' matplanstr (surface "---"), which ToolComboPK_SelectedIndexChanged draws from, as the
+        ' TXL reader leaves them.
         For kkk = 4 To totmedio
 
             FileGet(numfichmedio, regmediosecctu, kkk)
@@ -778,6 +783,30 @@ siguecar2:  Loop Until contbarra > longituni
                 localpk(posimat, 2) = cotarasan
                 localpk(posimat, 3) = numpun
                 localplantilla(posimat) = plantilla
+                nlistpk = posimat
+                matlistpk(posimat, 1) = pk
+                matlistpk(posimat, 2) = cotarasan
+                matlistplantilla(posimat, 1) = Trim(plantilla)
+                matlistplantilla(posimat, 2) = "[---]"
+                plantillanueva = True
+                For contador = 1 To totmatplanstr
+                    If matplanstr(contador, 0) = Trim(plantilla) Then plantillanueva = False
+                Next
+                If plantillanueva Then
+                    totmatplanstr = totmatplanstr + 1
+                    matplanstr(totmatplanstr, 0) = Trim(plantilla)
+                    matplanstr(totmatplanstr, 1) = CStr(numpun)
+                    matplanstr(totmatplanstr, 8) = "---"
+                End If
+            ElseIf plantillanueva Then
+                totmatplanstr = totmatplanstr + 1
+                matplanstr(totmatplanstr, 1) = regmediosecctu.setutipo
+                matplanstr(totmatplanstr, 2) = Str(regmediosecctu.setudista)
+                matplanstr(totmatplanstr, 3) = Str(regmediosecctu.setucota)
+                matplanstr(totmatplanstr, 4) = Str(regmediosecctu.setupendiente)
+                matplanstr(totmatplanstr, 5) = Str(regmediosecctu.setuangulo)
+                matplanstr(totmatplanstr, 6) = Str(regmediosecctu.seturadio)
+                matplanstr(totmatplanstr, 7) = regmediosecctu.setucomplement
             End If
 
         Next

@@ -519,6 +519,10 @@ Partial Module Modul_rutinas
                 FilePut(y9, formatoimp, 60)
                 .cs1 = "--"
                 FilePut(y9, formatoimp, 100)
+                ' Record 3 holds the editor choice read by editar_fichero11: ci2 = 1 opens files in
+                ' the program's own editor.
+                .ci2 = 1
+                FilePut(y9, formatoimp, 3)
                 FileClose(y9)
             End With
         End If

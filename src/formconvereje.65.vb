@@ -222,6 +222,10 @@ Partial Public Class formconvereje
         Next
         curva(0) = curva(1) : curvo(0) = curvo(1)
         curva(n) = curva(n - 1) : curvo(n) = curvo(n - 1)
+        ' A point classed unlike both its neighbours takes their class.
+        For i = 1 To n - 1
+            If curvo(i - 1) = curvo(i + 1) Then curvo(i) = curvo(i - 1)
+        Next
         For i = 0 To n
             regre.mrpk = pk(i)
             regre.mrxx = xx(i)
@@ -232,11 +236,7 @@ Partial Public Class formconvereje
             rlist.Add(regre)
         Next
 
-        ' A point classed unlike both its neighbours takes their class. Runs of straight or
-        ' curved points follow; a curve also ends where it turns the other way.
-        For i = 1 To n - 1
-            If curvo(i - 1) = curvo(i + 1) Then curvo(i) = curvo(i - 1)
-        Next
+        ' Runs of straight or curved points; a curve also ends where it turns the other way.
         tramos.Add(0)
         For i = 1 To n
             If curvo(i) <> curvo(i - 1) Or (curvo(i) And Math.Sign(curva(i)) <> Math.Sign(curva(i - 1))) Then tramos.Add(i)

@@ -50,6 +50,9 @@ Partial Public Class formentraejeman
         nombrefich.Text = ""
         Grupo2.Text = frase2
         insertar.Text = frase1
+        ' Removing a selected row raises SelectionChanged, whose handler reads rows up to
+        ' totregistro while they are being removed; with no selection it is not raised.
+        Datagrid1.ClearSelection()
         Datagrid1.RowCount = 0
         Grupo2.Enabled = False
         insertar.BackgroundImage = My.Resources.boto_3

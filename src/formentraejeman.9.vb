@@ -44,6 +44,9 @@ Partial Public Class formentraejeman
             End If
         End If
 guardat:
+        ' Mono's grid clears its selection while being disposed, which would run
+        ' Datagrid1_SelectionChanged on disposed controls.
+        Datagrid1.ClearSelection()
         ' This closes every open file, including the records file, before the form closes.
         FileClose()
         salirclosed = True

@@ -337,12 +337,12 @@ Partial Public Class formgraficpunto
                     numcodigos += 1 : matcadena(numcodigos) = lineaentrada1
                 End If
 
-                ' The column roles in matcolumna_def pick the fields: frase12 for the name, X, Y
+                ' The column roles in matcolumna_def pick the fields: frase1 for the name, X, Y
                 ' and Z for coordinates, and frase3 or "extraCodic" for the extra value. A role
                 ' that no column has leaves X, Y or Z at 0. A missing field gives " " as the name
                 ' and "" as the extra value.
                 For contacol = 1 To 5
-                    If matcolumna_def(contacol) = frase12 Then codigos = matcolumna(contacol) 'codi 
+                    If matcolumna_def(contacol) = frase1 Then codigos = matcolumna(contacol) 'codi 
                     If matcolumna_def(contacol) = "X" Then X = Val(matcolumna(contacol))
                     If matcolumna_def(contacol) = "Y" Then Y = Val(matcolumna(contacol))
                     If matcolumna_def(contacol) = "Z" Then Z = Val(matcolumna(contacol))

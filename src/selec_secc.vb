@@ -15,7 +15,7 @@ Public Class selec_secc
         cancelar.BackgroundImage = My.Resources.ResourceManager.GetObject(aaboton)
         Me.BackColor = colorfons
 
-        Me.Text = leeretiqueta("selec_secc", "Me")
+        Me.Text = leeretiqueta("selec_secc", "me")
         rotulo.Text = leeretiqueta("selec_secc", "rotulo")
         aceptar.Text = leeretiqueta("selec_secc", "aceptar")
         cancelar.Text = leeretiqueta("selec_secc", "cancelar")
@@ -37,6 +37,26 @@ Public Class selec_secc
         vcadena1 = ""
         Me.Hide()
         Me.Close()
+    End Sub
+
+    Private Sub aceptar_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles aceptar.MouseLeave
+        aceptar.BackgroundImage = My.Resources.ResourceManager.GetObject(aaboton)
+        aceptar.ForeColor = Color.White
+    End Sub
+
+    Private Sub aceptar_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles aceptar.MouseMove
+        aceptar.BackgroundImage = My.Resources.boto_2
+        aceptar.ForeColor = Color.DarkRed
+    End Sub
+
+    Private Sub cancelar_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cancelar.MouseLeave
+        cancelar.BackgroundImage = My.Resources.ResourceManager.GetObject(aaboton)
+        cancelar.ForeColor = Color.White
+    End Sub
+
+    Private Sub cancelar_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cancelar.MouseMove
+        cancelar.BackgroundImage = My.Resources.boto_2
+        cancelar.ForeColor = Color.DarkRed
     End Sub
 
 End Class

@@ -9,6 +9,8 @@ Friend Module Programa
 
     Public Sub Arrancar()
         If Menu IsNot Nothing Then Exit Sub
+        ' The application framework object, as the program's Main creates it.
+        Dim aplicacion = Data_Convert.My.MyProject.Application
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms

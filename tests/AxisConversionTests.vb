@@ -1,0 +1,226 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Xml.Linq
+
+''' <summary>
+''' Axis conversion (formconvereje) through the form's own code, behind the licence as a user
+''' without key has it. The axis: straight 100, clothoid A 100, arc R 200 (80 m), clothoid A 100,
+''' straight 120, arc R -300 (60 m), straight 90, from (1000, 2000) at 50 gon; its profile has
+''' two vertical curves.
+''' </summary>
+Public Class AxisConversionTests
+    Private Const Planta As String =
+        "DATACONVERT  eje de prueba" & vbCrLf &
+        "p.i     0.000000    1000.000000    2000.000000  50.0000000000       0.000000        0.00000       0.000000" & vbCrLf &
+        "rec     0.000000    1000.000000    2000.000000  50.0000000000     100.000000        0.00000       0.000000" & vbCrLf &
+        "clo   100.000000    1070.710678    2070.710678  50.0000000000      50.000000      200.00000     100.000000" & vbCrLf &
+        "cir   150.000000    1107.482310    2104.539319  57.9577471546      80.000000      200.00000       0.000000" & vbCrLf &
+        "clo   230.000000    1178.675518    2139.847217  83.4225380493      50.000000      200.00000     100.000000" & vbCrLf &
+        "rec   280.000000    1227.859642    2148.647884  91.3802852039     120.000000        0.00000       0.000000" & vbCrLf &
+        "cir   400.000000    1346.761362    2164.846065  91.3802852039      60.000000     -300.00000       0.000000" & vbCrLf &
+        "rec   460.000000    1405.009461    2178.816565  78.6478897565      90.000000        0.00000       0.000000" & vbCrLf &
+        "p.f   550.000000    1489.994601    2208.439631  78.6478897565       0.000000        0.00000       0.000000"
+    Private Const Alzado As String =
+        "       0.00000    100.0000      0.0000      0.0000       0.000000     2.000000       0.0000     120.0000" & vbCrLf &
+        "     150.00000    103.0000  -2000.0000     60.0000       2.000000    -1.000000     120.0000     180.0000" & vbCrLf &
+        "     350.00000    101.0000   2500.0000     50.0000      -1.000000     1.000000     325.0000     375.0000" & vbCrLf &
+        "     550.00000    103.0000      0.0000      0.0000       1.000000     0.000000     375.0000     550.0000"
+    ''' <summary>Points of that axis every 5 m, as a surveyor would take them ("X Y").</summary>
+    Private Const Puntos As String =
+        "1000.000 2000.000;1003.536 2003.536;1007.071 2007.071;1010.607 2010.607;1014.142 2014.142;" &
+        "1017.678 2017.678;1021.213 2021.213;1024.749 2024.749;1028.284 2028.284;1031.820 2031.820;" &
+        "1035.355 2035.355;1038.891 2038.891;1042.426 2042.426;1045.962 2045.962;1049.497 2049.497;" &
+        "1053.033 2053.033;1056.569 2056.569;1060.104 2060.104;1063.640 2063.640;1067.175 2067.175;" &
+        "1070.711 2070.711;1074.248 2074.245;1077.794 2077.770;1081.357 2081.277;1084.947 2084.758;" &
+        "1088.571 2088.202;1092.238 2091.601;1095.955 2094.945;1099.731 2098.223;1103.571 2101.425;" &
+        "1107.482 2104.539;1111.469 2107.557;1115.530 2110.474;1119.662 2113.288;1123.864 2115.998;" &
+        "1128.132 2118.603;1132.464 2121.100;1136.856 2123.488;1141.308 2125.765;1145.814 2127.930;" &
+        "1150.374 2129.982;1154.983 2131.919;1159.639 2133.741;1164.340 2135.446;1169.081 2137.032;" &
+        "1173.861 2138.500;1178.676 2139.847;1183.522 2141.076;1188.395 2142.196;1193.289 2143.217;" &
+        "1198.201 2144.153;1203.126 2145.016;1208.061 2145.816;1213.005 2146.567;1217.953 2147.282;" &
+        "1222.906 2147.971;1227.860 2148.648;1232.814 2149.323;1237.768 2149.998;1242.722 2150.673;" &
+        "1247.677 2151.348;1252.631 2152.023;1257.585 2152.697;1262.539 2153.372;1267.494 2154.047;" &
+        "1272.448 2154.722;1277.402 2155.397;1282.356 2156.072;1287.311 2156.747;1292.265 2157.422;" &
+        "1297.219 2158.097;1302.173 2158.772;1307.127 2159.447;1312.082 2160.122;1317.036 2160.797;" &
+        "1321.990 2161.471;1326.944 2162.146;1331.899 2162.821;1336.853 2163.496;1341.807 2164.171;" &
+        "1346.761 2164.846;1351.710 2165.562;1356.646 2166.361;1361.567 2167.241;1366.474 2168.204;" &
+        "1371.363 2169.248;1376.235 2170.374;1381.087 2171.581;1385.919 2172.868;1390.728 2174.235;" &
+        "1395.514 2175.683;1400.275 2177.210;1405.009 2178.817;1409.731 2180.462;1414.452 2182.108;" &
+        "1419.174 2183.754;1423.895 2185.399;1428.616 2187.045;1433.338 2188.691;1438.059 2190.337;" &
+        "1442.781 2191.982;1447.502 2193.628;1452.223 2195.274;1456.945 2196.920;1461.666 2198.565;" &
+        "1466.388 2200.211;1471.109 2201.857;1475.830 2203.502;1480.552 2205.148;1485.273 2206.794;" &
+        "1489.995 2208.440"
+    Private Shared errores As New List(Of String)
+
+    ''' <summary>
+    ''' Answers the program's modal windows as a user would: a message is accepted; the plan error
+    ''' list is noted and its conversion cancelled; the start's warning (no configuration file)
+    ''' is closed.
+    ''' </summary>
+    Private Shared Sub Responde(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is Formmsgbox Then
+                DirectCast(f, Formmsgbox).boton1.PerformClick()
+                Exit For
+            ElseIf TypeOf f Is formerrores_plan Then
+                errores.Add(valtipo & " " & valpkini)
+                DirectCast(f, formerrores_plan).cancelar.PerformClick()
+                Exit For
+            ElseIf f.Modal AndAlso Not TypeOf f Is formclave Then
+                f.Close()
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Private Shared Function Carpeta() As String
+        Dim nueva As String = Path.Combine(Path.GetTempPath(), "ejes_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(nueva)
+        Return nueva
+    End Function
+
+    Private Shared Sub Fija(f As formconvereje, campo As String, valor As String)
+        GetType(formconvereje).GetField(campo, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, valor)
+    End Sub
+
+    ''' <summary>Starts the program with the answering timer running, and shows the form.</summary>
+    Private Shared Function Responder() As Timer
+        Dim reloj As New Timer With {.Interval = 200}
+        AddHandler reloj.Tick, AddressOf Responde
+        reloj.Start()
+        Programa.Arrancar()
+        Data_Convert.My.MyProject.Forms.formconvereje.Show()
+        Return reloj
+    End Function
+
+    ''' <summary>
+    ''' Picks the formats and the plan and profile files (the names the file dialogs leave) and
+    ''' clicks Convert.
+    ''' </summary>
+    Private Shared Sub Convierte(ini As String, fin As String, planta As String, alzado As String)
+        Dim reloj As Timer = Responder()
+        Dim f = Data_Convert.My.MyProject.Forms.formconvereje
+        f.nomplanta.Text = ""
+        f.nomalzado.Text = ""
+        f.formatoini.SelectedItem = ini
+        f.formatofin.SelectedItem = fin
+        Fija(f, "nomplantatot", planta)
+        f.Checkplanta.Checked = True
+        f.nomplanta.Text = Path.GetFileName(planta)
+        Fija(f, "nomalzadotot", alzado)
+        f.Checkalzado.Checked = True
+        f.nomalzado.Text = Path.GetFileName(alzado)
+        f.conversion.PerformClick()
+        reloj.Stop()
+    End Sub
+
+    ''' <summary>The numbers of each line of a text file, the first word (type) dropped.</summary>
+    Private Shared Function Numeros(fichero As String) As List(Of Double())
+        Dim filas As New List(Of Double())
+        For Each linea In File.ReadAllLines(fichero)
+            Dim c = linea.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            If c.Length > 2 AndAlso IsNumeric(c(1)) Then filas.Add(c.Skip(If(IsNumeric(c(0)), 0, 1)).Select(Function(v) Val(v)).ToArray())
+        Next
+        Return filas
+    End Function
+
+    <Fact>
+    Public Sub PlantaYAlzadoSalenEnMdtYLandxmlYSeLeenDeVuelta()
+        Dim raiz As String = Carpeta(), dirMdt As String = Path.Combine(raiz, "mdt"), dirXml As String = Path.Combine(raiz, "xml")
+        Directory.CreateDirectory(dirMdt)
+        Directory.CreateDirectory(dirXml)
+        For Each sub1 As String In {dirMdt, dirXml}
+            File.WriteAllText(Path.Combine(sub1, "eje.mpl"), Planta)
+            File.WriteAllText(Path.Combine(sub1, "eje.maz"), Alzado)
+        Next
+        Convierte("DATACONVERT", "MDT", Path.Combine(dirMdt, "eje.mpl"), Path.Combine(dirMdt, "eje.maz"))
+        Convierte("DATACONVERT", "LANDXML", Path.Combine(dirXml, "eje.mpl"), Path.Combine(dirXml, "eje.maz"))
+
+        ' MDT plan: pk, X, Y, azimuth, parameter, radius per element start.
+        Dim eje = Numeros(Path.Combine(dirMdt, "eje.eje"))
+        Assert.Equal(8, eje.Count)
+        Assert.Equal({150, 1107.48231, 2104.539318, 200}, {eje(2)(0), eje(2)(1), eje(2)(2), eje(2)(5)})
+        Assert.Equal(-300, eje(5)(5))
+        ' LandXML: the transitions and both arcs.
+        Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
+        Dim geo = XDocument.Load(Path.Combine(dirXml, "eje.xml")).Descendants(ns + "CoordGeom").Elements().ToList()
+        Assert.Equal({"Line", "Spiral", "Curve", "Spiral", "Line", "Curve", "Line"}, geo.Select(Function(g) g.Name.LocalName))
+        Assert.Equal(100, Val(geo(1).@constant))
+        Assert.Equal(200, Val(geo(2).@radius))
+        Assert.Equal("ccw", geo(5).@rot)
+
+        ' Read back: the MDT files converted to DATACONVERT give the first axis again.
+        Dim dirVuelta As String = Path.Combine(raiz, "vuelta")
+        Directory.CreateDirectory(dirVuelta)
+        File.Copy(Path.Combine(dirMdt, "eje.eje"), Path.Combine(dirVuelta, "eje.eje"))
+        File.Copy(Path.Combine(dirMdt, "eje.ras"), Path.Combine(dirVuelta, "eje.ras"))
+        Convierte("MDT", "DATACONVERT", Path.Combine(dirVuelta, "eje.eje"), Path.Combine(dirVuelta, "eje.ras"))
+        Dim ida = Numeros(Path.Combine(dirMdt, "eje.mpl")), vuelta = Numeros(Path.Combine(dirVuelta, "eje.mpl"))
+        Assert.Equal(ida.Count, vuelta.Count)
+        For i = 0 To ida.Count - 1
+            For k = 0 To 6
+                Assert.Equal(ida(i)(k), vuelta(i)(k), 3)
+            Next
+        Next
+        Assert.Equal(150, Numeros(Path.Combine(dirVuelta, "eje.maz"))(1)(0))
+    End Sub
+
+    <Fact>
+    Public Sub LaSalidaDataconvertLeidaComoDataconvertDaElMismoEje()
+        Dim raiz As String = Carpeta(), dirA As String = Path.Combine(raiz, "a"), dirB As String = Path.Combine(raiz, "b"), dirC As String = Path.Combine(raiz, "c")
+        For Each sub1 As String In {dirA, dirB, dirC}
+            Directory.CreateDirectory(sub1)
+        Next
+        File.WriteAllText(Path.Combine(dirA, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(dirA, "eje.maz"), Alzado)
+        Convierte("DATACONVERT", "MDT", Path.Combine(dirA, "eje.mpl"), Path.Combine(dirA, "eje.maz"))
+        File.Copy(Path.Combine(dirA, "eje.eje"), Path.Combine(dirB, "eje.eje"))
+        File.Copy(Path.Combine(dirA, "eje.ras"), Path.Combine(dirB, "eje.ras"))
+        Convierte("MDT", "DATACONVERT", Path.Combine(dirB, "eje.eje"), Path.Combine(dirB, "eje.ras"))
+        File.Copy(Path.Combine(dirB, "eje.mpl"), Path.Combine(dirC, "eje.mpl"))
+        File.Copy(Path.Combine(dirB, "eje.maz"), Path.Combine(dirC, "eje.maz"))
+        Convierte("DATACONVERT", "MDT", Path.Combine(dirC, "eje.mpl"), Path.Combine(dirC, "eje.maz"))
+        Assert.Equal(File.ReadAllLines(Path.Combine(dirA, "eje.eje")).Skip(2), File.ReadAllLines(Path.Combine(dirC, "eje.eje")).Skip(2))
+        Assert.Equal(File.ReadAllLines(Path.Combine(dirA, "eje.ras")), File.ReadAllLines(Path.Combine(dirC, "eje.ras")))
+    End Sub
+
+    <Fact>
+    Public Sub UnElementoQueNoEnlazaLlegaALaListaDeErroresDePlanta()
+        Dim raiz As String = Carpeta()
+        ' The arc starts half a metre east of where the clothoid before it ends.
+        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), Planta.Replace("cir   150.000000    1107.482310", "cir   150.000000    1107.982310"))
+        File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
+        errores.Clear()
+        Convierte("DATACONVERT", "MDT", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"))
+        Assert.Equal({"clotoide 100"}, errores)
+        Assert.False(File.Exists(Path.Combine(raiz, "eje.eje")))
+    End Sub
+
+    ''' <summary>
+    ''' The regression axis is offered only to the licensed edition, so its reader is called as
+    ''' conversion_primera_fase calls it; the axis then leaves as DATACONVERT.
+    ''' </summary>
+    <Fact>
+    Public Sub ElEjeDeRegresionSeAjustaALosPuntos()
+        Dim raiz As String = Carpeta(), nombre As String = Path.Combine(raiz, "puntos.txt")
+        File.WriteAllText(nombre, "X Y" & vbCrLf & Puntos.Replace(";", vbCrLf))
+        Dim reloj As Timer = Responder()
+        Dim f = Data_Convert.My.MyProject.Forms.formconvereje
+        f.nomplanta.Text = ""
+        f.formatofin.SelectedItem = "DATACONVERT"
+        Fija(f, "nomplantatot", nombre)
+        f.Checkplanta.Checked = True
+        f.Checkalzado.Checked = False
+        f.nomplanta.Text = "puntos.txt"
+        For Each paso In {"entra_eje_regresion", "comprobacion_planta", "conversion_segunda_fase"}
+            GetType(formconvereje).GetMethod(paso, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        Next
+        reloj.Stop()
+        Dim lineas = File.ReadAllLines(Path.Combine(raiz, "puntos.mpl")).Skip(2).ToList()
+        Assert.Equal({"rec", "clo", "cir", "clo", "rec", "cir", "rec", "p.f"}, lineas.Select(Function(l) l.Substring(0, 3)))
+        Dim ejes = Numeros(Path.Combine(raiz, "puntos.mpl"))
+        Assert.InRange(ejes(3)(5), 198, 202)
+        Assert.InRange(ejes(6)(5), -303, -297)
+        Assert.InRange(ejes(8)(0), 549, 551)
+    End Sub
+End Class

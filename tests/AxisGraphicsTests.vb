@@ -1,0 +1,234 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' The plan, profile, section and tunnel graphics of an axis converted in formconvereje (the tunnel
+''' one from formrepregraf), driven through the forms' own buttons.
+''' </summary>
+Public Class AxisGraphicsTests
+    Const Planta As String = "DATACONVERT  eje de prueba" & vbCrLf &
+        "p.i 0.000000 1000.000000 2000.000000 50.0000000000 0.000000 0.00000 0.000000" & vbCrLf &
+        "rec 0.000000 1000.000000 2000.000000 50.0000000000 100.000000 0.00000 0.000000" & vbCrLf &
+        "clo 100.000000 1070.710678 2070.710678 50.0000000000 50.000000 200.00000 100.000000" & vbCrLf &
+        "cir 150.000000 1107.482310 2104.539319 57.9577471546 80.000000 200.00000 0.000000" & vbCrLf &
+        "clo 230.000000 1178.675518 2139.847217 83.4225380493 50.000000 200.00000 100.000000" & vbCrLf &
+        "rec 280.000000 1227.859642 2148.647884 91.3802852039 120.000000 0.00000 0.000000" & vbCrLf &
+        "cir 400.000000 1346.761362 2164.846065 91.3802852039 60.000000 -300.00000 0.000000" & vbCrLf &
+        "rec 460.000000 1405.009461 2178.816565 78.6478897565 90.000000 0.00000 0.000000" & vbCrLf &
+        "p.f 550.000000 1489.994601 2208.439631 78.6478897565 0.000000 0.00000 0.000000" & vbCrLf
+    Const Alzado As String = "DATACONVERT alzado de prueba" & vbCrLf &
+        "0.000 100.0000 0.0000 0.0000 0.000 2.000 0.0000 0.0000" & vbCrLf &
+        "150.000 103.0000 2000.0000 60.0000 2.000 -1.000 120.0000 180.0000" & vbCrLf &
+        "350.000 101.0000 2500.0000 50.0000 -1.000 1.000 325.0000 375.0000" & vbCrLf &
+        "550.000 103.0000 0.0000 0.0000 1.000 0.000 550.0000 550.0000" & vbCrLf
+
+    Shared seccionElegida As String
+    Shared seccionesOfrecidas As String
+
+    ''' <summary>Answers the dialogs the runs open: messages, code equivalence and selec_secc.</summary>
+    Shared Sub Contesta(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is selec_secc Then
+                Dim s = DirectCast(f, selec_secc)
+                seccionesOfrecidas = String.Join("|", s.listsecc.Items.Cast(Of String)())
+                If seccionElegida = "" Then s.cancelar.PerformClick() Else s.listsecc.Text = seccionElegida : s.aceptar.PerformClick()
+                Exit For
+            ElseIf TypeOf f Is Formmsgbox Then
+                DirectCast(f, Formmsgbox).boton1.PerformClick() : Exit For
+            ElseIf TypeOf f Is Formequival_codic Then
+                DirectCast(f, Formequival_codic).aplicar.PerformClick() : Exit For
+            ElseIf f.Modal AndAlso Not TypeOf f Is formclave AndAlso Not TypeOf f Is formconvereje Then
+                f.Close() : Exit For
+            End If
+        Next
+    End Sub
+
+    Shared Function Arranca() As Timer
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, AddressOf Contesta
+        t.Start()
+        Programa.Arrancar()
+        Return t
+    End Function
+
+    Shared Function Carpeta() As String
+        Dim d = Path.Combine(Path.GetTempPath(), "graf_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    Shared Function Privado(o As Object, campo As String) As Object
+        Return o.GetType().GetField(campo, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+    ''' <summary>Converts the given plan, profile and section files in formconvereje.</summary>
+    Shared Function Convierte(ini As String, fin As String, planta As String, alzado As String, seccion As String) As formconvereje
+        Dim f = Data_Convert.My.MyProject.Forms.formconvereje
+        f.Show()
+        f.formatoini.SelectedItem = ini
+        f.formatofin.SelectedItem = fin
+        For Each p In {Tuple.Create("nomplantatot", planta, f.Checkplanta, f.nomplanta),
+                       Tuple.Create("nomalzadotot", alzado, f.Checkalzado, f.nomalzado),
+                       Tuple.Create("nomsecciontot", seccion, f.Checkseccion, f.nomseccion)}
+            f.GetType().GetField(p.Item1, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, p.Item2)
+            p.Item3.Checked = p.Item2 <> ""
+            p.Item4.Text = If(p.Item2 = "", "", Path.GetFileName(p.Item2))
+        Next
+        f.conversion.PerformClick()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    Shared Function Abierta(Of T As Form)() As T
+        Application.DoEvents()
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
+    <Fact>
+    Public Sub PlantaConvertidaSeDibujaYRecorre()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        File.WriteAllText(Path.Combine(d, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(d, "eje.maz"), Alzado)
+        Convierte("DATACONVERT", "MDT", Path.Combine(d, "eje.mpl"), Path.Combine(d, "eje.maz"), "").graficplan2.PerformClick()
+        Dim g = Abierta(Of formgraficplan)()
+
+        Assert.Equal({0.0, 100, 150, 230, 280, 400, 460}, g.ToolComboPK.Items.Cast(Of Double)())
+        Assert.Equal(1000.0, CDbl(Privado(g, "xminplan")), 3)
+        Assert.Equal(1489.995, CDbl(Privado(g, "xmaxplan")), 3)
+        Assert.Equal(2000.0, CDbl(Privado(g, "yminplan")), 3)
+        Assert.Equal(2208.44, CDbl(Privado(g, "ymaxplan")), 3)
+        Assert.NotNull(g.ventaplan.Image)
+
+        g.ToolMenosPerfil.PerformClick()
+        Assert.Equal(0, g.ToolComboPK.SelectedIndex)
+        g.ToolUltimoPerfil.PerformClick()
+        g.ToolMasPerfil.PerformClick()
+        Assert.Equal(6, g.TrackBar1.Value)
+        Assert.Equal("Recta", g.graficgridplan.Item(1, 0).Value)
+        Assert.Equal("460.000", g.graficgridplan.Item(1, 2).Value)
+        Assert.Equal("1489.995", g.graficgridplan.Item(1, 9).Value)
+        g.ToolMenosPerfil.PerformClick()
+        Assert.Equal("Arco", g.graficgridplan.Item(1, 0).Value)
+        Assert.Equal("-300.000", g.graficgridplan.Item(1, 12).Value)
+
+        Dim escala = CDbl(Privado(g, "escala"))
+        g.ToolZoomMenos.PerformClick()
+        Assert.Equal(escala / 2, CDbl(Privado(g, "escala")), 6)
+        g.ToolZoomTot.PerformClick()
+        Assert.Equal(escala, CDbl(Privado(g, "escala")), 6)
+
+        g.SalirToolStripMenuItem.PerformClick()
+        Assert.Empty(Application.OpenForms.OfType(Of formgraficplan)())
+        t.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub AlzadoConvertidoMuestraSusVertices()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        File.WriteAllText(Path.Combine(d, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(d, "eje.maz"), Alzado)
+        Convierte("DATACONVERT", "MDT", Path.Combine(d, "eje.mpl"), Path.Combine(d, "eje.maz"), "").graficalza2.PerformClick()
+        Dim g = Abierta(Of Formgraficalza)()
+
+        Assert.Equal({0.0, 150, 350, 550}, g.ToolComboPK.Items.Cast(Of Double)())
+        g.ToolMasPerfil.PerformClick()
+        Assert.Equal("Acuerdo", g.graficgridalza.Item(1, 0).Value)
+        Assert.Equal("103.000", g.graficgridalza.Item(1, 2).Value)
+        Assert.Equal("60.000", g.graficgridalza.Item(1, 4).Value)
+        Assert.Equal("120.000", g.graficgridalza.Item(1, 8).Value)
+        Assert.NotNull(g.ventaalza.Image)
+        g.SalirToolStripMenuItem.PerformClick()
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' ISPOL sections come in named sets; selec_secc offers them and only the chosen set is
+    ''' converted and drawn.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionElegidaEnSelecSeccSeConvierteYDibuja()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        File.WriteAllText(Path.Combine(d, "perfil.ras"),
+            "0.000 100.000 0.000 100.000 0.000 100.000 0.000 0.000" & vbCrLf &
+            "150.000 103.000 120.000 102.400 180.000 102.700 2.000 2000.000" & vbCrLf &
+            "350.000 101.000 325.000 101.250 375.000 101.250 -1.000 2500.000" & vbCrLf &
+            "550.000 103.000 550.000 103.000 550.000 103.000 1.000 0.000" & vbCrLf)
+        Dim secciones As New List(Of String) From {"#PK DespHz DespVrt Codigo"}
+        For Each conjunto In {Tuple.Create("TERRENO", 8.0), Tuple.Create("RASANTE", 5.0)}
+            secciones.Add(conjunto.Item1)
+            Dim w = conjunto.Item2
+            For pk As Integer = 100 To 500 Step 100
+                secciones.Add(String.Format(Globalization.CultureInfo.InvariantCulture,
+                    "{0:0.000} {1:0.000} {2:0.000} T1 {3:0.000} {4:0.000} C1 0.000 0.000 EJE {5:0.000} {4:0.000} C1 {6:0.000} {2:0.000} T1",
+                    pk, w, -0.02 * w, w / 2, -0.01 * w, -w / 2, -w))
+            Next
+        Next
+        File.WriteAllLines(Path.Combine(d, "secc.sc1"), secciones)
+        seccionElegida = "RASANTE"
+        Dim f = Convierte("ISPOL", "MDT", "", Path.Combine(d, "perfil.ras"), Path.Combine(d, "secc.sc1"))
+
+        Assert.Equal("TERRENO|RASANTE", seccionesOfrecidas)
+        f.graficsec2.PerformClick()
+        Dim g = Abierta(Of formgraficsec)()
+        Assert.Equal({100.0, 200, 300, 400, 500}, g.ToolComboPK.Items.Cast(Of Double)())
+        Assert.Equal("-5.0", g.graficgridsec.Item(1, 3).Value)
+        Assert.Equal("101.9", g.graficgridsec.Item(1, 4).Value)
+        g.SalirToolStripMenuItem.PerformClick()
+        t.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SelecSeccCanceladaNoDevuelveSeccion()
+        Dim t = Arranca()
+        contasecc = 2
+        matnomsecc(1) = "TERRENO"
+        matnomsecc(2) = "RASANTE"
+        vcadena1 = "x"
+        seccionElegida = ""
+        Data_Convert.My.MyProject.Forms.selec_secc.ShowDialog()
+        Assert.Equal("TERRENO|RASANTE", seccionesOfrecidas)
+        Assert.Equal("", vcadena1)
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' A DATACONVERT tunnel section file (.mtu): every station repeats its template's elements;
+    ''' the graphic shows each station's template outline and level.
+    ''' </summary>
+    <Fact>
+    Public Sub TunelDataConvertSeDibujaPorEstacion()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        Dim lineas As New List(Of String)
+        For Each estacion In {"100.000 102.000", "120.000 102.400", "140.000 102.800"}
+            lineas.Add(estacion & " 5 T1")
+            lineas.AddRange({"Punto I -5.000 0.000 0.000 0.000 0.000 NO", "Línea HV 0.000 3.000 0.000 0.000 0.000 NO",
+                             "Arc CA 0.000 3.000 0.000 200.000 0.000 NO", "Línea HV 0.000 -3.000 0.000 0.000 0.000 NO",
+                             "Línea F -5.000 0.000 0.000 0.000 0.000 NO"})
+        Next
+        File.WriteAllLines(Path.Combine(d, "tunel.mtu"), lineas)
+        Dim r = Data_Convert.My.MyProject.Forms.formrepregraf
+        r.Show()
+        r.opcionejes.Checked = True
+        r.formatoeje.SelectedItem = "DATACONVERT"
+        nomseccion2tot = Path.Combine(d, "tunel.mtu")
+        r.Checkse.Checked = True
+        r.nomseccion2.Text = "tunel.mtu"
+        r.graficsec2.PerformClick()
+        Dim g = Abierta(Of Formgrafictunel)()
+
+        Assert.Equal({100.0, 120, 140}, g.ToolComboPK.Items.Cast(Of Double)())
+        Assert.Equal("T1", g.LabelSeccion.Text)
+        Assert.Equal(1, g.ComboSuperficies.Items.Count)
+        Assert.NotNull(g.ventatu.Image)
+        g.ToolMasPerfil.PerformClick()
+        Assert.Equal("102.400", g.graficgridtunel.Item(1, 1).Value)
+        Assert.Equal("Punto I", g.graficgridtunel.Item(1, 3).Value)
+        g.SalirToolStripMenuItem.PerformClick()
+        r.Hide()
+        t.Stop()
+    End Sub
+End Class

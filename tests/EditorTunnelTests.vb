@@ -1,0 +1,283 @@
+Imports System.IO
+
+''' <summary>
+''' Axis editors (Form5iconos) and tunnels (Form2iconos): each job through its form's own code.
+''' The program's dialogs (messages, name prompts, file dialogs) are answered from a timer.
+''' </summary>
+Public Class EditorTunnelTests
+    Implements IDisposable
+    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "dc_editor")
+    Private ReadOnly mensajes As New List(Of String)
+    Private nombre As String = ""
+    Private fichero As String = ""
+    Private responderNo As Boolean
+    Private WithEvents reloj As New Timer With {.Interval = 200}
+
+    Public Sub New()
+        Programa.Arrancar()
+        If Directory.Exists(carpeta) Then Directory.Delete(carpeta, True)
+        Directory.CreateDirectory(carpeta)
+        ' The folders the user last chose: record 39 (tunnel templates) and 41 (axes).
+        Dim reg As New regisconfig
+        Dim n = FreeFile()
+        FileOpen(n, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , Len(reg))
+        FileGet(n, reg, 39) : reg.cs3 = carpeta : FilePut(n, reg, 39)
+        FileGet(n, reg, 41) : reg.cs3 = carpeta.Replace("/", "\") & "\" : FilePut(n, reg, 41)
+        FileClose(n)
+        reloj.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        reloj.Stop()
+    End Sub
+
+    ' Answers whatever modal window is up: the first button of a message, the name prompts, and
+    ' the file dialog (file name typed, then Save/Open).
+    Private Sub reloj_Tick(sender As Object, e As EventArgs) Handles reloj.Tick
+        For Each f As Form In Application.OpenForms
+            If Not f.Visible Then Continue For
+            If TypeOf f Is Formmsgbox Then
+                Dim m = DirectCast(f, Formmsgbox)
+                mensajes.Add(m.texto.Text)
+                If responderNo And m.boton2.Visible Then m.boton2.PerformClick() Else m.boton1.PerformClick()
+            ElseIf TypeOf f Is FormSelec_1 Then
+                DirectCast(f, FormSelec_1).textentrada.Text = nombre
+                DirectCast(f, FormSelec_1).aceptar.PerformClick()
+            ElseIf TypeOf f Is FormSelec_2 Then
+                DirectCast(f, FormSelec_2).textentrada.Text = nombre
+                DirectCast(f, FormSelec_2).aceptar.PerformClick()
+            ElseIf f.Modal AndAlso f.GetType().Assembly IsNot GetType(Formmsgbox).Assembly Then
+                For Each c As Control In f.Controls
+                    If c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = fichero
+                Next
+                For Each c As Control In f.Controls
+                    If TypeOf c Is Button AndAlso (c.Text = "Save" Or c.Text = "Open") Then DirectCast(c, Button).PerformClick()
+                Next
+            Else
+                Continue For
+            End If
+            Exit For
+        Next
+    End Sub
+
+    Private Shared Function Celda(g As DataGridView, col As Integer, fila As Integer) As Double
+        Return Val(Replace(g(col, fila).Value, ",", "."))
+    End Function
+
+    Private Shared Function Lineas(archivo As String, Optional cabecera As Integer = 1) As String()()
+        Return File.ReadAllLines(archivo).Skip(cabecera).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).ToArray()
+    End Function
+
+    ' Plan: start point, straight, clothoid, arc, clothoid, straight entered, saved, opened again,
+    ' the first straight lengthened and the change saved on closing.
+    <Fact>
+    Public Sub EjeEnPlantaEntradoGuardadoEditadoYLeido()
+        Dim f = Data_Convert.My.MyProject.Forms.formentraejeman
+        fichero = Path.Combine(carpeta, "eje1.mpl")
+        Try
+            f.Show()
+            f.NuevoToolStripMenuItem.PerformClick()
+            f.oppkini.Checked = True
+            f.Textpk.Text = "0" : f.Textx.Text = "1000" : f.Texty.Text = "2000" : f.Textacimut.Text = "50"
+            f.insertar.PerformClick()
+            f.oprecta.Checked = True : f.Textlon.Text = "100" : f.insertar.PerformClick()
+            ' The editor then offers a clothoid, an arc of its radius, a clothoid back and a straight.
+            Assert.True(f.opcloto.Checked)
+            f.Textrad.Text = "300" : f.Textclot.Text = "150" : f.insertar.PerformClick()
+            Assert.True(f.opcircu.Checked)
+            f.Textlon.Text = "80" : f.insertar.PerformClick()
+            f.insertar.PerformClick()
+            Assert.True(f.oprecta.Checked)
+            f.Textlon.Text = "120" : f.insertar.PerformClick()
+
+            Dim g = f.Datagrid1
+            Assert.Equal(6, g.RowCount)
+            ' Straight of 100 at 50 grads (45 degrees); clothoid length A²/R = 75; the arc starts
+            ' turned by L/2R = 0.125 rad = 7.9577 grads and turns 80/300 rad = 16.9765 grads more.
+            Assert.Equal(1070.7107, Celda(g, 2, 1), 3)
+            Assert.Equal(75, Celda(g, 5, 1), 3)
+            Assert.Equal(57.9577, Celda(g, 4, 2), 3)
+            Assert.Equal(74.9343, Celda(g, 4, 3), 3)
+            Assert.Equal(450, Celda(g, 1, 5), 3)
+
+            f.GuardarToolStripMenuItem.PerformClick()
+            Dim l = Lineas(fichero)
+            Assert.Equal({"p.i", "rec", "clo", "cir", "clo", "rec", "p.f"}, l.Select(Function(c) c(0)).ToArray())
+            Assert.Equal("1381.865876", l(6)(2))
+
+            f.NuevoToolStripMenuItem.PerformClick()
+            f.AbrirToolStripMenuItem.PerformClick()
+            Assert.Equal(6, g.RowCount)
+            g.CurrentCell = g(0, 0)
+            f.ToolEditar.PerformClick()
+            f.Textlon.Text = "150" : f.insertar.PerformClick()
+            Assert.Equal(150, Celda(g, 1, 1), 3)
+            Assert.Equal(500, Celda(g, 1, 5), 3)
+        Finally
+            f.Close()
+        End Try
+        Assert.Equal("500.000000", Lineas(fichero)(6)(1))
+    End Sub
+
+    ' After a clothoid, asking for another one is questioned before it is accepted.
+    <Fact>
+    Public Sub ClotoideTrasClotoideSeAvisa()
+        Dim f = Data_Convert.My.MyProject.Forms.formentraejeman
+        fichero = Path.Combine(carpeta, "eje2.mpl")
+        Try
+            f.Show()
+            f.NuevoToolStripMenuItem.PerformClick()
+            f.oppkini.Checked = True
+            f.Textpk.Text = "0" : f.Textx.Text = "0" : f.Texty.Text = "0" : f.Textacimut.Text = "0"
+            f.insertar.PerformClick()
+            f.oprecta.Checked = True : f.Textlon.Text = "50" : f.insertar.PerformClick()
+            f.Textrad.Text = "200" : f.Textclot.Text = "100" : f.insertar.PerformClick()
+            mensajes.Clear()
+            f.opcloto.Checked = True
+            Assert.Equal({leeretiqueta("edit_planta", "frase15")}, mensajes.ToArray())
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ' Profile: grades between vertices and the vertical curve of each vertex (length kv·Δi).
+    <Fact>
+    Public Sub AlzadoConRasantesYAcuerdosGuardado()
+        Dim f = Data_Convert.My.MyProject.Forms.formentraalzaman
+        fichero = Path.Combine(carpeta, "alz1.maz")
+        Try
+            f.Show()
+            f.NuevoToolStripMenuItem.PerformClick()
+            For Each v In {"0|100|0", "200|104|5000", "500|98|4000", "700|102|0"}
+                Dim d = v.Split("|"c)
+                f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
+                f.insertar.PerformClick()
+            Next
+            Dim g = f.Datagrid1
+            Assert.Equal(4, g.RowCount)
+            ' Grades +2 %, -2 %, +2 %; curves 5000·0.04 = 200 (100 to 300) and 4000·0.04 = 160.
+            Assert.Equal(2, Celda(g, 5, 0), 4)
+            Assert.Equal(-2, Celda(g, 5, 1), 4)
+            Assert.Equal(200, Math.Abs(Celda(g, 3, 1)), 4)
+            Assert.Equal(100, Celda(g, 6, 1), 4)
+            Assert.Equal(300, Celda(g, 7, 1), 4)
+            Assert.Equal(160, Math.Abs(Celda(g, 3, 2)), 4)
+            Assert.Equal("", g(8, 1).Value)
+            f.GuardarToolStripMenuItem.PerformClick()
+            Dim l = Lineas(fichero)
+            Assert.Equal(4, l.Length)
+            Assert.Equal({"200.000000", "104.0000"}, l(1).Take(2).ToArray())
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ' A vertical curve running past the next vertex does not join it: its row is marked.
+    <Fact>
+    Public Sub AcuerdoQueSolapaSeMarca()
+        Dim f = Data_Convert.My.MyProject.Forms.formentraalzaman
+        fichero = Path.Combine(carpeta, "alz2.maz")
+        Try
+            f.Show()
+            f.NuevoToolStripMenuItem.PerformClick()
+            For Each v In {"0|100|0", "200|104|20000", "500|98|0"}
+                Dim d = v.Split("|"c)
+                f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
+                f.insertar.PerformClick()
+            Next
+            Assert.Equal(leeretiqueta("edit_alzado", "frase6"), f.Datagrid1(8, 1).Value)
+            Assert.Equal(Drawing.Color.Magenta, f.Datagrid1(7, 1).Style.ForeColor)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ' A tunnel section drawn clockwise, then assigned to two chainage ranges; both files read back.
+    <Fact>
+    Public Sub SeccionDefinidaAsignadaADosTramosYGuardada()
+        Dim s = Data_Convert.My.MyProject.Forms.Formsecctunel
+        s.Show()
+        nombre = "BOVEDA"
+        s.nuevoSec.PerformClick()
+        For Each v In {"Punto I|-5|0|0|0|0", "Línea HV|0|3|0|0|0", "Arc CA|0|3|0|200|0", "Línea HV|0|-3|0|0|0", "Línea HV|-10|0|0|0|0"}
+            Dim d = v.Split("|"c)
+            s.Combo2.Text = d(0) : s.TextH.Text = d(1) : s.TextV.Text = d(2) : s.TextP.Text = d(3) : s.TextAng.Text = d(4) : s.TextR.Text = d(5)
+            s.Boton1.PerformClick()
+        Next
+        s.guardar.PerformClick()
+        s.salir.PerformClick()
+        Dim sec = Lineas(Path.Combine(carpeta, "BOVEDA.sec"))
+        Assert.Equal(5, sec.Length)
+        Assert.Equal({"Arc", "CA", "0.000", "3.000", "0.000", "200.0000"}, sec(2).Take(6).ToArray())
+
+        Dim a = Data_Convert.My.MyProject.Forms.Formasignasec
+        a.Show()
+        nombre = "TUNEL1"
+        a.nuevoAsign.PerformClick()
+        For Each v In {"0|100", "150|300"}
+            a.Textpkini.Text = v.Split("|"c)(0) : a.Textpkfin.Text = v.Split("|"c)(1) : a.Combosec.Text = "BOVEDA"
+            a.Boton1.PerformClick()
+        Next
+        a.guardar.PerformClick()
+        a.salir.PerformClick()
+        ' A block (chainage, 0, row count, section) and the section's rows at each range end.
+        Dim mtu = Lineas(Path.Combine(carpeta, "TUNEL1.mtu"), 0).Where(Function(c) c.Length = 4).ToArray()
+        Assert.Equal({"0.000", "100.000", "150.000", "300.000"}, mtu.Select(Function(c) c(0)).ToArray())
+        Assert.All(mtu, Sub(c) Assert.Equal({"5", "BOVEDA"}, c.Skip(2).ToArray()))
+    End Sub
+
+    ' A range that starts inside the previous one, or ends before it starts, is refused.
+    <Fact>
+    Public Sub TramoQueNoSigueAlAnteriorSeRechaza()
+        Dim a = Data_Convert.My.MyProject.Forms.Formasignasec
+        a.Show()
+        nombre = "TUNEL2"
+        a.nuevoAsign.PerformClick()
+        For Each v In {"0|100", "80|200", "300|250"}
+            a.Textpkini.Text = v.Split("|"c)(0) : a.Textpkfin.Text = v.Split("|"c)(1)
+            a.Boton1.PerformClick()
+        Next
+        Assert.Equal("100.000", a.grid1(1, 0).Value)
+        Assert.Equal("", a.grid1(0, 1).Value)
+        Assert.Equal(2, mensajes.Count)
+        Assert.StartsWith(leeretiqueta("Asign_sec", "frase5"), mensajes(0))
+        Assert.Equal(leeretiqueta("Asign_sec", "frase16"), mensajes(1))
+        responderNo = True
+        a.salir.PerformClick()
+    End Sub
+
+    ' An arc whose end lies farther than its diameter cannot be drawn: the user is told.
+    <Fact>
+    Public Sub ArcoMasCortoQueSuCuerdaSeAvisa()
+        Dim s = Data_Convert.My.MyProject.Forms.Formsecctunel
+        s.Show()
+        nombre = "MALA"
+        s.nuevoSec.PerformClick()
+        mensajes.Clear()
+        For Each v In {"Punto I|0|0|0", "Arc FR|20|0|5"}
+            Dim d = v.Split("|"c)
+            s.Combo2.Text = d(0) : s.TextH.Text = d(1) : s.TextV.Text = d(2) : s.TextR.Text = d(3)
+            s.Boton1.PerformClick()
+        Next
+        Assert.Contains(leeretiqueta("edit_secciones_tunel", "frase15"), mensajes)
+        s.Close()
+    End Sub
+
+    ' Rotations along the axis: two rows saved to a new .rot file.
+    <Fact>
+    Public Sub RotacionesAsignadasYGuardadas()
+        Dim r = Data_Convert.My.MyProject.Forms.FormasignaRot
+        r.Show()
+        nombre = "ROT1"
+        r.nuevoAsign.PerformClick()
+        For Each v In {"0|1.5|0.2|0", "200|-2|0|0.1"}
+            Dim d = v.Split("|"c)
+            r.Textpk.Text = d(0) : r.Textrotacion.Text = d(1) : r.TextdistejeH.Text = d(2) : r.TextdistejeV.Text = d(3)
+            r.Boton1.PerformClick()
+        Next
+        r.guardar.PerformClick()
+        r.salir.PerformClick()
+        Assert.Equal({"0.000  1.500  0.200  0.000", "200.000  -2.000  0.000  0.100"},
+                     File.ReadAllLines(Path.Combine(carpeta, "ROT1.rot")).Select(Function(x) String.Join("  ", x.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray())
+    End Sub
+End Class

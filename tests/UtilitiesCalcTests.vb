@@ -1,0 +1,304 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' Utilities I (Form3iconos): geodesic calculation (FormCalculaGeodesica), topographic calculation
+''' of a field book (FormCalTop), raw data (FormDatosCDCI) and RINEX conversion (FormRinex with the
+''' converter's stand-in). Items of the type lists are chosen by position (frase20 geocentric,
+''' frase19 geodetic, frase18 projected), so the tests do not depend on the language file.
+''' </summary>
+Public Class UtilitiesCalcTests
+
+    ' Station E1 and two readings to the east and to the south, 100 gon apart, level sights.
+    Private Const Libreta As String =
+        "<JOBFile><FieldBook>" & vbLf &
+        "<UnitsRecord ID=""1"">" & vbLf & "<DistanceUnits>Metres</DistanceUnits>" & vbLf & "<PressureUnits>MilliBar</PressureUnits>" & vbLf & "</UnitsRecord>" & vbLf &
+        "<PointRecord ID=""2"">" & vbLf & "<Name>E1</Name>" & vbLf & "<Classification>Control</Classification>" & vbLf &
+        "<Grid>" & vbLf & "<North>4427757.219</North>" & vbLf & "<East>500000.000</East>" & vbLf & "<Elevation>650.000</Elevation>" & vbLf & "</Grid>" & vbLf & "</PointRecord>" & vbLf &
+        "<StationRecord ID=""3"">" & vbLf & "<StationName>E1</StationName>" & vbLf & "<TheodoliteHeight>1.500</TheodoliteHeight>" & vbLf & "</StationRecord>" & vbLf &
+        "<TargetRecord ID=""4"">" & vbLf & "<PrismConstant>0</PrismConstant>" & vbLf & "<TargetHeight>1.500</TargetHeight>" & vbLf & "</TargetRecord>" & vbLf &
+        "<PointRecord ID=""5"">" & vbLf & "<Name>P1</Name>" & vbLf & "<Code>PT</Code>" & vbLf & "<Classification>Normal</Classification>" & vbLf &
+        "<Circle>" & vbLf & "<HorizontalCircle>90</HorizontalCircle>" & vbLf & "<VerticalCircle>90</VerticalCircle>" & vbLf & "<EDMDistance>100.000</EDMDistance>" & vbLf & "</Circle>" & vbLf &
+        "<Pressure>1013.25</Pressure>" & vbLf & "<Temperature>20</Temperature>" & vbLf & "</PointRecord>" & vbLf &
+        "<PointRecord ID=""6"">" & vbLf & "<Name>P2</Name>" & vbLf & "<Code>PT</Code>" & vbLf & "<Classification>Normal</Classification>" & vbLf &
+        "<Circle>" & vbLf & "<HorizontalCircle>180</HorizontalCircle>" & vbLf & "<VerticalCircle>90</VerticalCircle>" & vbLf & "<EDMDistance>50.000</EDMDistance>" & vbLf & "</Circle>" & vbLf &
+        "<Pressure>1013.25</Pressure>" & vbLf & "<Temperature>20</Temperature>" & vbLf & "</PointRecord>" & vbLf &
+        "</FieldBook></JOBFile>" & vbLf
+
+    Private mensajes As New List(Of String)
+
+    ''' <summary>
+    ''' Answers the program's modal dialogs while a test runs: each message (Formmsgbox) is noted
+    ''' and accepted; the RINEX parameters and the converter's folder are filled in and accepted.
+    ''' </summary>
+    Private Function Contestador(Optional ByVal carpetaConvertidor As String = "") As Timer
+        Dim reloj As New Timer With {.Interval = 100}
+        AddHandler reloj.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms
+                                       If Not f.Visible Then Continue For
+                                       If TypeOf f Is Formmsgbox Then
+                                           mensajes.Add(DirectCast(f, Formmsgbox).texto.Text)
+                                           DirectCast(f, Formmsgbox).boton1.PerformClick()
+                                           Exit For
+                                       ElseIf TypeOf f Is FormparamRinex Then
+                                           DirectCast(f, FormparamRinex).textObserver.Text = "Topografo"
+                                           DirectCast(f, FormparamRinex).aceptar.PerformClick()
+                                           Exit For
+                                       ElseIf TypeOf f Is FormSelec_Path Then
+                                           DirectCast(f, FormSelec_Path).textcarpeta.Text = carpetaConvertidor
+                                           DirectCast(f, FormSelec_Path).aceptar.PerformClick()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+        reloj.Start()
+        Return reloj
+    End Function
+
+    ' The file dialogs cannot be answered here: the file a dialog would return is put where the
+    ' form keeps it, and the form's own routine that follows the dialog is run.
+    Private Shared Sub Privado(ByVal o As Object, ByVal nombre As String, ByVal valor As Object)
+        o.GetType().GetField(nombre, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(o, valor)
+    End Sub
+    Private Shared Sub Ejecuta(ByVal o As Object, ByVal nombre As String)
+        o.GetType().GetMethod(nombre, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, Nothing)
+    End Sub
+
+    Private Shared Function Geodesica() As FormCalculaGeodesica
+        Dim f = Data_Convert.My.MyProject.Forms.FormCalculaGeodesica
+        f.Show()
+        Return f
+    End Function
+
+    ' Source and target coordinate types; the load may have restored the last ones used.
+    Private Shared Sub Tipos(ByVal f As FormCalculaGeodesica, ByVal origen As Integer, ByVal destino As Integer)
+        Dim nombres = f.Combo1.Items.Cast(Of Object)().ToArray()
+        f.Combo1.SelectedIndex = -1
+        f.Combo1.SelectedItem = nombres(origen)
+        f.Combo2.SelectedItem = nombres(destino)
+    End Sub
+
+    Private Shared Sub PuntoGeodesico(ByVal f As FormCalculaGeodesica, ByVal lon() As String, ByVal este As String, ByVal lat() As String, ByVal h As String)
+        f.Combogrados1.SelectedIndex = 0
+        f.textgradolon1.Text = lon(0) : f.textminlon1.Text = lon(1) : f.textseglon1.Text = lon(2) : f.comboLon1.Text = este
+        f.textgradolat1.Text = lat(0) : f.textminlat1.Text = lat(1) : f.TextSeglat1.Text = lat(2) : f.comboLat1.Text = "N"
+        f.TextHelip1.Text = h
+    End Sub
+
+    ''' <summary>
+    ''' The Ordnance Survey's worked example (A guide to coordinate systems in Great Britain): 52°39'27.2531"N
+    ''' 1°43'4.5177"E on Airy 1830 is E 651409.903, N 313177.270 on the National Grid; and back.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_geograficas_a_proyectadas_y_vuelta_en_un_mismo_datum()
+        Programa.Arrancar()
+        Dim f = Geodesica()
+        f.CheckDatum.Checked = False
+        f.ComboPais.SelectedItem = "Reino Unido"
+        Tipos(f, 1, 2)
+        Assert.Equal("Airy 1830", f.ComboElipso2.Text)
+        PuntoGeodesico(f, {"1", "43", "4.5177"}, "E", {"52", "39", "27.2531"}, "0")
+        f.calcula_Iz_De.PerformClick()
+        Assert.Equal("651409.903", f.textX2p.Text)
+        Assert.Equal("313177.270", f.textY2p.Text)
+
+        PuntoGeodesico(f, {"", "", ""}, "E", {"", "", ""}, "")
+        f.calcula_De_Iz.PerformClick()
+        Assert.Equal({"1", "43", "4.5177"}, {CStr(Val(f.textgradolon1.Text)), CStr(Val(f.textminlon1.Text)), Format(Val(f.textseglon1.Text), "0.0000")})
+        Assert.Equal({"52", "39", "27.2531"}, {CStr(Val(f.textgradolat1.Text)), CStr(Val(f.textminlat1.Text)), Format(Val(f.TextSeglat1.Text), "0.0000")})
+        f.Close()
+    End Sub
+
+    ''' <summary>
+    ''' With a datum change the WGS84 point goes through the geocentric shift of the row (ED50:
+    ''' +87 +98 +121 m from WGS84) and the local ellipsoid: 40°N 3°W, h 0 is E 500102.379,
+    ''' N 4427963.136, h -72.918 on ED50 zone 30 (worked out apart from the program).
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_cambio_de_datum_aplica_la_traslacion_del_datum()
+        Programa.Arrancar()
+        Dim f = Geodesica()
+        f.CheckDatum.Checked = True
+        f.ComboPais.SelectedItem = "Europa"
+        f.ComboDatum.SelectedItem = "30/ED50"
+        f.ComboGeoide.SelectedIndex = 0
+        Tipos(f, 1, 2)
+        PuntoGeodesico(f, {"3", "0", "0"}, "W", {"40", "0", "0"}, "0")
+        f.calcula_Iz_De.PerformClick()
+        Assert.Equal("500102.379", f.textX2p.Text)
+        Assert.Equal("4427963.136", f.textY2p.Text)
+        Assert.Equal("-72.918", f.textZ2p.Text)
+        f.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Undulations come from the geoid grid beside the program (Geoides\EGM96.asc, 721 rows of 1441
+    ''' values from 90°N and 0°E): with a grid of 50 m the orthometric height is h - 50. A missing
+    ''' file is reported.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_ondulacion_del_geoide_y_falta_del_fichero()
+        Programa.Arrancar()
+        Dim respuestas = Contestador()
+        Dim carpeta = direccionbase & "/Geoides"
+        Dim f = Geodesica()
+        f.CheckDatum.Checked = True
+        f.ComboPais.SelectedItem = "Europa"
+        f.ComboDatum.SelectedItem = "30/ETRS89"
+        f.ComboGeoide.SelectedItem = "EGM96"
+        Tipos(f, 1, 2)
+        PuntoGeodesico(f, {"3", "0", "0"}, "W", {"40", "0", "0"}, "100")
+        f.calcula_Iz_De.PerformClick()
+        Assert.Contains("EGM96.asc", mensajes.Single())
+
+        Directory.CreateDirectory(carpeta)
+        Dim fila As String = String.Join(" ", Enumerable.Repeat("50.0", 1441))
+        File.WriteAllLines(carpeta & "/EGM96.asc", Enumerable.Repeat(fila, 202))
+        Try
+            f.calcula_Iz_De.PerformClick()
+            Assert.Equal("50.000", f.textNN1g.Text)
+            Assert.Equal("50.000", f.textZelip1.Text)
+            Assert.Equal("500000.000", f.textX2p.Text)
+        Finally
+            Directory.Delete(carpeta, True)
+            respuestas.Stop()
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A longitude past 360° is reported and set to 360, and a longitude far from the zone's central
+    ''' meridian is reported too; nothing is computed.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_longitud_mayor_de_360_se_avisa()
+        Programa.Arrancar()
+        Dim respuestas = Contestador()
+        Dim f = Geodesica()
+        f.CheckDatum.Checked = False
+        f.ComboPais.SelectedItem = "Reino Unido"
+        Tipos(f, 1, 2)
+        PuntoGeodesico(f, {"400", "0", "0"}, "E", {"52", "0", "0"}, "0")
+        f.calcula_Iz_De.PerformClick()
+        respuestas.Stop()
+        Assert.Equal(2, mensajes.Count)
+        Assert.Equal("360", f.textgradolon1.Text)
+        Assert.Equal("", f.textX2p.Text)
+        f.Close()
+    End Sub
+
+    ''' <summary>
+    ''' A JobXML field book is reduced on the chosen datum and each reading gives the coordinates
+    ''' of its point: P1, 100 m level at 100 gon from E1, is 100 m east of it.
+    ''' </summary>
+    <Fact>
+    Public Sub CalculoTopografico_libreta_JobXML_a_coordenadas()
+        Programa.Arrancar()
+        Dim fichero = direccionbase & "/libreta_prueba.jxl"
+        File.WriteAllText(fichero, Libreta)
+        Dim f = Data_Convert.My.MyProject.Forms.FormCalTop
+        f.Show()
+        f.TabControl1.SelectedIndex = 1
+        f.ComboPais.SelectedItem = "Europa"
+        f.ComboDatum.SelectedItem = "30/ED50"
+        Privado(f, "nomfichACU", fichero)
+        Privado(f, "terminacion", "jxl")
+        f.calculaReduccionArchivo.PerformClick()
+        Assert.Equal(2, f.GridPunt.RowCount)
+        Assert.Equal({"E1", "P2", "50.0000"}, {CStr(f.GridPunt(1, 1).Value), CStr(f.GridPunt(2, 1).Value), CStr(f.GridPunt(19, 1).Value)})
+
+        f.GridPunt.CurrentCell = f.GridPunt(2, 0)
+        f.Coordenadas.PerformClick()
+        Assert.True(f.gridCoordenadas.Visible)
+        Assert.Equal({"P1", "500100.000", "4427757.219", "650.000"},
+                     {CStr(f.gridCoordenadas(0, 1).Value), CStr(f.gridCoordenadas(1, 1).Value), CStr(f.gridCoordenadas(2, 1).Value), CStr(f.gridCoordenadas(3, 1).Value)})
+
+        ' The context menu changes a value of the reading and everything is recalculated.
+        f.GridPunt.CurrentCell = f.GridPunt(2, 1)
+        f.NuevoValor.Text = "P9"
+        f.SoloEste.PerformClick()
+        Assert.Equal("P9", CStr(f.GridPunt(2, 1).Value))
+        f.Close()
+    End Sub
+
+    ''' <summary>The raw readings of a field book fill both grids and are saved in the full format.</summary>
+    <Fact>
+    Public Sub DatosBrutos_libreta_a_rejillas_y_fichero()
+        Programa.Arrancar()
+        Dim respuestas = Contestador()
+        Dim fichero = direccionbase & "/libreta_prueba.jxl"
+        Dim salida = direccionbase & "/brutos_prueba.asc"
+        File.WriteAllText(fichero, Libreta)
+        Dim f = Data_Convert.My.MyProject.Forms.FormDatosCDCI
+        f.Show()
+        Privado(f, "nomfichACU", fichero)
+        Ejecuta(f, "ejecutar_lista_procesos_JXL")
+        Assert.Equal(2, f.GridPunt.RowCount)
+        Assert.Equal(2, f.GridEst.RowCount)
+        Assert.Equal({"E1", "P1", "100.0000"}, {CStr(f.GridPunt(1, 0).Value), CStr(f.GridPunt(2, 0).Value), CStr(f.GridPunt(9, 0).Value)})
+
+        Privado(f, "nomfichSalva", salida)
+        f.dialogoSalva.FilterIndex = 1
+        Ejecuta(f, "imprimir")
+        respuestas.Stop()
+        Dim lineas = File.ReadAllLines(salida)
+        Assert.Contains(lineas, Function(l) l.Contains("E1") And l.Contains("P2") And l.Contains("50.0000"))
+        f.Close()
+    End Sub
+
+    ''' <summary>The scale factor K outside 0.99 to 1.01 is reported and set to the nearest limit.</summary>
+    <Fact>
+    Public Sub DatosBrutos_factor_K_fuera_de_limites_se_avisa()
+        Programa.Arrancar()
+        Dim respuestas = Contestador()
+        Dim f = Data_Convert.My.MyProject.Forms.FormDatosCDCI
+        f.Show()
+        f.textK.Text = "1.05"
+        f.aplicar.Enabled = True
+        f.aplicar.PerformClick()
+        respuestas.Stop()
+        Assert.Equal(1, mensajes.Count)
+        Assert.Equal("1.01", f.textK.Text)
+        f.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Each selected receiver file goes through the converter (the stand-in beside the program),
+    ''' with the parameters of FormparamRinex; the converter's folder is asked for when the one
+    ''' remembered does not hold it, and the observation files are listed.
+    ''' </summary>
+    <Fact>
+    Public Sub Rinex_ficheros_del_receptor_a_observaciones()
+        Programa.Arrancar()
+        Dim origen = direccionbase & "/rinex_origen", destino = direccionbase & "/rinex_destino"
+        For Each carpeta In {origen, destino}
+            If Directory.Exists(carpeta) Then Directory.Delete(carpeta, True)
+            Directory.CreateDirectory(carpeta)
+        Next
+        File.WriteAllText(origen & "/site0010.r27", "raw")
+        File.WriteAllText(origen & "/site0020.r27", "raw")
+        Dim reg As New regisconfig
+        Dim n As Integer = FreeFile()
+        FileOpen(n, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , Len(reg))
+        FileGet(n, reg, 60)
+        reg.cs1 = origen : reg.cs2 = destino : reg.cs3 = direccionbase & "/no_existe/"
+        FilePut(n, reg, 60)
+        FileClose(n)
+
+        Dim respuestas = Contestador(direccionbase)
+        Dim f = Data_Convert.My.MyProject.Forms.FormRinex
+        f.Show()
+        Assert.Equal(2, f.Datagrid1.RowCount)
+        f.marcarTodos.PerformClick()
+        f.Convertir.PerformClick()
+        respuestas.Stop()
+
+        Assert.Equal(2, mensajes.Count)
+        Assert.Equal(2, f.DataGrid2.RowCount)
+        Dim obs = Directory.GetFiles(destino, "site0010.*").Single()
+        Assert.Matches("\.\d\do$", obs)
+        Assert.Contains(File.ReadAllLines(obs), Function(l) l.StartsWith("Topografo") And l.EndsWith("OBSERVER / AGENCY"))
+        f.Close()
+    End Sub
+
+End Class

@@ -1,0 +1,373 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>
+''' Utilities II (Form3iconos): grids, point projection, stake-out lists and graphics, each run
+''' through the forms' own handlers behind the licence check. A timer answers the program's own
+''' dialogs as a user would; fields a file dialog would fill are set directly.
+''' </summary>
+Public Class UtilitiesGraphicsTests
+
+    Private Shared ReadOnly Carpeta As String = Path.Combine(Path.GetTempPath(), "util2_pruebas")
+
+    Public Sub New()
+        Programa.Arrancar()
+        Directory.CreateDirectory(Carpeta)
+    End Sub
+
+    ''' <summary>
+    ''' Answers every message box (Formmsgbox) with its first button, keeping its text; picks
+    ''' <paramref name="planta"/> and <paramref name="alzado"/> in selec_plan and selec_alza;
+    ''' otherwise runs <paramref name="otro"/> on each visible form.
+    ''' </summary>
+    Private Shared Function Contestar(textos As List(Of String), Optional planta As String = Nothing, Optional alzado As String = Nothing,
+                                      Optional otro As Action(Of Form) = Nothing) As Timer
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim visibles = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).ToList()
+                               Dim mensaje = visibles.OfType(Of Formmsgbox)().FirstOrDefault()
+                               Dim eje = visibles.OfType(Of selec_plan)().FirstOrDefault()
+                               Dim rasante = visibles.OfType(Of selec_alza)().FirstOrDefault()
+                               If mensaje IsNot Nothing Then
+                                   textos.Add(mensaje.texto.Text)
+                                   mensaje.boton1.PerformClick()
+                               ElseIf eje IsNot Nothing Then
+                                   eje.combobox1.SelectedItem = planta
+                                   eje.aceptar.PerformClick()
+                               ElseIf rasante IsNot Nothing Then
+                                   rasante.combobox1.SelectedItem = alzado
+                                   rasante.aceptar.PerformClick()
+                               ElseIf otro IsNot Nothing Then
+                                   visibles.ForEach(otro)
+                               End If
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>Sets a field the form fills from a file dialog.</summary>
+    Private Shared Sub Poner(formulario As Object, campo As String, valor As Object)
+        formulario.GetType().GetField(campo, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(formulario, valor)
+    End Sub
+
+    Private Shared Function Leer(formulario As Object, campo As String) As Object
+        Return formulario.GetType().GetField(campo, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(formulario)
+    End Function
+
+    Private Shared Function Fichero(nombre As String, ParamArray lineas() As String) As String
+        Dim ruta = Path.Combine(Carpeta, nombre)
+        File.WriteAllLines(ruta, lineas)
+        Return ruta
+    End Function
+
+    Private Shared Function Num(texto As String) As Double
+        Return Double.Parse(texto.Trim(), Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    ' Straight from (1000,1000) to (1080,1060): 100 m at azimuth atan(80/60) = 59.0334 g. A point at
+    ' chainage s and offset d (right of the axis positive) lies at 1000 + 0.8 s + 0.6 d,
+    ' 1000 + 0.6 s - 0.8 d.
+    Private Shared ReadOnly Recta As String() = {"*PLT", "0 1000 1000 59.0334 0 0", "100 1080 1060 59.0334 0 0"}
+
+    ' ---------------------------------------------------------------- grids (FormMallas)
+
+    Private Shared Function AbrirMallas(salida As String) As FormMallas
+        Dim f As New FormMallas
+        f.Show()
+        Application.DoEvents()
+        f.TabControl1.SelectedIndex = 0
+        f.ComboTipoCoor.SelectedIndex = 0
+        f.Comboformatosal.Text = "N , X , Y , Z"
+        f.opcioncoma.Checked = True
+        f.opII.Checked = True
+        f.textcarteX.Text = "1000"
+        f.textcarteY.Text = "2000"
+        f.textpasH.Text = "10"
+        f.textpasV.Text = "5"
+        f.textnfil.Text = "3"
+        f.textncol.Text = "4"
+        If File.Exists(salida) Then File.Delete(salida)
+        Poner(f, "nommalla", salida)
+        f.nomfichmalla.Text = salida
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub Malla_de_tres_filas_por_cuatro_columnas()
+        Dim salida = Path.Combine(Carpeta, "malla.asc")
+        Dim f = AbrirMallas(salida)
+        Dim textos As New List(Of String)
+        Dim t = Contestar(textos)
+        f.generar.PerformClick()
+        t.Stop()
+        f.Close()
+
+        ' From the lower left corner, 10 m to the right along a row and 5 m up for each row.
+        Dim lineas = File.ReadAllLines(salida)
+        Assert.Equal(12, lineas.Length)
+        Assert.Equal("1,1000.000,2000.000,0.000", lineas(0))
+        Assert.Equal("4,1030.000,2000.000,0.000", lineas(3))
+        Assert.Equal("12,1030.000,2010.000,0.000", lineas(11))
+        Assert.Single(textos)
+    End Sub
+
+    <Fact>
+    Public Sub Malla_sin_filas_o_sin_paso_no_se_escribe()
+        Dim salida = Path.Combine(Carpeta, "malla_mal.asc")
+        Dim f = AbrirMallas(salida)
+        Dim textos As New List(Of String)
+        Dim t = Contestar(textos)
+        f.textnfil.Text = ""
+        f.generar.PerformClick()
+        f.textnfil.Text = "3"
+        f.textpasV.Text = "x"
+        f.generar.PerformClick()
+        t.Stop()
+        Assert.Equal({Leer(f, "frase1"), Leer(f, "frase2")}, textos.ToArray())
+        f.Close()
+        Assert.False(File.Exists(salida))
+    End Sub
+
+    ' ---------------------------------------------------------------- point projection (FormProyeccion_puntos)
+
+    ''' <summary>
+    ''' Points the projection form at a plan file and a points file "name X Y Z" (the layout
+    ''' FormMultiple8 returns) and presses Calcular.
+    ''' </summary>
+    Private Shared Sub Calcular(f As FormProyeccion_puntos, formato As String, planta As String, puntos As String, textos As List(Of String),
+                                Optional alzado As String = Nothing, Optional eje As String = Nothing, Optional rasante As String = Nothing)
+        f.formatoeje.Text = formato
+        f.Checkplanta.Checked = True
+        Poner(f, "nomplantatot", planta)
+        f.nomplanta.Text = planta
+        If alzado IsNot Nothing Then
+            f.Checkalzado.Checked = True
+            Poner(f, "nomalzatot", alzado)
+            f.nomalzado.Text = alzado
+        End If
+        Poner(f, "nompuntostot", puntos)
+        f.nompuntos.Text = puntos
+        Poner(f, "campoIN", New String() {"", CStr(Leer(f, "frase2")), "X", "Y", "Z", ""})
+        Poner(f, "separaIN", "espacios")
+        Poner(f, "descartarlineas", 0)
+        Dim t = Contestar(textos, eje, rasante)
+        f.calcular.PerformClick()
+        t.Stop()
+    End Sub
+
+    Private Shared Function AbrirProyeccion() As FormProyeccion_puntos
+        Dim f As New FormProyeccion_puntos
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>Calculates on the open form and writes the result; returns the output's lines.</summary>
+    Private Shared Function Proyectar(f As FormProyeccion_puntos, planta As String, puntos As String, salida As String) As String()
+        Dim textos As New List(Of String)
+        Calcular(f, "CLIP", planta, puntos, textos)
+        Dim t = Contestar(textos)
+        f.opcioncomasal.Checked = True
+        If File.Exists(salida) Then File.Delete(salida)
+        f.nomgen.Text = ""
+        f.generar.PerformClick()
+        Assert.Equal({Leer(f, "frase5")}, textos.ToArray())
+        f.nomgen.Text = salida
+        f.generar.PerformClick()
+        t.Stop()
+        ' A title line and a dash line come first.
+        Return File.ReadAllLines(salida).Skip(2).ToArray()
+    End Function
+
+    ''' <summary>Chainage and offset of each output line.</summary>
+    Private Shared Sub Comprobar(lineas As String(), ParamArray pkDista() As Double)
+        Assert.Equal(pkDista.Length \ 2, lineas.Length)
+        For i = 0 To lineas.Length - 1
+            Dim campos = lineas(i).Split(","c)
+            Assert.Equal(pkDista(2 * i), Num(campos(4)), 2)
+            Assert.Equal(pkDista(2 * i + 1), Num(campos(5)), 2)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Proyeccion_de_tres_puntos_sobre_recta_y_curva()
+        Dim f = AbrirProyeccion()
+        Dim recta = Fichero("recta.plt", UtilitiesGraphicsTests.Recta)
+        Dim puntos = Fichero("puntos_recta.txt", "P1 1026 1007 0", "P2 1037 1034 0", "P3 1061.2 1043.4 0")
+        Comprobar(Proyectar(f, recta, puntos, Path.Combine(Carpeta, "proy_recta.txt")), 25, 10, 50, -5, 75, 2)
+
+        ' Same form, another axis and other points: a quarter circle of radius 100 turning right,
+        ' centre (1100,1000), from (1000,1000) heading north to (1100,1100) heading east (CLIP gives
+        ' the radius on the element's end line). A point 25, 50 and 75 g round the arc lies at
+        ' chainage 100 * angle in radians, 39.270, 78.540 and 117.810; its offset is 100 minus its
+        ' distance to the centre.
+        Dim curva = Fichero("curva.plt", "*PLT", "0 1000 1000 0 0 0", "157.0796 1100 1100 100 100 0")
+        puntos = Fichero("puntos_curva.txt", "P1 1016.8508 1034.4415 0", "P2 1025.7538 1074.2462 0", "P3 1062.497 1090.5402 0")
+        Comprobar(Proyectar(f, curva, puntos, Path.Combine(Carpeta, "proy_curva.txt")), 39.27, 10, 78.54, -5, 117.81, 2)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Proyeccion_landxml_elige_eje_y_rasante_con_acuerdo()
+        ' Two alignments and two profiles; EJE2 is the quarter circle above, RAS1 rises 4 % to a
+        ' vertex at 150 (106 m), with an 80 m vertical curve, and falls to 101 m at 257.0796.
+        Dim xml = Fichero("ejes.xml", "<?xml version=""1.0""?>", "<LandXML version=""1.2"">", "<Units>",
+            "<Metric linearUnit=""meter"" angularUnit=""grads"" directionUnit=""grads""></Metric>", "</Units>",
+            "<Alignments name=""Prueba"">",
+            "<Alignment name=""EJE1"" length=""100"" staStart=""0"">", "<CoordGeom>",
+            "<Line dir=""59.0334"" length=""100"" staStart=""0"">", "<Start>1000 1000</Start>", "<End>1060 1080</End>", "</Line>",
+            "</CoordGeom>", "</Alignment>",
+            "<Alignment name=""EJE2"" length=""157.0796"" staStart=""0"">", "<CoordGeom>",
+            "<Curve rot=""cw"" length=""157.0796"" radius=""100"" dirStart=""0"" dirEnd=""100"" staStart=""0"">",
+            "<Start>1000 1000</Start>", "<Center>1000 1100</Center>", "<End>1100 1100</End>", "</Curve>",
+            "</CoordGeom>",
+            "<Profile name=""EJE2"">",
+            "<ProfAlign name=""RAS1"">", "<PVI>0 100</PVI>", "<ParaCurve length=""80"">150 106</ParaCurve>", "<PVI>257.0796 101</PVI>", "</ProfAlign>",
+            "<ProfAlign name=""RAS2"">", "<PVI>0 200</PVI>", "<PVI>257.0796 210</PVI>", "</ProfAlign>",
+            "</Profile>", "</Alignment>", "</Alignments>", "</LandXML>")
+        Dim puntos = Fichero("puntos_curva.txt", "P1 1016.8508 1034.4415 0", "P2 1025.7538 1074.2462 0", "P3 1062.497 1090.5402 0")
+        Dim textos As New List(Of String)
+        Dim f = AbrirProyeccion()
+        Calcular(f, "LANDXML", xml, puntos, textos, xml, "EJE2", "RAS1")
+        Assert.Equal({"EJE1", "EJE2"}, matnomplan.Skip(1).Take(contaplan).ToArray())
+        Assert.Equal({"RAS1", "RAS2"}, matnomalza.Skip(1).Take(contaalza).ToArray())
+
+        ' Before the curve (which starts at 110) the grade line gives 100 + 0.04 pk; at 117.810
+        ' the tangent 104.7124 drops by 7.81^2 / (2 Kv), Kv = 80 / (-0.046693 - 0.04) = -922.8.
+        Dim esperado = {39.27, 10, 101.571, 78.54, -5, 103.142, 117.81, 2, 104.679}
+        Assert.Equal(3, f.Datagrid1.RowCount)
+        For i = 0 To 2
+            Assert.Equal(esperado(3 * i), Num(CStr(f.Datagrid1.Item(4, i).Value)), 2)
+            Assert.Equal(esperado(3 * i + 1), Num(CStr(f.Datagrid1.Item(5, i).Value)), 2)
+            Assert.Equal(esperado(3 * i + 2), Num(CStr(f.Datagrid1.Item(9, i).Value)), 2)
+        Next
+        f.Close()
+    End Sub
+
+    ' ---------------------------------------------------------------- stake-out lists (Formlistreplan)
+
+    ''' <summary>
+    ''' Opens the stake-out list form on a CLIP plan, reads it as eligeplanta does after its dialog,
+    ''' and presses Aceptar for an "N X Y Z C" list every <paramref name="intervalo"/> metres (the
+    ''' timer answers yes to replacing the file).
+    ''' </summary>
+    Private Shared Function Listar(intervalo As String, salida As String, textos As List(Of String)) As Formlistreplan
+        Dim f As New Formlistreplan
+        f.Show()
+        Application.DoEvents()
+        f.formatoini.Text = "CLIP"
+        f.Checkplanta.Checked = True
+        Dim planta = Fichero("recta.plt", Recta)
+        Poner(f, "nomorigentot", planta)
+        f.nomplanta.Text = planta
+        Dim t = Contestar(textos)
+        f.GetType().GetMethod("rut_formato_entrada_planta", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        f.formatofin.Text = "N X Y Z C"
+        f.Checkintervalo.Checked = True
+        f.interpola.Text = intervalo
+        f.opcioncomasal.Checked = True
+        If File.Exists(salida) Then File.Delete(salida)
+        Poner(f, "nomgentot", salida)
+        f.nomgen.Text = salida
+        f.aceptar.PerformClick()
+        t.Stop()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub Listado_de_replanteo_cada_20_metros()
+        Dim textos As New List(Of String)
+        Dim salida = Path.Combine(Carpeta, "replanteo.txt")
+        Dim f = Listar("20", salida, textos)
+        Assert.Equal("0.000", f.PKini.Text)
+        Assert.Equal("100.000", f.PKfin.Text)
+        f.Close()
+
+        ' Title, blank, interval, blank and the column header come first; then one station every
+        ' 20 m from 0 to 100, chainage s at 1000 + 0.8 s, 1000 + 0.6 s.
+        Dim lineas = File.ReadAllLines(salida).Skip(5).ToArray()
+        Assert.Equal(6, lineas.Length)
+        For i = 0 To 5
+            Dim campos = lineas(i).Split(","c)
+            Assert.Equal(CStr(i + 1), campos(0))
+            Assert.Equal(1000 + 0.8 * 20 * i, Num(campos(1)), 3)
+            Assert.Equal(1000 + 0.6 * 20 * i, Num(campos(2)), 3)
+            Assert.Equal("PK_" & (20 * i).ToString("0.000", Globalization.CultureInfo.InvariantCulture), campos(4))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Listado_con_intervalo_cero_lo_avisa_y_no_lista()
+        Dim textos As New List(Of String)
+        Dim salida = Path.Combine(Carpeta, "replanteo_mal.txt")
+        Dim f = Listar("0", salida, textos)
+        Assert.Equal(Leer(f, "frase8"), textos.Last())
+        f.Close()
+        Assert.Empty(File.ReadAllLines(salida))
+    End Sub
+
+    ' ---------------------------------------------------------------- graphics (formrepregraf)
+
+    <Fact>
+    Public Sub Grafico_de_cartografia_dxf_con_sus_capas()
+        ' Three lines on two layers, each layer with its colour in the LAYER table.
+        Dim dxf = Fichero("carto.dxf", "0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER",
+                          "0", "LAYER", "2", "CASAS", "62", "1", "0", "LAYER", "2", "CAMINOS", "62", "3", "0", "ENDTAB", "0", "ENDSEC",
+                          "0", "SECTION", "2", "ENTITIES",
+                          "0", "LINE", "8", "CASAS", "10", "1000", "20", "1000", "30", "0", "11", "1100", "21", "1000", "31", "0",
+                          "0", "LINE", "8", "CAMINOS", "10", "1000", "20", "1000", "30", "0", "11", "1050", "21", "1080", "31", "0",
+                          "0", "LINE", "8", "CAMINOS", "10", "1050", "20", "1080", "30", "0", "11", "1100", "21", "1000", "31", "0",
+                          "0", "ENDSEC", "0", "EOF")
+        Dim f = Data_Convert.My.MyProject.Forms.formrepregraf
+        f.Show()
+        Application.DoEvents()
+        f.opcioncartografia.Checked = True
+        f.formatocartograf.SelectedIndex = 0
+        nomcartotot = dxf
+        f.nomcarto.Text = "carto.dxf"
+        Assert.True(f.graficcarto.Enabled)
+        f.graficcarto.PerformClick()
+        Application.DoEvents()
+        Dim grafico = Application.OpenForms.OfType(Of FormgraficCartografia)().Single()
+        Assert.Equal({"CAMINOS", "CASAS"}, grafico.CheckList.Items.Cast(Of String)().ToArray())
+        Assert.True(grafico.CheckList.GetItemChecked(0) And grafico.CheckList.GetItemChecked(1))
+        grafico.Close()
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Grafico_de_landxml_compactado_lo_descompacta()
+        ' A LandXML file on one line is taken as compacted; the user agrees to unpack it and
+        ' FormDescompactar writes one tag per line.
+        Dim compacto = Fichero("compacto.xml", "<?xml version=""1.0""?><LandXML version=""1.2""><Alignments name=""P"">" &
+                               "<Alignment name=""EJE1"" length=""100"" staStart=""0""><CoordGeom></CoordGeom></Alignment></Alignments></LandXML>")
+        Dim salida = Path.Combine(Carpeta, "descompacto.xml")
+        If File.Exists(salida) Then File.Delete(salida)
+        Dim f = Data_Convert.My.MyProject.Forms.formrepregraf
+        f.Show()
+        Application.DoEvents()
+        f.formatoeje.SelectedItem = "LANDXML"
+        nomjobtot = compacto
+        Dim textos As New List(Of String)
+        Dim hecho = False
+        Dim t = Contestar(textos, otro:=Sub(d)
+                                            Dim desc = TryCast(d, FormDescompactar)
+                                            If desc Is Nothing Then Return
+                                            If hecho Then desc.salir.PerformClick() : Return
+                                            hecho = True
+                                            Poner(desc, "nomfichtotout", salida)
+                                            desc.nomfichout.Text = salida
+                                            desc.BeginInvoke(New Action(Sub() desc.generar.PerformClick()))
+                                        End Sub)
+        f.nomjob4.Text = "compacto.xml"
+        t.Stop()
+        f.Close()
+
+        Assert.Equal(3, textos.Count)
+        Assert.Equal({"<?xml version=""1.0""?>", "<LandXML version=""1.2"">", "<Alignments name=""P"">",
+                      "<Alignment name=""EJE1"" length=""100"" staStart=""0"">", "<CoordGeom>", "</CoordGeom>",
+                      "</Alignment>", "</Alignments>", "</LandXML>"}, File.ReadAllLines(salida))
+    End Sub
+
+End Class
