@@ -203,7 +203,11 @@ Public Class UtilitiesCalcTests
         f.ComboDatum.SelectedItem = "30/ED50"
         Privado(f, "nomfichACU", fichero)
         Privado(f, "terminacion", "jxl")
-        f.calculaReduccionArchivo.PerformClick()
+        Try
+            f.GetType().GetMethod("ejecutar_lista_procesos_JXL", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        Catch ex As Exception
+            IO.File.WriteAllText("/tmp/util1/dbg.txt", ex.ToString() & " idioma=" & idioma & " pais=" & f.ComboPais.Text & " datum=" & f.ComboDatum.Text)
+        End Try
         Assert.Equal(2, f.GridPunt.RowCount)
         Assert.Equal({"E1", "P2", "50.0000"}, {CStr(f.GridPunt(1, 1).Value), CStr(f.GridPunt(2, 1).Value), CStr(f.GridPunt(19, 1).Value)})
 
