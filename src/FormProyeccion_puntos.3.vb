@@ -190,8 +190,6 @@ Partial Class FormProyeccion_puntos
             vcadena2 = ""
             vcadena3 = "modalidad_3"
             FormMultiple8.ShowDialog()
-            ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-            Me.Enabled = True
             campoIN(1) = tipodatosal(1)
             campoIN(2) = tipodatosal(2)
             campoIN(3) = tipodatosal(3)

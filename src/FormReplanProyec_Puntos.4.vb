@@ -447,8 +447,6 @@ recarga109:
             errores = New Formerrores_pun_2
             posi = numerr
             errores.ShowDialog()
-            ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-            Me.Enabled = True
             If vcadena1 = "cancelar" Then
                 FileClose(numfichasc)
                 FileClose(numfichmedio)

@@ -556,8 +556,6 @@ finlectura:
         Panel1.Focus()
         vcadena4 = "puntos"
         formu.ShowDialog()
-        ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-        Me.Enabled = True
         ' Redraws after the modal settings dialog closes.
         dibuja_puntos()
     End Sub

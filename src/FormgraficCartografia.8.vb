@@ -349,8 +349,6 @@ Partial Public Class FormgraficCartografia
         ' after FormCFG closes and shows any changed settings.
         vcadena4 = "planta"
         nuevoform.ShowDialog()
-        ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-        Me.Enabled = True
         dibuja_fondo()
     End Sub
 End Class

@@ -553,8 +553,6 @@ PRUETRA:
         vcadena2 = ""
         vcadena3 = "modalidad_2"
         FormMultiple8.ShowDialog()
-        ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-        Me.Enabled = True
 
         If finalizar = True Then
             finalizar = False
@@ -1606,8 +1604,6 @@ A2:
         Panel1.Focus()
         vcadena4 = "alzado"
         form20.ShowDialog()
-        ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-        Me.Enabled = True
         dibuja_alzado()
     End Sub
 

@@ -228,8 +228,6 @@ Line1:
             ' tipalin is read after this dialog closes: index 0 selects the separator, and indexes
             ' 1 to 5 name the columns.
             FormMultiple3.ShowDialog()
-            ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-            Me.Enabled = True
             If finalizar = True Then
                 progres2.Value = 0
                 Application.DoEvents()

@@ -352,8 +352,6 @@ Partial Public Class Formlistreplan
             If formatofin.Text = "Formato Múltiple" Then
                 vcadena1 = "ORDEN : LISTADO DE SALIDA"
                 FormMultiple4.ShowDialog()
-                ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-                Me.Enabled = True
                 If finalizar = True Then
                     finalizar = False
                     FileClose(fich)

@@ -535,8 +535,6 @@ Partial Public Class formrepregraf
                 ' The file to unpack is handed over through nomEjeUnictot.
                 nomEjeUnictot = nomjobtot
                 FormDescompactar.ShowDialog()
-                ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-                Me.Enabled = True
                 ' Whether or not the file was unpacked, finalizar ends up True. The caller then
                 ' stops scanning this file, and the user must select the unpacked file again.
                 If vcadena00 = "NoDescompactado" Then

@@ -24,8 +24,9 @@ Public Class AxisGraphicsTests
 
     Shared seccionElegida As String
     Shared seccionesOfrecidas As String
+    Shared erroresPlanta As String
 
-    ''' <summary>Answers the dialogs the runs open: messages, code equivalence and selec_secc.</summary>
+    ''' <summary>Answers the dialogs the runs open: messages, plan error list, code equivalence, selec_secc.</summary>
     Shared Sub Contesta(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms
             If TypeOf f Is selec_secc Then
@@ -35,6 +36,9 @@ Public Class AxisGraphicsTests
                 Exit For
             ElseIf TypeOf f Is Formmsgbox Then
                 DirectCast(f, Formmsgbox).boton1.PerformClick() : Exit For
+            ElseIf TypeOf f Is formerrores_plan Then
+                erroresPlanta &= valtipo & " " & valxori & " " & Math.Round(valxcal, 3) & ";"
+                DirectCast(f, formerrores_plan).continuar.PerformClick() : Exit For
             ElseIf TypeOf f Is Formequival_codic Then
                 DirectCast(f, Formequival_codic).aplicar.PerformClick() : Exit For
             ElseIf f.Modal AndAlso Not TypeOf f Is formclave AndAlso Not TypeOf f Is formconvereje Then
@@ -72,11 +76,22 @@ Public Class AxisGraphicsTests
                        Tuple.Create("nomsecciontot", seccion, f.Checkseccion, f.nomseccion)}
             f.GetType().GetField(p.Item1, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, p.Item2)
             p.Item3.Checked = p.Item2 <> ""
+            p.Item4.Text = ""
             p.Item4.Text = If(p.Item2 = "", "", Path.GetFileName(p.Item2))
         Next
         f.conversion.PerformClick()
         Application.DoEvents()
         Return f
+    End Function
+
+    ''' <summary>formrepregraf (utilities, graphics) set to DATACONVERT axis files.</summary>
+    Shared Function RepregrafDataConvert() As formrepregraf
+        Dim r = Data_Convert.My.MyProject.Forms.formrepregraf
+        r.Show()
+        r.opcionejes.Checked = True
+        r.formatoeje.SelectedIndex = -1
+        r.formatoeje.SelectedItem = "DATACONVERT"
+        Return r
     End Function
 
     Shared Function Abierta(Of T As Form)() As T
@@ -120,6 +135,31 @@ Public Class AxisGraphicsTests
 
         g.SalirToolStripMenuItem.PerformClick()
         Assert.Empty(Application.OpenForms.OfType(Of formgraficplan)())
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' An element whose end misses the next element's start is reported in formerrores_plan when
+    ''' the plan graphic reads the file (here from formrepregraf); going on still draws the plan.
+    ''' </summary>
+    <Fact>
+    Public Sub PlantaConElementoQueNoEnlazaSeAvisaYSeDibuja()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        File.WriteAllText(Path.Combine(d, "mal.mpl"), Planta.Replace("clo 100.000000 1070.710678", "clo 100.000000 1071.710678"))
+        erroresPlanta = ""
+        Dim r = RepregrafDataConvert()
+        nomplanta2tot = Path.Combine(d, "mal.mpl")
+        r.Checkpl.Checked = True
+        r.nomplanta2.Text = ""
+        r.nomplanta2.Text = "mal.mpl"
+        r.graficplan2.PerformClick()
+        Dim g = Abierta(Of formgraficplan)()
+
+        Assert.StartsWith("recta 1071.710678 1070.711;", erroresPlanta)
+        Assert.Equal(7, g.ToolComboPK.Items.Count)
+        g.SalirToolStripMenuItem.PerformClick()
+        r.Hide()
         t.Stop()
     End Sub
 
@@ -210,10 +250,7 @@ Public Class AxisGraphicsTests
                              "Línea F -5.000 0.000 0.000 0.000 0.000 NO"})
         Next
         File.WriteAllLines(Path.Combine(d, "tunel.mtu"), lineas)
-        Dim r = Data_Convert.My.MyProject.Forms.formrepregraf
-        r.Show()
-        r.opcionejes.Checked = True
-        r.formatoeje.SelectedItem = "DATACONVERT"
+        Dim r = RepregrafDataConvert()
         nomseccion2tot = Path.Combine(d, "tunel.mtu")
         r.Checkse.Checked = True
         r.nomseccion2.Text = "tunel.mtu"

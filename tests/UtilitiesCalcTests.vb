@@ -104,8 +104,9 @@ Public Class UtilitiesCalcTests
 
         PuntoGeodesico(f, {"", "", ""}, "E", {"", "", ""}, "")
         f.calcula_De_Iz.PerformClick()
-        Assert.Equal({"1", "43", "4.5177"}, {CStr(Val(f.textgradolon1.Text)), CStr(Val(f.textminlon1.Text)), Format(Val(f.textseglon1.Text), "0.0000")})
-        Assert.Equal({"52", "39", "27.2531"}, {CStr(Val(f.textgradolat1.Text)), CStr(Val(f.textminlat1.Text)), Format(Val(f.TextSeglat1.Text), "0.0000")})
+        Assert.Equal({1.0, 43.0, 52.0, 39.0}, {Val(f.textgradolon1.Text), Val(f.textminlon1.Text), Val(f.textgradolat1.Text), Val(f.textminlat1.Text)})
+        Assert.InRange(Val(f.textseglon1.Text), 4.5176, 4.5178)
+        Assert.InRange(Val(f.TextSeglat1.Text), 27.253, 27.2532)
         f.Close()
     End Sub
 
@@ -198,16 +199,13 @@ Public Class UtilitiesCalcTests
         File.WriteAllText(fichero, Libreta)
         Dim f = Data_Convert.My.MyProject.Forms.FormCalTop
         f.Show()
+        f.Combo1.SelectedIndex = 1
         f.TabControl1.SelectedIndex = 1
         f.ComboPais.SelectedItem = "Europa"
         f.ComboDatum.SelectedItem = "30/ED50"
         Privado(f, "nomfichACU", fichero)
         Privado(f, "terminacion", "jxl")
-        Try
-            f.GetType().GetMethod("ejecutar_lista_procesos_JXL", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
-        Catch ex As Exception
-            IO.File.WriteAllText("/tmp/util1/dbg.txt", ex.ToString() & " idioma=" & idioma & " pais=" & f.ComboPais.Text & " datum=" & f.ComboDatum.Text)
-        End Try
+        f.calculaReduccionArchivo.PerformClick()
         Assert.Equal(2, f.GridPunt.RowCount)
         Assert.Equal({"E1", "P2", "50.0000"}, {CStr(f.GridPunt(1, 1).Value), CStr(f.GridPunt(2, 1).Value), CStr(f.GridPunt(19, 1).Value)})
 

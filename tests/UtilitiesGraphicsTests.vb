@@ -17,12 +17,13 @@ Public Class UtilitiesGraphicsTests
     End Sub
 
     ''' <summary>
-    ''' Answers every message box (Formmsgbox) with its first button, keeping its text; picks
-    ''' <paramref name="planta"/> and <paramref name="alzado"/> in selec_plan and selec_alza;
-    ''' otherwise runs <paramref name="otro"/> on each visible form.
+    ''' Runs <paramref name="accion"/> while a timer answers every message box (Formmsgbox) with
+    ''' its first button, keeping its text, picks <paramref name="planta"/> and
+    ''' <paramref name="alzado"/> in selec_plan and selec_alza, and otherwise runs
+    ''' <paramref name="otro"/> on each visible form.
     ''' </summary>
-    Private Shared Function Contestar(textos As List(Of String), Optional planta As String = Nothing, Optional alzado As String = Nothing,
-                                      Optional otro As Action(Of Form) = Nothing) As Timer
+    Private Shared Sub Contestando(textos As List(Of String), accion As Action, Optional planta As String = Nothing, Optional alzado As String = Nothing,
+                                   Optional otro As Action(Of Form) = Nothing)
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                Dim visibles = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).ToList()
@@ -43,8 +44,12 @@ Public Class UtilitiesGraphicsTests
                                End If
                            End Sub
         t.Start()
-        Return t
-    End Function
+        Try
+            accion()
+        Finally
+            t.Stop()
+        End Try
+    End Sub
 
     ''' <summary>Sets a field the form fills from a file dialog.</summary>
     Private Shared Sub Poner(formulario As Object, campo As String, valor As Object)
@@ -98,9 +103,7 @@ Public Class UtilitiesGraphicsTests
         Dim salida = Path.Combine(Carpeta, "malla.asc")
         Dim f = AbrirMallas(salida)
         Dim textos As New List(Of String)
-        Dim t = Contestar(textos)
-        f.generar.PerformClick()
-        t.Stop()
+        Contestando(textos, Sub() f.generar.PerformClick())
         f.Close()
 
         ' From the lower left corner, 10 m to the right along a row and 5 m up for each row.
@@ -117,13 +120,13 @@ Public Class UtilitiesGraphicsTests
         Dim salida = Path.Combine(Carpeta, "malla_mal.asc")
         Dim f = AbrirMallas(salida)
         Dim textos As New List(Of String)
-        Dim t = Contestar(textos)
-        f.textnfil.Text = ""
-        f.generar.PerformClick()
-        f.textnfil.Text = "3"
-        f.textpasV.Text = "x"
-        f.generar.PerformClick()
-        t.Stop()
+        Contestando(textos, Sub()
+                                f.textnfil.Text = ""
+                                f.generar.PerformClick()
+                                f.textnfil.Text = "3"
+                                f.textpasV.Text = "x"
+                                f.generar.PerformClick()
+                            End Sub)
         Assert.Equal({Leer(f, "frase1"), Leer(f, "frase2")}, textos.ToArray())
         f.Close()
         Assert.False(File.Exists(salida))
@@ -151,9 +154,7 @@ Public Class UtilitiesGraphicsTests
         Poner(f, "campoIN", New String() {"", CStr(Leer(f, "frase2")), "X", "Y", "Z", ""})
         Poner(f, "separaIN", "espacios")
         Poner(f, "descartarlineas", 0)
-        Dim t = Contestar(textos, eje, rasante)
-        f.calcular.PerformClick()
-        t.Stop()
+        Contestando(textos, Sub() f.calcular.PerformClick(), eje, rasante)
     End Sub
 
     Private Shared Function AbrirProyeccion() As FormProyeccion_puntos
@@ -167,15 +168,13 @@ Public Class UtilitiesGraphicsTests
     Private Shared Function Proyectar(f As FormProyeccion_puntos, planta As String, puntos As String, salida As String) As String()
         Dim textos As New List(Of String)
         Calcular(f, "CLIP", planta, puntos, textos)
-        Dim t = Contestar(textos)
         f.opcioncomasal.Checked = True
         If File.Exists(salida) Then File.Delete(salida)
         f.nomgen.Text = ""
-        f.generar.PerformClick()
+        Contestando(textos, Sub() f.generar.PerformClick())
         Assert.Equal({Leer(f, "frase5")}, textos.ToArray())
         f.nomgen.Text = salida
-        f.generar.PerformClick()
-        t.Stop()
+        Contestando(textos, Sub() f.generar.PerformClick())
         ' A title line and a dash line come first.
         Return File.ReadAllLines(salida).Skip(2).ToArray()
     End Function
@@ -261,7 +260,6 @@ Public Class UtilitiesGraphicsTests
         Dim planta = Fichero("recta.plt", Recta)
         Poner(f, "nomorigentot", planta)
         f.nomplanta.Text = planta
-        Dim t = Contestar(textos)
         f.GetType().GetMethod("rut_formato_entrada_planta", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
         f.formatofin.Text = "N X Y Z C"
         f.Checkintervalo.Checked = True
@@ -270,8 +268,7 @@ Public Class UtilitiesGraphicsTests
         If File.Exists(salida) Then File.Delete(salida)
         Poner(f, "nomgentot", salida)
         f.nomgen.Text = salida
-        f.aceptar.PerformClick()
-        t.Stop()
+        Contestando(textos, Sub() f.aceptar.PerformClick())
         Return f
     End Function
 
@@ -351,17 +348,16 @@ Public Class UtilitiesGraphicsTests
         nomjobtot = compacto
         Dim textos As New List(Of String)
         Dim hecho = False
-        Dim t = Contestar(textos, otro:=Sub(d)
-                                            Dim desc = TryCast(d, FormDescompactar)
-                                            If desc Is Nothing Then Return
-                                            If hecho Then desc.salir.PerformClick() : Return
-                                            hecho = True
-                                            Poner(desc, "nomfichtotout", salida)
-                                            desc.nomfichout.Text = salida
-                                            desc.BeginInvoke(New Action(Sub() desc.generar.PerformClick()))
-                                        End Sub)
-        f.nomjob4.Text = "compacto.xml"
-        t.Stop()
+        Contestando(textos, Sub() f.nomjob4.Text = "compacto.xml",
+                    otro:=Sub(d)
+                              Dim desc = TryCast(d, FormDescompactar)
+                              If desc Is Nothing Then Return
+                              If hecho Then desc.salir.PerformClick() : Return
+                              hecho = True
+                              Poner(desc, "nomfichtotout", salida)
+                              desc.nomfichout.Text = salida
+                              desc.BeginInvoke(New Action(Sub() desc.generar.PerformClick()))
+                          End Sub)
         f.Close()
 
         Assert.Equal(3, textos.Count)

@@ -1,0 +1,200 @@
+Imports System.IO
+Imports System.Xml.Linq
+
+''' <summary>
+''' Point conversion (formconverpuntos) through the form's own code, behind the licence as a user
+''' without key has it: pick the formats, pick the point file in the file dialog, accept its column
+''' layout (FormMultiple8), convert, and read the output file back.
+''' </summary>
+Public Class PointConversionTests
+    Private Shared ReadOnly Puntos As String() = {
+        "P1 441250.125 4474820.500 652.310 EJE",
+        "P2 441262.750 4474835.250 652.880 EJE",
+        "P3 441275.000 4474850.000 653.415 BORDE",
+        "P4 441290.375 4474866.625 654.020 BORDE"}
+    Private Shared ruta As String
+    Private Shared lista As New List(Of String)
+    Private Shared cancelaLista As Boolean
+    Private Shared eliminaRepetido As Boolean
+
+    ''' <summary>
+    ''' Answers the modal windows as a user would: the file dialog gets the path typed in and Open
+    ''' or Save; the column layout and the output layout dialogs keep their first layout; a message
+    ''' is accepted; the list of bad lines is noted and continued (or cancelled); the repeated
+    ''' points dialog keeps both points (or deletes the second); the start's warning is closed.
+    ''' </summary>
+    Private Shared Sub Responde(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Visible Then
+                Continue For
+            ElseIf TypeOf f Is Formmsgbox Then
+                DirectCast(f, Formmsgbox).boton1.PerformClick()
+            ElseIf TypeOf f Is FormMultiple8 Then
+                DirectCast(f, FormMultiple8).aceptar.PerformClick()
+            ElseIf TypeOf f Is FormMultiple10 Then
+                DirectCast(f, FormMultiple10).aceptar.PerformClick()
+            ElseIf TypeOf f Is Formerrores_pun_2 Then
+                Dim errores = DirectCast(f, Formerrores_pun_2)
+                lista.AddRange(errores.List1.Items.Cast(Of String))
+                If cancelaLista Then errores.cancelar.PerformClick() Else errores.continuar.PerformClick()
+            ElseIf TypeOf f Is Formerrores_pun Then
+                Dim repetidos = DirectCast(f, Formerrores_pun)
+                lista.Add(repetidos.textnom1.Text & " " & repetidos.textnom2.Text)
+                If eliminaRepetido Then repetidos.eliminar.PerformClick() Else repetidos.continuar.PerformClick()
+            ElseIf f.GetType().FullName.EndsWith("+DialogForm") Then
+                Controles(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = ruta
+                Controles(Of Button)(f).First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+            ElseIf f.GetType().FullName.EndsWith("+MessageBoxForm") Then
+                Controles(Of Button)(f).First().PerformClick()
+            Else
+                Continue For
+            End If
+            Exit For
+        Next
+    End Sub
+
+    Private Shared Function Controles(Of T As Control)(padre As Control) As IEnumerable(Of T)
+        Return padre.Controls.Cast(Of Control)().SelectMany(Function(c) Controles(Of T)(c).Concat(If(TypeOf c Is T, {DirectCast(c, T)}, {})))
+    End Function
+
+    ''' <summary>
+    ''' A click, after the idle moment in which the program enables again the forms that a hidden
+    ''' dialog left disabled (My.MyApplication, under Mono).
+    ''' </summary>
+    Private Shared Sub Pulsa(boton As Button)
+        Application.RaiseIdle(EventArgs.Empty)
+        boton.PerformClick()
+    End Sub
+
+    Private Shared Function Carpeta() As String
+        Dim nueva As String = Path.Combine(Path.GetTempPath(), "puntos_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(nueva)
+        Return nueva
+    End Function
+
+    ''' <summary>
+    ''' Converts entrada from ASCII to the output format as a user does: formats, input file (the
+    ''' output name follows it, with the format's extension), Convert. Returns the form, left open.
+    ''' </summary>
+    Private Shared Function Convierte(entrada As String, salida As String, Optional duplicados As Boolean = False) As formconverpuntos
+        Dim reloj As New Timer With {.Interval = 150}
+        AddHandler reloj.Tick, AddressOf Responde
+        reloj.Start()
+        Programa.Arrancar()
+        Dim f = Data_Convert.My.MyProject.Forms.formconverpuntos
+        f.Show()
+        f.formatoini.SelectedItem = "ASCII"
+        f.formatogen.SelectedItem = salida
+        ruta = entrada
+        Pulsa(f.eligeasc)
+        f.duplicacionpun.Checked = duplicados
+        Pulsa(f.conversion)
+        reloj.Stop()
+        Return f
+    End Function
+
+    Private Shared Sub Cierra()
+        Data_Convert.My.MyProject.Forms.formconverpuntos.Close()
+        lista.Clear()
+        cancelaLista = False
+        eliminaRepetido = False
+    End Sub
+
+    ''' <summary>The DXF file as group code / value pairs.</summary>
+    Private Shared Function Pares(fichero As String) As List(Of KeyValuePair(Of String, String))
+        Dim lineas = File.ReadAllLines(fichero)
+        Return Enumerable.Range(0, lineas.Length \ 2).Select(Function(i) New KeyValuePair(Of String, String)(lineas(2 * i).Trim(), lineas(2 * i + 1).Trim())).ToList()
+    End Function
+
+    <Fact>
+    Public Sub UnFicheroAsciiSaleEnLandxmlYEnAscii()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt")
+        File.WriteAllLines(entrada, Puntos)
+        Try
+            Convierte(entrada, "LandXML")
+            Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
+            Dim cg = XDocument.Load(Path.Combine(dir, "obra.xml")).Descendants(ns + "CgPoint").ToList()
+            Assert.Equal({"P1", "P2", "P3", "P4"}, cg.Select(Function(p) p.@name))
+            Assert.Equal({"EJE", "EJE", "BORDE", "BORDE"}, cg.Select(Function(p) p.@code))
+            ' LandXML points are northing, easting, elevation.
+            Assert.Equal("4474835.25 441262.75 652.88", cg(1).Value)
+
+            Convierte(entrada, "ASCII")
+            Dim filas = File.ReadAllLines(Path.Combine(dir, "obra.asc")).Skip(1).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).ToList()
+            Assert.Equal(4, filas.Count)
+            Assert.Equal({"P3", "441275.000", "4474850.000", "653.415", "BORDE"}, filas(2))
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LaSalidaDxfTieneUnPuntoPorPuntoConSusTextos()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt")
+        File.WriteAllLines(entrada, Puntos)
+        Try
+            Convierte(entrada, "DXF")
+            Dim dxf = Pares(Path.Combine(dir, "obra.dxf"))
+            Dim inicios = Enumerable.Range(0, dxf.Count).Where(Function(i) dxf(i).Key = "0" AndAlso dxf(i).Value = "POINT").ToList()
+            Assert.Equal(4, inicios.Count)
+            Assert.Equal("441262.75", dxf.Skip(inicios(1)).First(Function(p) p.Key = "10").Value)
+            Assert.Equal("4474835.25", dxf.Skip(inicios(1)).First(Function(p) p.Key = "20").Value)
+            ' Each point carries its code, elevation and number as texts, on layers the table declares.
+            Assert.Equal(12, dxf.Where(Function(p) p.Key = "0" AndAlso p.Value = "TEXT").Count())
+            Assert.Contains("P2", dxf.Where(Function(p) p.Key = "1").Select(Function(p) p.Value))
+            Dim capas = dxf.Where(Function(p) p.Key = "2").Select(Function(p) p.Value).ToList()
+            Assert.True({"PUNTO", "CODIGO", "COTA", "N_PUNTO"}.All(Function(c) capas.Contains(c)))
+            Assert.Equal("EOF", dxf.Last().Value)
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UnaLineaSinCoordenadasLlegaALaListaDeErrores()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt")
+        File.WriteAllLines(entrada, Puntos.Take(2).Concat({"P9 sin coordenadas"}).Concat(Puntos.Skip(2)))
+        Try
+            cancelaLista = True
+            Convierte(entrada, "LandXML")
+            Assert.Equal({"P9 sin coordenadas"}, lista)
+            ' Cancelled in the list: no file is written.
+            Assert.False(File.Exists(Path.Combine(dir, "obra.xml")))
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UnPuntoRepetidoSeOfreceYSeElimina()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt")
+        File.WriteAllLines(entrada, Puntos.Concat({"P2 441262.750 4474835.250 652.880 EJE"}))
+        Try
+            eliminaRepetido = True
+            Convierte(entrada, "LandXML", duplicados:=True)
+            Assert.Equal({"P2 P2"}, lista.Distinct())
+            Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
+            Assert.Equal(4, XDocument.Load(Path.Combine(dir, "obra.xml")).Descendants(ns + "CgPoint").Count())
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ElGraficoDePuntosMuestraLosPuntosConvertidos()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt")
+        File.WriteAllLines(entrada, Puntos)
+        Try
+            Dim f = Convierte(entrada, "ASCII")
+            Pulsa(f.graficpunt)
+            Dim grafico = Application.OpenForms.OfType(Of formgraficpunto)().Single()
+            Assert.Equal({"P1", "P2", "P3", "P4"}, grafico.ToolComboNP.Items.Cast(Of String))
+            grafico.ToolComboNP.SelectedIndex = 2
+            Assert.Equal("441275.000", grafico.graficgridpunt(1, 1).Value)
+            Assert.Equal("BORDE", grafico.graficgridpunt(1, 4).Value)
+            grafico.Close()
+        Finally
+            Cierra()
+        End Try
+    End Sub
+End Class
