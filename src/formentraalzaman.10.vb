@@ -618,7 +618,7 @@ X1:     FileClose(canal)
             End If
 
             ' At least three points are needed, since two points give no segment at all. The
-            ' segments go to alist.
+            ' segments go to alistLongi, the background profile list the editor draws.
             If cont > 2 Then
                 For ei = 1 To cont - 1
                     ddx1 = xr(ei, 0)
@@ -635,7 +635,7 @@ X1:     FileClose(canal)
                     reg.fgrosor = 15
                     reg.ftexto = ""
                     reg.fnumcolor = 30
-                    alist.Add(reg)
+                    alistLongi.Add(reg)
 
                 Next ei
             End If
