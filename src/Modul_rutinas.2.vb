@@ -171,8 +171,8 @@ Partial Module Modul_rutinas
     Sub halla_solo_nom2()
         Dim i As Integer
         For i = Len(nomantmenu) To 1 Step -1
-            If Mid(nomantmenu, i, 1) = "\" Then
-                ' Text after the last backslash; with none, the whole value is kept.
+            If Mid(nomantmenu, i, 1) = "\" Or Mid(nomantmenu, i, 1) = "/" Then
+                ' Text after the last backslash or slash; with none, the whole value is kept.
                 solonom = Mid(nomantmenu, i + 1, Len(nomantmenu) - i)
                 Exit Sub
             End If
@@ -183,10 +183,10 @@ Partial Module Modul_rutinas
     Sub halla_solo_nombre(ByVal nombrecompleto As String, ByRef nombre As String)
         Dim i As Integer
         nombre = ""
-        ' The path is cut at the last backslash, then the extension at the last dot:
+        ' The path is cut at the last backslash or slash, then the extension at the last dot:
         ' "C:\a\b.c.txt" gives "b.c".
         For i = Len(nombrecompleto) To 1 Step -1
-            If Mid(nombrecompleto, i, 1) = "\" Then
+            If Mid(nombrecompleto, i, 1) = "\" Or Mid(nombrecompleto, i, 1) = "/" Then
                 nombre = Mid(nombrecompleto, i + 1, Len(nombrecompleto) - i)
                 GoTo buscapunto
             End If
@@ -204,8 +204,8 @@ buscapunto:
     Sub halla_solo_path()
         Dim i As Integer
         For i = Len(nomantmenu) To 1 Step -1
-            If Mid(nomantmenu, i, 1) = "\" Then
-                ' The trailing backslash is kept: "C:\d\f.txt" gives "C:\d\".
+            If Mid(nomantmenu, i, 1) = "\" Or Mid(nomantmenu, i, 1) = "/" Then
+                ' The trailing backslash (or slash) is kept: "C:\d\f.txt" gives "C:\d\".
                 solopath = Mid(nomantmenu, 1, i)
                 Exit Sub
             End If

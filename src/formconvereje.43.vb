@@ -327,6 +327,7 @@ Partial Public Class formconvereje
                         If ssrespuesta = "cancelar" Then
                             'ENTONCES SE CANCELA TODO EL PROCESO DE CONVERSION
                             Modul_variables.finalizar = True
+                            FileClose(escri)
                             Exit Sub
                         ElseIf ssrespuesta = "calculados" Then
                             'HAY QUE RECALCULAR LA RECTA SI EL ERROR SOLO ESTA EN Y Y AZ
@@ -510,6 +511,7 @@ Partial Public Class formconvereje
                         If ssrespuesta = "cancelar" Then
                             'ENTONCES SE CANCELA TODO EL PROCESO DE CONVERSION
                             Modul_variables.finalizar = True
+                            FileClose(escri)
                             Exit Sub
                         ElseIf ssrespuesta = "calculados" Then
                             'HAY QUE RECALCULAR LA ALINEACION SI EL ERROR SOLO ESTA EN Y Y AZ
@@ -823,6 +825,7 @@ Partial Public Class formconvereje
                         If ssrespuesta = "cancelar" Then
                             'ENTONCES SE CANCELA TODO EL PROCESO DE CONVERSION
                             Modul_variables.finalizar = True
+                            FileClose(escri)
                             Exit Sub
                         ElseIf ssrespuesta = "calculados" Then
                             'HAY QUE RECALCULAR LA CLOTOIDE SI EL ERROR SOLO ESTA EN Y Y AZ
@@ -1049,6 +1052,7 @@ Partial Public Class formconvereje
                     If ssrespuesta = "cancelar" Then
                         'ENTONCES SE CANCELA TODO EL PROCESO DE CONVERSION
                         Modul_variables.finalizar = True
+                        FileClose(escri)
                         Exit Sub
                     End If
                 End If

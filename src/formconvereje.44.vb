@@ -226,6 +226,7 @@ sigo:
                     formerrores_alza.ShowDialog()
                     If ssrespuesta = "cancelar" Then
                         finalizar = True
+                        FileClose(numfichmedio)
                         Exit Sub
                     End If
                 End If
@@ -282,6 +283,7 @@ sigo:
                     formerrores_alza.ShowDialog()
                     If ssrespuesta = "cancelar" Then
                         finalizar = True
+                        FileClose(numfichmedio)
                         Exit Sub
                     End If
                 End If
@@ -338,6 +340,7 @@ sigo:
                     formerrores_alza.ShowDialog()
                     If ssrespuesta = "cancelar" Then
                         finalizar = True
+                        FileClose(numfichmedio)
                         Exit Sub
                     End If
                 End If
@@ -365,6 +368,7 @@ sigo:
                     formerrores_alza.ShowDialog()
                     If ssrespuesta = "cancelar" Then
                         finalizar = True
+                        FileClose(numfichmedio)
                         Exit Sub
                     End If
                 End If
@@ -426,6 +430,7 @@ sigo:
                         formerrores_alza.ShowDialog()
                         If ssrespuesta = "cancelar" Then
                             finalizar = True
+                            FileClose(numfichmedio)
                             Exit Sub
                         End If
                     End If
@@ -489,6 +494,7 @@ sigo:
                     formerrores_alza.ShowDialog()
                     If ssrespuesta = "cancelar" Then
                         finalizar = True
+                        FileClose(numfichmedio)
                         Exit Sub
                     End If
                     ' Recalculation sets the grade that joins both heights exactly. Example: cota

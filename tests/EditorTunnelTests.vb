@@ -21,8 +21,8 @@ Public Class EditorTunnelTests
         Dim reg As New regisconfig
         Dim n = FreeFile()
         FileOpen(n, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , Len(reg))
-        FileGet(n, reg, 39) : reg.cs3 = carpeta : FilePut(n, reg, 39)
-        FileGet(n, reg, 41) : reg.cs3 = carpeta.Replace("/", "\") & "\" : FilePut(n, reg, 41)
+        FileGet(n, reg, 39) : reg.cs3 = carpeta : Microsoft.VisualBasic.FileSystem.FilePut(n, reg, 39)
+        FileGet(n, reg, 41) : reg.cs3 = carpeta.Replace("/", "\") & "\" : Microsoft.VisualBasic.FileSystem.FilePut(n, reg, 41)
         FileClose(n)
         reloj.Start()
     End Sub
@@ -46,7 +46,7 @@ Public Class EditorTunnelTests
             ElseIf TypeOf f Is FormSelec_2 Then
                 DirectCast(f, FormSelec_2).textentrada.Text = nombre
                 DirectCast(f, FormSelec_2).aceptar.PerformClick()
-            ElseIf f.Modal AndAlso f.GetType().Assembly IsNot GetType(Formmsgbox).Assembly Then
+            ElseIf f.Modal AndAlso f.GetType().FullName.Contains("CommonDialog") Then
                 For Each c As Control In f.Controls
                     If c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = fichero
                 Next
@@ -205,7 +205,7 @@ Public Class EditorTunnelTests
             s.Boton1.PerformClick()
         Next
         s.guardar.PerformClick()
-        s.salir.PerformClick()
+        s.Close()
         Dim sec = Lineas(Path.Combine(carpeta, "BOVEDA.sec"))
         Assert.Equal(5, sec.Length)
         Assert.Equal({"Arc", "CA", "0.000", "3.000", "0.000", "200.0000"}, sec(2).Take(6).ToArray())
@@ -219,7 +219,7 @@ Public Class EditorTunnelTests
             a.Boton1.PerformClick()
         Next
         a.guardar.PerformClick()
-        a.salir.PerformClick()
+        a.Close()
         ' A block (chainage, 0, row count, section) and the section's rows at each range end.
         Dim mtu = Lineas(Path.Combine(carpeta, "TUNEL1.mtu"), 0).Where(Function(c) c.Length = 4).ToArray()
         Assert.Equal({"0.000", "100.000", "150.000", "300.000"}, mtu.Select(Function(c) c(0)).ToArray())
@@ -243,7 +243,7 @@ Public Class EditorTunnelTests
         Assert.StartsWith(leeretiqueta("Asign_sec", "frase5"), mensajes(0))
         Assert.Equal(leeretiqueta("Asign_sec", "frase16"), mensajes(1))
         responderNo = True
-        a.salir.PerformClick()
+        a.Close()
     End Sub
 
     ' An arc whose end lies farther than its diameter cannot be drawn: the user is told.
@@ -276,7 +276,7 @@ Public Class EditorTunnelTests
             r.Boton1.PerformClick()
         Next
         r.guardar.PerformClick()
-        r.salir.PerformClick()
+        r.Close()
         Assert.Equal({"0.000  1.500  0.200  0.000", "200.000  -2.000  0.000  0.100"},
                      File.ReadAllLines(Path.Combine(carpeta, "ROT1.rot")).Select(Function(x) String.Join("  ", x.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray())
     End Sub

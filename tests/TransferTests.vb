@@ -42,7 +42,7 @@ Public Class TransferTests
         FileOpen(n, Path.Combine(Application.StartupPath, "dataconvert.cfg"), OpenMode.Random, OpenAccess.ReadWrite, , Len(registro))
         FileGet(n, registro, 53)
         registro.cs3 = ruta
-        FilePut(n, registro, 53)
+        Microsoft.VisualBasic.FileSystem.FilePut(n, registro, 53)
         FileClose(n)
     End Sub
 

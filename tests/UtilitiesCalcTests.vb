@@ -284,7 +284,7 @@ Public Class UtilitiesCalcTests
         FileOpen(n, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , Len(reg))
         FileGet(n, reg, 60)
         reg.cs1 = origen : reg.cs2 = destino : reg.cs3 = direccionbase & "/no_existe/"
-        FilePut(n, reg, 60)
+        Microsoft.VisualBasic.FileSystem.FilePut(n, reg, 60)
         FileClose(n)
 
         Dim respuestas = Contestador(direccionbase)
