@@ -240,8 +240,6 @@ Public Class Form1iconos
         ND0 = cadena
         vcadena1 = Num & " - " & FD0 & " - " & ND0
         formclave.ShowDialog()
-        ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-        Me.Enabled = True
 
         ' Cancelling greys and disables every icon except the help button. The form stays open.
         If vcadena3 = "cancelar" Then
@@ -1011,8 +1009,6 @@ error1:
             ayuda.BackgroundImage = My.Resources.dataconvert_3
             Panel1.Focus()
             formregistro.ShowDialog()
-            ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-            Me.Enabled = True
 
         End If
 

@@ -473,8 +473,6 @@ Public Class formregistro
         ' Moves focus onto the small Panel2 and off the button before the dialog opens.
         Panel2.Focus()
         FormActivaPRO.ShowDialog()
-        ' Mono leaves the form that opened a dialog disabled when the dialog ends with Hide.
-        Me.Enabled = True
     End Sub
 
     Private Sub activaER_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles activaER.Click
