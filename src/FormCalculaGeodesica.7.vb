@@ -141,7 +141,6 @@ bu1:                carini = Mid(salida, posicion, 1)
     Private Sub calcula_De_Iz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles calcula_De_Iz.Click
         Dim gradolon2 As Double
 
-        frase19 = "Geodésicas"
         If Combo2.Text = frase19 Then
             gradolon2 = Val(Textgradolon2.Text)
             If gradolon2 < -360 Then gradolon2 = 0

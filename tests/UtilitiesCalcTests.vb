@@ -111,6 +111,30 @@ Public Class UtilitiesCalcTests
     End Sub
 
     ''' <summary>
+    ''' In English the geodetic type reads "Geodetic": the worked example's projected coordinates
+    ''' still go back to geodetic ones.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_en_ingles_de_proyectadas_a_geograficas()
+        Programa.Arrancar()
+        idioma = "ingles"
+        Try
+            Dim f = Geodesica()
+            f.CheckDatum.Checked = False
+            f.ComboPais.SelectedItem = "Reino Unido"
+            Tipos(f, 1, 2)
+            PuntoGeodesico(f, {"1", "43", "4.5177"}, "E", {"52", "39", "27.2531"}, "0")
+            f.calcula_Iz_De.PerformClick()
+            PuntoGeodesico(f, {"", "", ""}, "E", {"", "", ""}, "")
+            f.calcula_De_Iz.PerformClick()
+            Assert.Equal({1.0, 43.0, 52.0, 39.0}, {Val(f.textgradolon1.Text), Val(f.textminlon1.Text), Val(f.textgradolat1.Text), Val(f.textminlat1.Text)})
+            f.Close()
+        Finally
+            idioma = "español"
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' With a datum change the WGS84 point goes through the geocentric shift of the row (ED50:
     ''' +87 +98 +121 m from WGS84) and the local ellipsoid: 40°N 3°W, h 0 is E 500102.379,
     ''' N 4427963.136, h -72.918 on ED50 zone 30 (worked out apart from the program).
