@@ -74,6 +74,7 @@ Public Class UtilitiesCalcTests
     Private Shared Sub Tipos(ByVal f As FormCalculaGeodesica, ByVal origen As Integer, ByVal destino As Integer)
         Dim nombres = f.Combo1.Items.Cast(Of Object)().ToArray()
         f.Combo1.SelectedIndex = -1
+        f.Combo2.SelectedIndex = -1
         f.Combo1.SelectedItem = nombres(origen)
         f.Combo2.SelectedItem = nombres(destino)
     End Sub
