@@ -71,7 +71,7 @@ Partial Public Class FormEditCalGeo
 
         ' Rotations and scale are required only for "Siete parámetros". They are still written to
         ' the record for every method.
-        If comboMetodo.Text = "Siete parámetros" Then
+        If comboMetodo.Text = "Siete parámetros" Or comboMetodo.Text = frase10 Then
             If Trim(textRotXde.Text) = "" Then cancela0 = 1
             If Trim(textRotYde.Text) = "" Then cancela0 = 1
             If Trim(textRotZde.Text) = "" Then cancela0 = 1

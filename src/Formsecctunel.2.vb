@@ -115,7 +115,6 @@ Partial Public Class Formsecctunel
         frase21 = leeretiqueta("edit_secciones_tunel", "frase21")
         frase22 = leeretiqueta("edit_secciones_tunel", "frase22")
         frase23 = leeretiqueta("edit_secciones_tunel", "frase23")
-        frase23 = "* Importante: Las plantillas deben definirse en dirección de las agujas del reloj."
 
         Combo2.Items.Clear()
         Combo2.Items.Add("Punto I")

@@ -76,7 +76,7 @@ Partial Public Class formconverpuntos
         Dim auxX, auxY, auxZ, S, f As Double
         ' The method tests are independent. An empty or unrecognised metodo either copies the
         ' input or, if nothing matches, leaves the ByRef outputs as they came in.
-        If metodo = "Sin transformación" Or metodo = frase35 Or metodo = "" Then
+        If metodo = "Sin transformación" Or metodo = leeretiqueta("conver_ejes", "frase152") Or metodo = "" Then
             Xsal = Xentra
             Ysal = Yentra
             Zsal = Zentra
@@ -100,7 +100,7 @@ Partial Public Class formconverpuntos
             End If
         End If
 
-        If metodo = "Siete parámetros" Or metodo = frase36 Then
+        If metodo = "Siete parámetros" Or metodo = leeretiqueta("conver_ejes", "frase153") Then
             If direccion = "iz_de" Then
                 f = (pi / 180)
 
