@@ -11,6 +11,8 @@ Public Class LicenceTests
     ''' it. Returns the menu once Load has ended.
     ''' </summary>
     Private Shared Function Arrancar(ByVal vistas As List(Of String), ByVal ParamArray respuestas As Action(Of formclave)()) As Form1iconos
+        ' The application framework object, as the program's Main creates it.
+        Dim aplicacion = Data_Convert.My.MyProject.Application
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms
@@ -30,6 +32,8 @@ Public Class LicenceTests
     End Function
 
     Private Shared Sub Apagados(ByVal menu As Form1iconos)
+        ' As the message loop does once it is idle (the start enables the forms a dialog left disabled).
+        Application.RaiseIdle(EventArgs.Empty)
         For Each icono As Button In {menu.transferico, menu.converpuntosico, menu.converejesico, menu.editor, menu.tunelico, menu.utilidadesico, menu.configuracionico}
             Assert.False(icono.Enabled, icono.Name)
         Next

@@ -107,6 +107,7 @@ Public Class TransferTests
         Programa.Menu.transferico.Enabled = False
         f.Show()
         t.Stop()
+        Application.RaiseIdle(EventArgs.Empty)
         Assert.Equal({leeretiqueta("Transfer", "frase5")}, avisos)
         Assert.True(f.IsDisposed)
         Assert.True(Programa.Menu.transferico.Enabled)
