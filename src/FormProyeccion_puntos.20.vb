@@ -75,7 +75,7 @@ Partial Public Class FormProyeccion_puntos
 
                 ' An empty selection stops the import and sets finalizar.
                 If Trim(vcadena1) = "" Then
-                    mensaje(frase20, "A", frase0, respuesta)
+                    mensaje(leeretiqueta("Proyeccion_puntos", "frase30"), "A", frase0, respuesta)
                     finalizar = True
                     Exit Sub
                 End If

@@ -195,7 +195,9 @@ sigcaracter:
         repregraf.graficalza2.Enabled = True
         repregraf.graficalza3.Enabled = True
         Me.Hide()
-        Me.Close()
+        ' Posted: a close asked for during Load then takes effect once Load has ended, as on
+        ' Windows (Mono would dispose the form inside Show).
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 
     Private Sub ToolPrimerPerfil_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolPrimerPerfil.Click

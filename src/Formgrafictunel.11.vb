@@ -15,7 +15,9 @@ Partial Public Class Formgrafictunel
         repregraf.graficsec2.Enabled = True
         repregraf.graficsec3.Enabled = True
         Me.Hide()
-        Me.Close()
+        ' Posted: a close asked for during Load then takes effect once Load has ended, as on
+        ' Windows (Mono would dispose the form inside Show).
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 
     Private Sub rut_buscarextremo_trazoeje_trazofondo(ByVal coordenadax As Double, ByVal coordenaday As Double, ByRef Xextrem As Double, ByRef Yextrem As Double)

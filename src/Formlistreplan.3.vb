@@ -1629,7 +1629,7 @@ repe100:
         Next c
         progres2.Value = 0
         FileClose(fich)
-        Call mensaje(frase14, "A", frase0, respuesta)
+        Call mensaje(frase5, "A", frase0, respuesta)
         verfichsalida.Enabled = True
         verfichsalida.BackgroundImage = My.Resources.ResourceManager.GetObject(AAver)
         longitud = Len(registro1)

@@ -185,7 +185,7 @@ Partial Public Class formconverpuntos
         If Trim(rutageoide) = "" Then
             'si no se ha seleccionado el fichero entonces mensaje de error y se va fuera
 
-            mensaje(frase38 & aux1 & frase39, "A", "Atención", respuesta)
+            mensaje(leeretiqueta("Cal_geodesica", "frase38") & aux1 & leeretiqueta("Cal_geodesica", "frase39A") & Chr(10) & leeretiqueta("Cal_geodesica", "frase39B"), "A", "Atención", respuesta)
             finalizar = True
         Else
             'se abre el fichero y nos vamos hacer la lectura.

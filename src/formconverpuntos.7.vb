@@ -956,7 +956,7 @@ Partial Public Class formconverpuntos
             If Checkcodigos.Checked = True And Trim(carpetablocs.Text) = "" Then
                 ' In this branch an empty block folder always stops the conversion, unlike the
                 ' 2000 branch, which can go on.
-                mensaje(frase18, "A", frase0, respuesta)
+                mensaje(frase26, "A", frase0, respuesta)
                 Exit Sub
             End If
             lonregconfig = Len(regconfig)

@@ -299,7 +299,9 @@ Partial Public Class formgraficplan
         FileClose() 'aqui se cierra el archivo de ejes y el cartográfico
 
         salirclosed = True
-        Me.Close()
+        ' Posted: a close asked for during Load then takes effect once Load has ended, as on
+        ' Windows (Mono would dispose the form inside Show).
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 
     Private Sub SalirToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalirToolStripMenuItem.Click

@@ -388,9 +388,8 @@ salerr:
 		For i = 1 To 10
 			tabla(i) = " "
 		Next
-		' An empty file is reported with frase10.
 		If EOF(numfichasc) = True Then
-			mensaje(frase10, "A", frase0, respuesta)
+			mensaje(frase7, "A", frase0, respuesta)
 			FileClose(numfichasc)
 			FileClose(numfichmedio)
 			finalizar = True

@@ -22,7 +22,9 @@ Partial Public Class formgraficsec
         Modul_variables.repregraf.graficsec2.Enabled = True
         Modul_variables.repregraf.graficsec3.Enabled = True
         Me.Hide()
-        Me.Close()
+        ' Posted: a close asked for during Load then takes effect once Load has ended, as on
+        ' Windows (Mono would dispose the form inside Show).
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 
 #End Region

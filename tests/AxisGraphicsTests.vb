@@ -25,6 +25,7 @@ Public Class AxisGraphicsTests
     Shared seccionElegida As String
     Shared seccionesOfrecidas As String
     Shared erroresPlanta As String
+    Shared cancelaErrores As Boolean
 
     ''' <summary>Answers the dialogs the runs open: messages, plan error list, code equivalence, selec_secc.</summary>
     Shared Sub Contesta(sender As Object, e As EventArgs)
@@ -38,7 +39,10 @@ Public Class AxisGraphicsTests
                 DirectCast(f, Formmsgbox).boton1.PerformClick() : Exit For
             ElseIf TypeOf f Is formerrores_plan Then
                 erroresPlanta &= valtipo & " " & valxori & " " & Math.Round(valxcal, 3) & ";"
-                DirectCast(f, formerrores_plan).continuar.PerformClick() : Exit For
+                With DirectCast(f, formerrores_plan)
+                    If cancelaErrores Then .cancelar.PerformClick() Else .continuar.PerformClick()
+                End With
+                Exit For
             ElseIf TypeOf f Is Formequival_codic Then
                 DirectCast(f, Formequival_codic).aplicar.PerformClick() : Exit For
             ElseIf f.Modal AndAlso Not TypeOf f Is formclave AndAlso Not TypeOf f Is formconvereje Then
@@ -52,6 +56,8 @@ Public Class AxisGraphicsTests
         AddHandler t.Tick, AddressOf Contesta
         t.Start()
         Programa.Arrancar()
+        ' A graphic's Salir closes it from the message loop: let the last test's close run now.
+        Application.DoEvents()
         Return t
     End Function
 
@@ -91,6 +97,17 @@ Public Class AxisGraphicsTests
         r.opcionejes.Checked = True
         r.formatoeje.SelectedIndex = -1
         r.formatoeje.SelectedItem = "DATACONVERT"
+        Return r
+    End Function
+
+    ''' <summary>formrepregraf with a plan whose first clothoid starts 1 m off the end of the straight before it.</summary>
+    Shared Function RepregrafPlantaMala(d As String) As formrepregraf
+        File.WriteAllText(Path.Combine(d, "mal.mpl"), Planta.Replace("clo 100.000000 1070.710678", "clo 100.000000 1071.710678"))
+        Dim r = RepregrafDataConvert()
+        nomplanta2tot = Path.Combine(d, "mal.mpl")
+        r.Checkpl.Checked = True
+        r.nomplanta2.Text = ""
+        r.nomplanta2.Text = "mal.mpl"
         Return r
     End Function
 
@@ -134,6 +151,7 @@ Public Class AxisGraphicsTests
         Assert.Equal(escala, CDbl(Privado(g, "escala")), 6)
 
         g.SalirToolStripMenuItem.PerformClick()
+        Application.DoEvents()
         Assert.Empty(Application.OpenForms.OfType(Of formgraficplan)())
         t.Stop()
     End Sub
@@ -145,20 +163,36 @@ Public Class AxisGraphicsTests
     <Fact>
     Public Sub PlantaConElementoQueNoEnlazaSeAvisaYSeDibuja()
         Dim t = Arranca()
-        Dim d = Carpeta()
-        File.WriteAllText(Path.Combine(d, "mal.mpl"), Planta.Replace("clo 100.000000 1070.710678", "clo 100.000000 1071.710678"))
         erroresPlanta = ""
-        Dim r = RepregrafDataConvert()
-        nomplanta2tot = Path.Combine(d, "mal.mpl")
-        r.Checkpl.Checked = True
-        r.nomplanta2.Text = ""
-        r.nomplanta2.Text = "mal.mpl"
+        Dim r = RepregrafPlantaMala(Carpeta())
         r.graficplan2.PerformClick()
         Dim g = Abierta(Of formgraficplan)()
 
         Assert.StartsWith("recta 1071.710678 1070.711;", erroresPlanta)
         Assert.Equal(7, g.ToolComboPK.Items.Count)
         g.SalirToolStripMenuItem.PerformClick()
+        r.Hide()
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' Cancelling in formerrores_plan ends the plan graphic while it loads: the window goes away and
+    ''' the calling button returns with the graphic buttons enabled again.
+    ''' </summary>
+    <Fact>
+    Public Sub PlantaCanceladaEnErroresCierraElGrafico()
+        Dim t = Arranca()
+        Dim r = RepregrafPlantaMala(Carpeta())
+        cancelaErrores = True
+        Try
+            r.graficplan2.PerformClick()
+        Finally
+            cancelaErrores = False
+        End Try
+        Application.DoEvents()
+
+        Assert.Empty(Application.OpenForms.OfType(Of formgraficplan)())
+        Assert.True(repregraf.graficplan2.Enabled)
         r.Hide()
         t.Stop()
     End Sub

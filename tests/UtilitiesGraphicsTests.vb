@@ -248,27 +248,28 @@ Public Class UtilitiesGraphicsTests
 
     ''' <summary>
     ''' Opens the stake-out list form on a CLIP plan, reads it as eligeplanta does after its dialog,
-    ''' and presses Aceptar for an "N X Y Z C" list every <paramref name="intervalo"/> metres (the
-    ''' timer answers yes to replacing the file).
+    ''' and presses Aceptar for a list in <paramref name="formato"/> every <paramref name="intervalo"/>
+    ''' metres (the timer answers yes to replacing the file; <paramref name="otro"/> answers other dialogs).
     ''' </summary>
-    Private Shared Function Listar(intervalo As String, salida As String, textos As List(Of String)) As Formlistreplan
+    Private Shared Function Listar(intervalo As String, salida As String, textos As List(Of String), Optional formato As String = "N X Y Z C",
+                                   Optional eje As String() = Nothing, Optional otro As Action(Of Form) = Nothing) As Formlistreplan
         Dim f As New Formlistreplan
         f.Show()
         Application.DoEvents()
         f.formatoini.Text = "CLIP"
         f.Checkplanta.Checked = True
-        Dim planta = Fichero("recta.plt", Recta)
+        Dim planta = Fichero("recta.plt", If(eje, Recta))
         Poner(f, "nomorigentot", planta)
         f.nomplanta.Text = planta
         f.GetType().GetMethod("rut_formato_entrada_planta", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
-        f.formatofin.Text = "N X Y Z C"
+        f.formatofin.Text = formato
         f.Checkintervalo.Checked = True
         f.interpola.Text = intervalo
         f.opcioncomasal.Checked = True
         If File.Exists(salida) Then File.Delete(salida)
         Poner(f, "nomgentot", salida)
         f.nomgen.Text = salida
-        Contestando(textos, Sub() f.aceptar.PerformClick())
+        Contestando(textos, Sub() f.aceptar.PerformClick(), otro:=otro)
         Return f
     End Function
 
@@ -302,6 +303,33 @@ Public Class UtilitiesGraphicsTests
         Assert.Equal(Leer(f, "frase8"), textos.Last())
         f.Close()
         Assert.Empty(File.ReadAllLines(salida))
+    End Sub
+
+    <Fact>
+    Public Sub Listado_multiple_con_las_columnas_elegidas()
+        ' The multiple format writes the columns chosen in FormMultiple4 (station, chainage and
+        ' radius) every 50 m along a right-hand arc of radius 100 from (1000,1000) heading east
+        ' (100 g) to (1100,900).
+        Dim textos As New List(Of String)
+        Dim salida = Path.Combine(Carpeta, "replanteo_multiple.txt")
+        Dim arco = {"*PLT", "0 1000 1000 100 100 0", "157.0796 1100 900 200 100 0"}
+        Dim f = Listar("50", salida, textos, "Formato Múltiple", arco,
+                       Sub(d)
+                           Dim orden = TryCast(d, FormMultiple4)
+                           If orden Is Nothing Then Return
+                           orden.Combo11.SelectedItem = "Estación"
+                           orden.Combo22.SelectedItem = "PK"
+                           orden.Combo33.SelectedItem = "Radio"
+                           orden.aceptar.PerformClick()
+                       End Sub)
+        f.Close()
+
+        ' After the title block, the header names each column by what it holds (the unused
+        ' slots leave trailing commas).
+        Dim lineas = File.ReadAllLines(salida).Skip(4).ToArray()
+        Assert.Equal("Estación,PK,Radio", lineas(0).Trim())
+        Assert.Equal({"1,0.000,100.000", "2,50.000,100.000", "3,100.000,100.000", "4,150.000,100.000", "5,157.080,100.000"},
+                     lineas.Skip(1).Select(Function(l) l.TrimEnd(","c)).ToArray())
     End Sub
 
     ' ---------------------------------------------------------------- graphics (formrepregraf)
