@@ -742,6 +742,8 @@ Partial Public Class formconvereje
                     Next
                 End If
             Next
+            ' A closing "PK" line ends the file; the PROTOPO reader counts the last section's points there.
+            PrintLine(numfichasc2, Chr(34) & "PK" & Chr(34))
 
             FileClose(numfichasc2)
             FileClose(numfichmediosecc)

@@ -956,7 +956,7 @@ ptoimr:             'IMPRIMIMOS EN ASCI
             If sw_ramp = True Then
                 mensaje(frase22, "A", frase0, respuesta)
             End If
-            If it <= 4 Then mensaje(frase29 & nomseccion.Text, "A", frase0, respuesta) : finalizar = True : Exit Sub
+            If it <= 4 Then mensaje(frase29 & nomseccion.Text, "A", frase0, respuesta) : finalizar = True : FileClose(numfichasc, numfichasc2, numfichmedio, numfic2) : Exit Sub
             If it > 4 Then
                 verseccion2.Enabled = True
                 graficsec2.Enabled = True

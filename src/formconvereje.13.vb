@@ -1388,6 +1388,7 @@ final8:
             If contasecciones <= 4 Then
                 mensaje(frase29 & nomseccion.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc, numfichasc2, numfichmedio, numfich)
                 Exit Sub
             Else
                 If contasecciones > 4 Then

@@ -1215,6 +1215,7 @@ Partial Public Class formconvereje
             If strg <= 4 Then
                 Call mensaje(frase29 + nomseccion.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc, numfichasc2, numfichmedio, numfictemp)
                 Exit Sub
             End If
 

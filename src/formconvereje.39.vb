@@ -62,8 +62,8 @@ Partial Public Class formconvereje
             If modelofin = "SIERRASOFT" Then Call sale_SIERRASOFT()
             If modelofin = "GOOGLE EARTH" Then Call sale_Google()
             If finalizar = True Then
-                ' Clearing the flag means a later run without success shows frase100 instead of
-                ' passing silently.
+                ' A stopped run ends without the end-of-conversion message (frase100); the flag is
+                ' cleared for the next run.
                 finalizar = False
                 Me.progreso1.Value = 4
                 Me.proceso.Text = ""

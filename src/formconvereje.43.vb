@@ -1545,6 +1545,8 @@ Partial Public Class formconvereje
                             numregis = numregis + 1
                             FilePut(escri, regismediosec, numregis)
                             analis2 = Val(puntos(3))
+                            ' Cleared as after a point line, so the count is not read as the next point's code.
+                            puntos(1) = "" : puntos(2) = "" : puntos(3) = "" : puntos(4) = ""
                         Else
                             If analis2 <> 0 Then
                                 regismediosec.sepk = k1

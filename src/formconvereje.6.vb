@@ -2511,6 +2511,7 @@ Partial Public Class formconvereje
             If numlinesecc <= 4 Then
                 mensaje(frase29 & nomseccion.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc, numfichasc2, numfichmedio, numfich22)
                 Exit Sub
             End If
 

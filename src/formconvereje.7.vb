@@ -1550,6 +1550,7 @@ Partial Public Class formconvereje
                 ventcar = "A"
                 mensaje(frase, ventcar, frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc, numfichasc2, numfichmedio, numficheroinde)
                 Exit Sub
             Else
                 If medicionesproy > 4 Then

@@ -2534,7 +2534,7 @@ Partial Public Class formconvereje
                         codpos = 1
                         totpt = 0
                         longil = Len(lineatxt)
-                        proceso.Text = frase2
+                        proceso.Text = leeretiqueta("descompactar", "frase2")
 10:
                         For i = codpos To longil
                             ' 60 and 62 are the codes of "<" and ">". Each tag from "<" to ">"
@@ -2558,7 +2558,7 @@ Partial Public Class formconvereje
                             End If
                         Next i
                     Loop
-                    proceso.Text = frase3
+                    proceso.Text = leeretiqueta("descompactar", "frase3")
                     FileClose(numfichasc)
                     FileClose(Numfichxml)
                     fichaux = direccionbase & "\" & "descompactado.xml"

@@ -50,7 +50,10 @@ Public Class AxisConversionTests
         "1442.781 2191.982;1447.502 2193.628;1452.223 2195.274;1456.945 2196.920;1461.666 2198.565;" &
         "1466.388 2200.211;1471.109 2201.857;1475.830 2203.502;1480.552 2205.148;1485.273 2206.794;" &
         "1489.995 2208.440"
-    Private Shared errores As New List(Of String)
+    ''' <summary>Sections of that axis: three coded points every 100 m.</summary>
+    Private Shared ReadOnly Secciones As String = String.Join(vbCrLf, {100, 200, 300, 400, 500}.Select(
+        Function(pk) pk & ".000 0.000 3" & vbCrLf & "   -4.000 100.000 C1" & vbCrLf & "   0.000 100.100 C0" & vbCrLf & "   4.000 100.000 C1"))
+    Private Shared errores As New List(Of String), mensajes As New List(Of String)
 
     ''' <summary>
     ''' Answers the program's modal windows as a user would: a message is accepted; the plan error
@@ -60,6 +63,7 @@ Public Class AxisConversionTests
     Private Shared Sub Responde(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms
             If TypeOf f Is Formmsgbox Then
+                mensajes.Add(DirectCast(f, Formmsgbox).texto.Text)
                 DirectCast(f, Formmsgbox).boton1.PerformClick()
                 Exit For
             ElseIf TypeOf f Is formerrores_plan Then
@@ -97,19 +101,23 @@ Public Class AxisConversionTests
     ''' Picks the formats and the plan and profile files (the names the file dialogs leave) and
     ''' clicks Convert.
     ''' </summary>
-    Private Shared Sub Convierte(ini As String, fin As String, planta As String, alzado As String)
+    Private Shared Sub Convierte(ini As String, fin As String, planta As String, alzado As String, Optional seccion As String = "")
         Dim reloj As Timer = Responder()
         Dim f = Data_Convert.My.MyProject.Forms.formconvereje
         f.nomplanta.Text = ""
         f.nomalzado.Text = ""
+        f.nomseccion.Text = ""
         f.formatoini.SelectedItem = ini
         f.formatofin.SelectedItem = fin
         Fija(f, "nomplantatot", planta)
-        f.Checkplanta.Checked = True
+        f.Checkplanta.Checked = planta <> ""
         f.nomplanta.Text = Path.GetFileName(planta)
         Fija(f, "nomalzadotot", alzado)
         f.Checkalzado.Checked = True
         f.nomalzado.Text = Path.GetFileName(alzado)
+        Fija(f, "nomsecciontot", seccion)
+        f.Checkseccion.Checked = seccion <> ""
+        f.nomseccion.Text = Path.GetFileName(seccion)
         f.conversion.PerformClick()
         reloj.Stop()
     End Sub
@@ -211,6 +219,7 @@ Public Class AxisConversionTests
         Fija(f, "nomplantatot", nombre)
         f.Checkplanta.Checked = True
         f.Checkalzado.Checked = False
+        f.Checkseccion.Checked = False
         f.nomplanta.Text = "puntos.txt"
         For Each paso In {"entra_eje_regresion", "comprobacion_planta", "conversion_segunda_fase"}
             GetType(formconvereje).GetMethod(paso, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
@@ -222,5 +231,63 @@ Public Class AxisConversionTests
         Assert.InRange(ejes(3)(5), 198, 202)
         Assert.InRange(ejes(6)(5), -303, -297)
         Assert.InRange(ejes(8)(0), 549, 551)
+    End Sub
+
+    ''' <summary>
+    ''' PROTOPO sections leave and come back whole: the last section is closed by the final "PK"
+    ''' line, and a point without code does not take the point count of its section as code.
+    ''' </summary>
+    <Fact>
+    Public Sub LasSeccionesProtopoVuelvenTodasYSinCodigoPrestado()
+        Dim ida As String = Carpeta(), vuelta As String = Carpeta()
+        File.WriteAllText(Path.Combine(ida, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(ida, "eje.maz"), Alzado)
+        File.WriteAllText(Path.Combine(ida, "eje.mse"), Secciones)
+        Convierte("DATACONVERT", "PROTOPO", Path.Combine(ida, "eje.mpl"), Path.Combine(ida, "eje.maz"), Path.Combine(ida, "eje.mse"))
+        For Each nombre In {"eje.asc", "eje.dat", "eje_se.txt"}
+            File.Copy(Path.Combine(ida, nombre), Path.Combine(vuelta, nombre))
+        Next
+        Convierte("PROTOPO", "DATACONVERT", Path.Combine(vuelta, "eje.asc"), Path.Combine(vuelta, "eje.dat"), Path.Combine(vuelta, "eje_se.txt"))
+        Dim filas = File.ReadAllLines(Path.Combine(vuelta, "eje_se.mse")).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).ToList()
+        Assert.Equal({100.0, 200, 300, 400, 500}, filas.Where(Function(c) c.Length = 3 AndAlso c(2) = "3").Select(Function(c) Val(c(0))))
+        Assert.Equal(15, filas.Where(Function(c) c.Length = 2).Count())
+    End Sub
+
+    ''' <summary>
+    ''' Sections with too few data are reported; the profile working file is closed again, so the
+    ''' next conversion opens it.
+    ''' </summary>
+    <Fact>
+    Public Sub TrasUnasSeccionesSinDatosLaSiguienteConversionSigue()
+        Dim mala As String = Carpeta(), buena As String = Carpeta()
+        File.WriteAllText(Path.Combine(mala, "eje.ras"), "0.000 100.000 0.000 100.000 0.000 100.000 0.000 0.000" & vbCrLf & "550.000 111.000 550.000 111.000 550.000 111.000 2.000 0.000")
+        File.WriteAllText(Path.Combine(mala, "eje.sc1"), "# sin secciones" & vbCrLf & "#")
+        mensajes.Clear()
+        Convierte("ISPOL", "MDT", "", Path.Combine(mala, "eje.ras"), Path.Combine(mala, "eje.sc1"))
+        Assert.Contains(mensajes, Function(m) m.EndsWith("eje.sc1"))
+        File.WriteAllText(Path.Combine(buena, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(buena, "eje.maz"), Alzado)
+        Convierte("DATACONVERT", "MDT", Path.Combine(buena, "eje.mpl"), Path.Combine(buena, "eje.maz"))
+        Assert.Equal(4, File.ReadAllLines(Path.Combine(buena, "eje.ras")).Count(Function(l) l.Trim() <> ""))
+    End Sub
+
+    ''' <summary>InRoads sections on one line are unpacked first; the progress line says so.</summary>
+    <Fact>
+    Public Sub SeccionesInroadsCompactadasSeDesempaquetanConSuTexto()
+        Dim ida As String = Carpeta(), vuelta As String = Carpeta(), textos As New List(Of String)
+        File.WriteAllText(Path.Combine(ida, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(ida, "eje.maz"), Alzado)
+        File.WriteAllText(Path.Combine(ida, "eje.mse"), Secciones)
+        Convierte("DATACONVERT", "INROADS", Path.Combine(ida, "eje.mpl"), Path.Combine(ida, "eje.maz"), Path.Combine(ida, "eje.mse"))
+        File.Copy(Path.Combine(ida, "eje.xml"), Path.Combine(vuelta, "eje.xml"))
+        File.WriteAllText(Path.Combine(vuelta, "secc.xml"), File.ReadAllText(Path.Combine(ida, "eje.xml")).Replace(vbCr, "").Replace(vbLf, ""))
+        Dim f = Data_Convert.My.MyProject.Forms.formconvereje
+        Dim anota As EventHandler = Sub() textos.Add(f.proceso.Text)
+        AddHandler f.proceso.TextChanged, anota
+        Convierte("INROADS", "DATACONVERT", Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "secc.xml"))
+        RemoveHandler f.proceso.TextChanged, anota
+        Assert.Contains(leeretiqueta("descompactar", "frase2"), textos)
+        Assert.Contains(leeretiqueta("descompactar", "frase3"), textos)
+        Assert.Equal(5, File.ReadAllLines(Path.Combine(vuelta, "secc.mse")).Count(Function(l) l.Trim().EndsWith(" 3")))
     End Sub
 End Class
