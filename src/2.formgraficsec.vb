@@ -196,9 +196,9 @@ Partial Public Class formgraficsec
             End If
 
         Loop Until EOF(numfichasc)
+1:
         FileClose(numfichasc)
 
-1:
 
         repasa = True
         bien = False
