@@ -73,25 +73,28 @@ Public Class PointConversionTests
     End Function
 
     ''' <summary>
-    ''' Converts entrada from ASCII to the output format as a user does: formats, input file (the
-    ''' output name follows it, with the format's extension), Convert. Returns the form, left open.
+    ''' Converts entrada from ASCII to the output format as a user does, from the main menu's icon:
+    ''' formats, input file (the output name follows it, with the format's extension), Convert;
+    ''' then what follows is done on the form, and Exit.
     ''' </summary>
-    Private Shared Function Convierte(entrada As String, salida As String, Optional duplicados As Boolean = False) As formconverpuntos
+    Private Shared Sub Convierte(entrada As String, salida As String, Optional duplicados As Boolean = False, Optional despues As Action(Of formconverpuntos) = Nothing)
         Dim reloj As New Timer With {.Interval = 150}
         AddHandler reloj.Tick, AddressOf Responde
         reloj.Start()
         Programa.Arrancar()
-        Dim f = Data_Convert.My.MyProject.Forms.formconverpuntos
-        f.Show()
-        f.formatoini.SelectedItem = "ASCII"
-        f.formatogen.SelectedItem = salida
-        ruta = entrada
-        Pulsa(f.eligeasc)
-        f.duplicacionpun.Checked = duplicados
-        Pulsa(f.conversion)
+        Programa.DesdeMenu(Of formconverpuntos)(Programa.Menu.converpuntosico,
+            Sub(f)
+                f.formatoini.SelectedItem = "ASCII"
+                f.formatogen.SelectedItem = salida
+                ruta = entrada
+                Pulsa(f.eligeasc)
+                f.duplicacionpun.Checked = duplicados
+                Pulsa(f.conversion)
+                If despues IsNot Nothing Then despues(f)
+                Pulsa(f.salir)
+            End Sub)
         reloj.Stop()
-        Return f
-    End Function
+    End Sub
 
     Private Shared Sub Cierra()
         Data_Convert.My.MyProject.Forms.formconverpuntos.Close()
@@ -185,14 +188,15 @@ Public Class PointConversionTests
         Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt")
         File.WriteAllLines(entrada, Puntos)
         Try
-            Dim f = Convierte(entrada, "ASCII")
-            Pulsa(f.graficpunt)
-            Dim grafico = Application.OpenForms.OfType(Of formgraficpunto)().Single()
-            Assert.Equal({"P1", "P2", "P3", "P4"}, grafico.ToolComboNP.Items.Cast(Of String))
-            grafico.ToolComboNP.SelectedIndex = 2
-            Assert.Equal("441275.000", grafico.graficgridpunt(1, 1).Value)
-            Assert.Equal("BORDE", grafico.graficgridpunt(1, 4).Value)
-            grafico.Close()
+            Convierte(entrada, "ASCII", despues:=Sub(f)
+                                                    Pulsa(f.graficpunt)
+                                                    Dim grafico = Application.OpenForms.OfType(Of formgraficpunto)().Single()
+                                                    Assert.Equal({"P1", "P2", "P3", "P4"}, grafico.ToolComboNP.Items.Cast(Of String))
+                                                    grafico.ToolComboNP.SelectedIndex = 2
+                                                    Assert.Equal("441275.000", grafico.graficgridpunt(1, 1).Value)
+                                                    Assert.Equal("BORDE", grafico.graficgridpunt(1, 4).Value)
+                                                    grafico.Close()
+                                                End Sub)
         Finally
             Cierra()
         End Try

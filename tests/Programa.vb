@@ -32,4 +32,34 @@ Friend Module Programa
         ' enables the forms that a hidden dialog left disabled.
         Application.RaiseIdle(EventArgs.Empty)
     End Sub
+
+    ''' <summary>
+    ''' Clicks a menu's icon as a user does, behind the licence (the icon is enabled first): the
+    ''' menu opens its form with ShowDialog. Once that form shows, the job runs on it from within
+    ''' the modal loop; the form is hidden if the job leaves it open, the click returns, and what
+    ''' the job threw is thrown again.
+    ''' </summary>
+    Public Sub DesdeMenu(Of T As Form)(icono As Button, trabajo As Action(Of T))
+        Dim fallo As Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
+        Dim reloj As New Timer With {.Interval = 100}
+        AddHandler reloj.Tick, Sub()
+                                   Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal)
+                                   If f Is Nothing Then Exit Sub
+                                   reloj.Stop()
+                                   Try
+                                       Application.RaiseIdle(EventArgs.Empty)
+                                       trabajo(f)
+                                   Catch ex As Exception
+                                       fallo = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
+                                   End Try
+                                   If f.Visible Then f.Hide()
+                               End Sub
+        reloj.Start()
+        Arrancar()
+        icono.Enabled = True
+        icono.PerformClick()
+        reloj.Stop()
+        Application.RaiseIdle(EventArgs.Empty)
+        If fallo IsNot Nothing Then fallo.Throw()
+    End Sub
 End Module
