@@ -34,12 +34,18 @@ Friend Module Programa
     End Sub
 
     ''' <summary>
-    ''' Clicks a menu's icon as a user does, behind the licence (the icon is enabled first): the
-    ''' menu opens its form with ShowDialog. Once that form shows, the job runs on it from within
-    ''' the modal loop; the form is hidden if the job leaves it open, the click returns, and what
+    ''' Clicks a menu's icon as a user does, behind the licence (after Arrancar; the icon is enabled
+    ''' first): the menu opens its form with ShowDialog. Once that form shows, the job runs on it
+    ''' from within the modal loop; the form is hidden if the job leaves it open, the click returns, and what
     ''' the job threw is thrown again.
     ''' </summary>
     Public Sub DesdeMenu(Of T As Form)(icono As Button, trabajo As Action(Of T))
+        icono.Enabled = True
+        DesdeMenu(AddressOf icono.PerformClick, trabajo)
+    End Sub
+
+    ''' <summary>The same, where the menu is opened as its icon's click does (abre).</summary>
+    Public Sub DesdeMenu(Of T As Form)(abre As Action, trabajo As Action(Of T))
         Dim fallo As Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
         Dim reloj As New Timer With {.Interval = 100}
         AddHandler reloj.Tick, Sub()
@@ -55,9 +61,7 @@ Friend Module Programa
                                    If f.Visible Then f.Hide()
                                End Sub
         reloj.Start()
-        Arrancar()
-        icono.Enabled = True
-        icono.PerformClick()
+        abre()
         reloj.Stop()
         Application.RaiseIdle(EventArgs.Empty)
         If fallo IsNot Nothing Then fallo.Throw()
