@@ -815,7 +815,7 @@ Public Class FormTransfer
 
                                 carp_pc_creacion = ""
                                 If rutbasePC <> mascarpetas Then
-                                    carp_pc_creacion = Mid(mascarpetas, Len(rutbasePC), Len(mascarpetas) - Len(rutbasePC) + 1)
+                                    carp_pc_creacion = Mid(mascarpetas, Len(rutbasePC) + 1, Len(mascarpetas) - Len(rutbasePC))
                                 End If
 
                                 carpeta_desktop_creacion_pc = ""

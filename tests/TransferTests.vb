@@ -8,7 +8,7 @@ Public Class TransferTests
 
     Private Const Dispositivo As String = "DATACONVERT_DEVICE_DIR"
 
-    ''' <summary>Answers each message box with its first button and keeps its text.</summary>
+    ''' <summary>Answers each message box (the program's and the system's) with its first button and keeps its text.</summary>
     Private Shared Function Responder(ByVal avisos As List(Of String)) As Timer
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
@@ -16,6 +16,11 @@ Public Class TransferTests
                                    If TypeOf f Is Formmsgbox AndAlso f.Visible Then
                                        avisos.Add(DirectCast(f, Formmsgbox).texto.Text)
                                        DirectCast(f, Formmsgbox).boton1.PerformClick()
+                                       Exit For
+                                   ElseIf f.GetType().FullName.EndsWith("+MessageBoxForm") AndAlso f.Visible Then
+                                       ' MsgBox under Mono: its text lies in a private field.
+                                       avisos.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                                       f.Controls.OfType(Of Button)().First().PerformClick()
                                        Exit For
                                    End If
                                Next
@@ -50,47 +55,108 @@ Public Class TransferTests
         Return nodos.Cast(Of TreeNode).Single(Function(n) n.Text = texto)
     End Function
 
-    <Fact>
-    Public Sub Lista_recibe_y_envia_carpetas_con_el_colector()
-        Programa.Arrancar()
-        Dim f = Data_Convert.My.MyProject.Forms.FormTransfer
-        Dim colector = Carpeta("Datos/obra1.txt", "Datos/obra2.txt")
-        Dim pc = Carpeta("Replanteo/eje1.txt", "Replanteo/eje2.txt")
+    ''' <summary>A click, after the idle moment in which the program enables again the form a message box left disabled.</summary>
+    Private Shared Sub Pulsa(ByVal boton As Button)
+        Application.RaiseIdle(EventArgs.Empty)
+        boton.PerformClick()
+    End Sub
+
+    ''' <summary>Every folder and file below raiz, relative to it, each file with its text.</summary>
+    Private Shared Function Arbol(ByVal raiz As String) As String()
+        Return Directory.GetFileSystemEntries(raiz, "*", SearchOption.AllDirectories).Select(Function(e) e.Substring(raiz.Length) & If(File.Exists(e), " " & File.ReadAllText(e), "")).OrderBy(Function(s) s).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Opens the transfer as a user does, from the main menu's icon, with the collector connected
+    ''' and no PC folder saved yet (first use: the PC tree starts at the drives). The job runs on
+    ''' the form, which is then left with its Exit button; message boxes get their first button.
+    ''' </summary>
+    Private Shared Sub Transfiere(ByVal colector As String, ByVal avisos As List(Of String), ByVal trabajo As Action(Of FormTransfer))
         Environment.SetEnvironmentVariable(Dispositivo, colector)
-        ' First use: no PC folder saved yet, the PC tree starts at the drives.
+        Programa.Arrancar()
         Ultima_carpeta_PC("")
-        Dim avisos As New List(Of String)
         Dim t = Responder(avisos)
         Try
-            f.Show()
-            Dim datos = Nodo(f.TreeView1.Nodes, "Datos")
-            Assert.Equal({"obra1.txt", "obra2.txt"}, datos.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(s) s))
-            ' The user opens the drive and goes down to the PC folder.
-            Dim carpetaPC = f.TreeView2.Nodes(0)
-            For Each parte In pc.Split({Path.DirectorySeparatorChar}, StringSplitOptions.RemoveEmptyEntries)
-                carpetaPC.Expand()
-                carpetaPC = Nodo(carpetaPC.Nodes, parte)
-            Next
-
-            ' Bring the collector's folder to the PC folder.
-            f.TreeView1.SelectedNode = datos
-            f.TreeView2.SelectedNode = carpetaPC
-            f.copia_dispPC.PerformClick()
-            For Each nombre In {"obra1.txt", "obra2.txt"}
-                Assert.Equal(File.ReadAllText(Path.Combine(colector, "Datos", nombre)), File.ReadAllText(Path.Combine(pc, "Datos", nombre)))
-            Next
-
-            ' Send the PC's folder into the collector's folder.
-            f.TreeView2.SelectedNode = Nodo(carpetaPC.Nodes, "Replanteo")
-            f.copia_PCdisp.PerformClick()
-            For Each nombre In {"eje1.txt", "eje2.txt"}
-                Assert.Equal(File.ReadAllText(Path.Combine(pc, "Replanteo", nombre)), File.ReadAllText(Path.Combine(colector, "Datos", "Replanteo", nombre)))
-            Next
-            Assert.Empty(avisos)
+            Programa.DesdeMenu(Of FormTransfer)(Programa.Menu.transferico,
+                Sub(f)
+                    Try
+                        trabajo(f)
+                    Finally
+                        Pulsa(f.salir)
+                    End Try
+                End Sub)
         Finally
             t.Stop()
-            f.salir.PerformClick()
             Environment.SetEnvironmentVariable(Dispositivo, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>The user opens the PC tree's drive and goes down to the folder ruta, and opens it.</summary>
+    Private Shared Function CarpetaPC(ByVal f As FormTransfer, ByVal ruta As String) As TreeNode
+        Dim carpeta = f.TreeView2.Nodes(0)
+        For Each parte In ruta.Split({Path.DirectorySeparatorChar}, StringSplitOptions.RemoveEmptyEntries)
+            carpeta.Expand()
+            carpeta = Nodo(carpeta.Nodes, parte)
+        Next
+        carpeta.Expand()
+        Return carpeta
+    End Function
+
+    <Fact>
+    Public Sub Lista_recibe_y_envia_carpetas_con_el_colector()
+        Dim colector = Carpeta("Datos/obra1.txt", "Datos/obra2.txt")
+        Dim pc = Carpeta("Replanteo/eje1.txt", "Replanteo/eje2.txt")
+        Dim avisos As New List(Of String)
+        Try
+            Transfiere(colector, avisos,
+                Sub(f)
+                    Dim datos = Nodo(f.TreeView1.Nodes, "Datos")
+                    Assert.Equal({"obra1.txt", "obra2.txt"}, datos.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(s) s))
+                    Dim carpeta = CarpetaPC(f, pc)
+
+                    ' Bring the collector's folder to the PC folder.
+                    f.TreeView1.SelectedNode = datos
+                    f.TreeView2.SelectedNode = carpeta
+                    Pulsa(f.copia_dispPC)
+                    For Each nombre In {"obra1.txt", "obra2.txt"}
+                        Assert.Equal(File.ReadAllText(Path.Combine(colector, "Datos", nombre)), File.ReadAllText(Path.Combine(pc, "Datos", nombre)))
+                    Next
+
+                    ' Send the PC's folder into the collector's folder.
+                    f.TreeView2.SelectedNode = Nodo(carpeta.Nodes, "Replanteo")
+                    Pulsa(f.copia_PCdisp)
+                    For Each nombre In {"eje1.txt", "eje2.txt"}
+                        Assert.Equal(File.ReadAllText(Path.Combine(pc, "Replanteo", nombre)), File.ReadAllText(Path.Combine(colector, "Datos", "Replanteo", nombre)))
+                    Next
+                End Sub)
+            Assert.Empty(avisos)
+            Assert.True(Programa.Menu.transferico.Enabled)
+        Finally
+            Directory.Delete(colector, True)
+            Directory.Delete(pc, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Envia_y_sustituye_en_el_colector_una_carpeta_con_subcarpetas()
+        Dim colector = Carpeta()
+        Directory.CreateDirectory(Path.Combine(colector, "Obra"))
+        Dim pc = Carpeta("Envio/r1.txt", "Envio/r2.txt", "Envio/Sub2/r3.txt", "Envio/Sub2/Sub3/r4.txt")
+        Dim avisos As New List(Of String)
+        Try
+            Transfiere(colector, avisos,
+                Sub(f)
+                    f.TreeView1.SelectedNode = Nodo(f.TreeView1.Nodes, "Obra")
+                    f.TreeView2.SelectedNode = Nodo(CarpetaPC(f, pc).Nodes, "Envio")
+                    Pulsa(f.copia_PCdisp)
+                    Assert.Equal(Arbol(pc), Arbol(Path.Combine(colector, "Obra")))
+                    ' Again, answering Yes to replace the collector's folder: what it held goes.
+                    File.WriteAllText(Path.Combine(colector, "Obra", "Envio", "viejo.txt"), "")
+                    Pulsa(f.copia_PCdisp)
+                End Sub)
+            Assert.Equal({leeretiqueta("Transfer", "frase2")}, avisos)
+            Assert.Equal(Arbol(pc), Arbol(Path.Combine(colector, "Obra")))
+        Finally
             Directory.Delete(colector, True)
             Directory.Delete(pc, True)
         End Try
@@ -102,14 +168,12 @@ Public Class TransferTests
         Programa.Arrancar()
         Dim avisos As New List(Of String)
         Dim t = Responder(avisos)
-        Dim f = Data_Convert.My.MyProject.Forms.FormTransfer
-        ' As transferico_Click does before opening the form.
-        Programa.Menu.transferico.Enabled = False
-        f.Show()
+        ' From the menu: the click returns once the window has closed.
+        Programa.Menu.transferico.Enabled = True
+        Programa.Menu.transferico.PerformClick()
         t.Stop()
         Application.RaiseIdle(EventArgs.Empty)
         Assert.Equal({leeretiqueta("Transfer", "frase5")}, avisos)
-        Assert.True(f.IsDisposed)
         Assert.True(Programa.Menu.transferico.Enabled)
     End Sub
 
