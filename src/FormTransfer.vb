@@ -334,7 +334,7 @@ Public Class FormTransfer
 
     End Sub
     ''' <summary>
-    ''' Fills TreeView1 with the visible top-level device entries, then gives each one bare child
+    ''' Fills TreeView1 afresh with the visible top-level device entries, then gives each one bare child
     ''' nodes so folders show an expand sign. Those children are unfiltered and have no icons, and
     ''' BeforeExpand replaces them.
     ''' </summary>
@@ -352,6 +352,7 @@ Public Class FormTransfer
         Dim fa As FileAttribute
         Try
             TreeView1.ShowPlusMinus = True
+            TreeView1.Nodes.Clear()
             sRootDir = "\*"
             fin = myrapi.EnumFiles(sRootDir)
             For Each fif In fin

@@ -131,6 +131,8 @@ Public Class TransferTests
                 End Sub)
             Assert.Empty(avisos)
             Assert.True(Programa.Menu.transferico.Enabled)
+            ' Opened again, the collector's tree shows each folder once.
+            Transfiere(colector, avisos, Sub(f) Assert.Equal({"Datos"}, f.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
         Finally
             Directory.Delete(colector, True)
             Directory.Delete(pc, True)
