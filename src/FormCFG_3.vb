@@ -1269,8 +1269,8 @@ Public Class FormCFG_3
             col = Trim(regmediocodigo.tcolor)
             bloc = Trim(regmediocodigo.tbloc)
 
-            ' A block field holding Chr(0) is shown as empty.
-            If Asc(Mid(bloc, 1, 1)) = 0 Then bloc = ""
+            ' A block field holding Chr(0), or only the spaces of an empty block, is shown as empty.
+            If Asc(Mid(bloc & Chr(0), 1, 1)) = 0 Then bloc = ""
 
             totregistro = totregistro + 1
             Datagrid1.Item(0, totregistro).Value = cod

@@ -32,19 +32,38 @@ Public Class ConfigTests
         reloj.Start()
     End Sub
 
+    ''' <summary>
+    ''' A click, after the idle moment in which the program enables again the form that a hidden
+    ''' dialog left disabled (My.MyApplication, under Mono).
+    ''' </summary>
+    Private Shared Sub Pulsa(ByVal boton As Button)
+        Application.RaiseIdle(EventArgs.Empty)
+        boton.PerformClick()
+    End Sub
+
     <Fact>
-    Public Sub Tolerancias_aplicar_guarda_los_registros_que_leen_los_calculos()
+    Public Sub Tolerancias_aplicar_guarda_los_registros_y_el_menu_los_vuelve_a_mostrar()
+        Dim mostrado As String = Nothing
         Programa.Arrancar()
-        vcadena4 = "datosCD/CI"
-        Dim f = Data_Convert.My.MyProject.Forms.FormCFG_2
-        f.Show()
-        Assert.Equal(1, f.TabControl1.SelectedIndex)
-        f.TextTolDist.Text = "0.025"
-        f.TextTolHz.Text = "0.002"
-        f.TextToleX.Text = "0.004"
-        f.TextTolePK.Text = "0.03"
-        f.aplicar.PerformClick()
-        Assert.False(f.Visible)
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG_2)(m.conftoleranciasico,
+                    Sub(f)
+                        f.TextTolDist.Text = "0.025"
+                        f.TextTolHz.Text = "0.002"
+                        f.TextToleX.Text = "0.004"
+                        f.TextTolePK.Text = "0.03"
+                        f.aplicar.PerformClick()
+                    End Sub)
+                ' Aplicar hid the dialog; the menu under it takes the next click.
+                Programa.DesdeMenu(Of FormCFG_2)(m.conftoleranciasico,
+                    Sub(f)
+                        mostrado = f.TextTolDist.Text
+                        f.cancelar.PerformClick()
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal("0.025", mostrado)
 
         ' configuraciones_tolerancias keeps an existing file; the readers find the new values.
         configuraciones_tolerancias()
@@ -52,9 +71,6 @@ Public Class ConfigTests
         Assert.Equal(0.002, Registro(46).cd2)
         Assert.Equal(0.004, Registro(35).cd1)
         Assert.Equal(0.03, Registro(36).cd1)
-        f.Show()
-        Assert.Equal("0.025", f.TextTolDist.Text)
-        f.Close()
     End Sub
 
     <Fact>
@@ -69,98 +85,126 @@ Public Class ConfigTests
         Assert.Equal(0.01, Registro(46).cd1)
         Assert.Equal(0.001, Registro(46).cd3)
         Assert.Equal(0.005, Registro(35).cd2)
+        Assert.Equal(0.005, Registro(35).cd3)
         Assert.Equal(Color.Black.ToArgb, CInt(Registro(5).cd1))
         Assert.Equal("I", Trim(Registro(48).cs1))
-        Dim f = Data_Convert.My.MyProject.Forms.FormCFG_2
-        vcadena4 = ""
-        f.Show()
-        Assert.Equal(0, f.TabControl1.SelectedIndex)
-        Assert.Equal("0.005", f.TextToleAz.Text)
-        f.Close()
     End Sub
 
     <Fact>
-    Public Sub Graficos_aplicar_y_restablecer_guardan_los_colores()
+    Public Sub Graficos_aplicar_guarda_los_colores_y_cancelar_los_deja()
+        Dim vistos As New List(Of Integer)
         Programa.Arrancar()
-        vcadena4 = "seccion"
-        Dim f = Data_Convert.My.MyProject.Forms.FormCFG
-        f.Show()
-        Assert.Equal(3, f.TabControl1.SelectedIndex)
-        f.colfondos.BackColor = Color.Blue
-        f.aplicar.PerformClick()
-        Assert.Equal(Color.Blue.ToArgb, CInt(Registro(5).cd1))
-
-        f.Show()
-        f.restablecers.PerformClick()
-        Assert.Equal(Color.Black.ToArgb, f.colfondos.BackColor.ToArgb)
-        f.aplicar.PerformClick()
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG)(m.confgraficosico,
+                    Sub(f)
+                        f.colfondos.BackColor = Color.Blue
+                        f.aplicar.PerformClick()
+                    End Sub)
+                Programa.DesdeMenu(Of FormCFG)(m.confgraficosico,
+                    Sub(f)
+                        vistos.Add(f.colfondos.BackColor.ToArgb)
+                        f.TabControl1.SelectedIndex = 3
+                        f.restablecers.PerformClick()
+                        f.cancelar.PerformClick()
+                    End Sub)
+                Programa.DesdeMenu(Of FormCFG)(m.confgraficosico,
+                    Sub(f)
+                        vistos.Add(f.colfondos.BackColor.ToArgb)
+                        f.TabControl1.SelectedIndex = 3
+                        f.restablecers.PerformClick()
+                        f.aplicar.PerformClick()
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        ' Each reopening shows what Aplicar saved; Cancelar saved nothing.
+        Assert.Equal({Color.Blue.ToArgb, Color.Blue.ToArgb}, vistos)
         Assert.Equal(Color.Black.ToArgb, CInt(Registro(5).cd1))
         Assert.Equal(Color.Lime.ToArgb, CInt(Registro(6).cd3))
-        f.Show()
-        f.Close()
     End Sub
 
     <Fact>
-    Public Sub Codificacion_importa_un_fichero_ascii_y_elige_el_tipo_de_linea()
+    Public Sub Codificacion_importa_una_lista_con_un_codigo_sin_bloque_y_la_edita()
         Programa.Arrancar()
         Dim origen As String = direccionbase & "\codigos_prueba.txt"
         Dim destino As String = direccionbase & "\codigos_prueba.cod"
-        File.WriteAllLines(Path.Combine(direccionbase, "codigos_prueba.txt"), {"P1,EJES,2,7,BLQ1,", "MU,MUROS,3,,,"})
+        File.WriteAllLines(Path.Combine(direccionbase, "codigos_prueba.txt"), {"P1,EJES,2,7,BLQ1,", "MUR,MUROS,2,7,", "MU,MUROS,3,,,"})
         File.Delete(Path.Combine(direccionbase, "codigos_prueba.cod"))
-        Dim f = Data_Convert.My.MyProject.Forms.FormCFG_3
-        f.Show()
-        AlAbrir(Of selec_cod)(Sub(s)
-                                  s.nomASC.Text = origen
-                                  s.nomCOD.Text = destino
-                                  s.aceptar.PerformClick()
-                              End Sub)
-        f.importar.PerformClick()
+        Dim filas As Func(Of FormCFG_3, String()) = Function(f) Enumerable.Range(0, f.Datagrid1.RowCount).Select(Function(i) String.Join("|", Enumerable.Range(0, 5).Select(Function(c) f.Datagrid1.Item(c, i).Value))).ToArray()
+        Dim tipoInicial As Integer = -1
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG_3)(m.confcodificacionico,
+                    Sub(f)
+                        AlAbrir(Of selec_cod)(Sub(s)
+                                                  s.nomASC.Text = origen
+                                                  s.nomCOD.Text = destino
+                                                  s.aceptar.PerformClick()
+                                              End Sub)
+                        f.importar.PerformClick()
+                        ' The code without block shows an empty one; an empty colour field keeps its place as 0.
+                        Assert.Equal({"P1|EJES|2|7|BLQ1", "MUR|MUROS|2|7|", "MU|MUROS|3|0|0"}, filas(f))
 
-        Assert.Equal("P1", f.Datagrid1.Item(0, 0).Value)
-        Assert.Equal("EJES", f.Datagrid1.Item(1, 0).Value)
-        Assert.Equal("2", f.Datagrid1.Item(2, 0).Value)
-        Assert.Equal("BLQ1", f.Datagrid1.Item(4, 0).Value)
-        ' The empty colour field keeps its place as 0.
-        Assert.Equal("0", f.Datagrid1.Item(3, 1).Value)
-        Assert.Equal("P1,EJES,2,7,BLQ1", File.ReadAllLines(Path.Combine(direccionbase, "codigos_prueba.cod"))(2))
+                        ' selec_cod hid; the form under it takes the next click. vent_tipolinea
+                        ' hands the line type in and out through vcadena4.
+                        f.Textcodigo.Text = "TAL"
+                        f.Textcapa.Text = "TALUD"
+                        f.Texttiplinea.Text = "2"
+                        AlAbrir(Of vent_tipolinea)(Sub(v)
+                                                       tipoInicial = v.List1.SelectedIndex
+                                                       v.List1.SelectedIndex = 4
+                                                       v.aceptar.PerformClick()
+                                                   End Sub)
+                        Pulsa(f.elige_tipolin)
+                        f.Textcolor.Text = "3"
+                        Pulsa(f.insertar)
+                        f.Datagrid1.CurrentCell = f.Datagrid1.Item(0, 0)
+                        Pulsa(f.borrar)
+                        Assert.Equal({"MUR|MUROS|2|7|", "MU|MUROS|3|0|0", "TAL|TALUD|5|3|"}, filas(f))
 
-
-        ' vent_tipolinea hands the line type in and out through vcadena4.
-        vcadena4 = "2"
-        AlAbrir(Of vent_tipolinea)(Sub(v)
-                                       Assert.Equal(1, v.List1.SelectedIndex)
-                                       v.List1.SelectedIndex = 4
-                                       v.aceptar.PerformClick()
-                                   End Sub)
-        Data_Convert.My.MyProject.Forms.vent_tipolinea.ShowDialog()
-        Assert.Equal("5", Trim(vcadena4))
-        FileClose()
-        f.Hide()
+                        AlAbrir(Of Formmsgbox)(Sub(x) x.boton1.PerformClick())
+                        Pulsa(f.guardar)
+                        Pulsa(f.salir)
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal(1, tipoInicial)
+        Dim guardado = File.ReadAllLines(Path.Combine(direccionbase, "codigos_prueba.cod"))
+        Assert.Equal({"MUR", "MU", "TAL"}, guardado.Skip(2).Select(Function(l) l.Split(","c)(0).Trim()))
+        Assert.Equal("", guardado(2).Split(","c)(4).Trim())
     End Sub
 
     <Fact>
     Public Sub Idioma_ingles_cambia_los_textos_de_los_formularios()
+        Dim textos As String() = Nothing
         Programa.Arrancar()
-        Try
-            Dim f = Data_Convert.My.MyProject.Forms.FormIdiomaCFG
-            f.Show()
-            f.opcioningles.Checked = True
-            f.salir.PerformClick()
-            Assert.Equal("ingles", idioma)
-            Assert.Equal("ingles", Trim(Registro(50).cs1))
-            Assert.Equal("Tolerances", Data_Convert.My.MyProject.Forms.Form4iconos.Label1.Text)
-            Dim t = Data_Convert.My.MyProject.Forms.FormCFG_2
-            t.Show()
-            Assert.Equal("Distance (m)", t.Label6.Text)
-            Assert.Equal("Apply", t.aplicar.Text)
-            t.Close()
-        Finally
-            Dim f = Data_Convert.My.MyProject.Forms.FormIdiomaCFG
-            f.Show()
-            f.opcionespañol.Checked = True
-            f.salir.PerformClick()
-        End Try
-        Assert.Equal("Tolerancias", Data_Convert.My.MyProject.Forms.Form4iconos.Label1.Text)
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Try
+                    Programa.DesdeMenu(Of FormIdiomaCFG)(m.confidiomaico,
+                        Sub(f)
+                            f.opcioningles.Checked = True
+                            f.salir.PerformClick()
+                        End Sub)
+                    Assert.Equal("ingles", idioma)
+                    Assert.Equal("ingles", Trim(Registro(50).cs1))
+                    Assert.Equal("Tolerances", m.Label1.Text)
+                    Programa.DesdeMenu(Of FormCFG_2)(m.conftoleranciasico,
+                        Sub(t)
+                            textos = {t.Label6.Text, t.aplicar.Text}
+                            t.cancelar.PerformClick()
+                        End Sub)
+                Finally
+                    Programa.DesdeMenu(Of FormIdiomaCFG)(m.confidiomaico,
+                        Sub(f)
+                            f.opcionespañol.Checked = True
+                            f.salir.PerformClick()
+                        End Sub)
+                End Try
+                Assert.Equal("Tolerancias", m.Label1.Text)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal({"Distance (m)", "Apply"}, textos)
     End Sub
 
     <Fact>
