@@ -1,8 +1,9 @@
 Imports System.IO
 
 ''' <summary>
-''' Axis editors (Form5iconos) and tunnels (Form2iconos): each job through its form's own code.
-''' The program's dialogs (messages, name prompts, file dialogs) are answered from a timer.
+''' Axis editors (Form5iconos) and tunnels (Form2iconos): each job started from its menu icon as a
+''' user does, in an edition that has them, and left by its own exit. The program's dialogs
+''' (messages, name prompts, file dialogs) are answered from a timer.
 ''' </summary>
 Public Class EditorTunnelTests
     Implements IDisposable
@@ -60,6 +61,51 @@ Public Class EditorTunnelTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Opens the tunnel menu as the main menu's icon does in an edition with tunnels; the job runs
+    ''' on it, and the menu is left by its return icon. After a failure the menu is closed as it
+    ''' is, enabled, so that the next test finds the main menu and this menu as a user does.
+    ''' </summary>
+    Private Shared Sub Tuneles(trabajo As Action(Of Form2iconos))
+        Programa.DesdeMenu(Of Form2iconos)(Sub() Data_Convert.My.MyProject.Forms.Form2iconos.ShowDialog(),
+            Sub(m)
+                Try
+                    trabajo(m)
+                    Pulsa(m.retorno)
+                    Assert.False(m.Visible)
+                Finally
+                    If m.Visible Then m.Enabled = True : m.Close()
+                End Try
+            End Sub)
+    End Sub
+
+    ''' <summary>The same with the axis editors' menu, in an edition with editors.</summary>
+    Private Shared Sub Editores(trabajo As Action(Of Form5iconos))
+        Programa.DesdeMenu(Of Form5iconos)(Sub() Data_Convert.My.MyProject.Forms.Form5iconos.ShowDialog(),
+            Sub(m)
+                Try
+                    trabajo(m)
+                    Pulsa(m.retorno)
+                    Assert.False(m.Visible)
+                Finally
+                    If m.Visible Then m.Enabled = True : m.Close()
+                End Try
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A click, after the idle moment in which the program enables again the form that a hidden
+    ''' dialog left disabled (My.MyApplication, under Mono).
+    ''' </summary>
+    Private Shared Sub Pulsa(boton As Button)
+        Application.RaiseIdle(EventArgs.Empty)
+        boton.PerformClick()
+    End Sub
+    Private Shared Sub Pulsa(opcion As ToolStripItem)
+        Application.RaiseIdle(EventArgs.Empty)
+        opcion.PerformClick()
+    End Sub
+
     Private Shared Function Celda(g As DataGridView, col As Integer, fila As Integer) As Double
         Return Val(Replace(g(col, fila).Value, ",", "."))
     End Function
@@ -69,158 +115,168 @@ Public Class EditorTunnelTests
     End Function
 
     ' Plan: start point, straight, clothoid, arc, clothoid, straight entered, saved, opened again,
-    ' the first straight lengthened and the change saved on closing.
+    ' the first straight lengthened and the change saved on leaving.
     <Fact>
     Public Sub EjeEnPlantaEntradoGuardadoEditadoYLeido()
-        Dim f = Data_Convert.My.MyProject.Forms.formentraejeman
         fichero = Path.Combine(carpeta, "eje1.mpl")
-        Try
-            f.Show()
-            f.NuevoToolStripMenuItem.PerformClick()
-            f.oppkini.Checked = True
-            f.Textpk.Text = "0" : f.Textx.Text = "1000" : f.Texty.Text = "2000" : f.Textacimut.Text = "50"
-            f.insertar.PerformClick()
-            f.oprecta.Checked = True : f.Textlon.Text = "100" : f.insertar.PerformClick()
-            ' The editor then offers a clothoid, an arc of its radius, a clothoid back and a straight.
-            Assert.True(f.opcloto.Checked)
-            f.Textrad.Text = "300" : f.Textclot.Text = "150" : f.insertar.PerformClick()
-            Assert.True(f.opcircu.Checked)
-            f.Textlon.Text = "80" : f.insertar.PerformClick()
-            f.insertar.PerformClick()
-            Assert.True(f.oprecta.Checked)
-            f.Textlon.Text = "120" : f.insertar.PerformClick()
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                f.oppkini.Checked = True
+                f.Textpk.Text = "0" : f.Textx.Text = "1000" : f.Texty.Text = "2000" : f.Textacimut.Text = "50"
+                Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                ' The editor then offers a clothoid, an arc of its radius, a clothoid back and a straight.
+                Assert.True(f.opcloto.Checked)
+                f.Textrad.Text = "300" : f.Textclot.Text = "150" : Pulsa(f.insertar)
+                Assert.True(f.opcircu.Checked)
+                f.Textlon.Text = "80" : Pulsa(f.insertar)
+                Pulsa(f.insertar)
+                Assert.True(f.oprecta.Checked)
+                f.Textlon.Text = "120" : Pulsa(f.insertar)
 
-            Dim g = f.Datagrid1
-            Assert.Equal(6, g.RowCount)
-            ' Straight of 100 at 50 grads (45 degrees); clothoid length A²/R = 75; the arc starts
-            ' turned by L/2R = 0.125 rad = 7.9577 grads and turns 80/300 rad = 16.9765 grads more.
-            Assert.Equal(1070.7107, Celda(g, 2, 1), 3)
-            Assert.Equal(75, Celda(g, 5, 1), 3)
-            Assert.Equal(57.9577, Celda(g, 4, 2), 3)
-            Assert.Equal(74.9343, Celda(g, 4, 3), 3)
-            Assert.Equal(450, Celda(g, 1, 5), 3)
+                Dim g = f.Datagrid1
+                Assert.Equal(6, g.RowCount)
+                ' Straight of 100 at 50 grads (45 degrees); clothoid length A²/R = 75; the arc starts
+                ' turned by L/2R = 0.125 rad = 7.9577 grads and turns 80/300 rad = 16.9765 grads more.
+                Assert.Equal(1070.7107, Celda(g, 2, 1), 3)
+                Assert.Equal(75, Celda(g, 5, 1), 3)
+                Assert.Equal(57.9577, Celda(g, 4, 2), 3)
+                Assert.Equal(74.9343, Celda(g, 4, 3), 3)
+                Assert.Equal(450, Celda(g, 1, 5), 3)
 
-            f.GuardarToolStripMenuItem.PerformClick()
-            Dim l = Lineas(fichero)
-            Assert.Equal({"p.i", "rec", "clo", "cir", "clo", "rec", "p.f"}, l.Select(Function(c) c(0)).ToArray())
-            Assert.Equal("1381.865876", l(6)(2))
+                Pulsa(f.GuardarToolStripMenuItem)
+                Dim l = Lineas(fichero)
+                Assert.Equal({"p.i", "rec", "clo", "cir", "clo", "rec", "p.f"}, l.Select(Function(c) c(0)).ToArray())
+                Assert.Equal("1381.865876", l(6)(2))
 
-            f.NuevoToolStripMenuItem.PerformClick()
-            f.AbrirToolStripMenuItem.PerformClick()
-            Assert.Equal(6, g.RowCount)
-            g.CurrentCell = g(0, 0)
-            f.ToolEditar.PerformClick()
-            f.Textlon.Text = "150" : f.insertar.PerformClick()
-            Assert.Equal(150, Celda(g, 1, 1), 3)
-            Assert.Equal(500, Celda(g, 1, 5), 3)
-        Finally
-            f.Close()
-        End Try
+                Pulsa(f.NuevoToolStripMenuItem)
+                Pulsa(f.AbrirToolStripMenuItem)
+                Assert.Equal(6, g.RowCount)
+                g.CurrentCell = g(0, 0)
+                Pulsa(f.ToolEditar)
+                f.Textlon.Text = "150" : Pulsa(f.insertar)
+                Assert.Equal(150, Celda(g, 1, 1), 3)
+                Assert.Equal(500, Celda(g, 1, 5), 3)
+                Pulsa(f.SalirToolStripMenuItem)
+                Assert.False(f.Visible)
+            End Sub))
         Assert.Equal("500.000000", Lineas(fichero)(6)(1))
     End Sub
 
-    ' After a clothoid, asking for another one is questioned before it is accepted.
+    ' After a clothoid, asking for another one is questioned; the Yes puts a short straight
+    ' between them, which the next click inserts.
     <Fact>
     Public Sub ClotoideTrasClotoideSeAvisa()
-        Dim f = Data_Convert.My.MyProject.Forms.formentraejeman
         fichero = Path.Combine(carpeta, "eje2.mpl")
-        Try
-            f.Show()
-            f.NuevoToolStripMenuItem.PerformClick()
-            f.oppkini.Checked = True
-            f.Textpk.Text = "0" : f.Textx.Text = "0" : f.Texty.Text = "0" : f.Textacimut.Text = "0"
-            f.insertar.PerformClick()
-            f.oprecta.Checked = True : f.Textlon.Text = "50" : f.insertar.PerformClick()
-            f.Textrad.Text = "200" : f.Textclot.Text = "100" : f.insertar.PerformClick()
-            mensajes.Clear()
-            f.opcloto.Checked = True
-            Assert.Equal({leeretiqueta("edit_planta", "frase15")}, mensajes.ToArray())
-        Finally
-            f.Close()
-        End Try
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                f.oppkini.Checked = True
+                f.Textpk.Text = "0" : f.Textx.Text = "0" : f.Texty.Text = "0" : f.Textacimut.Text = "0"
+                Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "50" : Pulsa(f.insertar)
+                f.Textrad.Text = "200" : f.Textclot.Text = "100" : Pulsa(f.insertar)
+                mensajes.Clear()
+                f.opcloto.Checked = True
+                Assert.Equal({leeretiqueta("edit_planta", "frase15")}, mensajes.ToArray())
+                Assert.Equal("0.001", f.Textlon.Text)
+                Pulsa(f.insertar)
+                Assert.Equal(4, f.Datagrid1.RowCount)
+                Assert.Equal("Recta", f.Datagrid1(0, 2).Value)
+                Assert.Equal(0.001, Celda(f.Datagrid1, 5, 2), 4)
+                Pulsa(f.SalirToolStripMenuItem)
+                Assert.False(f.Visible)
+            End Sub))
     End Sub
 
     ' Profile: grades between vertices and the vertical curve of each vertex (length kv·Δi).
     <Fact>
     Public Sub AlzadoConRasantesYAcuerdosGuardado()
-        Dim f = Data_Convert.My.MyProject.Forms.formentraalzaman
         fichero = Path.Combine(carpeta, "alz1.maz")
-        Try
-            f.Show()
-            f.NuevoToolStripMenuItem.PerformClick()
-            For Each v In {"0|100|0", "200|104|5000", "500|98|4000", "700|102|0"}
-                Dim d = v.Split("|"c)
-                f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
-                f.insertar.PerformClick()
-            Next
-            Dim g = f.Datagrid1
-            Assert.Equal(4, g.RowCount)
-            ' Grades +2 %, -2 %, +2 %; curves 5000·0.04 = 200 (100 to 300) and 4000·0.04 = 160.
-            Assert.Equal(2, Celda(g, 5, 0), 4)
-            Assert.Equal(-2, Celda(g, 5, 1), 4)
-            Assert.Equal(200, Math.Abs(Celda(g, 3, 1)), 4)
-            Assert.Equal(100, Celda(g, 6, 1), 4)
-            Assert.Equal(300, Celda(g, 7, 1), 4)
-            Assert.Equal(160, Math.Abs(Celda(g, 3, 2)), 4)
-            Assert.Equal("", g(8, 1).Value)
-            f.GuardarToolStripMenuItem.PerformClick()
-            Dim l = Lineas(fichero)
-            Assert.Equal(4, l.Length)
-            Assert.Equal({"200.000000", "104.0000"}, l(1).Take(2).ToArray())
-        Finally
-            f.Close()
-        End Try
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                For Each v In {"0|100|0", "200|104|5000", "500|98|4000", "700|102|0"}
+                    Dim d = v.Split("|"c)
+                    f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
+                    Pulsa(f.insertar)
+                Next
+                Dim g = f.Datagrid1
+                Assert.Equal(4, g.RowCount)
+                ' Grades +2 %, -2 %, +2 %; curves 5000·0.04 = 200 (100 to 300) and 4000·0.04 = 160.
+                Assert.Equal(2, Celda(g, 5, 0), 4)
+                Assert.Equal(-2, Celda(g, 5, 1), 4)
+                Assert.Equal(200, Math.Abs(Celda(g, 3, 1)), 4)
+                Assert.Equal(100, Celda(g, 6, 1), 4)
+                Assert.Equal(300, Celda(g, 7, 1), 4)
+                Assert.Equal(160, Math.Abs(Celda(g, 3, 2)), 4)
+                Assert.Equal("", g(8, 1).Value)
+                Pulsa(f.GuardarToolStripMenuItem)
+                Dim l = Lineas(fichero)
+                Assert.Equal(4, l.Length)
+                Assert.Equal({"200.000000", "104.0000"}, l(1).Take(2).ToArray())
+                Pulsa(f.SalirToolStripMenuItem)
+                Assert.False(f.Visible)
+            End Sub))
     End Sub
 
     ' A vertical curve running past the next vertex does not join it: its row is marked.
     <Fact>
     Public Sub AcuerdoQueSolapaSeMarca()
-        Dim f = Data_Convert.My.MyProject.Forms.formentraalzaman
         fichero = Path.Combine(carpeta, "alz2.maz")
-        Try
-            f.Show()
-            f.NuevoToolStripMenuItem.PerformClick()
-            For Each v In {"0|100|0", "200|104|20000", "500|98|0"}
-                Dim d = v.Split("|"c)
-                f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
-                f.insertar.PerformClick()
-            Next
-            Assert.Equal(leeretiqueta("edit_alzado", "frase6"), f.Datagrid1(8, 1).Value)
-            Assert.Equal(Drawing.Color.Magenta, f.Datagrid1(7, 1).Style.ForeColor)
-        Finally
-            f.Close()
-        End Try
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                For Each v In {"0|100|0", "200|104|20000", "500|98|0"}
+                    Dim d = v.Split("|"c)
+                    f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
+                    Pulsa(f.insertar)
+                Next
+                Assert.Equal(leeretiqueta("edit_alzado", "frase6"), f.Datagrid1(8, 1).Value)
+                Assert.Equal(Drawing.Color.Magenta, f.Datagrid1(7, 1).Style.ForeColor)
+                Pulsa(f.SalirToolStripMenuItem)
+                Assert.False(f.Visible)
+            End Sub))
     End Sub
 
-    ' A tunnel section drawn clockwise, then assigned to two chainage ranges; both files read back.
+    ' A tunnel section drawn clockwise and saved; once the sections form is left, the tunnel
+    ' menu's assignment icon opens the assignment form, where the section is given two chainage
+    ' ranges; both files read back.
     <Fact>
     Public Sub SeccionDefinidaAsignadaADosTramosYGuardada()
-        Dim s = Data_Convert.My.MyProject.Forms.Formsecctunel
-        s.Show()
-        nombre = "BOVEDA"
-        s.nuevoSec.PerformClick()
-        For Each v In {"Punto I|-5|0|0|0|0", "Línea HV|0|3|0|0|0", "Arc CA|0|3|0|200|0", "Línea HV|0|-3|0|0|0", "Línea HV|-10|0|0|0|0"}
-            Dim d = v.Split("|"c)
-            s.Combo2.Text = d(0) : s.TextH.Text = d(1) : s.TextV.Text = d(2) : s.TextP.Text = d(3) : s.TextAng.Text = d(4) : s.TextR.Text = d(5)
-            s.Boton1.PerformClick()
-        Next
-        s.guardar.PerformClick()
-        s.Close()
+        Tuneles(Sub(m)
+                    Programa.DesdeMenu(Of Formsecctunel)(m.tunelseccionesico,
+                        Sub(s)
+                            nombre = "BOVEDA"
+                            Pulsa(s.nuevoSec)
+                            For Each v In {"Punto I|-5|0|0|0|0", "Línea HV|0|3|0|0|0", "Arc CA|0|3|0|200|0", "Línea HV|0|-3|0|0|0", "Línea HV|-10|0|0|0|0"}
+                                Dim d = v.Split("|"c)
+                                s.Combo2.Text = d(0) : s.TextH.Text = d(1) : s.TextV.Text = d(2) : s.TextP.Text = d(3) : s.TextAng.Text = d(4) : s.TextR.Text = d(5)
+                                Pulsa(s.Boton1)
+                            Next
+                            Pulsa(s.guardar)
+                            Pulsa(s.salir)
+                            Assert.False(s.Visible)
+                        End Sub)
+                    Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+                        Sub(a)
+                            nombre = "TUNEL1"
+                            Pulsa(a.nuevoAsign)
+                            For Each v In {"0|100", "150|300"}
+                                a.Textpkini.Text = v.Split("|"c)(0) : a.Textpkfin.Text = v.Split("|"c)(1) : a.Combosec.Text = "BOVEDA"
+                                Pulsa(a.Boton1)
+                            Next
+                            Pulsa(a.guardar)
+                            Pulsa(a.salir)
+                            Assert.False(a.Visible)
+                        End Sub)
+                End Sub)
         Dim sec = Lineas(Path.Combine(carpeta, "BOVEDA.sec"))
         Assert.Equal(5, sec.Length)
         Assert.Equal({"Arc", "CA", "0.000", "3.000", "0.000", "200.0000"}, sec(2).Take(6).ToArray())
-
-        Dim a = Data_Convert.My.MyProject.Forms.Formasignasec
-        a.Show()
-        nombre = "TUNEL1"
-        a.nuevoAsign.PerformClick()
-        For Each v In {"0|100", "150|300"}
-            a.Textpkini.Text = v.Split("|"c)(0) : a.Textpkfin.Text = v.Split("|"c)(1) : a.Combosec.Text = "BOVEDA"
-            a.Boton1.PerformClick()
-        Next
-        a.guardar.PerformClick()
-        a.Close()
         ' A block (chainage, 0, row count, section) and the section's rows at each range end.
+        Assert.True(File.Exists(Path.Combine(carpeta, "TUNEL1.mtu")), "the assignment form did not open")
         Dim mtu = Lineas(Path.Combine(carpeta, "TUNEL1.mtu"), 0).Where(Function(c) c.Length = 4).ToArray()
         Assert.Equal({"0.000", "100.000", "150.000", "300.000"}, mtu.Select(Function(c) c(0)).ToArray())
         Assert.All(mtu, Sub(c) Assert.Equal({"5", "BOVEDA"}, c.Skip(2).ToArray()))
@@ -229,54 +285,60 @@ Public Class EditorTunnelTests
     ' A range that starts inside the previous one, or ends before it starts, is refused.
     <Fact>
     Public Sub TramoQueNoSigueAlAnteriorSeRechaza()
-        Dim a = Data_Convert.My.MyProject.Forms.Formasignasec
-        a.Show()
-        nombre = "TUNEL2"
-        a.nuevoAsign.PerformClick()
-        For Each v In {"0|100", "80|200", "300|250"}
-            a.Textpkini.Text = v.Split("|"c)(0) : a.Textpkfin.Text = v.Split("|"c)(1)
-            a.Boton1.PerformClick()
-        Next
-        Assert.Equal("100.000", a.grid1(1, 0).Value)
-        Assert.Equal("", a.grid1(0, 1).Value)
-        Assert.Equal(2, mensajes.Count)
-        Assert.StartsWith(leeretiqueta("Asign_sec", "frase5"), mensajes(0))
-        Assert.Equal(leeretiqueta("Asign_sec", "frase16"), mensajes(1))
-        responderNo = True
-        a.Close()
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+            Sub(a)
+                nombre = "TUNEL2"
+                Pulsa(a.nuevoAsign)
+                For Each v In {"0|100", "80|200", "300|250"}
+                    a.Textpkini.Text = v.Split("|"c)(0) : a.Textpkfin.Text = v.Split("|"c)(1)
+                    Pulsa(a.Boton1)
+                Next
+                Assert.Equal("100.000", a.grid1(1, 0).Value)
+                Assert.Equal("", a.grid1(0, 1).Value)
+                Assert.Equal(2, mensajes.Count)
+                Assert.StartsWith(leeretiqueta("Asign_sec", "frase5"), mensajes(0))
+                Assert.Equal(leeretiqueta("Asign_sec", "frase16"), mensajes(1))
+                responderNo = True
+                Pulsa(a.salir)
+                Assert.False(a.Visible)
+            End Sub))
     End Sub
 
     ' An arc whose end lies farther than its diameter cannot be drawn: the user is told.
     <Fact>
     Public Sub ArcoMasCortoQueSuCuerdaSeAvisa()
-        Dim s = Data_Convert.My.MyProject.Forms.Formsecctunel
-        s.Show()
-        nombre = "MALA"
-        s.nuevoSec.PerformClick()
-        mensajes.Clear()
-        For Each v In {"Punto I|0|0|0", "Arc FR|20|0|5"}
-            Dim d = v.Split("|"c)
-            s.Combo2.Text = d(0) : s.TextH.Text = d(1) : s.TextV.Text = d(2) : s.TextR.Text = d(3)
-            s.Boton1.PerformClick()
-        Next
-        Assert.Contains(leeretiqueta("edit_secciones_tunel", "frase15"), mensajes)
-        s.Close()
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formsecctunel)(m.tunelseccionesico,
+            Sub(s)
+                nombre = "MALA"
+                Pulsa(s.nuevoSec)
+                mensajes.Clear()
+                For Each v In {"Punto I|0|0|0", "Arc FR|20|0|5"}
+                    Dim d = v.Split("|"c)
+                    s.Combo2.Text = d(0) : s.TextH.Text = d(1) : s.TextV.Text = d(2) : s.TextR.Text = d(3)
+                    Pulsa(s.Boton1)
+                Next
+                Assert.Contains(leeretiqueta("edit_secciones_tunel", "frase15"), mensajes)
+                Pulsa(s.salir)
+                Assert.False(s.Visible)
+            End Sub))
     End Sub
 
     ' Rotations along the axis: two rows saved to a new .rot file.
     <Fact>
     Public Sub RotacionesAsignadasYGuardadas()
-        Dim r = Data_Convert.My.MyProject.Forms.FormasignaRot
-        r.Show()
-        nombre = "ROT1"
-        r.nuevoAsign.PerformClick()
-        For Each v In {"0|1.5|0.2|0", "200|-2|0|0.1"}
-            Dim d = v.Split("|"c)
-            r.Textpk.Text = d(0) : r.Textrotacion.Text = d(1) : r.TextdistejeH.Text = d(2) : r.TextdistejeV.Text = d(3)
-            r.Boton1.PerformClick()
-        Next
-        r.guardar.PerformClick()
-        r.Close()
+        Tuneles(Sub(m) Programa.DesdeMenu(Of FormasignaRot)(m.tunelrotacionesico,
+            Sub(r)
+                nombre = "ROT1"
+                Pulsa(r.nuevoAsign)
+                For Each v In {"0|1.5|0.2|0", "200|-2|0|0.1"}
+                    Dim d = v.Split("|"c)
+                    r.Textpk.Text = d(0) : r.Textrotacion.Text = d(1) : r.TextdistejeH.Text = d(2) : r.TextdistejeV.Text = d(3)
+                    Pulsa(r.Boton1)
+                Next
+                Pulsa(r.guardar)
+                Pulsa(r.salir)
+                Assert.False(r.Visible)
+            End Sub))
         Assert.Equal({"0.000  1.500  0.200  0.000", "200.000  -2.000  0.000  0.100"},
                      File.ReadAllLines(Path.Combine(carpeta, "ROT1.rot")).Select(Function(x) String.Join("  ", x.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray())
     End Sub

@@ -222,30 +222,96 @@ Public Class UtilitiesCalcTests
         Programa.Arrancar()
         Dim fichero = direccionbase & "/libreta_prueba.jxl"
         File.WriteAllText(fichero, Libreta)
-        Dim f = Data_Convert.My.MyProject.Forms.FormCalTop
-        f.Show()
-        f.Combo1.SelectedIndex = 1
-        f.TabControl1.SelectedIndex = 1
-        f.ComboPais.SelectedItem = "Europa"
-        f.ComboDatum.SelectedItem = "30/ED50"
-        Privado(f, "nomfichACU", fichero)
-        Privado(f, "terminacion", "jxl")
-        f.calculaReduccionArchivo.PerformClick()
-        Assert.Equal(2, f.GridPunt.RowCount)
-        Assert.Equal({"E1", "P2", "50.0000"}, {CStr(f.GridPunt(1, 1).Value), CStr(f.GridPunt(2, 1).Value), CStr(f.GridPunt(19, 1).Value)})
+        Utilidad(Of FormCalTop)(Function(m) m.UtilCalTopo,
+            Sub(f)
+                f.Combo1.SelectedIndex = 1
+                f.TabControl1.SelectedIndex = 1
+                f.ComboPais.SelectedItem = "Europa"
+                f.ComboDatum.SelectedItem = "30/ED50"
+                Privado(f, "nomfichACU", fichero)
+                Privado(f, "terminacion", "jxl")
+                Clic(f.calculaReduccionArchivo)
+                Assert.Equal(2, f.GridPunt.RowCount)
+                Assert.Equal({"E1", "P2", "50.0000"}, {CStr(f.GridPunt(1, 1).Value), CStr(f.GridPunt(2, 1).Value), CStr(f.GridPunt(19, 1).Value)})
 
-        f.GridPunt.CurrentCell = f.GridPunt(2, 0)
-        f.Coordenadas.PerformClick()
-        Assert.True(f.gridCoordenadas.Visible)
-        Assert.Equal({"P1", "500100.000", "4427757.219", "650.000"},
-                     {CStr(f.gridCoordenadas(0, 1).Value), CStr(f.gridCoordenadas(1, 1).Value), CStr(f.gridCoordenadas(2, 1).Value), CStr(f.gridCoordenadas(3, 1).Value)})
+                f.GridPunt.CurrentCell = f.GridPunt(2, 0)
+                f.Coordenadas.PerformClick()
+                Assert.True(f.gridCoordenadas.Visible)
+                Assert.Equal({"P1", "500100.000", "4427757.219", "650.000"},
+                             {CStr(f.gridCoordenadas(0, 1).Value), CStr(f.gridCoordenadas(1, 1).Value), CStr(f.gridCoordenadas(2, 1).Value), CStr(f.gridCoordenadas(3, 1).Value)})
 
-        ' The context menu changes a value of the reading and everything is recalculated.
-        f.GridPunt.CurrentCell = f.GridPunt(2, 1)
-        f.NuevoValor.Text = "P9"
-        f.SoloEste.PerformClick()
-        Assert.Equal("P9", CStr(f.GridPunt(2, 1).Value))
-        f.Close()
+                ' The context menu changes a value of the reading and everything is recalculated.
+                f.GridPunt.CurrentCell = f.GridPunt(2, 1)
+                f.NuevoValor.Text = "P9"
+                f.SoloEste.PerformClick()
+                Assert.Equal("P9", CStr(f.GridPunt(2, 1).Value))
+                Clic(f.salir)
+                Assert.False(f.Visible)
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Calculator tab: the station is given in the Datos dialog (FormEntra_ReduccionElip, with no
+    ''' geoid); Calcular then reduces the reading: 100 m at 100 gon, level, is 100 m on the horizon.
+    ''' </summary>
+    <Fact>
+    Public Sub CalculoTopografico_calculadora_tras_los_datos_de_la_estacion()
+        Programa.Arrancar()
+        Dim datos As New Timer With {.Interval = 100}
+        AddHandler datos.Tick, Sub()
+                                   Dim d = Application.OpenForms.OfType(Of FormEntra_ReduccionElip)().FirstOrDefault(Function(x) x.Visible)
+                                   If d Is Nothing Then Exit Sub
+                                   d.textX2p.Text = "500000" : d.textY2p.Text = "4000000" : d.textZ2p.Text = "100"
+                                   d.ComboGeoide.SelectedIndex = 0
+                                   d.aceptar.PerformClick()
+                               End Sub
+        datos.Start()
+        Try
+            Utilidad(Of FormCalTop)(Function(m) m.UtilCalTopo,
+                Sub(f)
+                    f.Combo1.SelectedIndex = 1
+                    f.TabControl1.SelectedIndex = 0
+                    f.form1txtDistGeom.Text = "100" : f.form1txtAngleVert.Text = "100"
+                    f.form1txtHighInstru.Text = "1.5" : f.txtHighPrisma.Text = "1.5"
+                    Clic(f.entradatos)
+                    f.GridResultados(0, 4).Value = True
+                    Clic(f.calculaReduccion)
+                    Assert.Equal(100.0, CDbl(f.GridResultados(3, 4).Value), 4)
+                    Clic(f.salir)
+                    Assert.False(f.Visible)
+                End Sub)
+        Finally
+            datos.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opens a utility as a user does: the main menu's utilities icon, then the utility's icon
+    ''' (the raw data and RINEX icons are on the menu's second page); the job runs on the utility's
+    ''' modal form, and the utilities menu is left by its return icon. After a failure the menu is
+    ''' closed as it is, enabled, so that the next test finds the main menu as a user does.
+    ''' </summary>
+    Private Shared Sub Utilidad(Of T As Form)(icono As Func(Of Form3iconos, Button), trabajo As Action(Of T))
+        Programa.DesdeMenu(Of Form3iconos)(Programa.Menu.utilidadesico,
+            Sub(m)
+                Try
+                    If Not icono(m).Visible Then Clic(m.desplaDe)
+                    Programa.DesdeMenu(icono(m), trabajo)
+                    Clic(m.retorno)
+                    Assert.False(m.Visible)
+                Finally
+                    If m.Visible Then m.Enabled = True : m.Close()
+                End Try
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A click, after the idle moment in which the program enables again the form that a hidden
+    ''' dialog left disabled (My.MyApplication, under Mono).
+    ''' </summary>
+    Private Shared Sub Clic(ByVal boton As Button)
+        Application.RaiseIdle(EventArgs.Empty)
+        boton.PerformClick()
     End Sub
 
     ''' <summary>The raw readings of a field book fill both grids and are saved in the full format.</summary>
@@ -256,21 +322,26 @@ Public Class UtilitiesCalcTests
         Dim fichero = direccionbase & "/libreta_prueba.jxl"
         Dim salida = direccionbase & "/brutos_prueba.asc"
         File.WriteAllText(fichero, Libreta)
-        Dim f = Data_Convert.My.MyProject.Forms.FormDatosCDCI
-        f.Show()
-        Privado(f, "nomfichACU", fichero)
-        Ejecuta(f, "ejecutar_lista_procesos_JXL")
-        Assert.Equal(2, f.GridPunt.RowCount)
-        Assert.Equal(2, f.GridEst.RowCount)
-        Assert.Equal({"E1", "P1", "100.0000"}, {CStr(f.GridPunt(1, 0).Value), CStr(f.GridPunt(2, 0).Value), CStr(f.GridPunt(9, 0).Value)})
+        Try
+            Utilidad(Of FormDatosCDCI)(Function(m) m.utilBrutosCDCI,
+                Sub(f)
+                    Privado(f, "nomfichACU", fichero)
+                    Ejecuta(f, "ejecutar_lista_procesos_JXL")
+                    Assert.Equal(2, f.GridPunt.RowCount)
+                    Assert.Equal(2, f.GridEst.RowCount)
+                    Assert.Equal({"E1", "P1", "100.0000"}, {CStr(f.GridPunt(1, 0).Value), CStr(f.GridPunt(2, 0).Value), CStr(f.GridPunt(9, 0).Value)})
 
-        Privado(f, "nomfichSalva", salida)
-        f.dialogoSalva.FilterIndex = 1
-        Ejecuta(f, "imprimir")
-        respuestas.Stop()
+                    Privado(f, "nomfichSalva", salida)
+                    f.dialogoSalva.FilterIndex = 1
+                    Ejecuta(f, "imprimir")
+                    Clic(f.salir)
+                    Assert.False(f.Visible)
+                End Sub)
+        Finally
+            respuestas.Stop()
+        End Try
         Dim lineas = File.ReadAllLines(salida)
         Assert.Contains(lineas, Function(l) l.Contains("E1") And l.Contains("P2") And l.Contains("50.0000"))
-        f.Close()
     End Sub
 
     ''' <summary>The scale factor K outside 0.99 to 1.01 is reported and set to the nearest limit.</summary>
@@ -278,15 +349,20 @@ Public Class UtilitiesCalcTests
     Public Sub DatosBrutos_factor_K_fuera_de_limites_se_avisa()
         Programa.Arrancar()
         Dim respuestas = Contestador()
-        Dim f = Data_Convert.My.MyProject.Forms.FormDatosCDCI
-        f.Show()
-        f.textK.Text = "1.05"
-        f.aplicar.Enabled = True
-        f.aplicar.PerformClick()
-        respuestas.Stop()
-        Assert.Equal(1, mensajes.Count)
-        Assert.Equal("1.01", f.textK.Text)
-        f.Close()
+        Try
+            Utilidad(Of FormDatosCDCI)(Function(m) m.utilBrutosCDCI,
+                Sub(f)
+                    f.textK.Text = "1.05"
+                    f.aplicar.Enabled = True
+                    Clic(f.aplicar)
+                    Assert.Equal(1, mensajes.Count)
+                    Assert.Equal("1.01", f.textK.Text)
+                    Clic(f.salir)
+                    Assert.False(f.Visible)
+                End Sub)
+        Finally
+            respuestas.Stop()
+        End Try
     End Sub
 
     ''' <summary>
@@ -313,19 +389,23 @@ Public Class UtilitiesCalcTests
         FileClose(n)
 
         Dim respuestas = Contestador(direccionbase)
-        Dim f = Data_Convert.My.MyProject.Forms.FormRinex
-        f.Show()
-        Assert.Equal(2, f.Datagrid1.RowCount)
-        f.marcarTodos.PerformClick()
-        f.Convertir.PerformClick()
-        respuestas.Stop()
-
-        Assert.Equal(2, mensajes.Count)
-        Assert.Equal(2, f.DataGrid2.RowCount)
+        Try
+            Utilidad(Of FormRinex)(Function(m) m.utilRinex,
+                Sub(f)
+                    Assert.Equal(2, f.Datagrid1.RowCount)
+                    Clic(f.marcarTodos)
+                    Clic(f.Convertir)
+                    Assert.Equal(2, mensajes.Count)
+                    Assert.Equal(2, f.DataGrid2.RowCount)
+                    Clic(f.salir)
+                    Assert.False(f.Visible)
+                End Sub)
+        Finally
+            respuestas.Stop()
+        End Try
         Dim obs = Directory.GetFiles(destino, "site0010.*").Single()
         Assert.Matches("\.\d\do$", obs)
         Assert.Contains(File.ReadAllLines(obs), Function(l) l.StartsWith("Topografo") And l.EndsWith("OBSERVER / AGENCY"))
-        f.Close()
     End Sub
 
 End Class
