@@ -250,9 +250,9 @@ seguir_arreglar:
                 longit = contrecta.plongi
                 tipotrazado = contrecta.ptipo
 
-                ' i never exceeds c inside this loop, so the read of record i + 1 is
-                ' unconditional.
-                If i <= c Then
+                ' The next record is read while there is one. On the last row, record c, tipo2
+                ' and the values beside it keep what they held from record c.
+                If i < c Then
                     FileGet(numfichmedio, contrecta, i + 1)
                     tipo2 = contrecta.ptipo
                     radio22 = contrecta.pradio

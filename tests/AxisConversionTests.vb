@@ -58,7 +58,7 @@ Public Class AxisConversionTests
     ''' <summary>
     ''' Answers the program's modal windows as a user would: a message is accepted; the plan error
     ''' list is noted and its conversion cancelled; the start's warning (no configuration file)
-    ''' is closed.
+    ''' is closed. The axis conversion form, modal from the menu, is the job's.
     ''' </summary>
     Private Shared Sub Responde(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms
@@ -70,7 +70,7 @@ Public Class AxisConversionTests
                 errores.Add(valtipo & " " & valpkini)
                 DirectCast(f, formerrores_plan).cancelar.PerformClick()
                 Exit For
-            ElseIf f.Modal AndAlso Not TypeOf f Is formclave Then
+            ElseIf f.Modal AndAlso Not TypeOf f Is formclave AndAlso Not TypeOf f Is formconvereje Then
                 f.Close()
                 Exit For
             End If
@@ -87,39 +87,63 @@ Public Class AxisConversionTests
         GetType(formconvereje).GetField(campo, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, valor)
     End Sub
 
-    ''' <summary>Starts the program with the answering timer running, and shows the form.</summary>
-    Private Shared Function Responder() As Timer
+    ''' <summary>
+    ''' Opens axis conversion from the main menu's icon as a user does, with the answering timer
+    ''' running; the job runs on the form, which is left through its own exit (salir), also when the
+    ''' job fails.
+    ''' </summary>
+    Private Shared Sub DesdeMenu(trabajo As Action(Of formconvereje))
         Dim reloj As New Timer With {.Interval = 200}
         AddHandler reloj.Tick, AddressOf Responde
         reloj.Start()
-        Programa.Arrancar()
-        Data_Convert.My.MyProject.Forms.formconvereje.Show()
-        Return reloj
-    End Function
+        Try
+            Programa.Arrancar()
+            Programa.DesdeMenu(Of formconvereje)(Programa.Menu.converejesico,
+                Sub(f)
+                    Try
+                        trabajo(f)
+                    Finally
+                        Pulsa(f.salir)
+                    End Try
+                End Sub)
+        Finally
+            reloj.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A click, after the idle moment in which the program enables again the form that a hidden
+    ''' dialog left disabled (My.MyApplication, under Mono).
+    ''' </summary>
+    Private Shared Sub Pulsa(boton As Button)
+        Application.RaiseIdle(EventArgs.Empty)
+        boton.PerformClick()
+    End Sub
 
     ''' <summary>
     ''' Picks the formats and the plan and profile files (the names the file dialogs leave) and
-    ''' clicks Convert.
+    ''' clicks Convert (what is given as antes is done on the form just before).
     ''' </summary>
-    Private Shared Sub Convierte(ini As String, fin As String, planta As String, alzado As String, Optional seccion As String = "")
-        Dim reloj As Timer = Responder()
-        Dim f = Data_Convert.My.MyProject.Forms.formconvereje
-        f.nomplanta.Text = ""
-        f.nomalzado.Text = ""
-        f.nomseccion.Text = ""
-        f.formatoini.SelectedItem = ini
-        f.formatofin.SelectedItem = fin
-        Fija(f, "nomplantatot", planta)
-        f.Checkplanta.Checked = planta <> ""
-        f.nomplanta.Text = Path.GetFileName(planta)
-        Fija(f, "nomalzadotot", alzado)
-        f.Checkalzado.Checked = True
-        f.nomalzado.Text = Path.GetFileName(alzado)
-        Fija(f, "nomsecciontot", seccion)
-        f.Checkseccion.Checked = seccion <> ""
-        f.nomseccion.Text = Path.GetFileName(seccion)
-        f.conversion.PerformClick()
-        reloj.Stop()
+    Private Shared Sub Convierte(ini As String, fin As String, planta As String, alzado As String, Optional seccion As String = "", Optional antes As Action(Of formconvereje) = Nothing)
+        DesdeMenu(
+            Sub(f)
+                f.nomplanta.Text = ""
+                f.nomalzado.Text = ""
+                f.nomseccion.Text = ""
+                f.formatoini.SelectedItem = ini
+                f.formatofin.SelectedItem = fin
+                Fija(f, "nomplantatot", planta)
+                f.Checkplanta.Checked = planta <> ""
+                f.nomplanta.Text = Path.GetFileName(planta)
+                Fija(f, "nomalzadotot", alzado)
+                f.Checkalzado.Checked = True
+                f.nomalzado.Text = Path.GetFileName(alzado)
+                Fija(f, "nomsecciontot", seccion)
+                f.Checkseccion.Checked = seccion <> ""
+                f.nomseccion.Text = Path.GetFileName(seccion)
+                If antes IsNot Nothing Then antes(f)
+                Pulsa(f.conversion)
+            End Sub)
     End Sub
 
     ''' <summary>The numbers of each line of a text file, the first word (type) dropped.</summary>
@@ -205,6 +229,31 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' The plan leaves as HTRAZADO whole: one row per element and one for the axis end, each with
+    ''' the P.K., length, X, Y and azimuth of its start, and the radius of an arc or the parameter
+    ''' of a clothoid; the run ends with the end-of-conversion message.
+    ''' </summary>
+    <Fact>
+    Public Sub LaPlantaSaleEnHtrazadoConTodosSusElementos()
+        Dim raiz As String = Carpeta()
+        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
+        mensajes.Clear()
+        Convierte("DATACONVERT", "HTRAZADO", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"))
+        Assert.Equal({leeretiqueta("conver_ejes", "frase100")}, mensajes)
+        Dim filas = File.ReadAllLines(Path.Combine(raiz, "eje_pl.sal")).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(c) c.Length = 8).ToList()
+        Assert.Equal({"RECTA", "CLOT.", "CIRC.", "CLOT.", "RECTA", "CIRC.", "RECTA", "RECTA"}, filas.Select(Function(c) c(1)))
+        Dim entrada = Numeros(Path.Combine(raiz, "eje.mpl")).Skip(1).ToList()
+        For i = 0 To 7
+            ' P.K., length, X, Y (to the millimetre) and azimuth (to 4 decimals)
+            Dim e = entrada(i)
+            Assert.Equal({e(0), e(4), e(1), e(2), e(3)}.Select(Function(v, k) Math.Round(v, If(k = 4, 4, 3))), filas(i).Skip(2).Take(5).Select(Function(v) Val(v)))
+        Next
+        ' The arcs' radii with their sign; the clothoids' parameter (signed by their turn).
+        Assert.Equal({100.0, 200, 100, 0, -300, 0}, filas.Skip(1).Take(6).Select(Function(c) If(c(1) = "CLOT.", Math.Abs(Val(c(7))), Val(c(7)))))
+    End Sub
+
+    ''' <summary>
     ''' The regression axis is offered only to the licensed edition, so its reader is called as
     ''' conversion_primera_fase calls it; the axis then leaves as DATACONVERT.
     ''' </summary>
@@ -212,19 +261,19 @@ Public Class AxisConversionTests
     Public Sub ElEjeDeRegresionSeAjustaALosPuntos()
         Dim raiz As String = Carpeta(), nombre As String = Path.Combine(raiz, "puntos.txt")
         File.WriteAllText(nombre, "X Y" & vbCrLf & Puntos.Replace(";", vbCrLf))
-        Dim reloj As Timer = Responder()
-        Dim f = Data_Convert.My.MyProject.Forms.formconvereje
-        f.nomplanta.Text = ""
-        f.formatofin.SelectedItem = "DATACONVERT"
-        Fija(f, "nomplantatot", nombre)
-        f.Checkplanta.Checked = True
-        f.Checkalzado.Checked = False
-        f.Checkseccion.Checked = False
-        f.nomplanta.Text = "puntos.txt"
-        For Each paso In {"entra_eje_regresion", "comprobacion_planta", "conversion_segunda_fase"}
-            GetType(formconvereje).GetMethod(paso, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
-        Next
-        reloj.Stop()
+        DesdeMenu(
+            Sub(f)
+                f.nomplanta.Text = ""
+                f.formatofin.SelectedItem = "DATACONVERT"
+                Fija(f, "nomplantatot", nombre)
+                f.Checkplanta.Checked = True
+                f.Checkalzado.Checked = False
+                f.Checkseccion.Checked = False
+                f.nomplanta.Text = "puntos.txt"
+                For Each paso In {"entra_eje_regresion", "comprobacion_planta", "conversion_segunda_fase"}
+                    GetType(formconvereje).GetMethod(paso, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+                Next
+            End Sub)
         Dim lineas = File.ReadAllLines(Path.Combine(raiz, "puntos.mpl")).Skip(2).ToList()
         Assert.Equal({"rec", "clo", "cir", "clo", "rec", "cir", "rec", "p.f"}, lineas.Select(Function(l) l.Substring(0, 3)))
         Dim ejes = Numeros(Path.Combine(raiz, "puntos.mpl"))
@@ -281,11 +330,8 @@ Public Class AxisConversionTests
         Convierte("DATACONVERT", "INROADS", Path.Combine(ida, "eje.mpl"), Path.Combine(ida, "eje.maz"), Path.Combine(ida, "eje.mse"))
         File.Copy(Path.Combine(ida, "eje.xml"), Path.Combine(vuelta, "eje.xml"))
         File.WriteAllText(Path.Combine(vuelta, "secc.xml"), File.ReadAllText(Path.Combine(ida, "eje.xml")).Replace(vbCr, "").Replace(vbLf, ""))
-        Dim f = Data_Convert.My.MyProject.Forms.formconvereje
-        Dim anota As EventHandler = Sub() textos.Add(f.proceso.Text)
-        AddHandler f.proceso.TextChanged, anota
-        Convierte("INROADS", "DATACONVERT", Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "secc.xml"))
-        RemoveHandler f.proceso.TextChanged, anota
+        Convierte("INROADS", "DATACONVERT", Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "secc.xml"),
+                  Sub(f) AddHandler f.proceso.TextChanged, Sub() textos.Add(f.proceso.Text))
         Assert.Contains(leeretiqueta("descompactar", "frase2"), textos)
         Assert.Contains(leeretiqueta("descompactar", "frase3"), textos)
         Assert.Equal(5, File.ReadAllLines(Path.Combine(vuelta, "secc.mse")).Count(Function(l) l.Trim().EndsWith(" 3")))
