@@ -178,7 +178,7 @@ Partial Public Class formgraficplan
         ' Column 0 holds the labels and column 1 the values. DarkGray labels mark headings. Rows 1
         ' and 6 are section headings, and their value cells are filled with spaces and grayed out.
         ' Lavender and LemonChiffon value cells share blue text.
-        graficgridplan.Item(x, y).Value = frase1 'ESTAT TÈCNIC
+        graficgridplan.Item(x, y).Value = frase1 'TIPUS
         graficgridplan.Item(x, y).Style.BackColor = Color.DarkGray
         y = 0
         x = 1
@@ -186,7 +186,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 1
         x = 0
-        graficgridplan.Item(x, y).Value = frase3 'CARRIL
+        graficgridplan.Item(x, y).Value = frase3 'INICI
         graficgridplan.Item(x, y).Style.BackColor = Color.DarkGray
         y = 1
         x = 1
@@ -194,7 +194,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.BackColor = Color.DarkGray
         y = 2
         x = 0
-        graficgridplan.Item(x, y).Value = frase2 'N. CARRIL
+        graficgridplan.Item(x, y).Value = frase2 'P.K.
         graficgridplan.Item(x, y).Style.BackColor = Color.LightGray
         y = 2
         x = 1
@@ -202,7 +202,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 3
         x = 0
-        graficgridplan.Item(x, y).Value = frase10 'LATERALITAT
+        graficgridplan.Item(x, y).Value = frase10 'AZIMUT
         graficgridplan.Item(x, y).Style.BackColor = Color.LightGray
         y = 3
         x = 1
@@ -210,7 +210,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 4
         x = 0
-        graficgridplan.Item(x, y).Value = frase4 'PERTANYA
+        graficgridplan.Item(x, y).Value = frase4 'X INICI
         graficgridplan.Item(x, y).Style.BackColor = Color.LightGray
         y = 4
         x = 1
@@ -218,7 +218,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 5
         x = 0
-        graficgridplan.Item(x, y).Value = frase5 'TITULARITAT
+        graficgridplan.Item(x, y).Value = frase5 'Y INICI
         graficgridplan.Item(x, y).Style.BackColor = Color.LightGray
         y = 5
         x = 1
@@ -226,7 +226,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 6
         x = 0
-        graficgridplan.Item(x, y).Value = frase6 'CARRETERA
+        graficgridplan.Item(x, y).Value = frase6 'FINAL
         graficgridplan.Item(x, y).Style.BackColor = Color.DarkGray
         y = 6
         x = 1
@@ -234,9 +234,9 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.BackColor = Color.DarkGray
         y = 7
         x = 0
-        ' Rows 7 and 8 use the same labels as rows 2 and 3, under the CARRETERA heading instead of
-        ' CARRIL.
-        graficgridplan.Item(x, y).Value = frase2 'N. CARRIL
+        ' Rows 7 and 8 use the same labels as rows 2 and 3 (P.K. and azimuth), under the end
+        ' heading instead of the start one.
+        graficgridplan.Item(x, y).Value = frase2 'P.K.
         graficgridplan.Item(x, y).Style.BackColor = Color.LightGray
         y = 7
         x = 1
@@ -244,7 +244,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 8
         x = 0
-        graficgridplan.Item(x, y).Value = frase10 'LATERALITAT
+        graficgridplan.Item(x, y).Value = frase10 'AZIMUT
         graficgridplan.Item(x, y).Style.BackColor = Color.LightGray
         y = 8
         x = 1
@@ -252,7 +252,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 9
         x = 0
-        graficgridplan.Item(x, y).Value = frase7 'DESCRIPCIÓ DINS
+        graficgridplan.Item(x, y).Value = frase7 'X FINAL
         graficgridplan.Item(x, y).Style.BackColor = Color.LightGray
         y = 9
         x = 1
@@ -260,7 +260,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 10
         x = 0
-        graficgridplan.Item(x, y).Value = frase8 'DESCRIPCIÓ FORA
+        graficgridplan.Item(x, y).Value = frase8 'Y FINAL
         graficgridplan.Item(x, y).Style.BackColor = Color.LightGray
         y = 10
         x = 1
@@ -268,7 +268,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 11
         x = 0
-        graficgridplan.Item(x, y).Value = frase9 'GEOMETRIA HORITZONTAL
+        graficgridplan.Item(x, y).Value = frase9 'LONGITUD
         graficgridplan.Item(x, y).Style.BackColor = Color.DarkGray
         y = 11
         x = 1
@@ -276,7 +276,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 12
         x = 0
-        graficgridplan.Item(x, y).Value = frase11 'GEOMETRIA VERTICAL
+        graficgridplan.Item(x, y).Value = frase11 'RADI
         graficgridplan.Item(x, y).Style.BackColor = Color.DarkGray
         y = 12
         x = 1
@@ -284,7 +284,7 @@ Partial Public Class formgraficplan
         graficgridplan.Item(x, y).Style.ForeColor = Color.Blue
         y = 13
         x = 0
-        graficgridplan.Item(x, y).Value = frase12 'NOMÉS HORITZONTAL
+        graficgridplan.Item(x, y).Value = frase12 'PARÀMETRE
         graficgridplan.Item(x, y).Style.BackColor = Color.DarkGray
         y = 13
         x = 1

@@ -26,6 +26,7 @@ Public Class AxisGraphicsTests
     Shared seccionesOfrecidas As String
     Shared erroresPlanta As String
     Shared cancelaErrores As Boolean
+    Shared mensajes As New List(Of String)
 
     ''' <summary>Answers the dialogs the runs open: messages, plan error list, code equivalence, selec_secc.</summary>
     Shared Sub Contesta(sender As Object, e As EventArgs)
@@ -36,6 +37,7 @@ Public Class AxisGraphicsTests
                 If seccionElegida = "" Then s.cancelar.PerformClick() Else s.listsecc.Text = seccionElegida : s.aceptar.PerformClick()
                 Exit For
             ElseIf TypeOf f Is Formmsgbox Then
+                mensajes.Add(DirectCast(f, Formmsgbox).texto.Text)
                 DirectCast(f, Formmsgbox).boton1.PerformClick() : Exit For
             ElseIf TypeOf f Is formerrores_plan Then
                 erroresPlanta &= valtipo & " " & valxori & " " & Math.Round(valxcal, 3) & ";"
@@ -71,24 +73,42 @@ Public Class AxisGraphicsTests
         Return o.GetType().GetField(campo, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
     End Function
 
-    ''' <summary>Converts the given plan, profile and section files in formconvereje.</summary>
-    Shared Function Convierte(ini As String, fin As String, planta As String, alzado As String, seccion As String) As formconvereje
-        Dim f = Data_Convert.My.MyProject.Forms.formconvereje
-        f.Show()
-        f.formatoini.SelectedItem = ini
-        f.formatofin.SelectedItem = fin
-        For Each p In {Tuple.Create("nomplantatot", planta, f.Checkplanta, f.nomplanta),
-                       Tuple.Create("nomalzadotot", alzado, f.Checkalzado, f.nomalzado),
-                       Tuple.Create("nomsecciontot", seccion, f.Checkseccion, f.nomseccion)}
-            f.GetType().GetField(p.Item1, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, p.Item2)
-            p.Item3.Checked = p.Item2 <> ""
-            p.Item4.Text = ""
-            p.Item4.Text = If(p.Item2 = "", "", Path.GetFileName(p.Item2))
-        Next
-        f.conversion.PerformClick()
-        Application.DoEvents()
-        Return f
-    End Function
+    ''' <summary>
+    ''' Opens axis conversion from the main menu's icon as a user does, converts the given plan,
+    ''' profile and section files, does what follows on the form (its graphics), and leaves it
+    ''' through its own exit (salir), also when that fails.
+    ''' </summary>
+    Shared Sub Convierte(ini As String, fin As String, planta As String, alzado As String, seccion As String, Optional despues As Action(Of formconvereje) = Nothing)
+        Programa.DesdeMenu(Of formconvereje)(Programa.Menu.converejesico,
+            Sub(f)
+                Try
+                    f.formatoini.SelectedItem = ini
+                    f.formatofin.SelectedItem = fin
+                    For Each p In {Tuple.Create("nomplantatot", planta, f.Checkplanta, f.nomplanta),
+                                   Tuple.Create("nomalzadotot", alzado, f.Checkalzado, f.nomalzado),
+                                   Tuple.Create("nomsecciontot", seccion, f.Checkseccion, f.nomseccion)}
+                        f.GetType().GetField(p.Item1, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, p.Item2)
+                        p.Item3.Checked = p.Item2 <> ""
+                        p.Item4.Text = ""
+                        p.Item4.Text = If(p.Item2 = "", "", Path.GetFileName(p.Item2))
+                    Next
+                    Pulsa(f.conversion)
+                    Application.DoEvents()
+                    If despues IsNot Nothing Then despues(f)
+                Finally
+                    Pulsa(f.salir)
+                End Try
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A click, after the idle moment in which the program enables again the form that a hidden
+    ''' dialog left disabled (My.MyApplication, under Mono).
+    ''' </summary>
+    Shared Sub Pulsa(boton As Button)
+        Application.RaiseIdle(EventArgs.Empty)
+        boton.PerformClick()
+    End Sub
 
     ''' <summary>formrepregraf (utilities, graphics) set to DATACONVERT axis files.</summary>
     Shared Function RepregrafDataConvert() As formrepregraf
@@ -111,6 +131,11 @@ Public Class AxisGraphicsTests
         Return r
     End Function
 
+    ''' <summary>A row of the plan graphic's grid: its label and the value beside it.</summary>
+    Shared Function Fila(g As formgraficplan, n As Integer) As String()
+        Return {CStr(g.graficgridplan.Item(0, n).Value), CStr(g.graficgridplan.Item(1, n).Value)}
+    End Function
+
     Shared Function Abierta(Of T As Form)() As T
         Application.DoEvents()
         Return Application.OpenForms.OfType(Of T)().Single()
@@ -122,37 +147,41 @@ Public Class AxisGraphicsTests
         Dim d = Carpeta()
         File.WriteAllText(Path.Combine(d, "eje.mpl"), Planta)
         File.WriteAllText(Path.Combine(d, "eje.maz"), Alzado)
-        Convierte("DATACONVERT", "MDT", Path.Combine(d, "eje.mpl"), Path.Combine(d, "eje.maz"), "").graficplan2.PerformClick()
-        Dim g = Abierta(Of formgraficplan)()
+        Convierte("DATACONVERT", "MDT", Path.Combine(d, "eje.mpl"), Path.Combine(d, "eje.maz"), "",
+            Sub(f)
+                Pulsa(f.graficplan2)
+                Dim g = Abierta(Of formgraficplan)()
 
-        Assert.Equal({0.0, 100, 150, 230, 280, 400, 460}, g.ToolComboPK.Items.Cast(Of Double)())
-        Assert.Equal(1000.0, CDbl(Privado(g, "xminplan")), 3)
-        Assert.Equal(1489.995, CDbl(Privado(g, "xmaxplan")), 3)
-        Assert.Equal(2000.0, CDbl(Privado(g, "yminplan")), 3)
-        Assert.Equal(2208.44, CDbl(Privado(g, "ymaxplan")), 3)
-        Assert.NotNull(g.ventaplan.Image)
+                Assert.Equal({0.0, 100, 150, 230, 280, 400, 460}, g.ToolComboPK.Items.Cast(Of Double)())
+                Assert.Equal(1000.0, CDbl(Privado(g, "xminplan")), 3)
+                Assert.Equal(1489.995, CDbl(Privado(g, "xmaxplan")), 3)
+                Assert.Equal(2000.0, CDbl(Privado(g, "yminplan")), 3)
+                Assert.Equal(2208.44, CDbl(Privado(g, "ymaxplan")), 3)
+                Assert.NotNull(g.ventaplan.Image)
 
-        g.ToolMenosPerfil.PerformClick()
-        Assert.Equal(0, g.ToolComboPK.SelectedIndex)
-        g.ToolUltimoPerfil.PerformClick()
-        g.ToolMasPerfil.PerformClick()
-        Assert.Equal(6, g.TrackBar1.Value)
-        Assert.Equal("Recta", g.graficgridplan.Item(1, 0).Value)
-        Assert.Equal("460.000", g.graficgridplan.Item(1, 2).Value)
-        Assert.Equal("1489.995", g.graficgridplan.Item(1, 9).Value)
-        g.ToolMenosPerfil.PerformClick()
-        Assert.Equal("Arco", g.graficgridplan.Item(1, 0).Value)
-        Assert.Equal("-300.000", g.graficgridplan.Item(1, 12).Value)
+                g.ToolMenosPerfil.PerformClick()
+                Assert.Equal(0, g.ToolComboPK.SelectedIndex)
+                g.ToolUltimoPerfil.PerformClick()
+                g.ToolMasPerfil.PerformClick()
+                Assert.Equal(6, g.TrackBar1.Value)
+                ' Each value beside the label that names it.
+                Assert.Equal({"Tipo", "Recta"}, Fila(g, 0))
+                Assert.Equal({"P.K.", "460.000"}, Fila(g, 2))
+                Assert.Equal({"X", "1489.995"}, Fila(g, 9))
+                g.ToolMenosPerfil.PerformClick()
+                Assert.Equal("Arco", g.graficgridplan.Item(1, 0).Value)
+                Assert.Equal({"Radio", "-300.000"}, Fila(g, 12))
 
-        Dim escala = CDbl(Privado(g, "escala"))
-        g.ToolZoomMenos.PerformClick()
-        Assert.Equal(escala / 2, CDbl(Privado(g, "escala")), 6)
-        g.ToolZoomTot.PerformClick()
-        Assert.Equal(escala, CDbl(Privado(g, "escala")), 6)
+                Dim escala = CDbl(Privado(g, "escala"))
+                g.ToolZoomMenos.PerformClick()
+                Assert.Equal(escala / 2, CDbl(Privado(g, "escala")), 6)
+                g.ToolZoomTot.PerformClick()
+                Assert.Equal(escala, CDbl(Privado(g, "escala")), 6)
 
-        g.SalirToolStripMenuItem.PerformClick()
-        Application.DoEvents()
-        Assert.Empty(Application.OpenForms.OfType(Of formgraficplan)())
+                g.SalirToolStripMenuItem.PerformClick()
+                Application.DoEvents()
+                Assert.Empty(Application.OpenForms.OfType(Of formgraficplan)())
+            End Sub)
         t.Stop()
     End Sub
 
@@ -203,28 +232,25 @@ Public Class AxisGraphicsTests
         Dim d = Carpeta()
         File.WriteAllText(Path.Combine(d, "eje.mpl"), Planta)
         File.WriteAllText(Path.Combine(d, "eje.maz"), Alzado)
-        Convierte("DATACONVERT", "MDT", Path.Combine(d, "eje.mpl"), Path.Combine(d, "eje.maz"), "").graficalza2.PerformClick()
-        Dim g = Abierta(Of Formgraficalza)()
+        Convierte("DATACONVERT", "MDT", Path.Combine(d, "eje.mpl"), Path.Combine(d, "eje.maz"), "",
+            Sub(f)
+                Pulsa(f.graficalza2)
+                Dim g = Abierta(Of Formgraficalza)()
 
-        Assert.Equal({0.0, 150, 350, 550}, g.ToolComboPK.Items.Cast(Of Double)())
-        g.ToolMasPerfil.PerformClick()
-        Assert.Equal("Acuerdo", g.graficgridalza.Item(1, 0).Value)
-        Assert.Equal("103.000", g.graficgridalza.Item(1, 2).Value)
-        Assert.Equal("60.000", g.graficgridalza.Item(1, 4).Value)
-        Assert.Equal("120.000", g.graficgridalza.Item(1, 8).Value)
-        Assert.NotNull(g.ventaalza.Image)
-        g.SalirToolStripMenuItem.PerformClick()
+                Assert.Equal({0.0, 150, 350, 550}, g.ToolComboPK.Items.Cast(Of Double)())
+                g.ToolMasPerfil.PerformClick()
+                Assert.Equal("Acuerdo", g.graficgridalza.Item(1, 0).Value)
+                Assert.Equal("103.000", g.graficgridalza.Item(1, 2).Value)
+                Assert.Equal("60.000", g.graficgridalza.Item(1, 4).Value)
+                Assert.Equal("120.000", g.graficgridalza.Item(1, 8).Value)
+                Assert.NotNull(g.ventaalza.Image)
+                g.SalirToolStripMenuItem.PerformClick()
+            End Sub)
         t.Stop()
     End Sub
 
-    ''' <summary>
-    ''' ISPOL sections come in named sets; selec_secc offers them and only the chosen set is
-    ''' converted and drawn.
-    ''' </summary>
-    <Fact>
-    Public Sub SeccionElegidaEnSelecSeccSeConvierteYDibuja()
-        Dim t = Arranca()
-        Dim d = Carpeta()
+    ''' <summary>An ISPOL profile and a section file with two named sets, TERRENO and RASANTE.</summary>
+    Shared Sub FicherosIspol(d As String)
         File.WriteAllText(Path.Combine(d, "perfil.ras"),
             "0.000 100.000 0.000 100.000 0.000 100.000 0.000 0.000" & vbCrLf &
             "150.000 103.000 120.000 102.400 180.000 102.700 2.000 2000.000" & vbCrLf &
@@ -241,31 +267,47 @@ Public Class AxisGraphicsTests
             Next
         Next
         File.WriteAllLines(Path.Combine(d, "secc.sc1"), secciones)
-        seccionElegida = "RASANTE"
-        Dim f = Convierte("ISPOL", "MDT", "", Path.Combine(d, "perfil.ras"), Path.Combine(d, "secc.sc1"))
+    End Sub
 
-        Assert.Equal("TERRENO|RASANTE", seccionesOfrecidas)
-        f.graficsec2.PerformClick()
-        Dim g = Abierta(Of formgraficsec)()
-        Assert.Equal({100.0, 200, 300, 400, 500}, g.ToolComboPK.Items.Cast(Of Double)())
-        Assert.Equal("-5.0", g.graficgridsec.Item(1, 3).Value)
-        Assert.Equal("101.9", g.graficgridsec.Item(1, 4).Value)
-        g.SalirToolStripMenuItem.PerformClick()
+    ''' <summary>
+    ''' ISPOL sections come in named sets; selec_secc offers them and only the chosen set is
+    ''' converted and drawn.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionElegidaEnSelecSeccSeConvierteYDibuja()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        FicherosIspol(d)
+        seccionElegida = "RASANTE"
+        Convierte("ISPOL", "MDT", "", Path.Combine(d, "perfil.ras"), Path.Combine(d, "secc.sc1"),
+            Sub(f)
+                Assert.Equal("TERRENO|RASANTE", seccionesOfrecidas)
+                Pulsa(f.graficsec2)
+                Dim g = Abierta(Of formgraficsec)()
+                Assert.Equal({100.0, 200, 300, 400, 500}, g.ToolComboPK.Items.Cast(Of Double)())
+                Assert.Equal("-5.0", g.graficgridsec.Item(1, 3).Value)
+                Assert.Equal("101.9", g.graficgridsec.Item(1, 4).Value)
+                g.SalirToolStripMenuItem.PerformClick()
+            End Sub)
         t.Stop()
     End Sub
 
+    ''' <summary>
+    ''' Cancelling selec_secc stops the conversion with its message: nothing is written.
+    ''' </summary>
     <Fact>
-    Public Sub SelecSeccCanceladaNoDevuelveSeccion()
+    Public Sub SelecSeccCanceladaDetieneLaConversion()
         Dim t = Arranca()
-        contasecc = 2
-        matnomsecc(1) = "TERRENO"
-        matnomsecc(2) = "RASANTE"
-        vcadena1 = "x"
+        Dim d = Carpeta()
+        FicherosIspol(d)
         seccionElegida = ""
-        Data_Convert.My.MyProject.Forms.selec_secc.ShowDialog()
-        Assert.Equal("TERRENO|RASANTE", seccionesOfrecidas)
-        Assert.Equal("", vcadena1)
+        seccionesOfrecidas = ""
+        mensajes.Clear()
+        Convierte("ISPOL", "MDT", "", Path.Combine(d, "perfil.ras"), Path.Combine(d, "secc.sc1"))
         t.Stop()
+        Assert.Equal("TERRENO|RASANTE", seccionesOfrecidas)
+        Assert.Equal(leeretiqueta("conver_ejes", "frase25"), mensajes.Last())
+        Assert.Equal({"perfil.ras", "secc.sc1"}, Directory.GetFiles(d).Select(Function(n) Path.GetFileName(n)).OrderBy(Function(n) n))
     End Sub
 
     ''' <summary>
