@@ -35,7 +35,7 @@ Friend Module Programa
 
     ''' <summary>
     ''' Clicks a menu's icon as a user does, behind the licence (after Arrancar; the icon is enabled
-    ''' first): the menu opens its form with ShowDialog. Once that form shows, the job runs on it
+    ''' first): the menu opens its form with ShowDialog. Once that form is shown, the job runs on it
     ''' from within the modal loop; the form is hidden if the job leaves it open, the click returns, and what
     ''' the job threw is thrown again.
     ''' </summary>
@@ -50,7 +50,8 @@ Friend Module Programa
         Dim reloj As New Timer With {.Interval = 100}
         AddHandler reloj.Tick, Sub()
                                    Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal)
-                                   If f Is Nothing Then Exit Sub
+                                   ' Not while its Load still runs (a Load that calls DoEvents lets the timer in).
+                                   If f Is Nothing OrElse New Diagnostics.StackTrace().GetFrames().Any(Function(m) m.GetMethod().Name = "OnLoad" AndAlso m.GetMethod().DeclaringType Is GetType(Form)) Then Exit Sub
                                    reloj.Stop()
                                    Try
                                        Application.RaiseIdle(EventArgs.Empty)
