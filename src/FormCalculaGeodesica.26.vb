@@ -188,13 +188,14 @@ Partial Public Class FormCalculaGeodesica
         Dim idd As Integer
         Dim regEnt As New Modul_variables.regisCalGeo
         idd = ComboPais.SelectedIndex
-        ' Entries below position 73 get frase9 and are not deleted, and position 73 does nothing.
-        ' This also covers -1, when nothing is selected.
-        If idd < 73 Then
+        ' Entries up to numpaisori are the countries supplied with the program: they get frase9 and
+        ' are not deleted, and the separator at numpaisori + 1 does nothing. This also covers -1,
+        ' when nothing is selected.
+        If idd <= numpaisori Then
             mensaje(frase9, "A", "Atención", respuesta)
-        ElseIf idd = 73 Then
+        ElseIf idd = numpaisori + 1 Then
             Exit Sub
-        ElseIf idd > 73 Then
+        ElseIf idd > numpaisori + 1 Then
 
             ' vcadena1 carries the name into FormBorrar_PaisDatum, which sets it to "borrados"
             ' when it deletes.

@@ -153,17 +153,19 @@ Partial Public Class FormCalculaGeodesica
                 ComboElipso2.Text = ElipsoPais
 
             End If
+            ' Without a datum change the conversion uses the local axes, which ComboElipso2 sets, so
+            ' the list is offered there, as for the opposite pair above.
             If Combo1.Text = frase19 And Combo2.Text = frase20 Then
-                ComboElipso1.Enabled = True
-                ComboElipso1.BackColor = Color.White
-                ComboElipso1.Items.Clear()
-                For fi = 1 To totmattablaelipsoides
-                    ComboElipso1.Items.Add(Trim(mattablaelipsoides(fi, 1)))
-                Next fi
-                ComboElipso1.Text = ElipsoPais
-                ComboElipso2.Enabled = False
-                ComboElipso2.BackColor = Color.Silver
+                ComboElipso2.Enabled = True
+                ComboElipso2.BackColor = Color.White
                 ComboElipso2.Items.Clear()
+                For fi = 1 To totmattablaelipsoides
+                    ComboElipso2.Items.Add(Trim(mattablaelipsoides(fi, 1)))
+                Next fi
+                ComboElipso2.Text = ElipsoPais
+                ComboElipso1.Enabled = False
+                ComboElipso1.BackColor = Color.Silver
+                ComboElipso1.Items.Clear()
 
             End If
             If Combo1.Text = frase18 And Combo2.Text = frase20 Then

@@ -47,7 +47,11 @@ Partial Public Class FormEditCalGeo
 
     End Sub
 
-    Private Sub comboElipL_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles comboElipL.TextChanged
+    ''' <summary>
+    ''' Under Mono a DropDownList raises no TextChanged when its selection changes, so the lookup
+    ''' also runs on SelectedIndexChanged.
+    ''' </summary>
+    Private Sub comboElipL_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles comboElipL.TextChanged, comboElipL.SelectedIndexChanged
 
         ' While aplicaorigen is True, text changes do not run the ellipsoid lookup.
         If aplicaorigen = True Then Exit Sub
@@ -279,9 +283,11 @@ siguiente:
                 hh = hh + 1
 
 
-                mattablaelipsoides(hh, 1) = paises.ecgElipsoide
-                mattablaelipsoides(hh, 2) = paises.ecgA
-                mattablaelipsoides(hh, 3) = paises.ecgB
+                ' Trimmed as the text file's rows are: the fixed-length record pads the name, and the
+                ' forms look the axes up by the combo's trimmed text.
+                mattablaelipsoides(hh, 1) = Trim(paises.ecgElipsoide)
+                mattablaelipsoides(hh, 2) = Trim(paises.ecgA)
+                mattablaelipsoides(hh, 3) = Trim(paises.ecgB)
 
 
             Next i

@@ -64,11 +64,24 @@ Public Class UtilitiesCalcTests
         o.GetType().GetMethod(nombre, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, Nothing)
     End Sub
 
-    Private Shared Function Geodesica() As FormCalculaGeodesica
-        Dim f = Data_Convert.My.MyProject.Forms.FormCalculaGeodesica
-        f.Show()
-        Return f
-    End Function
+    ''' <summary>
+    ''' Opens the geodesic calculation as a user does, from the icons of the main menu and of
+    ''' Utilities (the form is then a modal dialog), does the job on it and leaves with its Salir
+    ''' and the menu's return.
+    ''' </summary>
+    Private Shared Sub Geodesica(ByVal trabajo As Action(Of FormCalculaGeodesica))
+        Programa.Arrancar()
+        Programa.DesdeMenu(Of Form3iconos)(Programa.Menu.utilidadesico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCalculaGeodesica)(m.utilcalgeo,
+                    Sub(f)
+                        trabajo(f)
+                        Application.RaiseIdle(EventArgs.Empty)
+                        f.salir.PerformClick()
+                    End Sub)
+                m.retorno.PerformClick()
+            End Sub)
+    End Sub
 
     ' Source and target coordinate types; the load may have restored the last ones used.
     Private Shared Sub Tipos(ByVal f As FormCalculaGeodesica, ByVal origen As Integer, ByVal destino As Integer)
@@ -89,26 +102,42 @@ Public Class UtilitiesCalcTests
     ''' <summary>
     ''' The Ordnance Survey's worked example (A guide to coordinate systems in Great Britain): 52°39'27.2531"N
     ''' 1°43'4.5177"E on Airy 1830 is E 651409.903, N 313177.270 on the National Grid; and back.
+    ''' Then, geodetic to geocentric on the ellipsoid the form offers for it, Internacional 1924:
+    ''' X 3875489.011, Y 116235.124, Z 5047619.757 (on Airy 1830, the country's, it would be
+    ''' 3874923.874, 116218.175, 5047148.570; worked out apart from the program); and back.
     ''' </summary>
     <Fact>
     Public Sub Geodesica_geograficas_a_proyectadas_y_vuelta_en_un_mismo_datum()
-        Programa.Arrancar()
-        Dim f = Geodesica()
-        f.CheckDatum.Checked = False
-        f.ComboPais.SelectedItem = "Reino Unido"
-        Tipos(f, 1, 2)
-        Assert.Equal("Airy 1830", f.ComboElipso2.Text)
-        PuntoGeodesico(f, {"1", "43", "4.5177"}, "E", {"52", "39", "27.2531"}, "0")
-        f.calcula_Iz_De.PerformClick()
-        Assert.Equal("651409.903", f.textX2p.Text)
-        Assert.Equal("313177.270", f.textY2p.Text)
+        Geodesica(Sub(f)
+                      f.CheckDatum.Checked = False
+                      f.ComboPais.SelectedItem = "Reino Unido"
+                      Tipos(f, 1, 2)
+                      Assert.Equal("Airy 1830", f.ComboElipso2.Text)
+                      PuntoGeodesico(f, {"1", "43", "4.5177"}, "E", {"52", "39", "27.2531"}, "0")
+                      f.calcula_Iz_De.PerformClick()
+                      Assert.Equal("651409.903", f.textX2p.Text)
+                      Assert.Equal("313177.270", f.textY2p.Text)
 
-        PuntoGeodesico(f, {"", "", ""}, "E", {"", "", ""}, "")
-        f.calcula_De_Iz.PerformClick()
-        Assert.Equal({1.0, 43.0, 52.0, 39.0}, {Val(f.textgradolon1.Text), Val(f.textminlon1.Text), Val(f.textgradolat1.Text), Val(f.textminlat1.Text)})
-        Assert.InRange(Val(f.textseglon1.Text), 4.5176, 4.5178)
-        Assert.InRange(Val(f.TextSeglat1.Text), 27.253, 27.2532)
-        f.Close()
+                      PuntoGeodesico(f, {"", "", ""}, "E", {"", "", ""}, "")
+                      f.calcula_De_Iz.PerformClick()
+                      Assert.Equal({1.0, 43.0, 52.0, 39.0}, {Val(f.textgradolon1.Text), Val(f.textminlon1.Text), Val(f.textgradolat1.Text), Val(f.textminlat1.Text)})
+                      Assert.InRange(Val(f.textseglon1.Text), 4.5176, 4.5178)
+                      Assert.InRange(Val(f.TextSeglat1.Text), 27.253, 27.2532)
+
+                      Tipos(f, 1, 0)
+                      Dim elipsoide = {f.ComboElipso1, f.ComboElipso2}.Single(Function(c) c.Enabled)
+                      elipsoide.SelectedItem = "Internacional 1924"
+                      PuntoGeodesico(f, {"1", "43", "4.5177"}, "E", {"52", "39", "27.2531"}, "0")
+                      f.calcula_Iz_De.PerformClick()
+                      Assert.Equal({"3875489.011", "116235.124", "5047619.757"}, {f.TextXecef2.Text, f.TextYecef2.Text, f.TextZecef2.Text})
+
+                      PuntoGeodesico(f, {"", "", ""}, "E", {"", "", ""}, "")
+                      f.calcula_De_Iz.PerformClick()
+                      Assert.Equal({1.0, 43.0, 52.0, 39.0}, {Val(f.textgradolon1.Text), Val(f.textminlon1.Text), Val(f.textgradolat1.Text), Val(f.textminlat1.Text)})
+                      Assert.InRange(Val(f.textseglon1.Text), 4.5176, 4.5178)
+                      Assert.InRange(Val(f.TextSeglat1.Text), 27.253, 27.2532)
+                      Assert.InRange(Val(f.TextHelip1.Text), -0.001, 0.001)
+                  End Sub)
     End Sub
 
     ''' <summary>
@@ -117,19 +146,18 @@ Public Class UtilitiesCalcTests
     ''' </summary>
     <Fact>
     Public Sub Geodesica_en_ingles_de_proyectadas_a_geograficas()
-        Programa.Arrancar()
         idioma = "ingles"
         Try
-            Dim f = Geodesica()
-            f.CheckDatum.Checked = False
-            f.ComboPais.SelectedItem = "Reino Unido"
-            Tipos(f, 1, 2)
-            PuntoGeodesico(f, {"1", "43", "4.5177"}, "E", {"52", "39", "27.2531"}, "0")
-            f.calcula_Iz_De.PerformClick()
-            PuntoGeodesico(f, {"", "", ""}, "E", {"", "", ""}, "")
-            f.calcula_De_Iz.PerformClick()
-            Assert.Equal({1.0, 43.0, 52.0, 39.0}, {Val(f.textgradolon1.Text), Val(f.textminlon1.Text), Val(f.textgradolat1.Text), Val(f.textminlat1.Text)})
-            f.Close()
+            Geodesica(Sub(f)
+                          f.CheckDatum.Checked = False
+                          f.ComboPais.SelectedItem = "Reino Unido"
+                          Tipos(f, 1, 2)
+                          PuntoGeodesico(f, {"1", "43", "4.5177"}, "E", {"52", "39", "27.2531"}, "0")
+                          f.calcula_Iz_De.PerformClick()
+                          PuntoGeodesico(f, {"", "", ""}, "E", {"", "", ""}, "")
+                          f.calcula_De_Iz.PerformClick()
+                          Assert.Equal({1.0, 43.0, 52.0, 39.0}, {Val(f.textgradolon1.Text), Val(f.textminlon1.Text), Val(f.textgradolat1.Text), Val(f.textminlat1.Text)})
+                      End Sub)
         Finally
             idioma = "español"
         End Try
@@ -142,19 +170,18 @@ Public Class UtilitiesCalcTests
     ''' </summary>
     <Fact>
     Public Sub Geodesica_cambio_de_datum_aplica_la_traslacion_del_datum()
-        Programa.Arrancar()
-        Dim f = Geodesica()
-        f.CheckDatum.Checked = True
-        f.ComboPais.SelectedItem = "Europa"
-        f.ComboDatum.SelectedItem = "30/ED50"
-        f.ComboGeoide.SelectedIndex = 0
-        Tipos(f, 1, 2)
-        PuntoGeodesico(f, {"3", "0", "0"}, "W", {"40", "0", "0"}, "0")
-        f.calcula_Iz_De.PerformClick()
-        Assert.Equal("500102.379", f.textX2p.Text)
-        Assert.Equal("4427963.136", f.textY2p.Text)
-        Assert.Equal("-72.918", f.textZ2p.Text)
-        f.Close()
+        Geodesica(Sub(f)
+                      f.CheckDatum.Checked = True
+                      f.ComboPais.SelectedItem = "Europa"
+                      f.ComboDatum.SelectedItem = "30/ED50"
+                      f.ComboGeoide.SelectedIndex = 0
+                      Tipos(f, 1, 2)
+                      PuntoGeodesico(f, {"3", "0", "0"}, "W", {"40", "0", "0"}, "0")
+                      f.calcula_Iz_De.PerformClick()
+                      Assert.Equal("500102.379", f.textX2p.Text)
+                      Assert.Equal("4427963.136", f.textY2p.Text)
+                      Assert.Equal("-72.918", f.textZ2p.Text)
+                  End Sub)
     End Sub
 
     ''' <summary>
@@ -167,28 +194,28 @@ Public Class UtilitiesCalcTests
         Programa.Arrancar()
         Dim respuestas = Contestador()
         Dim carpeta = direccionbase & "/Geoides"
-        Dim f = Geodesica()
-        f.CheckDatum.Checked = True
-        f.ComboPais.SelectedItem = "Europa"
-        f.ComboDatum.SelectedItem = "30/ETRS89"
-        f.ComboGeoide.SelectedItem = "EGM96"
-        Tipos(f, 1, 2)
-        PuntoGeodesico(f, {"3", "0", "0"}, "W", {"40", "0", "0"}, "100")
-        f.calcula_Iz_De.PerformClick()
-        Assert.Contains("EGM96.asc", mensajes.Single())
-
-        Directory.CreateDirectory(carpeta)
-        Dim fila As String = String.Join(" ", Enumerable.Repeat("50.0", 1441))
-        File.WriteAllLines(carpeta & "/EGM96.asc", Enumerable.Repeat(fila, 202))
         Try
-            f.calcula_Iz_De.PerformClick()
-            Assert.Equal("50.000", f.textNN1g.Text)
-            Assert.Equal("50.000", f.textZelip1.Text)
-            Assert.Equal("500000.000", f.textX2p.Text)
+            Geodesica(Sub(f)
+                          f.CheckDatum.Checked = True
+                          f.ComboPais.SelectedItem = "Europa"
+                          f.ComboDatum.SelectedItem = "30/ETRS89"
+                          f.ComboGeoide.SelectedItem = "EGM96"
+                          Tipos(f, 1, 2)
+                          PuntoGeodesico(f, {"3", "0", "0"}, "W", {"40", "0", "0"}, "100")
+                          f.calcula_Iz_De.PerformClick()
+                          Assert.Contains("EGM96.asc", mensajes.Single())
+
+                          Directory.CreateDirectory(carpeta)
+                          Dim fila As String = String.Join(" ", Enumerable.Repeat("50.0", 1441))
+                          File.WriteAllLines(carpeta & "/EGM96.asc", Enumerable.Repeat(fila, 202))
+                          f.calcula_Iz_De.PerformClick()
+                          Assert.Equal("50.000", f.textNN1g.Text)
+                          Assert.Equal("50.000", f.textZelip1.Text)
+                          Assert.Equal("500000.000", f.textX2p.Text)
+                      End Sub)
         Finally
-            Directory.Delete(carpeta, True)
+            If Directory.Exists(carpeta) Then Directory.Delete(carpeta, True)
             respuestas.Stop()
-            f.Close()
         End Try
     End Sub
 
@@ -198,19 +225,174 @@ Public Class UtilitiesCalcTests
     ''' </summary>
     <Fact>
     Public Sub Geodesica_longitud_mayor_de_360_se_avisa()
-        Programa.Arrancar()
         Dim respuestas = Contestador()
-        Dim f = Geodesica()
-        f.CheckDatum.Checked = False
-        f.ComboPais.SelectedItem = "Reino Unido"
-        Tipos(f, 1, 2)
-        PuntoGeodesico(f, {"400", "0", "0"}, "E", {"52", "0", "0"}, "0")
-        f.calcula_Iz_De.PerformClick()
-        respuestas.Stop()
-        Assert.Equal(2, mensajes.Count)
-        Assert.Equal("360", f.textgradolon1.Text)
-        Assert.Equal("", f.textX2p.Text)
-        f.Close()
+        Try
+            Geodesica(Sub(f)
+                          f.CheckDatum.Checked = False
+                          f.ComboPais.SelectedItem = "Reino Unido"
+                          Tipos(f, 1, 2)
+                          PuntoGeodesico(f, {"400", "0", "0"}, "E", {"52", "0", "0"}, "0")
+                          f.calcula_Iz_De.PerformClick()
+                          Assert.Equal(2, mensajes.Count)
+                          Assert.Equal("360", f.textgradolon1.Text)
+                          Assert.Equal("", f.textX2p.Text)
+                      End Sub)
+        Finally
+            respuestas.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>A step of a geodesic job: the dialog it expects, and what the user does in it.</summary>
+    Private Shared Function Paso(Of T As Form)(ByVal accion As Action(Of T)) As KeyValuePair(Of Type, Action(Of Form))
+        Return New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(d) accion(DirectCast(d, T)))
+    End Function
+
+    ''' <summary>
+    ''' Answers the dialog in front as a user does: the next step's dialog gets that step, and a
+    ''' message (Formmsgbox) is noted and answered with its first button (Aceptar, or Sí). The answer
+    ''' runs once the tick is over, so the dialogs it opens are answered too.
+    ''' </summary>
+    Private Function Dialogos(ByVal ParamArray pasos() As KeyValuePair(Of Type, Action(Of Form))) As Timer
+        Dim cola As New Queue(Of KeyValuePair(Of Type, Action(Of Form)))(pasos)
+        Dim pendiente As Boolean = False
+        Dim reloj As New Timer With {.Interval = 100}
+        AddHandler reloj.Tick, Sub()
+                                   If pendiente Then Exit Sub
+                                   Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso x.Enabled)
+                                   Dim accion As Action(Of Form) = Nothing
+                                   If d Is Nothing Then
+                                       Exit Sub
+                                   ElseIf cola.Count > 0 AndAlso cola.Peek().Key Is d.GetType() Then
+                                       accion = cola.Dequeue().Value
+                                   ElseIf TypeOf d Is Formmsgbox Then
+                                       accion = Sub(m)
+                                                    mensajes.Add(DirectCast(m, Formmsgbox).texto.Text)
+                                                    DirectCast(m, Formmsgbox).boton1.PerformClick()
+                                                End Sub
+                                   Else
+                                       Exit Sub
+                                   End If
+                                   pendiente = True
+                                   d.BeginInvoke(Sub()
+                                                     pendiente = False
+                                                     accion(d)
+                                                 End Sub)
+                               End Sub
+        reloj.Start()
+        Return reloj
+    End Function
+
+    ''' <summary>
+    ''' An ellipsoid the user adds (from the country editor, FormAñadir_Elipso: ElipPrueba, a 6378200 m,
+    ''' 1/f 298.3) is the one a calculation uses: geocentric X 4852710.884, Y -312758.399,
+    ''' Z 4114491.645 on it is 40°25'30.123"N 3°41'15.456"W, h 650.000 (on WGS84 it would be
+    ''' 40°25'30.214", h 714.198; worked out apart from the program). Elipsoide2.tab is put back.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_un_elipsoide_del_usuario_se_usa_en_el_calculo()
+        Programa.Arrancar()
+        Dim tabla = direccionbase & "/Elipsoide2.tab"
+        Dim antes = File.ReadAllBytes(tabla)
+        Dim respuestas = Dialogos(
+            Paso(Of FormSelec_1)(Sub(d)
+                                     d.textentrada.Text = "PaisPrueba"
+                                     d.aceptar.PerformClick()
+                                 End Sub),
+            Paso(Of FormEditCalGeo)(Sub(d)
+                                        d.EditElipsoide.PerformClick()
+                                        d.cancelar.PerformClick()
+                                    End Sub),
+            Paso(Of FormAñadir_Elipso)(Sub(d)
+                                          d.textNomElip.Text = "ElipPrueba"
+                                          d.textAlocal.Text = "6378200"
+                                          d.textachatalocal.Text = "298.3"
+                                          d.guardar.PerformClick()
+                                          If d.Visible Then d.cancelar.PerformClick()
+                                      End Sub))
+        Try
+            Geodesica(Sub(f)
+                          f.CheckDatum.Checked = True
+                          f.EditPais.PerformClick()
+                          f.CheckDatum.Checked = False
+                          Tipos(f, 0, 1)
+                          f.ComboElipso2.SelectedItem = "ElipPrueba"
+                          f.TextXecef1.Text = "4852710.884"
+                          f.TextYecef1.Text = "-312758.399"
+                          f.TextZecef1.Text = "4114491.645"
+                          f.calcula_Iz_De.PerformClick()
+                          Assert.Equal({3.0, 41.0, 40.0, 25.0}, {Val(f.Textgradolon2.Text), Val(f.textminlon2.Text), Val(f.textgradolat2.Text), Val(f.textminlat2.Text)})
+                          Assert.Equal({"W", "N"}, {f.comboLon2.Text, f.comboLat2.Text})
+                          Assert.InRange(Val(f.textseglon2.Text), 15.4559, 15.4561)
+                          Assert.InRange(Val(f.textSeglat2.Text), 30.1229, 30.1231)
+                          Assert.InRange(Val(f.textHelip2.Text), 649.999, 650.001)
+                      End Sub)
+        Finally
+            respuestas.Stop()
+            File.WriteAllBytes(tabla, antes)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A country the user adds (PaisPrueba: Transversal Mercator on Internacional 1924, central
+    ''' meridian 3°W, k 0.9996, E0 500000 m, no datum shift) is listed after the separator and
+    ''' computes: 40°N 2°W is E 585364.321, N 4428311.985 (worked out apart from the program); then
+    ''' it is deleted, and Geodesica2.tab holds again what it held. On the way, the editor tells
+    ''' what is missing: the ellipsoid, then the projection, then the datum.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_un_pais_del_usuario_se_anade_y_se_elimina()
+        Programa.Arrancar()
+        Dim tabla = direccionbase & "/Geodesica2.tab"
+        Dim antes = File.ReadAllBytes(tabla)
+        Dim respuestas = Dialogos(
+            Paso(Of FormSelec_1)(Sub(d)
+                                     d.textentrada.Text = "PaisPrueba"
+                                     d.aceptar.PerformClick()
+                                 End Sub),
+            Paso(Of FormEditCalGeo)(Sub(d)
+                                        d.guardar.PerformClick()
+                                        d.comboElipL.SelectedItem = "Internacional 1924"
+                                        d.guardar.PerformClick()
+                                        d.textZona.Text = "30"
+                                        d.textLonCentral.Text = "03º 00' 00.00000"""
+                                        d.comboLongitud.SelectedItem = "W"
+                                        d.textLadCentral.Text = "00º 00' 00.00000"""
+                                        d.textFalsoE.Text = "500000"
+                                        d.textFalsoN.Text = "0"
+                                        d.textFacEscala.Text = "0.9996"
+                                        d.comboMetodo.SelectedIndex = 1
+                                        d.guardar.PerformClick()
+                                        d.comboMetodo.SelectedIndex = 0
+                                        d.guardar.PerformClick()
+                                        If d.Visible Then d.cancelar.PerformClick()
+                                    End Sub),
+            Paso(Of FormBorrar_PaisDatum)(Sub(d)
+                                              d.todos.PerformClick()
+                                              d.borrar.PerformClick()
+                                              If d.Visible Then d.salir.PerformClick()
+                                          End Sub))
+        Try
+            Geodesica(Sub(f)
+                          f.CheckDatum.Checked = True
+                          f.menuPais_añadir.PerformClick()
+                          Assert.Equal({"Faltan datos del elipsoide.", "Faltan datos de la proyección.", "Faltan datos del dátum.", "Datos guardados."}, mensajes)
+                          Assert.Equal("PaisPrueba", f.ComboPais.Text)
+                          Assert.StartsWith("-----", CStr(f.ComboPais.Items(f.ComboPais.SelectedIndex - 1)))
+
+                          f.CheckDatum.Checked = False
+                          Tipos(f, 1, 2)
+                          PuntoGeodesico(f, {"2", "0", "0"}, "W", {"40", "0", "0"}, "0")
+                          f.calcula_Iz_De.PerformClick()
+                          Assert.Equal({"585364.321", "4428311.985"}, {f.textX2p.Text, f.textY2p.Text})
+
+                          f.menuPais_eliminar.PerformClick()
+                          Assert.DoesNotContain("PaisPrueba", f.ComboPais.Items.Cast(Of String)())
+                          Assert.Equal(antes, File.ReadAllBytes(tabla).Take(antes.Length))
+                      End Sub)
+        Finally
+            respuestas.Stop()
+            File.WriteAllBytes(tabla, antes)
+        End Try
     End Sub
 
     ''' <summary>
