@@ -186,17 +186,18 @@ Partial Public Class FormEditCalGeo
 
         Dim contador1 As Integer
         registro = New regisElipsoide
-        ' Only entries after index 200 can be deleted. A lower index shows frase6 and stops, and
-        ' index 200 returns with no message.
+        ' Only entries after the separator at index totmattablaelipsoidesori (the ellipsoids
+        ' supplied with the program come before it) can be deleted. A lower index shows frase6 and
+        ' stops, and the separator returns with no message.
         salir = comboElipL.SelectedIndex
-        If salir < 200 Then
+        If salir < totmattablaelipsoidesori Then
             Call mensaje(frase6, "A", "Atención", respuesta)
             Exit Sub
         End If
-        If salir = 200 Then
+        If salir = totmattablaelipsoidesori Then
             Exit Sub
         End If
-        If salir > 200 Then
+        If salir > totmattablaelipsoidesori Then
             Call mensaje(frase7 & comboElipL.Text, "SN", "Atención", respuesta)
             If respuesta = vbNo Then Exit Sub
             ' leer tabla
@@ -251,9 +252,8 @@ Partial Public Class FormEditCalGeo
                     FileClose(fichFreefile)
                     cargar_tabla_elipsoides()
                     rut_llenarlista_elipsoides()
-                    ' After the reload the list needs at least 197 items, or setting index 196
-                    ' throws ArgumentOutOfRangeException.
-                    comboElipL.SelectedIndex = 196
+                    ' The selection goes to the fourth supplied ellipsoid from the separator.
+                    comboElipL.SelectedIndex = totmattablaelipsoidesori - 4
                     Call mensaje(frase8, "A", "Atención", respuesta)
                     Exit Sub
                 End If

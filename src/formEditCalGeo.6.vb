@@ -42,8 +42,9 @@ Partial Public Class FormEditCalGeo
 
     Private Sub comboElipL_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles comboElipL.SelectedIndexChanged
 
-        ' Index 200 cannot stay selected. It moves to 199, and the event fires once more for 199.
-        If comboElipL.SelectedIndex = 200 Then comboElipL.SelectedIndex = 199
+        ' The separator (index totmattablaelipsoidesori) cannot stay selected. It moves to the last
+        ' supplied ellipsoid, and the event fires once more for it.
+        If comboElipL.SelectedIndex = totmattablaelipsoidesori Then comboElipL.SelectedIndex = totmattablaelipsoidesori - 1
 
     End Sub
 

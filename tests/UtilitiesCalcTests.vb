@@ -286,7 +286,8 @@ Public Class UtilitiesCalcTests
     ''' An ellipsoid the user adds (from the country editor, FormAñadir_Elipso: ElipPrueba, a 6378200 m,
     ''' 1/f 298.3) is the one a calculation uses: geocentric X 4852710.884, Y -312758.399,
     ''' Z 4114491.645 on it is 40°25'30.123"N 3°41'15.456"W, h 650.000 (on WGS84 it would be
-    ''' 40°25'30.214", h 714.198; worked out apart from the program). Elipsoide2.tab is put back.
+    ''' 40°25'30.214", h 714.198; worked out apart from the program). Then it is deleted, and
+    ''' Elipsoide2.tab holds again what it held.
     ''' </summary>
     <Fact>
     Public Sub Geodesica_un_elipsoide_del_usuario_se_usa_en_el_calculo()
@@ -308,7 +309,17 @@ Public Class UtilitiesCalcTests
                                           d.textachatalocal.Text = "298.3"
                                           d.guardar.PerformClick()
                                           If d.Visible Then d.cancelar.PerformClick()
-                                      End Sub))
+                                      End Sub),
+            Paso(Of FormSelec_1)(Sub(d)
+                                     d.textentrada.Text = "PaisPrueba"
+                                     d.aceptar.PerformClick()
+                                 End Sub),
+            Paso(Of FormEditCalGeo)(Sub(d)
+                                        d.comboElipL.SelectedItem = "ElipPrueba"
+                                        d.menuElipEliminar.PerformClick()
+                                        Assert.DoesNotContain("ElipPrueba", d.comboElipL.Items.Cast(Of String)())
+                                        d.cancelar.PerformClick()
+                                    End Sub))
         Try
             Geodesica(Sub(f)
                           f.CheckDatum.Checked = True
@@ -325,6 +336,11 @@ Public Class UtilitiesCalcTests
                           Assert.InRange(Val(f.textseglon2.Text), 15.4559, 15.4561)
                           Assert.InRange(Val(f.textSeglat2.Text), 30.1229, 30.1231)
                           Assert.InRange(Val(f.textHelip2.Text), 649.999, 650.001)
+
+                          ' The user's ellipsoid is deleted in the editor, and the table holds again what it held.
+                          f.CheckDatum.Checked = True
+                          f.EditPais.PerformClick()
+                          Assert.Equal(antes, File.ReadAllBytes(tabla).Take(antes.Length))
                       End Sub)
         Finally
             respuestas.Stop()
