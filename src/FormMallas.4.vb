@@ -118,7 +118,7 @@ Partial Public Class FormMallas
         textncol.Text = Str(ncol)
     End Sub
 
-    Private Sub Combogrados1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Combogrados1.TextChanged
+    Private Sub Combogrados1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Combogrados1.TextChanged, Combogrados1.SelectedIndexChanged
 
         Dim compltotal, elip As Boolean
         Dim vgradoslon, vgradoslat, vminutoslon, vminutoslat, vsegundoslon, vsegundoslat, vhelip, vcotaelip As Double
@@ -164,7 +164,7 @@ Partial Public Class FormMallas
 
     End Sub
 
-    Private Sub Combogrados2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles combogrados2.TextChanged
+    Private Sub Combogrados2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles combogrados2.TextChanged, combogrados2.SelectedIndexChanged
         Dim compltotal, elip As Boolean
         Dim vgradoslon, vgradoslat, vminutoslon, vminutoslat, vsegundoslon, vsegundoslat, vhelip, vcotaelip As Double
         Dim ant_vgradoslon, ant_vgradoslat, ant_vminutoslon, ant_vminutoslat, ant_vsegundoslon, ant_vsegundoslat, ant_vhelip, ant_vcotaelip As Double
