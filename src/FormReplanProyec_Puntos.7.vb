@@ -451,10 +451,9 @@ finlectura:
     Private Sub ToolComboNP_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolComboNP.TextChanged
         Dim i As Integer
         Dim asunto As String
-        ' Both the first and the last point names must convert to Integer, or CInt throws before
-        ' any lookup.
-        Dim numlimit1 As Integer = CInt(matnomcod(1, 0))
-        Dim numlimit2 As Integer = CInt(matnomcod(totmedio, 0))
+        ' The numbers of the first and the last point names; Val gives 0 for a name such as P1.
+        Dim numlimit1 As Integer = Val(matnomcod(1, 0))
+        Dim numlimit2 As Integer = Val(matnomcod(totmedio, 0))
 
         For i = 1 To totmedio
             asunto = matnomcod(i, 0)
