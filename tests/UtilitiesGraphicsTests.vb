@@ -3,9 +3,10 @@ Imports System.Linq
 Imports System.Reflection
 
 ''' <summary>
-''' Utilities II (Form3iconos): grids, point projection, stake-out lists and graphics, each run
-''' through the forms' own handlers behind the licence check. A timer answers the program's own
-''' dialogs as a user would; fields a file dialog would fill are set directly.
+''' Utilities II (Form3iconos): grids, point projection, stake-out lists and graphics, each
+''' opened as a user does, from the main menu's Utilidades icon and the tool's icon, behind the
+''' licence check, and left by the tool's own exit. A timer answers the program's own dialogs as a
+''' user would; fields a file dialog would fill are set directly.
 ''' </summary>
 Public Class UtilitiesGraphicsTests
 
@@ -70,6 +71,31 @@ Public Class UtilitiesGraphicsTests
         Return Double.Parse(texto.Trim(), Globalization.CultureInfo.InvariantCulture)
     End Function
 
+    ''' <summary>
+    ''' A click, after the idle moment in which the program enables again the forms that a hidden
+    ''' dialog left disabled (My.MyApplication, under Mono).
+    ''' </summary>
+    Private Shared Sub Pulsa(boton As Button)
+        Application.RaiseIdle(EventArgs.Empty)
+        boton.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Opens a tool as a user does, from the main menu's Utilidades icon and then the tool's icon
+    ''' on Form3iconos; runs <paramref name="trabajo"/> on the tool's form, then goes back to the
+    ''' main menu with Form3iconos' return button.
+    ''' </summary>
+    Private Shared Sub Utilidad(Of T As Form)(icono As Func(Of Form3iconos, Button), trabajo As Action(Of T))
+        Programa.DesdeMenu(Of Form3iconos)(Programa.Menu.utilidadesico,
+            Sub(m)
+                Try
+                    Programa.DesdeMenu(Of T)(icono(m), trabajo)
+                Finally
+                    Pulsa(m.retorno)
+                End Try
+            End Sub)
+    End Sub
+
     ' Straight from (1000,1000) to (1080,1060): 100 m at azimuth atan(80/60) = 59.0334 g. A point at
     ' chainage s and offset d (right of the axis positive) lies at 1000 + 0.8 s + 0.6 d,
     ' 1000 + 0.6 s - 0.8 d.
@@ -77,10 +103,17 @@ Public Class UtilitiesGraphicsTests
 
     ' ---------------------------------------------------------------- grids (FormMallas)
 
-    Private Shared Function AbrirMallas(salida As String) As FormMallas
-        Dim f As New FormMallas
-        f.Show()
-        Application.DoEvents()
+    ''' <summary>
+    ''' Opens the grid generator from its icon with a cartesian grid of 3 rows by 4 columns from
+    ''' (1000,2000), 10 m by 5 m, to be written with commas to <paramref name="salida"/>; runs
+    ''' <paramref name="trabajo"/> on it and leaves by its exit button.
+    ''' </summary>
+    Private Shared Sub Mallas(salida As String, trabajo As Action(Of FormMallas))
+        If File.Exists(salida) Then File.Delete(salida)
+        Utilidad(Of FormMallas)(Function(m) m.utilgenMallas, Sub(f) Rellenar(f, salida, trabajo))
+    End Sub
+
+    Private Shared Sub Rellenar(f As FormMallas, salida As String, trabajo As Action(Of FormMallas))
         f.TabControl1.SelectedIndex = 0
         f.ComboTipoCoor.SelectedIndex = 0
         f.Comboformatosal.Text = "N , X , Y , Z"
@@ -92,19 +125,18 @@ Public Class UtilitiesGraphicsTests
         f.textpasV.Text = "5"
         f.textnfil.Text = "3"
         f.textncol.Text = "4"
-        If File.Exists(salida) Then File.Delete(salida)
         Poner(f, "nommalla", salida)
         f.nomfichmalla.Text = salida
-        Return f
-    End Function
+        trabajo(f)
+        Pulsa(f.salir)
+        Assert.False(f.Visible)
+    End Sub
 
     <Fact>
     Public Sub Malla_de_tres_filas_por_cuatro_columnas()
         Dim salida = Path.Combine(Carpeta, "malla.asc")
-        Dim f = AbrirMallas(salida)
         Dim textos As New List(Of String)
-        Contestando(textos, Sub() f.generar.PerformClick())
-        f.Close()
+        Mallas(salida, Sub(f) Contestando(textos, Sub() Pulsa(f.generar)))
 
         ' From the lower left corner, 10 m to the right along a row and 5 m up for each row.
         Dim lineas = File.ReadAllLines(salida)
@@ -118,18 +150,55 @@ Public Class UtilitiesGraphicsTests
     <Fact>
     Public Sub Malla_sin_filas_o_sin_paso_no_se_escribe()
         Dim salida = Path.Combine(Carpeta, "malla_mal.asc")
-        Dim f = AbrirMallas(salida)
         Dim textos As New List(Of String)
-        Contestando(textos, Sub()
-                                f.textnfil.Text = ""
-                                f.generar.PerformClick()
-                                f.textnfil.Text = "3"
-                                f.textpasV.Text = "x"
-                                f.generar.PerformClick()
-                            End Sub)
-        Assert.Equal({Leer(f, "frase1"), Leer(f, "frase2")}, textos.ToArray())
-        f.Close()
+        Mallas(salida, Sub(f)
+                           Contestando(textos, Sub()
+                                                   f.textnfil.Text = ""
+                                                   Pulsa(f.generar)
+                                                   f.textnfil.Text = "3"
+                                                   f.textpasV.Text = "x"
+                                                   Pulsa(f.generar)
+                                               End Sub)
+                           Assert.Equal({Leer(f, "frase1"), Leer(f, "frase2")}, textos.ToArray())
+                       End Sub)
         Assert.False(File.Exists(salida))
+    End Sub
+
+    <Fact>
+    Public Sub Malla_geografica_tecleada_en_gms_y_vista_en_grados_decimales()
+        ' The corner typed as 3° 42' 15.5" E, 40° 25' 30" N and the step as 0° 1' 30" by 0° 0' 45"
+        ' read, once the format is switched to decimal degrees, 3 + 42/60 + 15.5/3600 = 3.704305556,
+        ' 40 + 25.5/60 = 40.425, 0.025 and 0.0125.
+        Dim salida = Path.Combine(Carpeta, "malla_geo.asc")
+        Dim textos As New List(Of String)
+        Mallas(salida, Sub(f)
+                           ' The code lays out frase5 as degrees, minutes and seconds and frase7 as
+                           ' decimal degrees.
+                           Dim gms = Leer(f, "frase5"), decimales = Leer(f, "frase7")
+                           f.ComboTipoCoor.SelectedIndex = 1
+                           f.Comboformatosal.Text = "N , Longitud , Latitud , Z"
+                           f.Combogrados3.SelectedItem = decimales
+                           f.Combogrados1.SelectedItem = gms
+                           f.combogrados2.SelectedItem = gms
+                           f.textgradolon1.Text = "3" : f.textminlon1.Text = "42" : f.textseglon1.Text = "15.5"
+                           f.textgradolat1.Text = "40" : f.textminlat1.Text = "25" : f.TextSeglat1.Text = "30"
+                           f.Textgradolon2.Text = "0" : f.textminlon2.Text = "1" : f.textseglon2.Text = "30"
+                           f.textgradolat2.Text = "0" : f.textminlat2.Text = "0" : f.textSeglat2.Text = "45"
+                           f.Combogrados1.SelectedItem = decimales
+                           f.combogrados2.SelectedItem = decimales
+                           Assert.Equal(3.704305556, Num(f.textgradolon1.Text), 9)
+                           Assert.Equal(40.425, Num(f.textgradolat1.Text), 9)
+                           Assert.Equal(0.025, Num(f.Textgradolon2.Text), 9)
+                           Assert.Equal(0.0125, Num(f.textgradolat2.Text), 9)
+                           f.textnfil.Text = "2"
+                           f.textncol.Text = "3"
+                           Contestando(textos, Sub() Pulsa(f.generar))
+                       End Sub)
+
+        ' From the lower left corner, 0.025° east along a row and 0.0125° north for each row.
+        Assert.Equal({"1,3.704306,40.425000,0.000", "2,3.729306,40.425000,0.000", "3,3.754306,40.425000,0.000",
+                      "4,3.704306,40.437500,0.000", "5,3.729306,40.437500,0.000", "6,3.754306,40.437500,0.000"},
+                     File.ReadAllLines(salida))
     End Sub
 
     ' ---------------------------------------------------------------- point projection (FormProyeccion_puntos)
@@ -154,15 +223,18 @@ Public Class UtilitiesGraphicsTests
         Poner(f, "campoIN", New String() {"", CStr(Leer(f, "frase2")), "X", "Y", "Z", ""})
         Poner(f, "separaIN", "espacios")
         Poner(f, "descartarlineas", 0)
-        Contestando(textos, Sub() f.calcular.PerformClick(), eje, rasante)
+        Contestando(textos, Sub() Pulsa(f.calcular), eje, rasante)
     End Sub
 
-    Private Shared Function AbrirProyeccion() As FormProyeccion_puntos
-        Dim f As New FormProyeccion_puntos
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
+    ''' <summary>Opens the projection form from its icon, runs trabajo on it and leaves by its exit button.</summary>
+    Private Shared Sub Proyeccion(trabajo As Action(Of FormProyeccion_puntos))
+        Utilidad(Of FormProyeccion_puntos)(Function(m) m.utilproyeccion,
+            Sub(f)
+                trabajo(f)
+                Pulsa(f.salir)
+                Assert.False(f.Visible)
+            End Sub)
+    End Sub
 
     ''' <summary>Calculates on the open form and writes the result; returns the output's lines.</summary>
     Private Shared Function Proyectar(f As FormProyeccion_puntos, planta As String, puntos As String, salida As String) As String()
@@ -171,10 +243,10 @@ Public Class UtilitiesGraphicsTests
         f.opcioncomasal.Checked = True
         If File.Exists(salida) Then File.Delete(salida)
         f.nomgen.Text = ""
-        Contestando(textos, Sub() f.generar.PerformClick())
+        Contestando(textos, Sub() Pulsa(f.generar))
         Assert.Equal({Leer(f, "frase5")}, textos.ToArray())
         f.nomgen.Text = salida
-        Contestando(textos, Sub() f.generar.PerformClick())
+        Contestando(textos, Sub() Pulsa(f.generar))
         ' A title line and a dash line come first.
         Return File.ReadAllLines(salida).Skip(2).ToArray()
     End Function
@@ -191,20 +263,53 @@ Public Class UtilitiesGraphicsTests
 
     <Fact>
     Public Sub Proyeccion_de_tres_puntos_sobre_recta_y_curva()
-        Dim f = AbrirProyeccion()
+        Proyeccion(Sub(f)
+                       Dim recta = Fichero("recta.plt", UtilitiesGraphicsTests.Recta)
+                       Dim puntos = Fichero("puntos_recta.txt", "P1 1026 1007 0", "P2 1037 1034 0", "P3 1061.2 1043.4 0")
+                       Comprobar(Proyectar(f, recta, puntos, Path.Combine(Carpeta, "proy_recta.txt")), 25, 10, 50, -5, 75, 2)
+
+                       ' Same form, another axis and other points: a quarter circle of radius 100
+                       ' turning right, centre (1100,1000), from (1000,1000) heading north to
+                       ' (1100,1100) heading east (CLIP gives the radius on the element's end line).
+                       ' A point 25, 50 and 75 g round the arc lies at chainage 100 * angle in
+                       ' radians, 39.270, 78.540 and 117.810; its offset is 100 minus its distance
+                       ' to the centre.
+                       Dim curva = Fichero("curva.plt", "*PLT", "0 1000 1000 0 0 0", "157.0796 1100 1100 100 100 0")
+                       puntos = Fichero("puntos_curva.txt", "P1 1016.8508 1034.4415 0", "P2 1025.7538 1074.2462 0", "P3 1062.497 1090.5402 0")
+                       Comprobar(Proyectar(f, curva, puntos, Path.Combine(Carpeta, "proy_curva.txt")), 39.27, 10, 78.54, -5, 117.81, 2)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Proyeccion_grafico_de_puntos_con_nombre()
+        ' The graphic of the projected points (FormReplanProyec_Puntos) shows each point, named P1,
+        ' P2, P3, with its chainage and offset, and moves on to the next one.
         Dim recta = Fichero("recta.plt", UtilitiesGraphicsTests.Recta)
         Dim puntos = Fichero("puntos_recta.txt", "P1 1026 1007 0", "P2 1037 1034 0", "P3 1061.2 1043.4 0")
-        Comprobar(Proyectar(f, recta, puntos, Path.Combine(Carpeta, "proy_recta.txt")), 25, 10, 50, -5, 75, 2)
-
-        ' Same form, another axis and other points: a quarter circle of radius 100 turning right,
-        ' centre (1100,1000), from (1000,1000) heading north to (1100,1100) heading east (CLIP gives
-        ' the radius on the element's end line). A point 25, 50 and 75 g round the arc lies at
-        ' chainage 100 * angle in radians, 39.270, 78.540 and 117.810; its offset is 100 minus its
-        ' distance to the centre.
-        Dim curva = Fichero("curva.plt", "*PLT", "0 1000 1000 0 0 0", "157.0796 1100 1100 100 100 0")
-        puntos = Fichero("puntos_curva.txt", "P1 1016.8508 1034.4415 0", "P2 1025.7538 1074.2462 0", "P3 1062.497 1090.5402 0")
-        Comprobar(Proyectar(f, curva, puntos, Path.Combine(Carpeta, "proy_curva.txt")), 39.27, 10, 78.54, -5, 117.81, 2)
-        f.Close()
+        Dim vistos As New List(Of String)
+        Proyeccion(Sub(f)
+                       Calcular(f, "CLIP", recta, puntos, New List(Of String))
+                       ' Its Load calls DoEvents before the points are read, so the graphic is
+                       ' looked at only once shown.
+                       Dim g = Data_Convert.My.MyProject.Forms.FormReplanProyec_Puntos
+                       Dim mostrado = False
+                       AddHandler g.Shown, Sub() mostrado = True
+                       Contestando(New List(Of String), Sub() Pulsa(f.graficplan),
+                                   otro:=Sub(d)
+                                             If d IsNot g OrElse Not mostrado Then Return
+                                             mostrado = False
+                                             Try
+                                                 For i = 1 To 2
+                                                     vistos.Add(String.Join(" ", Enumerable.Range(0, 3).Select(Function(fila) Trim(CStr(g.graficgridpunt.Item(1, fila).Value)))))
+                                                     g.ToolMasPerfil.PerformClick()
+                                                 Next
+                                             Catch ex As Exception
+                                                 vistos.Add(ex.Message)
+                                             End Try
+                                             g.SalirToolStripMenuItem.PerformClick()
+                                         End Sub)
+                   End Sub)
+        Assert.Equal({"P1 25.000 10.000", "P2 50.000 -5.000"}, vistos.ToArray())
     End Sub
 
     <Fact>
@@ -227,35 +332,47 @@ Public Class UtilitiesGraphicsTests
             "</Profile>", "</Alignment>", "</Alignments>", "</LandXML>")
         Dim puntos = Fichero("puntos_curva.txt", "P1 1016.8508 1034.4415 0", "P2 1025.7538 1074.2462 0", "P3 1062.497 1090.5402 0")
         Dim textos As New List(Of String)
-        Dim f = AbrirProyeccion()
-        Calcular(f, "LANDXML", xml, puntos, textos, xml, "EJE2", "RAS1")
-        Assert.Equal({"EJE1", "EJE2"}, matnomplan.Skip(1).Take(contaplan).ToArray())
-        Assert.Equal({"RAS1", "RAS2"}, matnomalza.Skip(1).Take(contaalza).ToArray())
+        Proyeccion(Sub(f)
+                       Calcular(f, "LANDXML", xml, puntos, textos, xml, "EJE2", "RAS1")
+                       Assert.Equal({"EJE1", "EJE2"}, matnomplan.Skip(1).Take(contaplan).ToArray())
+                       Assert.Equal({"RAS1", "RAS2"}, matnomalza.Skip(1).Take(contaalza).ToArray())
 
-        ' Before the curve (which starts at 110) the grade line gives 100 + 0.04 pk; at 117.810
-        ' the tangent 104.7124 drops by 7.81^2 / (2 Kv), Kv = 80 / (-0.046693 - 0.04) = -922.8.
-        Dim esperado = {39.27, 10, 101.571, 78.54, -5, 103.142, 117.81, 2, 104.679}
-        Assert.Equal(3, f.Datagrid1.RowCount)
-        For i = 0 To 2
-            Assert.Equal(esperado(3 * i), Num(CStr(f.Datagrid1.Item(4, i).Value)), 2)
-            Assert.Equal(esperado(3 * i + 1), Num(CStr(f.Datagrid1.Item(5, i).Value)), 2)
-            Assert.Equal(esperado(3 * i + 2), Num(CStr(f.Datagrid1.Item(9, i).Value)), 2)
-        Next
-        f.Close()
+                       ' Before the curve (which starts at 110) the grade line gives 100 + 0.04 pk;
+                       ' at 117.810 the tangent 104.7124 drops by 7.81^2 / (2 Kv),
+                       ' Kv = 80 / (-0.046693 - 0.04) = -922.8.
+                       Dim esperado = {39.27, 10, 101.571, 78.54, -5, 103.142, 117.81, 2, 104.679}
+                       Assert.Equal(3, f.Datagrid1.RowCount)
+                       For i = 0 To 2
+                           Assert.Equal(esperado(3 * i), Num(CStr(f.Datagrid1.Item(4, i).Value)), 2)
+                           Assert.Equal(esperado(3 * i + 1), Num(CStr(f.Datagrid1.Item(5, i).Value)), 2)
+                           Assert.Equal(esperado(3 * i + 2), Num(CStr(f.Datagrid1.Item(9, i).Value)), 2)
+                       Next
+                   End Sub)
     End Sub
 
     ' ---------------------------------------------------------------- stake-out lists (Formlistreplan)
 
     ''' <summary>
-    ''' Opens the stake-out list form on a CLIP plan, reads it as eligeplanta does after its dialog,
-    ''' and presses Aceptar for a list in <paramref name="formato"/> every <paramref name="intervalo"/>
-    ''' metres (the timer answers yes to replacing the file; <paramref name="otro"/> answers other dialogs).
+    ''' Opens the stake-out list form from its icon on a CLIP plan, reads it as eligeplanta does
+    ''' after its dialog, and presses Aceptar for a list in <paramref name="formato"/> every
+    ''' <paramref name="intervalo"/> metres (the timer answers yes to replacing the file;
+    ''' <paramref name="otro"/> answers other dialogs); then runs <paramref name="despues"/> on the
+    ''' form and leaves by its exit button.
     ''' </summary>
-    Private Shared Function Listar(intervalo As String, salida As String, textos As List(Of String), Optional formato As String = "N X Y Z C",
-                                   Optional eje As String() = Nothing, Optional otro As Action(Of Form) = Nothing) As Formlistreplan
-        Dim f As New Formlistreplan
-        f.Show()
-        Application.DoEvents()
+    Private Shared Sub Listar(intervalo As String, salida As String, textos As List(Of String), Optional formato As String = "N X Y Z C",
+                              Optional eje As String() = Nothing, Optional otro As Action(Of Form) = Nothing, Optional despues As Action(Of Formlistreplan) = Nothing)
+        If File.Exists(salida) Then File.Delete(salida)
+        Utilidad(Of Formlistreplan)(Function(m) m.utillistreplan,
+            Sub(f)
+                Listar(f, intervalo, salida, textos, formato, eje, otro)
+                If despues IsNot Nothing Then despues(f)
+                Pulsa(f.salir)
+                Assert.False(f.Visible)
+            End Sub)
+    End Sub
+
+    Private Shared Sub Listar(f As Formlistreplan, intervalo As String, salida As String, textos As List(Of String), formato As String,
+                              eje As String(), otro As Action(Of Form))
         f.formatoini.Text = "CLIP"
         f.Checkplanta.Checked = True
         Dim planta = Fichero("recta.plt", If(eje, Recta))
@@ -266,21 +383,19 @@ Public Class UtilitiesGraphicsTests
         f.Checkintervalo.Checked = True
         f.interpola.Text = intervalo
         f.opcioncomasal.Checked = True
-        If File.Exists(salida) Then File.Delete(salida)
         Poner(f, "nomgentot", salida)
         f.nomgen.Text = salida
-        Contestando(textos, Sub() f.aceptar.PerformClick(), otro:=otro)
-        Return f
-    End Function
+        Contestando(textos, Sub() Pulsa(f.aceptar), otro:=otro)
+    End Sub
 
     <Fact>
     Public Sub Listado_de_replanteo_cada_20_metros()
         Dim textos As New List(Of String)
         Dim salida = Path.Combine(Carpeta, "replanteo.txt")
-        Dim f = Listar("20", salida, textos)
-        Assert.Equal("0.000", f.PKini.Text)
-        Assert.Equal("100.000", f.PKfin.Text)
-        f.Close()
+        Listar("20", salida, textos, despues:=Sub(f)
+                                                  Assert.Equal("0.000", f.PKini.Text)
+                                                  Assert.Equal("100.000", f.PKfin.Text)
+                                              End Sub)
 
         ' Title, blank, interval, blank and the column header come first; then one station every
         ' 20 m from 0 to 100, chainage s at 1000 + 0.8 s, 1000 + 0.6 s.
@@ -299,9 +414,7 @@ Public Class UtilitiesGraphicsTests
     Public Sub Listado_con_intervalo_cero_lo_avisa_y_no_lista()
         Dim textos As New List(Of String)
         Dim salida = Path.Combine(Carpeta, "replanteo_mal.txt")
-        Dim f = Listar("0", salida, textos)
-        Assert.Equal(Leer(f, "frase8"), textos.Last())
-        f.Close()
+        Listar("0", salida, textos, despues:=Sub(f) Assert.Equal(Leer(f, "frase8"), textos.Last()))
         Assert.Empty(File.ReadAllLines(salida))
     End Sub
 
@@ -313,16 +426,15 @@ Public Class UtilitiesGraphicsTests
         Dim textos As New List(Of String)
         Dim salida = Path.Combine(Carpeta, "replanteo_multiple.txt")
         Dim arco = {"*PLT", "0 1000 1000 100 100 0", "157.0796 1100 900 200 100 0"}
-        Dim f = Listar("50", salida, textos, "Formato Múltiple", arco,
-                       Sub(d)
-                           Dim orden = TryCast(d, FormMultiple4)
-                           If orden Is Nothing Then Return
-                           orden.Combo11.SelectedItem = "Estación"
-                           orden.Combo22.SelectedItem = "PK"
-                           orden.Combo33.SelectedItem = "Radio"
-                           orden.aceptar.PerformClick()
-                       End Sub)
-        f.Close()
+        Listar("50", salida, textos, "Formato Múltiple", arco,
+               Sub(d)
+                   Dim orden = TryCast(d, FormMultiple4)
+                   If orden Is Nothing Then Return
+                   orden.Combo11.SelectedItem = "Estación"
+                   orden.Combo22.SelectedItem = "PK"
+                   orden.Combo33.SelectedItem = "Radio"
+                   orden.aceptar.PerformClick()
+               End Sub)
 
         ' After the title block, the header names each column by what it holds (the unused
         ' slots leave trailing commas).
@@ -334,6 +446,30 @@ Public Class UtilitiesGraphicsTests
 
     ' ---------------------------------------------------------------- graphics (formrepregraf)
 
+    ''' <summary>Opens the graphics form from its icon, runs trabajo on it and leaves by its exit button.</summary>
+    Private Shared Sub Graficos(trabajo As Action(Of formrepregraf))
+        Utilidad(Of formrepregraf)(Function(m) m.graficosico,
+            Sub(f)
+                trabajo(f)
+                Pulsa(f.salir)
+                Assert.False(f.Visible)
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the cartography of <paramref name="fichero"/> in plan (<paramref name="tipo"/> 0) or
+    ''' in profile (1) and returns its graphic.
+    ''' </summary>
+    Private Shared Function Cartografia(Of T As Form)(f As formrepregraf, tipo As Integer, fichero As String) As T
+        f.opcioncartografia.Checked = True
+        f.formatocartograf.SelectedIndex = tipo
+        nomcartotot = fichero
+        f.nomcarto.Text = Path.GetFileName(fichero)
+        Assert.True(f.graficcarto.Enabled)
+        Pulsa(f.graficcarto)
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
     <Fact>
     Public Sub Grafico_de_cartografia_dxf_con_sus_capas()
         ' Three lines on two layers, each layer with its colour in the LAYER table.
@@ -344,21 +480,28 @@ Public Class UtilitiesGraphicsTests
                           "0", "LINE", "8", "CAMINOS", "10", "1000", "20", "1000", "30", "0", "11", "1050", "21", "1080", "31", "0",
                           "0", "LINE", "8", "CAMINOS", "10", "1050", "20", "1080", "30", "0", "11", "1100", "21", "1000", "31", "0",
                           "0", "ENDSEC", "0", "EOF")
-        Dim f = Data_Convert.My.MyProject.Forms.formrepregraf
-        f.Show()
-        Application.DoEvents()
-        f.opcioncartografia.Checked = True
-        f.formatocartograf.SelectedIndex = 0
-        nomcartotot = dxf
-        f.nomcarto.Text = "carto.dxf"
-        Assert.True(f.graficcarto.Enabled)
-        f.graficcarto.PerformClick()
-        Application.DoEvents()
-        Dim grafico = Application.OpenForms.OfType(Of FormgraficCartografia)().Single()
-        Assert.Equal({"CAMINOS", "CASAS"}, grafico.CheckList.Items.Cast(Of String)().ToArray())
-        Assert.True(grafico.CheckList.GetItemChecked(0) And grafico.CheckList.GetItemChecked(1))
-        grafico.Close()
-        f.Close()
+        Graficos(Sub(f)
+                     Dim grafico = Cartografia(Of FormgraficCartografia)(f, 0, dxf)
+                     Assert.Equal({"CAMINOS", "CASAS"}, grafico.CheckList.Items.Cast(Of String)().ToArray())
+                     Assert.True(grafico.CheckList.GetItemChecked(0) And grafico.CheckList.GetItemChecked(1))
+                     grafico.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Grafico_de_cartografia_en_alzado_con_desnivel_y_pendiente()
+        ' A long section (.mlo: two header lines, then chainage and height) that rises 2.5 m over
+        ' its first 50 m: a height difference of 2.500 m and a gradient of 5 %.
+        Dim mlo = Fichero("perfil.mlo", "Longitudinal", "------------", "0 100", "50 102.5", "100 101", "150 104")
+        Dim filas As New List(Of String)
+        Graficos(Sub(f)
+                     Dim grafico = Cartografia(Of FormgraficCartografiaAlza)(f, 1, mlo)
+                     For fila = 6 To 8
+                         filas.Add(CStr(grafico.graficgridalza(0, fila).Value) & " " & CStr(grafico.graficgridalza(1, fila).Value))
+                     Next
+                     grafico.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+        Assert.Equal({"Longitud 50.000", "Desnivel 2.500", "Pendiente (%) 5.000"}, filas.ToArray())
     End Sub
 
     <Fact>
@@ -369,24 +512,22 @@ Public Class UtilitiesGraphicsTests
                                "<Alignment name=""EJE1"" length=""100"" staStart=""0""><CoordGeom></CoordGeom></Alignment></Alignments></LandXML>")
         Dim salida = Path.Combine(Carpeta, "descompacto.xml")
         If File.Exists(salida) Then File.Delete(salida)
-        Dim f = Data_Convert.My.MyProject.Forms.formrepregraf
-        f.Show()
-        Application.DoEvents()
-        f.formatoeje.SelectedItem = "LANDXML"
-        nomjobtot = compacto
         Dim textos As New List(Of String)
         Dim hecho = False
-        Contestando(textos, Sub() f.nomjob4.Text = "compacto.xml",
-                    otro:=Sub(d)
-                              Dim desc = TryCast(d, FormDescompactar)
-                              If desc Is Nothing Then Return
-                              If hecho Then desc.salir.PerformClick() : Return
-                              hecho = True
-                              Poner(desc, "nomfichtotout", salida)
-                              desc.nomfichout.Text = salida
-                              desc.BeginInvoke(New Action(Sub() desc.generar.PerformClick()))
-                          End Sub)
-        f.Close()
+        Graficos(Sub(f)
+                     f.formatoeje.SelectedItem = "LANDXML"
+                     nomjobtot = compacto
+                     Contestando(textos, Sub() f.nomjob4.Text = "compacto.xml",
+                                 otro:=Sub(d)
+                                           Dim desc = TryCast(d, FormDescompactar)
+                                           If desc Is Nothing Then Return
+                                           If hecho Then desc.salir.PerformClick() : Return
+                                           hecho = True
+                                           Poner(desc, "nomfichtotout", salida)
+                                           desc.nomfichout.Text = salida
+                                           desc.BeginInvoke(New Action(Sub() desc.generar.PerformClick()))
+                                       End Sub)
+                 End Sub)
 
         Assert.Equal(3, textos.Count)
         Assert.Equal({"<?xml version=""1.0""?>", "<LandXML version=""1.2"">", "<Alignments name=""P"">",
