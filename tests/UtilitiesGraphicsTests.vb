@@ -499,6 +499,10 @@ Public Class UtilitiesGraphicsTests
                      For fila = 6 To 8
                          filas.Add(CStr(grafico.graficgridalza(0, fila).Value) & " " & CStr(grafico.graficgridalza(1, fila).Value))
                      Next
+                     ' After its configuration dialog hides, the graphic takes clicks again.
+                     Contestando(filas, AddressOf grafico.ToolConfig.PerformClick, otro:=Sub(d) If TypeOf d Is FormCFG Then DirectCast(d, FormCFG).cancelar.PerformClick())
+                     Application.RaiseIdle(EventArgs.Empty)
+                     Assert.True(grafico.Enabled)
                      grafico.SalirToolStripMenuItem.PerformClick()
                  End Sub)
         Assert.Equal({"Longitud 50.000", "Desnivel 2.500", "Pendiente (%) 5.000"}, filas.ToArray())

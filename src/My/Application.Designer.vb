@@ -18,22 +18,26 @@ Namespace My
             AddHandler Global.System.Windows.Forms.Application.Idle, AddressOf ReactivarFormularios
         End Sub
 
-        ''' <summary>The visible modal forms, in the order they were shown.</summary>
-        Private ReadOnly dialogos As New Global.System.Collections.Generic.List(Of Global.System.Windows.Forms.Form)
+        ''' <summary>The visible forms, in the order they were shown.</summary>
+        Private ReadOnly vistos As New Global.System.Collections.Generic.List(Of Global.System.Windows.Forms.Form)
 
         ''' <summary>
         ''' The program's dialogs end with Me.Hide(). Under Mono, ShowDialog disables the other open
         ''' forms and enables them again only when the dialog closes, so a hidden dialog would leave
         ''' them disabled. Once a dialog has hidden, the modal form in front (the one shown last) is
-        ''' enabled again and those behind it stay disabled; once no modal form is visible, all are.
+        ''' enabled again, with the forms shown after it (opened from it with Show), while those
+        ''' behind it stay disabled; once no modal form is visible, all are.
         ''' </summary>
         Private Sub ReactivarFormularios(ByVal sender As Object, ByVal e As Global.System.EventArgs)
-            dialogos.RemoveAll(Function(f) Not (f.Modal AndAlso f.Visible))
+            vistos.RemoveAll(Function(f) Not f.Visible)
             For Each f As Global.System.Windows.Forms.Form In Global.System.Windows.Forms.Application.OpenForms
-                If f.Modal AndAlso f.Visible AndAlso Not dialogos.Contains(f) Then dialogos.Add(f)
+                If f.Visible AndAlso Not vistos.Contains(f) Then vistos.Add(f)
             Next
-            If dialogos.Count > 0 Then
-                dialogos(dialogos.Count - 1).Enabled = True
+            Dim delante As Integer = vistos.FindLastIndex(Function(f) f.Modal)
+            If delante >= 0 Then
+                For i As Integer = delante To vistos.Count - 1
+                    If Not vistos(i).Enabled Then vistos(i).Enabled = True
+                Next
                 Exit Sub
             End If
             For Each f As Global.System.Windows.Forms.Form In Global.System.Windows.Forms.Application.OpenForms
