@@ -172,9 +172,8 @@ Public Class UtilitiesGraphicsTests
         Dim salida = Path.Combine(Carpeta, "malla_geo.asc")
         Dim textos As New List(Of String)
         Mallas(salida, Sub(f)
-                           ' The code lays out frase5 as degrees, minutes and seconds and frase7 as
-                           ' decimal degrees.
-                           Dim gms = Leer(f, "frase5"), decimales = Leer(f, "frase7")
+                           ' The formats as the user reads them.
+                           Dim gms = "Grados, minutos y segundos", decimales = "Grados decimales"
                            f.ComboTipoCoor.SelectedIndex = 1
                            f.Comboformatosal.Text = "N , Longitud , Latitud , Z"
                            f.Combogrados3.SelectedItem = decimales
