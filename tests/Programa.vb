@@ -6,6 +6,8 @@
 ''' </summary>
 Friend Module Programa
     Public Menu As Form1iconos
+    ''' <summary>What a handler run by the message loop threw, for the test to fail with.</summary>
+    Private falloBucle As Runtime.ExceptionServices.ExceptionDispatchInfo
 
     Public Sub Arrancar()
         If Menu Is Nothing Then
@@ -22,6 +24,9 @@ Friend Module Programa
                                    Next
                                End Sub
             t.Start()
+            ' An exception in a handler the message loop runs fails the test (instead of Mono's
+            ' error window).
+            AddHandler Application.ThreadException, Sub(s, e) Falla(e.Exception)
             ' The program's own default instance, the one its forms refer to.
             Menu = Data_Convert.My.MyProject.Forms.Form1iconos
             Menu.Show()
@@ -34,10 +39,20 @@ Friend Module Programa
     End Sub
 
     ''' <summary>
+    ''' Keeps what a handler run by the message loop threw, for the test to fail with, and hides
+    ''' the dialog in front so that the test reaches its end.
+    ''' </summary>
+    Public Sub Falla(ex As Exception)
+        If falloBucle Is Nothing Then falloBucle = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
+        Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso x.Modal)
+        If d IsNot Nothing Then d.Hide()
+    End Sub
+
+    ''' <summary>
     ''' Clicks a menu's icon as a user does, behind the licence (after Arrancar; the icon is enabled
     ''' first): the menu opens its form with ShowDialog. Once that form is shown, the job runs on it
-    ''' from within the modal loop; the form is hidden if the job leaves it open, the click returns, and what
-    ''' the job threw is thrown again.
+    ''' from within the modal loop; the form is hidden if the job leaves it open, the click returns,
+    ''' and what the job (or a handler the loop ran meanwhile) threw is thrown again.
     ''' </summary>
     Public Sub DesdeMenu(Of T As Form)(icono As Button, trabajo As Action(Of T))
         icono.Enabled = True
@@ -65,6 +80,8 @@ Friend Module Programa
         abre()
         reloj.Stop()
         Application.RaiseIdle(EventArgs.Empty)
+        If fallo Is Nothing Then fallo = falloBucle
+        falloBucle = Nothing
         If fallo IsNot Nothing Then fallo.Throw()
     End Sub
 End Module

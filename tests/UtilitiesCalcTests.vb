@@ -275,7 +275,12 @@ Public Class UtilitiesCalcTests
                                    pendiente = True
                                    d.BeginInvoke(Sub()
                                                      pendiente = False
-                                                     accion(d)
+                                                     ' Mono drops what a call posted with BeginInvoke throws.
+                                                     Try
+                                                         accion(d)
+                                                     Catch ex As Exception
+                                                         Programa.Falla(ex)
+                                                     End Try
                                                  End Sub)
                                End Sub
         reloj.Start()
