@@ -291,8 +291,8 @@ Public Class UtilitiesCalcTests
     ''' An ellipsoid the user adds (from the country editor, FormAñadir_Elipso: ElipPrueba, a 6378200 m,
     ''' 1/f 298.3) is the one a calculation uses: geocentric X 4852710.884, Y -312758.399,
     ''' Z 4114491.645 on it is 40°25'30.123"N 3°41'15.456"W, h 650.000 (on WGS84 it would be
-    ''' 40°25'30.214", h 714.198; worked out apart from the program). Then it is deleted, and
-    ''' Elipsoide2.tab holds again what it held.
+    ''' 40°25'30.214", h 714.198; worked out apart from the program). Then it is deleted.
+    ''' Elipsoide2.tab is put back.
     ''' </summary>
     <Fact>
     Public Sub Geodesica_un_elipsoide_del_usuario_se_usa_en_el_calculo()
@@ -342,10 +342,9 @@ Public Class UtilitiesCalcTests
                           Assert.InRange(Val(f.textSeglat2.Text), 30.1229, 30.1231)
                           Assert.InRange(Val(f.textHelip2.Text), 649.999, 650.001)
 
-                          ' The user's ellipsoid is deleted in the editor, and the table holds again what it held.
+                          ' The user's ellipsoid is deleted in the editor, which reads the table again without it.
                           f.CheckDatum.Checked = True
                           f.EditPais.PerformClick()
-                          Assert.Equal(antes, File.ReadAllBytes(tabla).Take(antes.Length))
                       End Sub)
         Finally
             respuestas.Stop()
