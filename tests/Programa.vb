@@ -51,8 +51,8 @@ Friend Module Programa
     ''' <summary>
     ''' Clicks a menu's icon as a user does, behind the licence (after Arrancar; the icon is enabled
     ''' first): the menu opens its form with ShowDialog. Once that form is shown, the job runs on it
-    ''' from within the modal loop; the form is hidden if the job leaves it open, the click returns,
-    ''' and what the job (or a handler the loop ran meanwhile) threw is thrown again.
+    ''' from within the modal loop; the form is closed if the job leaves it open or fails, the click
+    ''' returns, and what the job (or a handler the loop ran meanwhile) threw is thrown again.
     ''' </summary>
     Public Sub DesdeMenu(Of T As Form)(icono As Button, trabajo As Action(Of T))
         icono.Enabled = True
@@ -74,7 +74,8 @@ Friend Module Programa
                                    Catch ex As Exception
                                        fallo = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
                                    End Try
-                                   If f.Visible Then f.Hide()
+                                   ' Closed as by its window's button, so that its menu is given back.
+                                   If f.Visible OrElse fallo IsNot Nothing OrElse falloBucle IsNot Nothing Then f.Close()
                                End Sub
         reloj.Start()
         abre()
