@@ -47,7 +47,7 @@ Public Class AxisGraphicsTests
                 Exit For
             ElseIf TypeOf f Is Formequival_codic Then
                 DirectCast(f, Formequival_codic).aplicar.PerformClick() : Exit For
-            ElseIf f.Modal AndAlso Not TypeOf f Is formclave AndAlso Not TypeOf f Is formconvereje Then
+            ElseIf f.Modal AndAlso Not {GetType(formclave), GetType(formconvereje), GetType(Form3iconos), GetType(formrepregraf)}.Contains(f.GetType()) Then
                 f.Close() : Exit For
             End If
         Next
@@ -110,26 +110,33 @@ Public Class AxisGraphicsTests
         boton.PerformClick()
     End Sub
 
-    ''' <summary>formrepregraf (utilities, graphics) set to DATACONVERT axis files.</summary>
-    Shared Function RepregrafDataConvert() As formrepregraf
-        Dim r = Data_Convert.My.MyProject.Forms.formrepregraf
-        r.Show()
-        r.opcionejes.Checked = True
-        r.formatoeje.SelectedIndex = -1
-        r.formatoeje.SelectedItem = "DATACONVERT"
-        Return r
-    End Function
+    ''' <summary>
+    ''' Opens formrepregraf as a user does, from the icons of the main menu and of Utilities, sets
+    ''' it to DATACONVERT axis files, runs trabajo on it and leaves by its Salir and the menu's return.
+    ''' </summary>
+    Shared Sub Graficos(trabajo As Action(Of formrepregraf))
+        Programa.DesdeMenu(Of Form3iconos)(Programa.Menu.utilidadesico,
+            Sub(m)
+                Programa.DesdeMenu(Of formrepregraf)(m.graficosico,
+                    Sub(r)
+                        r.opcionejes.Checked = True
+                        r.formatoeje.SelectedIndex = -1
+                        r.formatoeje.SelectedItem = "DATACONVERT"
+                        trabajo(r)
+                        Pulsa(r.salir)
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+    End Sub
 
-    ''' <summary>formrepregraf with a plan whose first clothoid starts 1 m off the end of the straight before it.</summary>
-    Shared Function RepregrafPlantaMala(d As String) As formrepregraf
+    ''' <summary>formrepregraf given a plan whose first clothoid starts 1 m off the end of the straight before it.</summary>
+    Shared Sub PlantaMala(r As formrepregraf, d As String)
         File.WriteAllText(Path.Combine(d, "mal.mpl"), Planta.Replace("clo 100.000000 1070.710678", "clo 100.000000 1071.710678"))
-        Dim r = RepregrafDataConvert()
         nomplanta2tot = Path.Combine(d, "mal.mpl")
         r.Checkpl.Checked = True
         r.nomplanta2.Text = ""
         r.nomplanta2.Text = "mal.mpl"
-        Return r
-    End Function
+    End Sub
 
     ''' <summary>A row of the plan graphic's grid: its label and the value beside it.</summary>
     Shared Function Fila(g As formgraficplan, n As Integer) As String()
@@ -193,14 +200,15 @@ Public Class AxisGraphicsTests
     Public Sub PlantaConElementoQueNoEnlazaSeAvisaYSeDibuja()
         Dim t = Arranca()
         erroresPlanta = ""
-        Dim r = RepregrafPlantaMala(Carpeta())
-        r.graficplan2.PerformClick()
-        Dim g = Abierta(Of formgraficplan)()
+        Graficos(Sub(r)
+                     PlantaMala(r, Carpeta())
+                     r.graficplan2.PerformClick()
+                     Dim g = Abierta(Of formgraficplan)()
 
-        Assert.StartsWith("recta 1071.710678 1070.711;", erroresPlanta)
-        Assert.Equal(7, g.ToolComboPK.Items.Count)
-        g.SalirToolStripMenuItem.PerformClick()
-        r.Hide()
+                     Assert.StartsWith("recta 1071.710678 1070.711;", erroresPlanta)
+                     Assert.Equal(7, g.ToolComboPK.Items.Count)
+                     g.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
         t.Stop()
     End Sub
 
@@ -211,18 +219,19 @@ Public Class AxisGraphicsTests
     <Fact>
     Public Sub PlantaCanceladaEnErroresCierraElGrafico()
         Dim t = Arranca()
-        Dim r = RepregrafPlantaMala(Carpeta())
-        cancelaErrores = True
-        Try
-            r.graficplan2.PerformClick()
-        Finally
-            cancelaErrores = False
-        End Try
-        Application.DoEvents()
+        Graficos(Sub(r)
+                     PlantaMala(r, Carpeta())
+                     cancelaErrores = True
+                     Try
+                         r.graficplan2.PerformClick()
+                     Finally
+                         cancelaErrores = False
+                     End Try
+                     Application.DoEvents()
 
-        Assert.Empty(Application.OpenForms.OfType(Of formgraficplan)())
-        Assert.True(repregraf.graficplan2.Enabled)
-        r.Hide()
+                     Assert.Empty(Application.OpenForms.OfType(Of formgraficplan)())
+                     Assert.True(repregraf.graficplan2.Enabled)
+                 End Sub)
         t.Stop()
     End Sub
 
@@ -326,22 +335,22 @@ Public Class AxisGraphicsTests
                              "Línea F -5.000 0.000 0.000 0.000 0.000 NO"})
         Next
         File.WriteAllLines(Path.Combine(d, "tunel.mtu"), lineas)
-        Dim r = RepregrafDataConvert()
-        nomseccion2tot = Path.Combine(d, "tunel.mtu")
-        r.Checkse.Checked = True
-        r.nomseccion2.Text = "tunel.mtu"
-        r.graficsec2.PerformClick()
-        Dim g = Abierta(Of Formgrafictunel)()
+        Graficos(Sub(r)
+                     nomseccion2tot = Path.Combine(d, "tunel.mtu")
+                     r.Checkse.Checked = True
+                     r.nomseccion2.Text = "tunel.mtu"
+                     r.graficsec2.PerformClick()
+                     Dim g = Abierta(Of Formgrafictunel)()
 
-        Assert.Equal({100.0, 120, 140}, g.ToolComboPK.Items.Cast(Of Double)())
-        Assert.Equal("T1", g.LabelSeccion.Text)
-        Assert.Equal(1, g.ComboSuperficies.Items.Count)
-        Assert.NotNull(g.ventatu.Image)
-        g.ToolMasPerfil.PerformClick()
-        Assert.Equal("102.400", g.graficgridtunel.Item(1, 1).Value)
-        Assert.Equal("Punto I", g.graficgridtunel.Item(1, 3).Value)
-        g.SalirToolStripMenuItem.PerformClick()
-        r.Hide()
+                     Assert.Equal({100.0, 120, 140}, g.ToolComboPK.Items.Cast(Of Double)())
+                     Assert.Equal("T1", g.LabelSeccion.Text)
+                     Assert.Equal(1, g.ComboSuperficies.Items.Count)
+                     Assert.NotNull(g.ventatu.Image)
+                     g.ToolMasPerfil.PerformClick()
+                     Assert.Equal("102.400", g.graficgridtunel.Item(1, 1).Value)
+                     Assert.Equal("Punto I", g.graficgridtunel.Item(1, 3).Value)
+                     g.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
         t.Stop()
     End Sub
 End Class
