@@ -60,7 +60,7 @@ Namespace OpenNETCF.Desktop.Communication
         Public Sub Disconnect()
         End Sub
 
-        ''' <summary>Entries matching the pattern's last part in its folder, or Nothing when none match.</summary>
+        ''' <summary>Entries matching the pattern's last part in its folder, or Nothing when there is no such folder.</summary>
         Public Function EnumFiles(ByVal fileName As String) As FileList
             Dim posicion As Integer = Math.Max(fileName.LastIndexOf("\"c), fileName.LastIndexOf("/"c))
             Dim carpeta As String = RutaLocal(fileName.Substring(0, posicion + 1))
@@ -69,7 +69,6 @@ Namespace OpenNETCF.Desktop.Communication
             For Each entrada As String In Directory.GetFileSystemEntries(carpeta, fileName.Substring(posicion + 1))
                 lista.Add(New FileInformation With {.FileName = Path.GetFileName(entrada), .FileAttributes = File.GetAttributes(entrada)})
             Next
-            If lista.Count = 0 Then Return Nothing
             Return lista
         End Function
 
