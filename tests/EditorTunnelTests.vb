@@ -63,19 +63,14 @@ Public Class EditorTunnelTests
 
     ''' <summary>
     ''' Opens the tunnel menu as the main menu's icon does in an edition with tunnels; the job runs
-    ''' on it, and the menu is left by its return icon. After a failure the menu is closed as it
-    ''' is, enabled, so that the next test finds the main menu and this menu as a user does.
+    ''' on it, and the menu is left by its return icon.
     ''' </summary>
     Private Shared Sub Tuneles(trabajo As Action(Of Form2iconos))
         Programa.DesdeMenu(Of Form2iconos)(Sub() Data_Convert.My.MyProject.Forms.Form2iconos.ShowDialog(),
             Sub(m)
-                Try
-                    trabajo(m)
-                    Pulsa(m.retorno)
-                    Assert.False(m.Visible)
-                Finally
-                    If m.Visible Then m.Enabled = True : m.Close()
-                End Try
+                trabajo(m)
+                Pulsa(m.retorno)
+                Assert.False(m.Visible)
             End Sub)
     End Sub
 
@@ -83,13 +78,9 @@ Public Class EditorTunnelTests
     Private Shared Sub Editores(trabajo As Action(Of Form5iconos))
         Programa.DesdeMenu(Of Form5iconos)(Sub() Data_Convert.My.MyProject.Forms.Form5iconos.ShowDialog(),
             Sub(m)
-                Try
-                    trabajo(m)
-                    Pulsa(m.retorno)
-                    Assert.False(m.Visible)
-                Finally
-                    If m.Visible Then m.Enabled = True : m.Close()
-                End Try
+                trabajo(m)
+                Pulsa(m.retorno)
+                Assert.False(m.Visible)
             End Sub)
     End Sub
 
