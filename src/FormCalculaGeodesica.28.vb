@@ -142,8 +142,9 @@ Partial Public Class FormCalculaGeodesica
             Calcular_7param.Visible = False
             Calcular_7param.Enabled = False
 
-            ' Without datum change, a side set to frase19 gets the full ellipsoid table and a side
-            ' set to frase18 gets only ElipsoPais. A frase20 side stays disabled and empty. Pairs
+            ' Without datum change, a frase19/frase20 pair gets the full ellipsoid table in
+            ' ComboElipso2Archi, whose choice (copied into ComboElipso2) sets the local axes the
+            ' conversion uses either way, and a side set to frase18 gets only ElipsoPais. Pairs
             ' not listed here leave both combos disabled.
             If checkDatumArchi.Checked = False Then
                 ComboElipso1Archi.Items.Clear()
@@ -167,16 +168,16 @@ Partial Public Class FormCalculaGeodesica
                     ComboElipso2Archi.Text = ElipsoPais
                 End If
                 If combo1Archi.Text = frase19 And combo2Archi.Text = frase20 Then
-                    ComboElipso1Archi.Enabled = True
-                    ComboElipso1Archi.BackColor = Color.White
-                    ComboElipso1Archi.Items.Clear()
-                    For ii = 1 To totmattablaelipsoides
-                        ComboElipso1Archi.Items.Add(Trim(mattablaelipsoides(ii, 1)))
-                    Next ii
-                    ComboElipso1Archi.Text = ElipsoPais
-                    ComboElipso2Archi.Enabled = False
-                    ComboElipso2Archi.BackColor = Color.Silver
+                    ComboElipso2Archi.Enabled = True
+                    ComboElipso2Archi.BackColor = Color.White
                     ComboElipso2Archi.Items.Clear()
+                    For ii = 1 To totmattablaelipsoides
+                        ComboElipso2Archi.Items.Add(Trim(mattablaelipsoides(ii, 1)))
+                    Next ii
+                    ComboElipso2Archi.Text = ElipsoPais
+                    ComboElipso1Archi.Enabled = False
+                    ComboElipso1Archi.BackColor = Color.Silver
+                    ComboElipso1Archi.Items.Clear()
                 End If
                 If combo1Archi.Text = frase18 And combo2Archi.Text = frase20 Then
                     ComboElipso1Archi.Enabled = True

@@ -415,6 +415,53 @@ Public Class UtilitiesCalcTests
         End Try
     End Sub
 
+    ''' <summary>A step that answers Mono's file dialog with the file a user types in it.</summary>
+    Private Shared Function Archivo(ByVal ruta As String) As KeyValuePair(Of Type, Action(Of Form))
+        Return New KeyValuePair(Of Type, Action(Of Form))(GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic),
+            Sub(d)
+                Dim todos As Func(Of Control, IEnumerable(Of Control)) = Nothing
+                todos = Function(c) c.Controls.Cast(Of Control)().SelectMany(Function(h) todos(h).Concat({h}))
+                todos(d).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = ruta
+                todos(d).OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+            End Sub)
+    End Function
+
+    ''' <summary>
+    ''' Files (Ficheros tab) as well: the worked example's point and 51°15'N 1°30'W, h 100, go from
+    ''' geodetic to geocentric on the ellipsoid the form offers for it, Internacional 1924 (on Airy
+    ''' 1830, the country's, P1 would be 3874923.874, 116218.175, 5047148.570; worked out apart
+    ''' from the program).
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_fichero_de_geodesicas_a_geocentricas_en_el_elipsoide_ofrecido()
+        Programa.Arrancar()
+        Dim entrada = direccionbase & "/geodesicas_prueba.txt", salida = direccionbase & "/geocentricas_prueba.txt"
+        ' A file left there would make the save dialog ask before overwriting it.
+        File.Delete(salida)
+        File.WriteAllLines(entrada, {"P1 1.717921583 52.657570306 0.000", "P2 -1.500000000 51.250000000 100.000"})
+        Dim respuestas = Dialogos(Archivo(entrada), Paso(Of FormMultiple5)(Sub(d) d.aceptar.PerformClick()),
+                                  Archivo(salida), Paso(Of FormMultiple6)(Sub(d) d.aceptar.PerformClick()))
+        Try
+            Geodesica(Sub(f)
+                          f.TabControl1.SelectedIndex = 1
+                          f.checkDatumArchi.Checked = False
+                          f.ComboPaisArchi.SelectedItem = "Reino Unido"
+                          f.combo1Archi.SelectedIndex = 1
+                          f.combo2Archi.SelectedItem = f.combo1Archi.Items(0)
+                          Dim elipsoide = {f.ComboElipso1Archi, f.ComboElipso2Archi}.Single(Function(c) c.Enabled)
+                          elipsoide.SelectedItem = "Internacional 1924"
+                          Clic(f.eligeentra)
+                          Clic(f.eligesal)
+                          Clic(f.FFgenerar)
+                      End Sub)
+            Assert.Equal({"P1   3875489.011   116235.124   5047619.757", "P2   3999261.705   -104724.353   4951175.070"}, File.ReadAllLines(salida))
+        Finally
+            respuestas.Stop()
+            File.Delete(entrada)
+            File.Delete(salida)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' A JobXML field book is reduced on the chosen datum and each reading gives the coordinates
     ''' of its point: P1, 100 m level at 100 gon from E1, is 100 m east of it.
