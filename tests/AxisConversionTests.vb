@@ -112,15 +112,6 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
-    ''' A click, after the idle moment in which the program enables again the form that a hidden
-    ''' dialog left disabled (My.MyApplication, under Mono).
-    ''' </summary>
-    Private Shared Sub Pulsa(boton As Button)
-        Application.RaiseIdle(EventArgs.Empty)
-        boton.PerformClick()
-    End Sub
-
-    ''' <summary>
     ''' Picks the formats and the plan and profile files (the names the file dialogs leave) and
     ''' clicks Convert (what is given as antes is done on the form just before).
     ''' </summary>

@@ -102,30 +102,17 @@ Public Class AxisGraphicsTests
     End Sub
 
     ''' <summary>
-    ''' A click, after the idle moment in which the program enables again the form that a hidden
-    ''' dialog left disabled (My.MyApplication, under Mono).
-    ''' </summary>
-    Shared Sub Pulsa(boton As Button)
-        Application.RaiseIdle(EventArgs.Empty)
-        boton.PerformClick()
-    End Sub
-
-    ''' <summary>
     ''' Opens formrepregraf as a user does, from the icons of the main menu and of Utilities, sets
     ''' it to DATACONVERT axis files, runs trabajo on it and leaves by its Salir and the menu's return.
     ''' </summary>
     Shared Sub Graficos(trabajo As Action(Of formrepregraf))
-        Programa.DesdeMenu(Of Form3iconos)(Programa.Menu.utilidadesico,
-            Sub(m)
-                Programa.DesdeMenu(Of formrepregraf)(m.graficosico,
-                    Sub(r)
-                        r.opcionejes.Checked = True
-                        r.formatoeje.SelectedIndex = -1
-                        r.formatoeje.SelectedItem = "DATACONVERT"
-                        trabajo(r)
-                        Pulsa(r.salir)
-                    End Sub)
-                Pulsa(m.retorno)
+        Utilidad(Of formrepregraf)(Function(m) m.graficosico,
+            Sub(r)
+                r.opcionejes.Checked = True
+                r.formatoeje.SelectedIndex = -1
+                r.formatoeje.SelectedItem = "DATACONVERT"
+                trabajo(r)
+                Pulsa(r.salir)
             End Sub)
     End Sub
 

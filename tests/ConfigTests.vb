@@ -32,15 +32,6 @@ Public Class ConfigTests
         reloj.Start()
     End Sub
 
-    ''' <summary>
-    ''' A click, after the idle moment in which the program enables again the form that a hidden
-    ''' dialog left disabled (My.MyApplication, under Mono).
-    ''' </summary>
-    Private Shared Sub Pulsa(ByVal boton As Button)
-        Application.RaiseIdle(EventArgs.Empty)
-        boton.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub Tolerancias_aplicar_guarda_los_registros_y_el_menu_los_vuelve_a_mostrar()
         Dim mostrado As String = Nothing

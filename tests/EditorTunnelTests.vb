@@ -84,19 +84,6 @@ Public Class EditorTunnelTests
             End Sub)
     End Sub
 
-    ''' <summary>
-    ''' A click, after the idle moment in which the program enables again the form that a hidden
-    ''' dialog left disabled (My.MyApplication, under Mono).
-    ''' </summary>
-    Private Shared Sub Pulsa(boton As Button)
-        Application.RaiseIdle(EventArgs.Empty)
-        boton.PerformClick()
-    End Sub
-    Private Shared Sub Pulsa(opcion As ToolStripItem)
-        Application.RaiseIdle(EventArgs.Empty)
-        opcion.PerformClick()
-    End Sub
-
     Private Shared Function Celda(g As DataGridView, col As Integer, fila As Integer) As Double
         Return Val(Replace(g(col, fila).Value, ",", "."))
     End Function

@@ -57,15 +57,6 @@ Public Class PointConversionTests
         Return padre.Controls.Cast(Of Control)().SelectMany(Function(c) Controles(Of T)(c).Concat(If(TypeOf c Is T, {DirectCast(c, T)}, {})))
     End Function
 
-    ''' <summary>
-    ''' A click, after the idle moment in which the program enables again the forms that a hidden
-    ''' dialog left disabled (My.MyApplication, under Mono).
-    ''' </summary>
-    Private Shared Sub Pulsa(boton As Button)
-        Application.RaiseIdle(EventArgs.Empty)
-        boton.PerformClick()
-    End Sub
-
     Private Shared Function Carpeta() As String
         Dim nueva As String = Path.Combine(Path.GetTempPath(), "puntos_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(nueva)

@@ -39,6 +39,19 @@ Friend Module Programa
     End Sub
 
     ''' <summary>
+    ''' A click, after the idle moment in which the program enables again the forms that a hidden
+    ''' dialog left disabled (My.MyApplication, under Mono), as before a user's.
+    ''' </summary>
+    Public Sub Pulsa(boton As Button)
+        Application.RaiseIdle(EventArgs.Empty)
+        boton.PerformClick()
+    End Sub
+    Public Sub Pulsa(opcion As ToolStripItem)
+        Application.RaiseIdle(EventArgs.Empty)
+        opcion.PerformClick()
+    End Sub
+
+    ''' <summary>
     ''' Keeps what a handler run by the message loop threw, for the test to fail with, and hides
     ''' the dialog in front so that the test reaches its end.
     ''' </summary>
@@ -84,5 +97,20 @@ Friend Module Programa
         If fallo Is Nothing Then fallo = falloBucle
         falloBucle = Nothing
         If fallo IsNot Nothing Then fallo.Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Opens a utility as a user does: the main menu's utilities icon, then the utility's icon
+    ''' (the raw data and RINEX icons are on the menu's second page); the job runs on the utility's
+    ''' modal form, and the utilities menu is left by its return icon.
+    ''' </summary>
+    Public Sub Utilidad(Of T As Form)(icono As Func(Of Form3iconos, Button), trabajo As Action(Of T))
+        Programa.DesdeMenu(Of Form3iconos)(Programa.Menu.utilidadesico,
+            Sub(m)
+                If Not icono(m).Visible Then Pulsa(m.desplaDe)
+                Programa.DesdeMenu(icono(m), trabajo)
+                Pulsa(m.retorno)
+                Assert.False(m.Visible)
+            End Sub)
     End Sub
 End Module

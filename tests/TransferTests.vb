@@ -55,12 +55,6 @@ Public Class TransferTests
         Return nodos.Cast(Of TreeNode).Single(Function(n) n.Text = texto)
     End Function
 
-    ''' <summary>A click, after the idle moment in which the program enables again the form a message box left disabled.</summary>
-    Private Shared Sub Pulsa(ByVal boton As Button)
-        Application.RaiseIdle(EventArgs.Empty)
-        boton.PerformClick()
-    End Sub
-
     ''' <summary>Every folder and file below raiz, relative to it, each file with its text.</summary>
     Private Shared Function Arbol(ByVal raiz As String) As String()
         Return Directory.GetFileSystemEntries(raiz, "*", SearchOption.AllDirectories).Select(Function(e) e.Substring(raiz.Length) & If(File.Exists(e), " " & File.ReadAllText(e), "")).OrderBy(Function(s) s).ToArray()

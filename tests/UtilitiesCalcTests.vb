@@ -71,15 +71,10 @@ Public Class UtilitiesCalcTests
     ''' </summary>
     Private Shared Sub Geodesica(ByVal trabajo As Action(Of FormCalculaGeodesica))
         Programa.Arrancar()
-        Programa.DesdeMenu(Of Form3iconos)(Programa.Menu.utilidadesico,
-            Sub(m)
-                Programa.DesdeMenu(Of FormCalculaGeodesica)(m.utilcalgeo,
-                    Sub(f)
-                        trabajo(f)
-                        Application.RaiseIdle(EventArgs.Empty)
-                        f.salir.PerformClick()
-                    End Sub)
-                m.retorno.PerformClick()
+        Utilidad(Of FormCalculaGeodesica)(Function(m) m.utilcalgeo,
+            Sub(f)
+                trabajo(f)
+                Pulsa(f.salir)
             End Sub)
     End Sub
 
@@ -450,9 +445,9 @@ Public Class UtilitiesCalcTests
                           f.combo2Archi.SelectedItem = f.combo1Archi.Items(0)
                           Dim elipsoide = {f.ComboElipso1Archi, f.ComboElipso2Archi}.Single(Function(c) c.Enabled)
                           elipsoide.SelectedItem = "Internacional 1924"
-                          Clic(f.eligeentra)
-                          Clic(f.eligesal)
-                          Clic(f.FFgenerar)
+                          Pulsa(f.eligeentra)
+                          Pulsa(f.eligesal)
+                          Pulsa(f.FFgenerar)
                       End Sub)
             Assert.Equal({"P1   3875489.011   116235.124   5047619.757", "P2   3999261.705   -104724.353   4951175.070"}, File.ReadAllLines(salida))
         Finally
@@ -479,7 +474,7 @@ Public Class UtilitiesCalcTests
                 f.ComboDatum.SelectedItem = "30/ED50"
                 Privado(f, "nomfichACU", fichero)
                 Privado(f, "terminacion", "jxl")
-                Clic(f.calculaReduccionArchivo)
+                Pulsa(f.calculaReduccionArchivo)
                 Assert.Equal(2, f.GridPunt.RowCount)
                 Assert.Equal({"E1", "P2", "50.0000"}, {CStr(f.GridPunt(1, 1).Value), CStr(f.GridPunt(2, 1).Value), CStr(f.GridPunt(19, 1).Value)})
 
@@ -494,7 +489,7 @@ Public Class UtilitiesCalcTests
                 f.NuevoValor.Text = "P9"
                 f.SoloEste.PerformClick()
                 Assert.Equal("P9", CStr(f.GridPunt(2, 1).Value))
-                Clic(f.salir)
+                Pulsa(f.salir)
                 Assert.False(f.Visible)
             End Sub)
     End Sub
@@ -522,45 +517,16 @@ Public Class UtilitiesCalcTests
                     f.TabControl1.SelectedIndex = 0
                     f.form1txtDistGeom.Text = "100" : f.form1txtAngleVert.Text = "100"
                     f.form1txtHighInstru.Text = "1.5" : f.txtHighPrisma.Text = "1.5"
-                    Clic(f.entradatos)
+                    Pulsa(f.entradatos)
                     f.GridResultados(0, 4).Value = True
-                    Clic(f.calculaReduccion)
+                    Pulsa(f.calculaReduccion)
                     Assert.Equal(100.0, CDbl(f.GridResultados(3, 4).Value), 4)
-                    Clic(f.salir)
+                    Pulsa(f.salir)
                     Assert.False(f.Visible)
                 End Sub)
         Finally
             datos.Stop()
         End Try
-    End Sub
-
-    ''' <summary>
-    ''' Opens a utility as a user does: the main menu's utilities icon, then the utility's icon
-    ''' (the raw data and RINEX icons are on the menu's second page); the job runs on the utility's
-    ''' modal form, and the utilities menu is left by its return icon. After a failure the menu is
-    ''' closed as it is, enabled, so that the next test finds the main menu as a user does.
-    ''' </summary>
-    Private Shared Sub Utilidad(Of T As Form)(icono As Func(Of Form3iconos, Button), trabajo As Action(Of T))
-        Programa.DesdeMenu(Of Form3iconos)(Programa.Menu.utilidadesico,
-            Sub(m)
-                Try
-                    If Not icono(m).Visible Then Clic(m.desplaDe)
-                    Programa.DesdeMenu(icono(m), trabajo)
-                    Clic(m.retorno)
-                    Assert.False(m.Visible)
-                Finally
-                    If m.Visible Then m.Enabled = True : m.Close()
-                End Try
-            End Sub)
-    End Sub
-
-    ''' <summary>
-    ''' A click, after the idle moment in which the program enables again the form that a hidden
-    ''' dialog left disabled (My.MyApplication, under Mono).
-    ''' </summary>
-    Private Shared Sub Clic(ByVal boton As Button)
-        Application.RaiseIdle(EventArgs.Empty)
-        boton.PerformClick()
     End Sub
 
     ''' <summary>The raw readings of a field book fill both grids and are saved in the full format.</summary>
@@ -583,7 +549,7 @@ Public Class UtilitiesCalcTests
                     Privado(f, "nomfichSalva", salida)
                     f.dialogoSalva.FilterIndex = 1
                     Ejecuta(f, "imprimir")
-                    Clic(f.salir)
+                    Pulsa(f.salir)
                     Assert.False(f.Visible)
                 End Sub)
         Finally
@@ -603,10 +569,10 @@ Public Class UtilitiesCalcTests
                 Sub(f)
                     f.textK.Text = "1.05"
                     f.aplicar.Enabled = True
-                    Clic(f.aplicar)
+                    Pulsa(f.aplicar)
                     Assert.Equal(1, mensajes.Count)
                     Assert.Equal("1.01", f.textK.Text)
-                    Clic(f.salir)
+                    Pulsa(f.salir)
                     Assert.False(f.Visible)
                 End Sub)
         Finally
@@ -642,11 +608,11 @@ Public Class UtilitiesCalcTests
             Utilidad(Of FormRinex)(Function(m) m.utilRinex,
                 Sub(f)
                     Assert.Equal(2, f.Datagrid1.RowCount)
-                    Clic(f.marcarTodos)
-                    Clic(f.Convertir)
+                    Pulsa(f.marcarTodos)
+                    Pulsa(f.Convertir)
                     Assert.Equal(2, mensajes.Count)
                     Assert.Equal(2, f.DataGrid2.RowCount)
-                    Clic(f.salir)
+                    Pulsa(f.salir)
                     Assert.False(f.Visible)
                 End Sub)
         Finally

@@ -71,31 +71,6 @@ Public Class UtilitiesGraphicsTests
         Return Double.Parse(texto.Trim(), Globalization.CultureInfo.InvariantCulture)
     End Function
 
-    ''' <summary>
-    ''' A click, after the idle moment in which the program enables again the forms that a hidden
-    ''' dialog left disabled (My.MyApplication, under Mono).
-    ''' </summary>
-    Private Shared Sub Pulsa(boton As Button)
-        Application.RaiseIdle(EventArgs.Empty)
-        boton.PerformClick()
-    End Sub
-
-    ''' <summary>
-    ''' Opens a tool as a user does, from the main menu's Utilidades icon and then the tool's icon
-    ''' on Form3iconos; runs <paramref name="trabajo"/> on the tool's form, then goes back to the
-    ''' main menu with Form3iconos' return button.
-    ''' </summary>
-    Private Shared Sub Utilidad(Of T As Form)(icono As Func(Of Form3iconos, Button), trabajo As Action(Of T))
-        Programa.DesdeMenu(Of Form3iconos)(Programa.Menu.utilidadesico,
-            Sub(m)
-                Try
-                    Programa.DesdeMenu(Of T)(icono(m), trabajo)
-                Finally
-                    Pulsa(m.retorno)
-                End Try
-            End Sub)
-    End Sub
-
     ' Straight from (1000,1000) to (1080,1060): 100 m at azimuth atan(80/60) = 59.0334 g. A point at
     ' chainage s and offset d (right of the axis positive) lies at 1000 + 0.8 s + 0.6 d,
     ' 1000 + 0.6 s - 0.8 d.
