@@ -89,8 +89,7 @@ Public Class AxisConversionTests
 
     ''' <summary>
     ''' Opens axis conversion from the main menu's icon as a user does, with the answering timer
-    ''' running; the job runs on the form, which is left through its own exit (salir), also when the
-    ''' job fails.
+    ''' running; the job runs on the form, which is left through its own exit (salir).
     ''' </summary>
     Private Shared Sub DesdeMenu(trabajo As Action(Of formconvereje))
         Dim reloj As New Timer With {.Interval = 200}
@@ -100,11 +99,8 @@ Public Class AxisConversionTests
             Programa.Arrancar()
             Programa.DesdeMenu(Of formconvereje)(Programa.Menu.converejesico,
                 Sub(f)
-                    Try
-                        trabajo(f)
-                    Finally
-                        Pulsa(f.salir)
-                    End Try
+                    trabajo(f)
+                    Pulsa(f.salir)
                 End Sub)
         Finally
             reloj.Stop()
@@ -229,6 +225,8 @@ Public Class AxisConversionTests
         Dim raiz As String = Carpeta()
         File.WriteAllText(Path.Combine(raiz, "eje.mpl"), Planta)
         File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
+        ' No longer working file left by an earlier conversion: its records would lie past this plan's.
+        File.Delete(Path.Combine(Application.StartupPath, "intermedio.mpl"))
         mensajes.Clear()
         Convierte("DATACONVERT", "HTRAZADO", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"))
         Assert.Equal({leeretiqueta("conver_ejes", "frase100")}, mensajes)

@@ -73,11 +73,8 @@ Public Class TransferTests
         Try
             Programa.DesdeMenu(Of FormTransfer)(Programa.Menu.transferico,
                 Sub(f)
-                    Try
-                        trabajo(f)
-                    Finally
-                        Pulsa(f.salir)
-                    End Try
+                    trabajo(f)
+                    Pulsa(f.salir)
                 End Sub)
         Finally
             t.Stop()
