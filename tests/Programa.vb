@@ -87,12 +87,22 @@ Friend Module Programa
                                    Catch ex As Exception
                                        fallo = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
                                    End Try
-                                   ' Closed as by its window's button, so that its menu is given back.
+                                   ' Closed as by its window's button, so that its menu is given back (hidden
+                                   ' if the form refuses to close after a failure).
                                    If f.Visible OrElse fallo IsNot Nothing OrElse falloBucle IsNot Nothing Then f.Close()
+                                   If f.Visible AndAlso (fallo IsNot Nothing OrElse falloBucle IsNot Nothing) Then f.Hide()
                                End Sub
+        ' A dialog that nobody answers fails the test instead of keeping it waiting.
+        Dim guarda As New Timer With {.Interval = 60000}
+        AddHandler guarda.Tick, Sub()
+                                    guarda.Interval = 1000
+                                    Falla(New TimeoutException(GetType(T).Name & ": a dialog was left waiting"))
+                                End Sub
         reloj.Start()
+        guarda.Start()
         abre()
         reloj.Stop()
+        guarda.Stop()
         Application.RaiseIdle(EventArgs.Empty)
         If fallo Is Nothing Then fallo = falloBucle
         falloBucle = Nothing

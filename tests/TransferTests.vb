@@ -82,10 +82,14 @@ Public Class TransferTests
         End Try
     End Sub
 
-    ''' <summary>The user opens the PC tree's drive and goes down to the folder ruta, and opens it.</summary>
+    ''' <summary>
+    ''' The user picks the drive that holds the folder ruta (this machine's mounts decide which
+    ''' drive comes first), goes down the PC tree to the folder, and opens it.
+    ''' </summary>
     Private Shared Function CarpetaPC(ByVal f As FormTransfer, ByVal ruta As String) As TreeNode
+        f.Combo2.SelectedItem = f.Combo2.Items.Cast(Of String).Where(Function(u) ruta.StartsWith(u)).OrderBy(Function(u) u.Length).Last()
         Dim carpeta = f.TreeView2.Nodes(0)
-        For Each parte In ruta.Split({Path.DirectorySeparatorChar}, StringSplitOptions.RemoveEmptyEntries)
+        For Each parte In ruta.Substring(f.Combo2.Text.Length).Split({Path.DirectorySeparatorChar}, StringSplitOptions.RemoveEmptyEntries)
             carpeta.Expand()
             carpeta = Nodo(carpeta.Nodes, parte)
         Next
