@@ -106,13 +106,12 @@ Public Class AxisGraphicsTests
     ''' it to DATACONVERT axis files, runs trabajo on it and leaves by its Salir and the menu's return.
     ''' </summary>
     Shared Sub Graficos(trabajo As Action(Of formrepregraf))
-        Utilidad(Of formrepregraf)(Function(m) m.graficosico,
+        UtilitiesGraphicsTests.Graficos(
             Sub(r)
                 r.opcionejes.Checked = True
                 r.formatoeje.SelectedIndex = -1
                 r.formatoeje.SelectedItem = "DATACONVERT"
                 trabajo(r)
-                Pulsa(r.salir)
             End Sub)
     End Sub
 

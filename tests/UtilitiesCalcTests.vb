@@ -242,6 +242,14 @@ Public Class UtilitiesCalcTests
         Return New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(d) accion(DirectCast(d, T)))
     End Function
 
+    ''' <summary>The step in which the user names the country PaisPrueba (FormSelec_1).</summary>
+    Private Shared Function PaisPrueba() As KeyValuePair(Of Type, Action(Of Form))
+        Return Paso(Of FormSelec_1)(Sub(d)
+                                        d.textentrada.Text = "PaisPrueba"
+                                        d.aceptar.PerformClick()
+                                    End Sub)
+    End Function
+
     ''' <summary>
     ''' Answers the dialog in front as a user does: the next step's dialog gets that step, and a
     ''' message (Formmsgbox) is noted and answered with its first button (Aceptar, or Sí). The answer
@@ -295,10 +303,7 @@ Public Class UtilitiesCalcTests
         Dim tabla = direccionbase & "/Elipsoide2.tab"
         Dim antes = File.ReadAllBytes(tabla)
         Dim respuestas = Dialogos(
-            Paso(Of FormSelec_1)(Sub(d)
-                                     d.textentrada.Text = "PaisPrueba"
-                                     d.aceptar.PerformClick()
-                                 End Sub),
+            PaisPrueba(),
             Paso(Of FormEditCalGeo)(Sub(d)
                                         d.EditElipsoide.PerformClick()
                                         d.cancelar.PerformClick()
@@ -310,10 +315,7 @@ Public Class UtilitiesCalcTests
                                           d.guardar.PerformClick()
                                           If d.Visible Then d.cancelar.PerformClick()
                                       End Sub),
-            Paso(Of FormSelec_1)(Sub(d)
-                                     d.textentrada.Text = "PaisPrueba"
-                                     d.aceptar.PerformClick()
-                                 End Sub),
+            PaisPrueba(),
             Paso(Of FormEditCalGeo)(Sub(d)
                                         d.comboElipL.SelectedItem = "ElipPrueba"
                                         d.menuElipEliminar.PerformClick()
@@ -360,10 +362,7 @@ Public Class UtilitiesCalcTests
         Dim tabla = direccionbase & "/Geodesica2.tab"
         Dim antes = File.ReadAllBytes(tabla)
         Dim respuestas = Dialogos(
-            Paso(Of FormSelec_1)(Sub(d)
-                                     d.textentrada.Text = "PaisPrueba"
-                                     d.aceptar.PerformClick()
-                                 End Sub),
+            PaisPrueba(),
             Paso(Of FormEditCalGeo)(Sub(d)
                                         d.guardar.PerformClick()
                                         d.comboElipL.SelectedItem = "Internacional 1924"

@@ -421,7 +421,7 @@ Public Class UtilitiesGraphicsTests
     ' ---------------------------------------------------------------- graphics (formrepregraf)
 
     ''' <summary>Opens the graphics form from its icon, runs trabajo on it and leaves by its exit button.</summary>
-    Private Shared Sub Graficos(trabajo As Action(Of formrepregraf))
+    Friend Shared Sub Graficos(trabajo As Action(Of formrepregraf))
         Utilidad(Of formrepregraf)(Function(m) m.graficosico,
             Sub(f)
                 trabajo(f)
