@@ -271,12 +271,12 @@ Partial Public Class FormMallas
 
 
                             'Se da formato a las variables
-                            cadnum = Trim(Str(numerosegundos1))
+                            ' The seconds always take two digit positions: Str of 100 + seconds,
+                            ' from its third character, gives "07" for 7, "08.25" for 8.25 and
+                            ' "00.5" for 0.5. Without the pad, 82°05'07" would be packed as 82.057,
+                            ' which reads back as seventy seconds.
+                            cadnum = Mid(Str(100 + numerosegundos1), 3)
                             elimina_punto(cadnum)
-                            ' Pads single-digit seconds so they always take two digit positions.
-                            ' Without the pad, 82°05'07" would be packed as 82.057, which reads
-                            ' back as seventy seconds.
-                            If Len(cadnum) = 1 Then cadnum = "0" + cadnum
 
                             cadmin = Trim(Str(numerominutos1))
                             ' Minutes must fill exactly two positions after the point. Padding 5'
@@ -312,9 +312,8 @@ Partial Public Class FormMallas
 
 
                             'Se da formato a las variables
-                            cadnum = Trim(Str(numerosegundos11))
+                            cadnum = Mid(Str(100 + numerosegundos11), 3)
                             elimina_punto(cadnum)
-                            If Len(cadnum) = 1 Then cadnum = "0" + cadnum
 
                             cadmin = Trim(Str(numerominutos11))
                             If Len(cadmin) = 1 Then cadmin = "0" + cadmin
@@ -341,9 +340,10 @@ Partial Public Class FormMallas
                             ' Packs the degrees with minutes that carry the seconds as a fraction.
                             ' For 82°30'36" the minutes are 30 + 36/60 = 30.6, and cadenadec then
                             ' goes through elimina_punto before being appended after the degree
-                            ' point. The result is not decimal degrees.
+                            ' point. The result is not decimal degrees. As in the packing above,
+                            ' the minutes take two digit positions: 5.5 is written "05.5".
                             decimales = numerosegundos1 / 60
-                            cadenadec = Str(numerominutos1 + decimales)
+                            cadenadec = Mid(Str(100 + numerominutos1 + decimales), 3)
                             elimina_punto(cadenadec)
 
                             'Aqui ocurre la conversión de la cadena amodo numerico.
@@ -355,7 +355,7 @@ Partial Public Class FormMallas
                             If numerominutos11 < 0 Then numerominutos11 = -numerominutos11
 
                             decimales = numerosegundos11 / 60
-                            cadenadec = Str(numerominutos11 + decimales)
+                            cadenadec = Mid(Str(100 + numerominutos11 + decimales), 3)
                             elimina_punto(cadenadec)
 
                             'Aqui ocurre la conversión de la cadena amodo numerico.

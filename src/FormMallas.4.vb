@@ -573,7 +573,7 @@ Partial Public Class FormMallas
 
     ''' <summary>
     ''' Same conversion rules as rut_obtenervaloresGeodesica_entrada1, reading the second group of
-    ''' boxes.
+    ''' boxes, except that every output starts at 0, so an empty box gives no step.
     ''' </summary>
     Private Sub rut_obtenervaloresGeodesica_entrada2(ByVal formato As String, ByRef completo As Boolean, ByRef vgradoslon As Double, ByRef vminutoslon As Double, ByRef vsegundoslon As Double, _
                                                      ByRef vgradoslat As Double, ByRef vminutoslat As Double, ByRef vsegundoslat As Double, ByRef vhelip As Double)
@@ -583,6 +583,7 @@ Partial Public Class FormMallas
         Dim decimalgradoslon, decimalminutoslon, decimalgradoslat, decimalminutoslat, pteciomil As Double
 
         completo = True
+        vgradoslon = 0 : vminutoslon = 0 : vsegundoslon = 0 : vgradoslat = 0 : vminutoslat = 0 : vsegundoslat = 0
         vgradoslon_c = "" : vminutoslon_c = "" : vsegundoslon_c = ""
         vminutoslat_c = "" : vgradoslat_c = "" : vsegundoslat_c = ""
         'Primera comparacion

@@ -175,6 +175,39 @@ Public Class UtilitiesGraphicsTests
                      File.ReadAllLines(salida))
     End Sub
 
+    <Fact>
+    Public Sub Malla_geografica_en_gms_y_en_grados_minutos_con_menos_de_diez()
+        ' Corner 3° 05' 08.25" E, 40° 07' 00.5" N, step 1" by 1", one row of two points. Packed
+        ' DDD.MMSSss: 3.050825, 3.050925 and 40.070050; packed DDD.MMmmmm: 5 + 8.25/60 = 5.1375',
+        ' 5 + 9.25/60 = 5.154167' and 7 + 0.5/60 = 7.008333'. An empty step is no step.
+        Dim salida = Path.Combine(Carpeta, "malla_gms.asc")
+        Dim textos As New List(Of String)
+        Dim lineas As New List(Of String())
+        Mallas(salida, Sub(f)
+                           f.ComboTipoCoor.SelectedIndex = 1
+                           f.Comboformatosal.Text = "N , Longitud , Latitud , Z"
+                           f.Combogrados1.SelectedIndex = 0
+                           f.combogrados2.SelectedIndex = 0
+                           f.textgradolon1.Text = "3" : f.textminlon1.Text = "05" : f.textseglon1.Text = "08.25"
+                           f.textgradolat1.Text = "40" : f.textminlat1.Text = "07" : f.TextSeglat1.Text = "00.5"
+                           f.textnfil.Text = "1"
+                           f.textncol.Text = "2"
+                           Contestando(textos, Sub() Pulsa(f.generar))
+                           Assert.Equal({Leer(f, "frase2")}, textos.ToArray())
+                           Assert.False(File.Exists(salida))
+                           f.Textgradolon2.Text = "0" : f.textminlon2.Text = "0" : f.textseglon2.Text = "1"
+                           f.textgradolat2.Text = "0" : f.textminlat2.Text = "0" : f.textSeglat2.Text = "1"
+                           For Each formato In {0, 1}
+                               f.Combogrados3.SelectedIndex = formato
+                               Contestando(textos, Sub() Pulsa(f.generar))
+                               lineas.Add(File.ReadAllLines(salida))
+                           Next
+                       End Sub)
+
+        Assert.Equal({"1,3.050825,40.070050,0.000", "2,3.050925,40.070050,0.000"}, lineas(0))
+        Assert.Equal({"1,3.051375,40.070083,0.000", "2,3.051542,40.070083,0.000"}, lineas(1))
+    End Sub
+
     ' ---------------------------------------------------------------- point projection (FormProyeccion_puntos)
 
     ''' <summary>
