@@ -95,7 +95,7 @@ Partial Class formentraejeman
                     ' The last four characters are dropped to remove the ".mpl" extension:
                     ' "eje1.mpl" becomes "eje1".
                     nombrefich.Text = Mid(solonom, 1, Len(solonom) - 4)
-                    nomantmenu = nomplanta2tot
+                    nomantmenu = nombreguardar
                     halla_solo_path()
                     camino = solopath
 
@@ -321,7 +321,7 @@ Partial Class formentraejeman
             nomantmenu = nombreguardar
             halla_solo_nom2()
             nombrefich.Text = Mid(solonom, 1, Len(solonom) - 4)
-            nomantmenu = nomplanta2tot
+            nomantmenu = nombreguardar
             halla_solo_path()
             camino = solopath
             longitud = Len(auxreg)

@@ -199,6 +199,37 @@ Public Class EditorTunnelTests
             End Sub))
     End Sub
 
+    ' A new plan saved into another folder of the user's: the profile editor's New then saves
+    ' into that folder (the one record 41 keeps), not into the one the plan was started from.
+    <Fact>
+    Public Sub AlzadoNuevoVaALaCarpetaDelEjeGuardado()
+        Dim ejes = Directory.CreateDirectory(Path.Combine(carpeta, "ejes")).FullName
+        fichero = Path.Combine(ejes, "ejeB.mpl")
+        Editores(Sub(m)
+                     Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+                        Sub(f)
+                            Pulsa(f.NuevoToolStripMenuItem)
+                            f.oppkini.Checked = True
+                            f.Textpk.Text = "0" : f.Textx.Text = "0" : f.Texty.Text = "0" : f.Textacimut.Text = "0"
+                            Pulsa(f.insertar)
+                            f.oprecta.Checked = True : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                            Pulsa(f.GuardarToolStripMenuItem)
+                            Pulsa(f.SalirToolStripMenuItem)
+                        End Sub)
+                     fichero = "alzB.maz"
+                     Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+                        Sub(f)
+                            Pulsa(f.NuevoToolStripMenuItem)
+                            f.TextPk.Text = "0" : f.Textcota.Text = "100" : f.Textkv.Text = "0" : Pulsa(f.insertar)
+                            f.TextPk.Text = "100" : f.Textcota.Text = "102" : Pulsa(f.insertar)
+                            Pulsa(f.GuardarToolStripMenuItem)
+                            Pulsa(f.SalirToolStripMenuItem)
+                        End Sub)
+                 End Sub)
+        Assert.True(File.Exists(Path.Combine(ejes, "ejeB.mpl")))
+        Assert.True(File.Exists(Path.Combine(ejes, "alzB.maz")))
+    End Sub
+
     ' A vertical curve running past the next vertex does not join it: its row is marked.
     <Fact>
     Public Sub AcuerdoQueSolapaSeMarca()
