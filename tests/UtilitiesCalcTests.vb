@@ -556,6 +556,12 @@ Public Class UtilitiesCalcTests
         End Try
         Dim lineas = File.ReadAllLines(salida)
         Assert.Contains(lineas, Function(l) l.Contains("E1") And l.Contains("P2") And l.Contains("50.0000"))
+        ' Each value of the summary's first row stands under its own name of the header line.
+        Dim nombres = Text.RegularExpressions.Regex.Matches(lineas(0), "\S+( \S+)*"), valores = Text.RegularExpressions.Regex.Matches(lineas(2), "\S+")
+        Assert.Equal(11, nombres.Count)
+        For i = 0 To 10
+            Assert.InRange(valores(i).Index, nombres(i).Index, If(i = 10, 999, nombres(i + 1).Index - valores(i).Length))
+        Next
     End Sub
 
     ''' <summary>The scale factor K outside 0.99 to 1.01 is reported and set to the nearest limit.</summary>
