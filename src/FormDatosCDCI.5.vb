@@ -117,7 +117,7 @@ Partial Public Class FormDatosCDCI
         Dim aux As String
 
         'primero grabamos la cabecera
-        aux = frase3
+        aux = "  " + frase3
         PrintLine(CanalSalida, aux)
         aux = "  ----------------------------------------------------------------------------------------------------------------------"
         PrintLine(CanalSalida, aux)

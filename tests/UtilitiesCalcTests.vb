@@ -548,6 +548,10 @@ Public Class UtilitiesCalcTests
                     Privado(f, "nomfichSalva", salida)
                     f.dialogoSalva.FilterIndex = 1
                     Ejecuta(f, "imprimir")
+                    ' The summary format: the same table alone.
+                    Privado(f, "nomfichSalva", salida & ".res")
+                    f.dialogoSalva.FilterIndex = 2
+                    Ejecuta(f, "imprimir")
                     Pulsa(f.salir)
                     Assert.False(f.Visible)
                 End Sub)
@@ -556,11 +560,14 @@ Public Class UtilitiesCalcTests
         End Try
         Dim lineas = File.ReadAllLines(salida)
         Assert.Contains(lineas, Function(l) l.Contains("E1") And l.Contains("P2") And l.Contains("50.0000"))
-        ' Each value of the summary's first row stands under its own name of the header line.
-        Dim nombres = Text.RegularExpressions.Regex.Matches(lineas(0), "\S+( \S+)*"), valores = Text.RegularExpressions.Regex.Matches(lineas(2), "\S+")
-        Assert.Equal(11, nombres.Count)
-        For i = 0 To 10
-            Assert.InRange(valores(i).Index, nombres(i).Index, If(i = 10, 999, nombres(i + 1).Index - valores(i).Length))
+        ' In both formats each value of the summary's first row stands under its own name of the header line.
+        For Each tabla In {lineas, File.ReadAllLines(salida & ".res")}
+            Dim nombres = Text.RegularExpressions.Regex.Matches(tabla(0), "\S+( \S+)*"), valores = Text.RegularExpressions.Regex.Matches(tabla(2), "\S+")
+            Assert.Equal(11, nombres.Count)
+            Assert.Equal(nombres(0).Index, valores(0).Index)
+            For i = 0 To 10
+                Assert.InRange(valores(i).Index, nombres(i).Index, If(i = 10, 999, nombres(i + 1).Index - valores(i).Length))
+            Next
         Next
     End Sub
 
