@@ -62,13 +62,15 @@ Partial Public Class formconvereje
         Dim separa1 As String, separa2 As String
         Dim errorico As Integer
 
+        On Error GoTo falta_archivo
+
         If Checkplanta.Checked And Trim(nomplantatot) <> "" Then
 
             Dim sep() As String
             ReDim sep(9)
 
-            ' This handler is set only inside the horizontal block, so when that block is skipped
-            ' the later blocks run without it.
+            ' This handler is also set before the horizontal block, so when that block is skipped
+            ' the later blocks still run with it.
             On Error GoTo falta_archivo
 
             numfichasc = FreeFile()
@@ -99,8 +101,8 @@ Partial Public Class formconvereje
             proceso.Text = frase8
             proceso.BackColor = colorfase1
 
-            ' sep is cleared once per file, not once per line, so a row with fewer than seven
-            ' tokens keeps the trailing values of the row before it. A row with more than nine
+            ' sep is cleared here and again before each line, so a row with fewer than seven
+            ' tokens leaves its trailing values empty. A row with more than nine
             ' tokens raises error 9.
             For i = 1 To 9
                 sep(i) = ""
@@ -139,6 +141,9 @@ Partial Public Class formconvereje
                 colactual1 = 1
                 iinit = 0
                 parte = ""
+                For i = 1 To 9
+                    sep(i) = ""
+                Next i
 
 1024:           simboloant = Mid(linea, colactual1, 1)
                 codigoascii1 = Asc(simboloant)
@@ -390,10 +395,10 @@ Partial Public Class formconvereje
                     If medio0.ptipo = 3 Then
                         trazoant = "clotoide"
                     End If
+                Else
+                    radioanttraz = radiotraz
+                    paramanttraz = 0
                 End If
-
-                radioanttraz = radiotraz
-                paramanttraz = 0
                 analiza_clotoide()
 
                 FileGet(numfichmedio, medio0, totala)
@@ -408,6 +413,9 @@ Partial Public Class formconvereje
 1010:       If totala <= 4 Then
                 mensaje(frase29 & nomplanta.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc)
+                FileClose(numfichasc2)
+                FileClose(numfichmedio)
                 Exit Sub
             End If
 
@@ -1130,6 +1138,9 @@ Partial Public Class formconvereje
             If totalaa <= 4 Then
                 mensaje(frase29 & nomalzado.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc)
+                FileClose(numfichasc2)
+                FileClose(numfichmedio)
                 Exit Sub
             End If
 
@@ -1445,6 +1456,9 @@ Partial Public Class formconvereje
             If totalas <= 4 Then
                 mensaje(frase29 & nomseccion.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc)
+                FileClose(numfichasc2)
+                FileClose(numfichmedio)
                 Exit Sub
             End If
 
@@ -1702,6 +1716,9 @@ Partial Public Class formconvereje
 12464:      If totalperal <= 4 Then
                 mensaje(frase29 & nomperalte.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfich)
+                FileClose(numfichasc2)
+                FileClose(numfichmedio)
                 Exit Sub
             End If
 
@@ -1783,15 +1800,21 @@ falta_archivo:
 14464:  errorico = Err.Number
 
         ' Error 9 is subscript out of range, which a row with too many tokens or too many rows
-        ' raises in the arrays above. It is reported with frase24; any other error ends the
-        ' routine with no message.
+        ' raises in the arrays above. It is reported with frase24; any other error is reported
+        ' with its description and sets finalizar. Either way the open converter files are closed.
         Select Case errorico
             Case 9
                 mensaje(frase24, "A", frase0, respuesta)
 
             Case Else
+                mensaje(Err.Description, "A", frase0, respuesta)
+                finalizar = True
 
         End Select
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If numfich <> 0 Then FileClose(numfich)
 
     End Sub
 End Class
