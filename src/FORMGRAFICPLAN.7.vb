@@ -14,6 +14,8 @@ Partial Public Class formgraficplan
     Dim pxx, pyy As Double
 
     Call converplan_de_SIERRASOFT(fich2, fich1, ntotal, errorz)
+    ' The converter has told the user and set finalizar when the plan gave too few elements.
+    If finalizar = True Then Exit Sub
 
     lon = Len(regmedioplan)
     numfichmedio = FreeFile()
@@ -66,6 +68,9 @@ Partial Public Class formgraficplan
           ymin -= Math.Abs(valor)
           ymax += Math.Abs(2 * valor)
         End If
+      Else
+        If xmin = xmax Then xmax = xmin + 30
+        If ymin = ymax Then ymax = ymin + 30
       End If
     Else
       If xmin = xmax Then
@@ -153,6 +158,9 @@ Partial Public Class formgraficplan
           ymin -= Math.Abs(valor)
           ymax += Math.Abs(2 * valor)
         End If
+      Else
+        If xmin = xmax Then xmax = xmin + 30
+        If ymin = ymax Then ymax = ymin + 30
       End If
     Else
       If xmin = xmax Then
@@ -233,6 +241,9 @@ Partial Public Class formgraficplan
           ymin -= Math.Abs(radio)
           ymax += Math.Abs(2 * radio)
         End If
+      Else
+        If xmin = xmax Then xmax = xmin + 30
+        If ymin = ymax Then ymax = ymin + 30
       End If
     Else
       If xmin = xmax Then
