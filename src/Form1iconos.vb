@@ -877,8 +877,8 @@ error1:
         Else
             mensaje(frase1, "A", frase0, respuesta)
         End If
-        ' Resets tunnel, utilities, editor and configuration to the edition images, whichever
-        ' branch ran.
+        ' Resets utilities and configuration, and the tunnel and editor when available, to the
+        ' edition images, whichever branch ran.
         restablecer_botones()
 
     End Sub
@@ -1057,9 +1057,13 @@ error1:
     ''' </summary>
     Private Sub restablecer_botones()
 
-        tunelico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomtunel)
+        If ena_tunelico = True Then
+            tunelico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomtunel)
+        End If
         utilidadesico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomutilidades)
-        editor.BackgroundImage = My.Resources.ResourceManager.GetObject(nomeditor)
+        If ena_editor = True Then
+            editor.BackgroundImage = My.Resources.ResourceManager.GetObject(nomeditor)
+        End If
         configuracionico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomconfiguracion)
 
     End Sub
