@@ -70,6 +70,7 @@ Public Class Form2iconos
         tunelseccionesico.BackgroundImage = My.Resources.secciones_3
 
         formselecdia.ShowDialog()
+        formselecdia.Dispose()
         tunelseccionesico.Enabled = True
         tunelseccionesico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomtunelseccion)
 
