@@ -84,6 +84,7 @@ Public Class Form4iconos
         conftoleranciasico.Enabled = False
         conftoleranciasico.BackgroundImage = My.Resources.tolerancias_3
         f.ShowDialog()
+        f.Dispose()
         conftoleranciasico.Enabled = True
         conftoleranciasico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomtolerancias)
     End Sub
@@ -95,6 +96,7 @@ Public Class Form4iconos
         confgraficosico.BackgroundImage = My.Resources.graficosX_3
         vcadena4 = "planta" 'parametro de entrada el nombre de la maquina del que acceder los datos
         f.ShowDialog()
+        f.Dispose()
         confgraficosico.Enabled = True
         confgraficosico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomgraficos)
     End Sub
@@ -113,6 +115,7 @@ Public Class Form4iconos
         Else
             mensaje(frase1, "A", frase0, respuesta)
         End If
+        f.Dispose()
         confcodificacionico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomcodifica)
     End Sub
 
@@ -122,6 +125,7 @@ Public Class Form4iconos
         confidiomaico.Enabled = False
         confidiomaico.BackgroundImage = My.Resources.idioma_3
         f.ShowDialog()
+        f.Dispose()
         confidiomaico.Enabled = True
         confidiomaico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomidioma)
     End Sub
