@@ -80,7 +80,8 @@ Public Class Form5iconos
             ' When disabled, a message is shown instead of opening the editor.
             mensaje(frase1, "A", frase0, respuesta)
         End If
-        utilediplantaico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomeditplanta)
+        If ena_utilediplantaico Then utilediplantaico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomeditplanta)
+        dibujao.Dispose()
     End Sub
     Private Sub utiledialzadoico_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles utiledialzadoico.Click
         Dim dibujao As New formentraalzaman
@@ -94,7 +95,8 @@ Public Class Form5iconos
         Else
             mensaje(frase1, "A", frase0, respuesta)
         End If
-        utiledialzadoico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomeditalza)
+        If ena_utiledialzadoico Then utiledialzadoico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomeditalza)
+        dibujao.Dispose()
     End Sub
     Private Sub utilediplantaico_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles utilediplantaico.MouseLeave
         If ena_utilediplantaico Then
