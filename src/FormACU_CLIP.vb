@@ -127,6 +127,7 @@ Public Class FormACU_CLIP
 
         numfichACU = FreeFile()
         FileOpen(numfichACU, nomfichACU, OpenMode.Input)
+        Try
 
         numfichsalida = FreeFile()
         FileOpen(numfichsalida, nomfichsalida, OpenMode.Output)
@@ -160,7 +161,7 @@ Public Class FormACU_CLIP
                         ' header is followed by another header before any A1 is discarded.
                         Continue While
                     End If
-                Loop While Not cadena2 = "A1"
+                Loop While Not cadena2 = "A1" AndAlso Not EOF(numfichACU)
 
                 If Mid$(cadena1, 1, 2) = "A1" Then
                     ' A1 fields are 16 characters each: PK at column 22, horizontal offset at 38,
@@ -181,7 +182,7 @@ Public Class FormACU_CLIP
 
                         ' This line is only tested as the next header. If it is not one, the outer
                         ' loop reads past it.
-                        cadena1 = LineInput(numfichACU)
+                        If Not EOF(numfichACU) Then cadena1 = LineInput(numfichACU)
 
                         ' Example: offset 5.200 with increment 0.015 gives 5.185, and elevation
                         ' 100.000 less 0.120 gives 99.880.
@@ -255,8 +256,10 @@ Public Class FormACU_CLIP
             Next puntero
 
         End If
+        Finally
         FileClose(numfichACU)
         FileClose(numfichsalida)
+        End Try
         ver2.Enabled = True
         ver2.BackgroundImage = My.Resources.llistat_1
         mensaje(frase1, "A", frase0, respuesta)
