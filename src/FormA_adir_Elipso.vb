@@ -294,11 +294,11 @@ Public Class FormAñadir_Elipso
     End Sub
 
     Private Sub textBlocal_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textBlocal.LostFocus
-        If opcionB.Checked = False And Trim(textBlocal.Text) <> "" And Val(textBlocal.Text) < 6354000 Then
+        If opcionB.Checked = True And Trim(textBlocal.Text) <> "" And Val(textBlocal.Text) < 6354000 Then
             textBlocal.Text = "6354000"
             mensaje(frase8, "A", frase0, respuesta)
         Else
-            If opcionB.Checked = False And Trim(textBlocal.Text) <> "" And Val(textBlocal.Text) > 6359000 Then
+            If opcionB.Checked = True And Trim(textBlocal.Text) <> "" And Val(textBlocal.Text) > 6359000 Then
                 textBlocal.Text = "6359000"
                 mensaje(frase9, "A", frase0, respuesta)
             End If
@@ -324,11 +324,11 @@ Public Class FormAñadir_Elipso
     End Sub
 
     Private Sub textachatalocal_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textachatalocal.LostFocus
-        If opcion1F.Checked = False And Trim(textachatalocal.Text) <> "" And Val(textachatalocal.Text) < 236 Then
+        If opcion1F.Checked = True And Trim(textachatalocal.Text) <> "" And Val(textachatalocal.Text) < 236 Then
             textachatalocal.Text = "236"
             mensaje(frase10, "A", frase0, respuesta)
         Else
-            If opcion1F.Checked = False And Trim(textachatalocal.Text) <> "" And Val(textachatalocal.Text) > 398 Then
+            If opcion1F.Checked = True And Trim(textachatalocal.Text) <> "" And Val(textachatalocal.Text) > 398 Then
                 textachatalocal.Text = "398"
                 mensaje(frase11, "A", frase0, respuesta)
             End If
