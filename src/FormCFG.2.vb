@@ -3,7 +3,7 @@ Partial Public Class FormCFG
 
     Private Sub FormCFG_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim gridxya, gridxyptxt, gridxypuntxt, gridxy, gridyatxt As String
-        Dim fal, r6 As Integer
+        Dim fal, r6 As Integer, leido As Boolean
         Dim numfijoptxt, numfijopuntxt, numfijostxt, numfijoxatxt, numfijoyatxt As String
         Dim regis As New regisconfig()
         If formatover = 1 Then aaboton = "boto-1"
@@ -24,9 +24,9 @@ Partial Public Class FormCFG
         TrackBarVisibilidad.BackColor = colorfons
         TrackBarVisibilidadalza.BackColor = colorfons
 
-        ' Errors are ignored from here to the end of the method. A missing or short file, a bad
-        ' colour, or a value the trackbar rejects skips only that statement, so the control keeps
-        ' its designer value and loading carries on.
+        ' Errors are ignored from here to the end of the method. A missing or short file skips all
+        ' record reads, and a bad colour or a value the trackbar rejects skips only that statement,
+        ' so the controls keep their designer values and loading carries on.
         On Error Resume Next
         ' Random mode needs a fixed record length. Using the structure size makes record n start
         ' at byte (n-1)*fal, so FileGet(r6%, regis, 4) reads at 3*fal.
@@ -35,6 +35,8 @@ Partial Public Class FormCFG
         ' Records used here are 4-6 (sections), 8-10 (plan), 12-14 (profile) and 16-17 (points).
         ' Records 7, 11 and 15 are not read by this form.
         FileOpen(r6%, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , fal%)
+        leido = LOF(r6%) >= 17 * fal%
+        If leido Then
         FileGet(r6%, regis, 4) '-------------------------------------------------------------------Leemos Grids importadas 
         ' These module-level settings are reloaded from the file, as well as the controls.
         activagrids = regis.ccheck1
@@ -64,6 +66,7 @@ Partial Public Class FormCFG
         coltramos.BackColor = Color.FromArgb(regis.cd1)
         colrejillas.BackColor = Color.FromArgb(regis.cd2)
         colsuperficieselec.BackColor = Color.FromArgb(regis.cd3)
+        End If
 
         ComboGridXs.Items.Clear()
         ComboGridXs.Items.Add("sin")
@@ -83,6 +86,7 @@ Partial Public Class FormCFG
         ComboNormales.Items.Add("20")
         ComboNormales.Items.Add("10")
 
+        If leido Then
         FileGet(r6%, regis, 8)
         activagridp = regis.ccheck1
         gridxyp = regis.cd1
@@ -150,6 +154,7 @@ Partial Public Class FormCFG
         Combofuentep2.Text = fuentep2
         Combotamañotextp2.Text = tamtextop2
         Checkpkp3.Checked = dibupkp3
+        End If
         ' The third label option depends on the second. When the second is off, the third is
         ' disabled and cleared, so a stored ci3 of 1 is dropped.
         If Checkpkp2.Checked = True Then
@@ -214,6 +219,7 @@ Partial Public Class FormCFG
         ComboGridya.Items.Add("100")
         ComboGridya.Items.Add("200")
 
+        If leido Then
         FileGet(r6%, regis, 12)
         activagrida = regis.ccheck1
         gridxa = regis.cd1
@@ -296,6 +302,7 @@ Partial Public Class FormCFG
         If iconopun = 1 Then opcioncruz.Checked = True
         If iconopun = 2 Then opcionaspa.Checked = True
         If iconopun = 3 Then opcionpunto.Checked = True
+        End If
 
         Combofuentepun.Items.Clear()
         Combofuentepun.Items.Add("Arial")
@@ -311,6 +318,7 @@ Partial Public Class FormCFG
         Combotamañotextpun.Items.Add("12")
         Combotamañotextpun.Items.Add("14")
         Combotamañotextpun.Items.Add("16")
+        If leido Then
         fuentepun = Trim(regis.cs1)
         If Asc(Mid(fuentepun, 1, 1)) < 65 Then fuentepun = "Arial"
         tamtextopun = regis.ci5
@@ -319,6 +327,7 @@ Partial Public Class FormCFG
         If tamtextopun = 0 Then tamtextopun = 8
         Combofuentepun.Text = fuentepun
         Combotamañotextpun.Text = tamtextopun
+        End If
 
         CombogridXpun.Items.Clear()
         CombogridXpun.Items.Add("sin")
