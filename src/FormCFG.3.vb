@@ -166,6 +166,11 @@ Partial Public Class FormCFG
         ' reader has to use the same structure and length, or every field lands at the wrong
         ' offset.
         FileOpen(fp, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , longr)
+        ' A file that cannot be opened is reported, and the form stays open with nothing saved.
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
         'Planta
         registre.ccheck1 = activagrids
         registre.cd1 = gridxys
