@@ -551,7 +551,7 @@ Public Class FormCalGeo_7param
             n = k - 1
             Datagrid1.Item(0, n).Value = nombre
             ' "global-local" puts the WGS triple in columns 2 to 4 and the local one in 6 to 8.
-            ' Any other value swaps them. The tick in column 1 is only written in this branch.
+            ' Any other value swaps them. The tick in column 1 is written in both branches.
             If direccion = "global-local" Then
                 Datagrid1.Item(1, n).Value = col
                 Datagrid1.Item(2, n).Value = z
@@ -562,6 +562,7 @@ Public Class FormCalGeo_7param
                 Datagrid1.Item(7, n).Value = y
                 Datagrid1.Item(8, n).Value = rz
             Else
+                Datagrid1.Item(1, n).Value = col
                 Datagrid1.Item(2, n).Value = x
                 Datagrid1.Item(3, n).Value = y
                 Datagrid1.Item(4, n).Value = rz
@@ -630,7 +631,7 @@ Public Class FormCalGeo_7param
     End Sub
 
     Private Sub eligegen_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles eligegen.MouseLeave
-        eligegen.BackgroundImage = My.Resources.carpeta_1
+        eligegen.BackgroundImage = My.Resources.ResourceManager.GetObject(AAcarpeta)
     End Sub
 
     Private Sub eligegen_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles eligegen.MouseMove
@@ -642,7 +643,7 @@ Public Class FormCalGeo_7param
         Dim rows As Integer = e.RowIndex
         ' A content click on any column enables recalcular, not just one on the tick column.
         ' Selecting the spacer cell in column 9 selects the whole row, because of FullRowSelect.
-        Datagrid1.Item(9, rows).Selected = True
+        If rows >= 0 Then Datagrid1.Item(9, rows).Selected = True
         recalcular.Enabled = True
         recalcular.BackgroundImage = My.Resources.ResourceManager.GetObject(AAboton)
         recalcular.ForeColor = Color.White
