@@ -86,7 +86,7 @@ Partial Public Class FormCalTop
 
                 ' Not binds looser than =, so this is true when the closing tag is present. The
                 ' inner loop then ends and the outer loop reads on.
-                If Not (InStr(1, cadena0, "</FieldBook>", CompareMethod.Text)) = 0 Then Exit Do
+                If Not (InStr(1, cadena0, "</FieldBook>", CompareMethod.Text)) = 0 Then primervalorI = False : Exit Do
 
 
                 If InStr(1, cadena0, "<UnitsRecord ", CompareMethod.Text) <> 0 Then
