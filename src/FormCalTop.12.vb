@@ -300,6 +300,18 @@ Partial Public Class FormCalTop
             End If
 lectura_correcta:
         Next
+        If nested = True Then
+            nested = False
+            ib = ListaPtos_ACU.Count - 1
+            cod = cod + 1
+            cod_arreglado = "_" & Chr(cod)
+            For i = reng To ib Step 1
+                Punto_ACU = ListaPtos_ACU.Item(i)
+                npto3 = Punto_ACU.Npunto
+                Punto_ACU.Npunto = npto3 & cod_arreglado
+                ListaPtos_ACU.Item(i) = Punto_ACU
+            Next
+        End If
     End Sub
     Private Sub procesar_EstacionCoordenadas(ByVal linea As String)
         Dim registro As Integer
