@@ -60,9 +60,9 @@ Partial Public Class FormCalTop
             dhraw = dhraw + kprisma 'Sumamos la constante del Prisma
 
             Dim i As Integer ' para buscar un nombre en el fichero de aproximaciones de coordenadas
-            Dim x As Double
-            Dim y As Double
-            Dim cota As Double
+            Dim x As Double = 0
+            Dim y As Double = 0
+            Dim cota As Double = 0
             ' mat_estaciones is 1-based, with name, x, y and height in columns 1 to 4. Names are
             ' compared after Trim, and Val turns a non-numeric cell into 0.
             For i = 1 To totEstaciones
