@@ -199,6 +199,8 @@ seguir:
             End If
             If aux1 <> 0 And aux2 <> 0 Then
                 omega = (AZest + DRest) / 2
+                If Math.Abs(AZest - DRest) > 200 Then omega += 200
+                If omega >= 400 Then omega -= 400
             End If
             If aux1 <> 0 And aux2 = 0 Then
                 alfa = AZprisma
