@@ -344,7 +344,8 @@ siguiente3:
             For j = 1 To totmattabla
                 If p = 0 And mattabla(j, 1) = paisactual Then
                     p = j
-                ElseIf p <> 0 And mattabla(j, 1) <> paisactual Then
+                End If
+                If p <> 0 And mattabla(j, 1) <> paisactual Then
                     q = j - 1
                     tablaPais_Proyeccion(i, 1) = Str(p)
                     tablaPais_Proyeccion(i, 2) = Str(q)
