@@ -21,13 +21,13 @@ Partial Public Class FormCalTop
             If Trim(lineaACU) = "" Then Continue While
             ' Tags match without regard to case (vbTextCompare). Each line is checked for every
             ' tag, so several tags on one line are all taken. The value must close on the same
-            ' line, because copying stops at the next "<".
+            ' line, because copying stops at the next "<" or at the end of the line.
             i = InStr(1, lineaACU, "<StationName>", vbTextCompare)
             If i <> 0 Then
                 ' 13 is the length of "<StationName>". For "  <StationName>ST1</StationName>",
                 ' InStr gives 3, so copying starts at 16 and yields "ST1".
                 i = i + 13
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Lestacionstr = Lestacionstr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -35,7 +35,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<TheodoliteHeight>", vbTextCompare)
             If i <> 0 Then
                 i = i + 18
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Listr = Listr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -65,7 +65,7 @@ Partial Public Class FormCalTop
             If i <> 0 Then
                 ' 15 is the length of "<PrismConstant>".
                 i = i + 15
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Lkprismastr = Lkprismastr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -73,7 +73,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<TargetHeight>", vbTextCompare)
             If i <> 0 Then
                 i = i + 14
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Lmstr = Lmstr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -107,7 +107,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<Name>", vbTextCompare)
             If i <> 0 Then
                 i = i + 6
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Lnombrestr = Lnombrestr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -115,7 +115,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<Code>", vbTextCompare)
             If i <> 0 Then
                 i = i + 6
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Lcodicstr = Lcodicstr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -123,7 +123,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<Classification>", vbTextCompare)
             If i <> 0 Then
                 i = i + 16
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Lclasestr = Lclasestr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -138,7 +138,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<HorizontalCircle>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 18
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Lahstr = Lahstr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -146,7 +146,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<VerticalCircle>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 16
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Lavstr = Lavstr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -154,7 +154,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<EDMDistance>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 13
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Ldrstr = Ldrstr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -162,7 +162,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<Face>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 6
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Lcarastr = Lcarastr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -178,7 +178,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<Pressure>", vbTextCompare)
             If i <> 0 Then
                 i = i + 10
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Lpresionstr = Lpresionstr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -186,7 +186,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<Temperature>", vbTextCompare)
             If i <> 0 Then
                 i = i + 13
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Ltemperaturastr = Ltemperaturastr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -200,7 +200,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<North>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 7
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Lystr = Lystr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -208,7 +208,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<East>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 6
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Lxstr = Lxstr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -216,7 +216,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<Elevation>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 11
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Lzstr = Lzstr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -234,7 +234,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<North>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 7
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Lycalculadastr = Lycalculadastr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -242,7 +242,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<East>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 6
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Lxcalculadastr = Lxcalculadastr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -250,7 +250,7 @@ Partial Public Class FormCalTop
                     i = InStr(1, lineaACU, "<Elevation>", vbTextCompare)
                     If i <> 0 Then
                         i = i + 11
-                        While Mid(lineaACU, i, 1) <> "<"
+                        While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                             Lzcalculadastr = Lzcalculadastr + Mid(lineaACU, i, 1)
                             i += 1
                         End While
@@ -281,7 +281,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<SystemName>", vbTextCompare)
             If i <> 0 Then
                 i = i + 12
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Lpaisstr = Lpaisstr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -289,7 +289,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<ZoneName>", vbTextCompare)
             If i <> 0 Then
                 i = i + 10
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Lzonastr = Lzonastr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
@@ -297,7 +297,7 @@ Partial Public Class FormCalTop
             i = InStr(1, lineaACU, "<DatumName>", vbTextCompare)
             If i <> 0 Then
                 i = i + 11
-                While Mid(lineaACU, i, 1) <> "<"
+                While i <= Len(lineaACU) AndAlso Mid(lineaACU, i, 1) <> "<"
                     Ldatumstr = Ldatumstr + Mid(lineaACU, i, 1)
                     i += 1
                 End While
