@@ -19,6 +19,7 @@ Partial Public Class FormCalTop
         Dim respuestaa As String
         Dim opcio, opcio2, opcio3, opcio4, opcio5, opcio6 As Boolean
         Dim ret1 As Double
+        Dim opH2pPrevio As Boolean
 
         ' Zero station coordinates mean no station is set, so the run stops before any step.
         If Xesta = 0 And Yesta = 0 Then
@@ -46,7 +47,7 @@ Partial Public Class FormCalTop
         Ue = xsal
         Ve = ysal
 
-        If (opH2p = True) Then
+        If (opH2p = True Or recalcular_proyec_proyecUTM = True) Then
             ZenitReducido = (hesta + (EstiLocal - EstmLocal) + EstdistaGeometricaLocal * Math.Sin(ret1))
         End If
         If (opZ2p = True) Then
@@ -64,11 +65,13 @@ Partial Public Class FormCalTop
         ' The latitude, ellipsoidal height and scale factor returned here feed the
         ' mean-latitude, height and scale steps.
         rut_proyecLoc_proyecGlo(ret2c, ret2cc, ret2ccc, retEjeX, retLat, retAlzElip, retKVal)
-        ' This sets the field opH2p for good, so it stays True on later clicks as well.
+        ' This sets the field opH2p only for the call and restores it afterwards.
         If (recalcular_proyec_proyecUTM = True) Then
+            opH2pPrevio = opH2p
             opH2p = True
             ret2ccc = Z2p
             rut_proyecLoc_proyecGlo(ret2c, ret2cc, ret2ccc, retEjeX, retLat, retAlzElip, retKVal) 'emplearem el proyecUTM comu originari
+            opH2p = opH2pPrevio
         End If
         latM = retLat
         LatradEstacion = latM
@@ -84,9 +87,11 @@ Partial Public Class FormCalTop
         rut_proyecLoc_proyecGlo(ret2c, ret2cc, ret2ccc, retEjeX, retLat, retAlzElip, retKVal)
 
         If (recalcular_proyec_proyecUTM = True) Then
+            opH2pPrevio = opH2p
             opH2p = True
             ret2ccc = Z2p
             rut_proyecLoc_proyecGlo(ret2c, ret2cc, ret2ccc, retEjeX, retLat, retAlzElip, retKVal)
+            opH2p = opH2pPrevio
         End If
         latM = retLat
         LatradPrisma = latM
@@ -175,7 +180,7 @@ Partial Public Class FormCalTop
                 Ai = 1 + (287.604 + (4.8864 / (Lo ^ 2)) + (0.068 / (Lo ^ 4))) * 10 ^ -6
                 Ce = 26.12612 - (3049.5 / (Dh + 273.15)) - 5.8697 * Math.Log(Dh + 273.15) / Math.Log(10)
                 De = 10 ^ Ce
-                Dd = De - 0.00066 * (1 + 0.0015 * Dh * M * 0.7500616827041697 * (Tsec - Dh))
+                Dd = De - 0.00066 * (1 + 0.0015 * Dh) * M * 0.7500616827041697 * (Tsec - Dh)
                 Ct = 1 + 0.359474 * (Ai - 1) * M * 0.7500616827041697 / (273.2 + Tsec) - (1.5026 * Dd * (10 ^ -5)) / (273.2 + Tsec)
                 ' AE is only used here, as the reference Ct is compared against.
                 CorrecDistancia = DGeom * (AE - Ct)
