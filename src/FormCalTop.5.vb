@@ -83,10 +83,10 @@ Partial Public Class FormCalTop
             txtProyeccionDC.Text = proyeccion3
             txtZonaDC.Text = zonadc
 
-            ' The readers start from "---", which is not blank, so this branch runs even when
-            ' nothing was found. The projection search below runs only when the DC reader leaves
-            ' the country blank.
-            If Not Trim(pais3) = "" Then
+            ' The readers start from "---", so that value, like a blank, means nothing was found.
+            ' The projection search below runs only when the DC reader leaves the country blank
+            ' or at "---".
+            If Not Trim(pais3) = "" And Not Trim(pais3) = "---" Then
                 lista = False
                 ' First match in list order wins. A country is accepted when it equals the file's
                 ' name or is contained in it, so an item "ESPAÑA" matches a file country "ESPAÑA
