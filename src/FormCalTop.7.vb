@@ -67,7 +67,7 @@ Partial Public Class FormCalTop
             C1 = e2cuad * Cos(fip) ^ 2
             d1 = (Xentra - falsoeste) / (ni1 * factorescala)
             [Long] = lon0rad + (d1 - (1 + 2 * t1 + C1) * d1 ^ 3 / 6 + (5 - 2 * C1 + 28 * t1 - 3 * C1 ^ 2 + 8 * e2cuad + 24 * t1 ^ 2) * d1 ^ 5 / 120) / Cos(fip)
-            lat = fip - (ni1 * Tan(fip) / ro1) * ((d1 ^ 2) / 2 - (5 + 3 * t1 + 10 * C1 - 4 * C1 ^ 2 - 9 * e2cuad) * (d1 ^ 4) / 24 + (61 + 90 * t1 + 298 * C1 + 45 * t1 - 252 * e2cuad - 3 * C1 ^ 2) * d1 ^ 6 / 720)
+            lat = fip - (ni1 * Tan(fip) / ro1) * ((d1 ^ 2) / 2 - (5 + 3 * t1 + 10 * C1 - 4 * C1 ^ 2 - 9 * e2cuad) * (d1 ^ 4) / 24 + (61 + 90 * t1 + 298 * C1 + 45 * t1 ^ 2 - 252 * e2cuad - 3 * C1 ^ 2) * d1 ^ 6 / 720)
 
             ' Both of these hold degrees, not radians.
             lonrad = ([Long] * 180 / PI)
@@ -77,7 +77,7 @@ Partial Public Class FormCalTop
             ' convergence and scale series.
             tgma = (lonrad - lon0) * PI / 180
 
-            cieGC = tgma * Sin(lat) + tgma ^ 3 / 3 * Sin(lat) * Cos(lat) ^ 2 * (1 + 3 * ni2 ^ 2 + 2 * ni2 ^ 4) + (tgma ^ 5) / 15 * Sin(lat) * Cos(lat) ^ 4 * (2 - Tan(lat)) ^ 2
+            cieGC = tgma * Sin(lat) + tgma ^ 3 / 3 * Sin(lat) * Cos(lat) ^ 2 * (1 + 3 * ni2 ^ 2 + 2 * ni2 ^ 4) + (tgma ^ 5) / 15 * Sin(lat) * Cos(lat) ^ 4 * (2 - Tan(lat) ^ 2)
             wwsgm = ((cieGC * 180) / PI)
             wwgrad = Math.Truncate(wwsgm)
             wwmin = Math.Truncate((wwsgm - wwgrad) * 60)
