@@ -189,7 +189,7 @@ Partial Public Class FormCalTop
 
         hemisf = ""
         ' Global uses the WGS84 semi-axes.
-        If ambito = "global" Then af = 6378137 : bf = 6356752.314245
+        If ambito = "global" Then af = 6378137 : bf = 6356752.314245 Else af = facElipALocal : bf = facElipBLocal
         ' UTM scale factor on the central meridian.
         k0f = 0.9996
 
@@ -239,7 +239,7 @@ Partial Public Class FormCalTop
 
         ' Grid convergence as a series in alphaf, converted to degrees and then split into DMS
         ' below.
-        npf = ((alphaf * sin(latf)) + ((alphaf ^ 3 / 3) * (sin(latf)) * (cos(latf)) ^ 2) * (1 + (3 * (eef ^ 2)) + (2 * (eef ^ 4))) + ((alphaf ^ 5 / 15) * (sin(latf)) * (cos(latf)) ^ 4 * ((2 - (tan(latf))) ^ 2)))
+        npf = ((alphaf * sin(latf)) + ((alphaf ^ 3 / 3) * (sin(latf)) * (cos(latf)) ^ 2) * (1 + (3 * (eef ^ 2)) + (2 * (eef ^ 4))) + ((alphaf ^ 5 / 15) * (sin(latf)) * (cos(latf)) ^ 4 * (2 - (tan(latf) ^ 2))))
         wwf = npf * 180 / pi
         ' Point scale factor. It equals k0 on the central meridian and grows with the square of
         ' alphaf.
@@ -424,7 +424,7 @@ Partial Public Class FormCalTop
         If Trim(tipoGeoide) = "EGM08" Then
 
             nmatrizlat = 10801
-            nmatrizlon = 21600
+            nmatrizlon = 21601
 
 
         End If
@@ -470,6 +470,8 @@ Partial Public Class FormCalTop
         LatPonDer = LatMinIzq - ((npon - 1) * pondlat)
         LatPonIzq1 = LatMinIzq - ((npon1 - 1) * pondlat)
         LatPonDer1 = LatMinIzq - ((npon1 - 1) * pondlat)
+        ' The one-minute rows hold 21600 columns, 0° to 359°59', so the node at 360° is column 1.
+        If nponxp1 > 21600 Then nponxp1 = 1
 
         ' The four corner undulations are fetched only when the cell changes. Otherwise the values
         ' kept from the previous call are reused, so these cached fields must stay in step with
