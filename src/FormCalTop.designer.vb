@@ -292,7 +292,7 @@ Partial Class FormCalTop
         '
         'dialogoSalva
         '
-        Me.dialogoSalva.CheckFileExists = True
+        Me.dialogoSalva.CheckFileExists = False
         '
         'Label2
         '
