@@ -174,6 +174,8 @@ Partial Class FormCalculaGeodesica
             Y7 = Val(textY1p.Text)
             rutpunto(textZ1p.Text)
             Z7 = Val(textZ1p.Text)
+            rutpunto(textZZ1p.Text)
+            altu = Val(textZZ1p.Text)
             Hus = Val(Huso1.Text)                           ' Convertimos el Huso en entero
             Hem = Hemi1.Text
             ambito = "global"
