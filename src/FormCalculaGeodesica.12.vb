@@ -97,11 +97,11 @@ Partial Public Class FormCalculaGeodesica
                Trim(textY2p.Text) = "" Then
                 Exit Sub
             Else
-                ' Because And binds tighter than Or, this reads as: ellipsoidal height chosen with
-                ' a blank field, or both orthometric options chosen with blank fields. Or and And
-                ' also evaluate every operand, with no short-circuit.
+                ' This reads as: ellipsoidal height chosen with a blank field, or either
+                ' orthometric option chosen with a blank field. Or and And also evaluate every
+                ' operand, with no short-circuit.
                 If (opH2p.Checked And Trim(textZ2p.Text) = "") Or _
-                   (opZ2p.Checked And Trim(textZZ2p.Text) = "") And _
+                   (opZ2p.Checked And Trim(textZZ2p.Text) = "") Or _
                    (opZ2g.Checked And Trim(textZelip2.Text) = "") Then
                     Exit Sub
                 Else
@@ -149,6 +149,7 @@ Partial Public Class FormCalculaGeodesica
                     ' With local scope the geoid is applied only for country "UTM". Otherwise
                     ' Zorto is not used to derive the height.
                     trans_Geodesicas_Geocentricas(ambito, longrad2, lonmin2, lonseg2, latgrad2, latmin2, latseg2, cotaelip2, Zorto, Xsal, Ysal, Zsal)
+                    If finalizar = True Then Exit Sub
                     X2 = Xsal
                     Y2 = Ysal
                     Z2 = Zsal
@@ -340,6 +341,9 @@ Partial Public Class FormCalculaGeodesica
         End If
         If Yentra < 0 And LON1 > 0 Then
             LON1 = LON1 - pi
+        End If
+        If Yentra = 0 And Xentra < 0 Then
+            LON1 = pi
         End If
         LAT1 = Math.Atan((Zentra + ESFACII * facElipB * (Math.Sin(ALFA5)) ^ 3) / (DLON - ESFACI * facElipA * (Math.Cos(ALFA5)) ^ 3))
         ALFA4 = LON1 * (180 / pi)
