@@ -86,12 +86,12 @@ Partial Public Class FormCalculaGeodesica
             ' The variable longitud holds the footpoint-corrected latitude in radians, not a
             ' longitude; latdec and the convergence and scale terms below all read it as latitude.
             longitud = latpie - (Nu * Math.Tan(latpie) / Rvert) * (((dfac ^ 2) / 2 - (5 + 3 * relmin + 10 * eta2 - 4 * eta2 ^ 2 - 9 * refver) * (dfac ^ 4) / 24 _
-                                                                             + (61 + 90 * relmin + 298 * eta2 + 45 * relmin - 252 * refver - 3 * eta2 ^ 2) * (dfac ^ 6) / 720))
+                                                                             + (61 + 90 * relmin + 298 * eta2 + 45 * relmin ^ 2 - 252 * refver - 3 * eta2 ^ 2) * (dfac ^ 6) / 720))
             longdec = longi * 180 / pi
             latdec = longitud * 180 / pi
             etafin = exct2 * Math.Cos(longitud)
             dlon = (longdec - longrefseg) * pi / 180
-            gammach = dlon * Math.Sin(longitud) + dlon ^ 3 / 3 * Math.Sin(longitud) * Math.Cos(longitud) ^ 2 * (1 + 3 * etafin ^ 2 + 2 * etafin ^ 4) + dlon ^ 5 / 15 * Math.Sin(longitud) * Math.Cos(longitud) ^ 4 * (2 - Math.Tan(longitud)) ^ 2
+            gammach = dlon * Math.Sin(longitud) + dlon ^ 3 / 3 * Math.Sin(longitud) * Math.Cos(longitud) ^ 2 * (1 + 3 * etafin ^ 2 + 2 * etafin ^ 4) + dlon ^ 5 / 15 * Math.Sin(longitud) * Math.Cos(longitud) ^ 4 * (2 - Math.Tan(longitud) ^ 2)
             wwgrad1 = gammach * 180 / pi
             ' Truncate rounds toward zero, so negative angles keep the sign in every part. For
             ' example, -3.5° gives -3°, -30', 0".
