@@ -119,7 +119,7 @@ Partial Public Class FormCalculaGeodesica
             End If
             ' This is the convergence series in dlon (radians) and eta. The result stays in
             ' radians until it is converted below.
-            v = dlon * Math.Sin(latrad) + ((dlon ^ 3) / 3) * (Math.Sin(latrad)) * ((Math.Cos(latrad)) ^ 2) * (1 + 3 * (eta ^ 2) + 2 * (eta ^ 4)) + ((dlon ^ 5) / 15) * (Math.Sin(latrad)) * ((Math.Cos(latrad)) ^ 4) * ((2 - Math.Tan(latrad)) ^ 2)
+            v = dlon * Math.Sin(latrad) + ((dlon ^ 3) / 3) * (Math.Sin(latrad)) * ((Math.Cos(latrad)) ^ 2) * (1 + 3 * (eta ^ 2) + 2 * (eta ^ 4)) + ((dlon ^ 5) / 15) * (Math.Sin(latrad)) * ((Math.Cos(latrad)) ^ 4) * (2 - (Math.Tan(latrad) ^ 2))
             'Cálculo aproximado de la convergencia de meridianos (manual militar)
             convergencia = v * 180 / pi
             'Cálculo aproximado del factor de escala
