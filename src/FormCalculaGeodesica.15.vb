@@ -384,7 +384,7 @@ Partial Public Class FormCalculaGeodesica
         x1 = (m1 - C11 * (A1 ^ 2) + E2 * A1 ^ 4 - G1 * A1 ^ 6 + I1 * A1 ^ 8) * k0
 
         '2006
-        s3 = (A1 * Math.Sin(latrad)) + (((A1 ^ 3) / 3) * Math.Sin(latrad) * (Math.Cos(latrad)) ^ 2 * (1 + 3 * (epv ^ 2) + 2 * epv ^ 4)) + A1 ^ 5 / 15 * Math.Sin(latrad) * Math.Cos(latrad) ^ 4 * (2 - Math.Tan(latrad)) ^ 2
+        s3 = (A1 * Math.Sin(latrad)) + (((A1 ^ 3) / 3) * Math.Sin(latrad) * (Math.Cos(latrad)) ^ 2 * (1 + 3 * (epv ^ 2) + 2 * epv ^ 4)) + A1 ^ 5 / 15 * Math.Sin(latrad) * Math.Cos(latrad) ^ 4 * (2 - Math.Tan(latrad) ^ 2)
         ' s3 is the grid convergence in radians, converted here to degrees.
         xhelip = (s3 * 180) / pi
 
