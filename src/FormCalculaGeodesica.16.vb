@@ -91,7 +91,7 @@ Partial Public Class FormCalculaGeodesica
         End If
 
         'Calculo del numero del punto mas cercano
-        resultlon = (longP1 - longP) / (Num_elem_long - 1)
+        resultlon = reslong
         ' resultlat is negative (EGM96: -180 / 720 = -0.25), so the row index grows
         ' southwards.
         resultlat = (latP1 - latP) / (Num_elem_lat - 1)
@@ -99,6 +99,8 @@ Partial Public Class FormCalculaGeodesica
         ' 2.3 gives 2.3 / 0.25 = 9.2, truncated to 9, so columns 10 and 11.
         Num_longp1 = Math.Truncate((rellong - longP) / resultlon) + 1
         Num_longp2 = Math.Truncate((rellong - longP) / resultlon) + 2
+        ' Past the last column the grid starts again at column 1, longitude 0.
+        If Num_longp2 > Num_elem_long Then Num_longp2 = 1
         ' Rows work the same way: latitude 41.3 gives (41.3 - 90) / -0.25 = 194.8, so rows 195
         ' and 196.
         Num_latp1 = Math.Truncate((rellat - latP) / resultlat) + 1
