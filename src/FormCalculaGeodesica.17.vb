@@ -129,7 +129,7 @@ Partial Public Class FormCalculaGeodesica
 
             densidad = Combogrados1.Text
             enseña_casillas_geodesica1(densidad)
-            rut_enseñadatos_geodesica1(vgrados2, vminutos2, vsegundos2, vgradosseg, vminutoslat, vsegundoslat, vhelip)
+            If seguir Then rut_enseñadatos_geodesica1(vgrados2, vminutos2, vsegundos2, vgradosseg, vminutoslat, vsegundoslat, vhelip)
         Else
             densidad = Combogrados1.Text
             enseña_casillas_geodesica1(densidad)
@@ -271,8 +271,8 @@ Partial Public Class FormCalculaGeodesica
             gradoslon = textgradolon1.Text
             minutoslon = textminlon1.Text
             segundoslon = textseglon1.Text
-            ' Only the seconds, the height and textZelip1 go through rutpunto; degrees and minutes
-            ' are taken as typed.
+            ' Here only the seconds, the height and textZelip1 go through rutpunto; degrees and
+            ' minutes are taken as typed.
             rutpunto(segundoslon)
 
             ' Val reads only up to the first character it cannot parse and accepts only a period
@@ -321,6 +321,7 @@ Partial Public Class FormCalculaGeodesica
             vgradoslon = Val(gradoslon)
             ' Decimal minutes are split into whole minutes and seconds. For example, 12.5 gives
             ' 12' and 30".
+            rutpunto(minutoslon)
             minseg = Val(minutoslon)
             vminutoslon = Math.Truncate(minseg)
             vsegundoslon = (minseg - vminutoslon) * 60
@@ -331,6 +332,7 @@ Partial Public Class FormCalculaGeodesica
             End If
             gradoslat = textgradolat1.Text
             minutoslat = textminlat1.Text
+            rutpunto(minutoslat)
 
             vgradoslat = Val(gradoslat)
             minseg = Val(minutoslat)
@@ -360,6 +362,7 @@ Partial Public Class FormCalculaGeodesica
             ' Decimal degrees are split into parts. For example, 2.345 gives 2°, then 0.345 × 60 =
             ' 20.7 gives 20', then 0.7 × 60 = 42". Math.Truncate rounds toward zero, so -2.5 gives
             ' -2°, -30' and 0", with every part keeping the sign.
+            rutpunto(gradoslon)
             vueltas = Val(gradoslon)
             vgradoslon = Math.Truncate(vueltas)
             Dpasos = vueltas - vgradoslon
@@ -371,6 +374,7 @@ Partial Public Class FormCalculaGeodesica
                 Exit Sub
             End If
             gradoslat = textgradolat1.Text
+            rutpunto(gradoslat)
 
             vueltas = Val(gradoslat)
             vgradoslat = Math.Truncate(vueltas)
@@ -457,6 +461,7 @@ Partial Public Class FormCalculaGeodesica
             End If
             gradoslon = Textgradolon2.Text
             minutoslon = textminlon2.Text
+            rutpunto(minutoslon)
 
             vgradoslon = Val(gradoslon)
             minseg = Val(minutoslon)
@@ -469,6 +474,7 @@ Partial Public Class FormCalculaGeodesica
             End If
             gradoslat = textgradolat2.Text
             minutoslat = textminlat2.Text
+            rutpunto(minutoslat)
 
             vgradoslat = Val(gradoslat)
             minseg = Val(minutoslat)
@@ -488,6 +494,7 @@ Partial Public Class FormCalculaGeodesica
                 Exit Sub
             End If
             gradoslon = Textgradolon2.Text
+            rutpunto(gradoslon)
 
             vueltas = Val(gradoslon)
             vgradoslon = Math.Truncate(vueltas)
@@ -500,6 +507,7 @@ Partial Public Class FormCalculaGeodesica
                 Exit Sub
             End If
             gradoslat = textgradolat2.Text
+            rutpunto(gradoslat)
 
             vueltas = Val(gradoslat)
             vgradoslat = Math.Truncate(vueltas)
@@ -568,9 +576,9 @@ Partial Public Class FormCalculaGeodesica
 
         ' Datos en grados minutos y segundos
         If Combogrados1.Text = frase1 Then
-            ' When the whole degrees are zero on both axes, nothing is written and the boxes keep
+            ' When every part is zero on both axes, nothing is written and the boxes keep
             ' their current text. An incomplete reading also produces this case.
-            If longrad = 0 And latgrad = 0 Then Exit Sub
+            If longrad = 0 And lonmin = 0 And lonseg = 0 And latgrad = 0 And latmin = 0 And latseg = 0 Then Exit Sub
             ' The boxes hold magnitudes only and the hemisphere lives in the combo. Any negative
             ' part switches it to W and stores absolute values. Positive values keep an existing W
             ' and turn any other text into E, so they never change W back to E.
@@ -623,7 +631,7 @@ Partial Public Class FormCalculaGeodesica
 
         ' Datos en grados y minutos
         If Combogrados1.Text = frase2 Then
-            If longrad = 0 And latgrad = 0 Then Exit Sub
+            If longrad = 0 And lonmin = 0 And lonseg = 0 And latgrad = 0 And latmin = 0 And latseg = 0 Then Exit Sub
             If longrad < 0 Or lonmin < 0 Or lonseg < 0 Then
                 If longrad < 0 Then longrad = -longrad
                 If lonmin < 0 Then lonmin = -lonmin
