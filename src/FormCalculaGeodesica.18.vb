@@ -119,9 +119,8 @@ Partial Public Class FormCalculaGeodesica
             textHelip2.Text = Format(cotaelip, "0.000") : rutpunto(textHelip2.Text)
         End If
         If combogrados2.Text = frase3 Then
-            ' This format returns only when every minute and second part is zero, whatever the
-            ' degree values are.
-            If lonmin = 0 And lonseg = 0 And latmin = 0 And latseg = 0 Then
+            ' This format returns only when every degree, minute and second part is zero.
+            If longrad = 0 And latgrad = 0 And lonmin = 0 And lonseg = 0 And latmin = 0 And latseg = 0 Then
                 Exit Sub
             End If
             If longrad < 0 Or lonmin < 0 Or lonseg < 0 Then
