@@ -85,7 +85,7 @@ Partial Public Class FormCalculaGeodesica
             comboModoArchi.Items.Add(frase24)
             comboModoArchi.Items.Add(frase23)
             comboModoArchi.SelectedIndex = 0
-            textModosal.Text = frase23
+            textModosal.Text = frase24
         Else
             comboModoArchi.Items.Clear()
             comboModoArchi.Items.Add(frase23)
@@ -237,14 +237,14 @@ Partial Public Class FormCalculaGeodesica
             stringvariable = ""
             grado = Math.Truncate(valor)
             stringvariable = Trim(Str(grado))
-            ' The integer part is padded to four digits and read as two degree and two minute
-            ' digits, so degrees above 99 do not fit this format. Example: 4030.1234 gives 40° and
+            ' The integer part is padded to four digits; the last two digits are the minutes and
+            ' the digits before them the degrees. Example: 4030.1234 gives 40° and
             ' 30.1234 minutes, 40.502057°.
             Do While Len(stringvariable) < 4
                 stringvariable = "0" & stringvariable
             Loop
-            stringgrado = Mid(stringvariable, 1, 2)
-            stringminuto = Mid(stringvariable, 3, 2)
+            stringgrado = Mid(stringvariable, 1, Len(stringvariable) - 2)
+            stringminuto = Mid(stringvariable, Len(stringvariable) - 1, 2)
 
             'minutos a minutos y decimales
             resto = valor - grado
@@ -290,6 +290,15 @@ Partial Public Class FormCalculaGeodesica
             minutos = resto * 60
             segundosaux = Math.Truncate(minutos)
             segundosresto = minutos - segundosaux
+            If Mid(Format(segundosresto, "0.0000000"), 1, 1) = "1" Then
+                segundosaux = segundosaux + 1
+                segundosresto = 0
+                If segundosaux = 60 Then
+                    segundosaux = 0
+                    deggrad = deggrad + 1
+                    stringdeggrad = Trim(Str(deggrad))
+                End If
+            End If
             stringmingrad = Trim(Str(segundosaux))
             ' Minutes are padded to two digits so they hold the first two places after the point:
             ' 5 minutes must read .05, not .5.
