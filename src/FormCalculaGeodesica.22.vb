@@ -98,7 +98,7 @@ Partial Public Class FormCalculaGeodesica
 
             latrad = Phi1 - (cunormal * Math.Tan(Phi1) / kot) * ((eme ^ 2 / 2) _
                  - (5 + 3 * mm + 10 * cl - 4 * cl ^ 2 - 9 * in2) * eme ^ 4 / 24 _
-                 + (61 + 90 * mm + 298 * cl + 45 * mm - 252 * in2 - 3 * cl ^ 2) * eme ^ 6 / 720)
+                 + (61 + 90 * mm + 298 * cl + 45 * mm ^ 2 - 252 * in2 - 3 * cl ^ 2) * eme ^ 6 / 720)
 
             longdeg = lonrad * 180 / pi
             latdeg = latrad * 180 / pi
@@ -112,7 +112,7 @@ Partial Public Class FormCalculaGeodesica
             TT = (longdeg - loncentro) * pi / 180 ' diferencia de meridiano
             wwrad = TT * Math.Sin(latrad) + TT ^ 3 / 3 * Math.Sin(latrad) * Math.Cos(latrad) ^ 2 _
                    * (1 + (3 * uu ^ 2) + 2 * uu ^ 4) + TT ^ 5 / 15 * Math.Sin(latrad) _
-                   * Math.Cos(latrad) ^ 4 * (2 - Math.Tan(latrad)) ^ 2
+                   * Math.Cos(latrad) ^ 4 * (2 - Math.Tan(latrad) ^ 2)
             wwdeg = wwrad * 180 / pi
             ' Truncate rounds toward zero, so a negative angle gets all three parts negative.
             ' Example: -3.51° gives -3, -30, -36.
