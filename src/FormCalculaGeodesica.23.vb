@@ -160,7 +160,7 @@ Partial Public Class FormCalculaGeodesica
             Dim eee As Double
             eee = (lonc) * Sin(latR)
             eee = eee + ((lonc ^ 3) / 3) * Sin(latR) * ((Cos(latR)) ^ 2) * (1 + 3 * (etasen ^ 2) + 2 * (etasen ^ 4))
-            eee = eee + ((lonc ^ 5) / 15) * Sin(latR) * (Cos(latR) ^ 4) * ((2 - (Tan(latR))) ^ 2)
+            eee = eee + ((lonc ^ 5) / 15) * Sin(latR) * (Cos(latR) ^ 4) * (2 - ((Tan(latR)) ^ 2))
 
             Dim convrad As Double
             convrad = eee * 180 / pi
