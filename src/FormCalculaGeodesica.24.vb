@@ -410,7 +410,7 @@ aqui:
         Dim lam13 As Double
         Dim lam11 As Double
 
-        lam13 = Zn * Sin(Alt1xx) + Zn ^ 3 / 3 * Sin(Alt1xx) * Cos(Alt1xx) ^ 2 * (1 + 3 * N2 ^ 2 + 2 * N2 ^ 4) + Zn ^ 5 / 15 * Sin(Alt1xx) * Cos(Alt1xx) ^ 4 * (2 - Tan(Alt1xx)) ^ 2
+        lam13 = Zn * Sin(Alt1xx) + Zn ^ 3 / 3 * Sin(Alt1xx) * Cos(Alt1xx) ^ 2 * (1 + 3 * N2 ^ 2 + 2 * N2 ^ 4) + Zn ^ 5 / 15 * Sin(Alt1xx) * Cos(Alt1xx) ^ 4 * (2 - Tan(Alt1xx) ^ 2)
         lam11 = lam13 * 180 / pi
 
         kk = factorescala * (1 + (Zn ^ 2 / 2) * Cos(Alt1xx) ^ 2 * (1 - (Tan(Alt1xx)) ^ 2 + (N2 ^ 2))) * (1 + (Zn ^ 2 / 2) * Sin(Alt1xx) ^ 2)
@@ -491,7 +491,7 @@ aqui:
                 i = i + 1
                 If i <= longitud Then Continue Do
                 Exit Do
-            ElseIf separador = "comas" And letra = "," Then
+            ElseIf separador = "comas" And (letra = "," Or (j < 32 And j <> 9)) Then
                 i = i + 1
                 If i <= longitud Then Continue Do
                 Exit Do
@@ -499,6 +499,7 @@ aqui:
             End If
             ' Fields are numbered from 1; campos(0) is never filled.
             conta = conta + 1
+            If conta > 10 Then Exit Do
 
 2:
             letra = Mid(linea, i, 1)
