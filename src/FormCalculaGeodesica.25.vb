@@ -55,12 +55,12 @@ Partial Public Class FormCalculaGeodesica
 
             'contamos el número de líneas del archivo para saber el tamaño de la barra
             numLinea = 0
-            ' This first pass only counts lines to size the progress bar. The loop reads
-            ' before testing EOF, so at least one LineInput happens.
-            Do
+            ' This first pass only counts lines to size the progress bar. The loop tests
+            ' EOF before each read, so an empty file gives a count of 0.
+            Do While Not EOF(archivoEntrada)
                 linea = LineInput(archivoEntrada)
                 numLinea += 1
-            Loop Until EOF(archivoEntrada)
+            Loop
             FileClose(archivoEntrada)
             Progres.Minimum = 0
             Progres.Maximum = numLinea
@@ -817,6 +817,8 @@ Partial Public Class FormCalculaGeodesica
                             If tipoEntrada = frase19 Then
                                 'hay que convertir las coordenadas geodesicas de entrada a grados decimales
                                 If formgradoIN <> "GGMM.SSSS" Then
+                                    conMinutos = False
+                                    conSegundos = False
 
                                     If Mid(longitudTexto, Len(longitudTexto), 1) = "W" Or Mid(longitudTexto, Len(longitudTexto), 1) = "O" Or Mid(longitudTexto, Len(longitudTexto), 1) = "E" Then
                                         If InStr(1, longitudTexto, "'", CompareMethod.Text) <> 0 Then conMinutos = True
@@ -1321,6 +1323,8 @@ fgeoid:
                         If tipoEntrada = frase19 Then            'en geodesicas grados decimales convertir primero a geodesicas
                             'y despues a proyectada
                             If formgradoIN <> "GGMM.SSSS" Then
+                                conMinutos = False
+                                conSegundos = False
                                 If Mid(longitudTexto, Len(longitudTexto), 1) = "W" Or Mid(longitudTexto, Len(longitudTexto), 1) = "O" Or Mid(longitudTexto, Len(longitudTexto), 1) = "E" Then
                                     If InStr(1, longitudTexto, "'", CompareMethod.Text) <> 0 Then conMinutos = True
                                     If InStr(1, longitudTexto, """", CompareMethod.Text) <> 0 Then conSegundos = True
@@ -1586,6 +1590,9 @@ fgeoid:
                         rutpunto(cadZ)
                         rutpunto(cadOndulacion)
                         rutpunto(cadEscala)
+                        rutpunto(cadConvergencia)
+                        rutpunto(cadLatitud)
+                        rutpunto(cadLongitud)
                         codigoEscrito = False
                         'pasamos e imprimimos las líneas al archivo de salida
                         For campo = 1 To 11
