@@ -70,6 +70,7 @@ Partial Public Class FormCalculaGeodesica
         comprobador1 = False
         comprobador2 = False
 
+        Try
         Do While Not EOF(a)
             f = f + 1
             primer = ""
@@ -126,8 +127,9 @@ Partial Public Class FormCalculaGeodesica
                 matprimerOri(filor, 1) = Trim(lin)
             End If
         Loop
-
-        FileClose(a)
+        Finally
+            FileClose(a)
+        End Try
         'FIN próxima fila
 
         b = FreeFile()
