@@ -113,6 +113,7 @@ Partial Public Class FormCalculaGeodesica
         ' FileOpen; otherwise both files would get the same number.
         archiOri = FreeFile()
         FileOpen(archiOri, nomOri, OpenMode.Input)
+        Try
         archiDesti = FreeFile()
         FileOpen(archiDesti, nomDesti, OpenMode.Input)
 
@@ -647,6 +648,9 @@ tugobernicolas2:
             End If
         Loop
         FileClose(archiDesti)
+        Finally
+            FileClose(archiOri, archiDesti)
+        End Try
 
         ' Only points flagged in matUtiles are copied into matORI and matDESTI. Origin and
         ' destination rows stay paired by their position in the files, not by name. The loop
@@ -672,16 +676,16 @@ tugobernicolas2:
 
             mayor = posi
 
-            If comprodesorden = False Then
-                Exit Do
-            End If
-
             ' Pairing is by row number, so both files must yield the same number of points.
             ' Otherwise the run stops with finalizar set.
             If positotOriini <> eluin Then
                 Call mensaje(frase40, "A", "Atención", respuesta)
                 finalizar = True
                 Exit Sub
+            End If
+
+            If comprodesorden = False Then
+                Exit Do
             End If
 
             Xorigen = 0
@@ -719,7 +723,7 @@ tugobernicolas2:
             ' If every point but one is rejected in a pass, the reference point is taken as the
             ' odd one out. All flags go back to True, including ones cleared in earlier passes,
             ' and the fit runs on every point.
-            If ele_posorb = positotOriini - 1 Then
+            If ele_posorb = positotOri - 1 Then
                 For i = 1 To positotOriini
                     matUtiles(i) = True
                 Next i
