@@ -292,7 +292,7 @@ Partial Public Class FormCalculaGeodesica
                     ' Hemi1 takes the first character of column 2, or "N" when it is empty.
                     hemisferio = Trim(mattabla(k, 2))
                     If hemisferio <> "" Then
-                        Hemi1.Text = Mid(mattabla(k, 2), 1, 1)
+                        Hemi1.Text = Mid(hemisferio, 1, 1)
                     Else
                         Hemi1.Text = "N"
                     End If
