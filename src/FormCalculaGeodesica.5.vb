@@ -409,7 +409,6 @@ nuevopai:
         If nuevopais = False Then
             ComboPais.SelectedIndex = 0
         Else
-            nuevopais = False
             ComboPais.SelectedIndex = ComboPais.Items.Count - 1
         End If
 
@@ -454,6 +453,11 @@ nuevopai:
                 ' country with no match keeps its old columns 1 and 2.
                 If inicial = 0 And mattabla(fd, 1) = pais Then
                     inicial = fd
+                    If fd = totmattabla Then
+                        final = totmattabla
+                        tablaPais_Proyeccion(fs, 1) = Str(inicial)
+                        tablaPais_Proyeccion(fs, 2) = Str(final)
+                    End If
 
                 ElseIf inicial <> 0 And mattabla(fd, 1) <> pais Then
                     final = fd - 1
