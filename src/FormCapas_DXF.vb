@@ -1,7 +1,7 @@
 Public Class FormCapas_DXF
     Dim nomfichDXF As String
     ''' <summary>
-    ''' Slot 0 stays unused; names fill slots 1 to 100, so a 101st layer runs past the array.
+    ''' Slot 0 stays unused; names fill slots 1 upward, and the array grows when more layers are found.
     ''' </summary>
     Dim matlistcapas(100) As String
     Dim numcapas As Integer = 0
@@ -64,6 +64,7 @@ Public Class FormCapas_DXF
 
         numf = FreeFile()
         FileOpen(numf, nomfichDXF, OpenMode.Input)
+        Try
         Do While Not EOF(numf)
             entrada = LineInput(numf)
             ' After TABLES the file is read as group-code/value line pairs; codes are trimmed,
@@ -90,6 +91,7 @@ Public Class FormCapas_DXF
                                     ' rest of that entry is skipped until the next LAYER marker.
                                     If Trim(codigo) = "2" Then
                                         numcapas = numcapas + 1
+                                        If numcapas > UBound(matlistcapas) Then ReDim Preserve matlistcapas(numcapas)
                                         matlistcapas(numcapas) = Trim(valor)
                                         Exit Do
                                     End If
@@ -101,7 +103,9 @@ Public Class FormCapas_DXF
                 Loop
             End If
         Loop
-        FileClose(numf)
+        Finally
+            FileClose(numf)
+        End Try
     End Sub
 
     Private Sub aceptar_Click(sender As System.Object, e As System.EventArgs) Handles aceptar.Click
