@@ -113,6 +113,8 @@ Public Class FormConver_codigos
       ' cleared, but only entries 1 to cuenta are read.
       colec.Clear()
       cuenta = 0
+      numfichorigen = 0
+      numfichsalida = 0
       On Error GoTo gestionerr
 
       If UCase(terminacion) = "BDC" Then
@@ -192,6 +194,8 @@ Public Class FormConver_codigos
                pcodic.PIndi = " "
 
                colec.Add(pcodic)
+               cuenta = cuenta + 1
+               matcod(cuenta) = pcodic
 
                For i = 1 To 12
                   lista(i) = ""
@@ -304,10 +308,10 @@ bucsaldad:
                   lista(i) = palabra
                Next
 
-               ' This fills field 2 from field 1 by position, whichever column was chosen as
-               ' description.
-               If Trim(lista(2)) = "" Then
-                  lista(2) = lista(1)
+               ' This fills the column chosen as description from the column chosen as code
+               ' when the description is empty.
+               If centdad <> 0 AndAlso Trim(lista(centdad)) = "" Then
+                  lista(centdad) = lista(simbad)
                End If
 
 
@@ -326,6 +330,9 @@ bucsaldad:
                Next
             End If
 salto:
+            For i = 1 To 12
+               lista(i) = ""
+            Next
          Loop Until (EOF(numfichorigen))
 
 
@@ -337,14 +344,16 @@ salto:
       End If
       Exit Sub
 ' Error 75 is the path/file access error and is reported as a file already open. Any other error
-' ends the run without a message.
+' ends the run with its description shown.
 gestionerr:
       letra__ = Err.Number
       If letra__ = 75 Then
          MsgBox(frase1, MsgBoxStyle.Exclamation, frase0)
       Else
-
+         MsgBox(Err.Description, MsgBoxStyle.Exclamation, frase0)
       End If
+      If numfichorigen <> 0 Then FileClose(numfichorigen)
+      If numfichsalida <> 0 Then FileClose(numfichsalida)
    End Sub
 
    ''' <summary>
@@ -463,7 +472,7 @@ salto2:
             capa = Trim(PS(i))
             salida = "    <LayerDefinition>"
             PrintLine(numfichsalida, salida)
-            salida = "      <Name>" & capa & "</Name>"
+            salida = "      <Name>" & System.Security.SecurityElement.Escape(capa) & "</Name>"
             PrintLine(numfichsalida, salida)
             salida = "      <Color>FFFFFFFF</Color>"
             PrintLine(numfichsalida, salida)
@@ -504,9 +513,9 @@ salto2:
          salida = "  <FeatureDefinitions>"
          PrintLine(numfichsalida, salida)
          For l = 1 To cuenta
-            codi = matcod(l).PCodigo
-            capa = matcod(l).PCapa
-            nom = matcod(l).PNombre
+            codi = System.Security.SecurityElement.Escape(matcod(l).PCodigo)
+            capa = System.Security.SecurityElement.Escape(matcod(l).PCapa)
+            nom = System.Security.SecurityElement.Escape(matcod(l).PNombre)
             temp = matcod(l).PIndi
             If temp = "O" Then
                salida = "    <PointFeatureDefinition Code=" & Chr(34) & codi & Chr(34) & " Name=" & Chr(34) & nom & Chr(34) & " Category=" & Chr(34) & "0" & Chr(34) & " IncludeInSurface=" & Chr(34) & "false" & Chr(34) & " Color=" & Chr(34) & "FE000000" & Chr(34) & " Layer=" & Chr(34) & capa & Chr(34) & "></PointFeatureDefinition>"
@@ -514,9 +523,9 @@ salto2:
             End If
          Next l
          For l = 1 To cuenta
-            codi = matcod(l).PCodigo
-            capa = matcod(l).PCapa
-            nom = matcod(l).PNombre
+            codi = System.Security.SecurityElement.Escape(matcod(l).PCodigo)
+            capa = System.Security.SecurityElement.Escape(matcod(l).PCapa)
+            nom = System.Security.SecurityElement.Escape(matcod(l).PNombre)
             temp = matcod(l).PIndi
             If temp = "R" Then
                salida = "    <PointFeatureDefinition Code=" & Chr(34) & codi & Chr(34) & " Name=" & Chr(34) & nom & Chr(34) & " Category=" & Chr(34) & "0" & Chr(34) & " IncludeInSurface=" & Chr(34) & "false" & Chr(34) & " Color=" & Chr(34) & "FE000000" & Chr(34) & " Layer=" & Chr(34) & capa & Chr(34) & "></PointFeatureDefinition>"
