@@ -111,7 +111,7 @@ Partial Public Class FormDatosCDCI
                 i = i + Len("<DistanceUnits>")
                 ' The value must be followed by "<" on the same line. Values split across lines
                 ' are not supported.
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     ' Appends to the ByRef argument instead of replacing it, so callers must pass
                     ' empty strings. A tag that appears twice yields both values joined.
                     Udistanciastr = Udistanciastr & Mid(linea, i, 1)
@@ -122,7 +122,7 @@ Partial Public Class FormDatosCDCI
             i = InStr(1, linea, "<HeightUnits>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<HeightUnits>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Ualturastr = Ualturastr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -131,7 +131,7 @@ Partial Public Class FormDatosCDCI
             i = InStr(1, linea, "<AngleUnits>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<AngleUnits>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Uangulosstr = Uangulosstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -140,7 +140,7 @@ Partial Public Class FormDatosCDCI
             i = InStr(1, linea, "<AzimuthFormat>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<AzimuthFormat>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Uacimutformstr = Uacimutformstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -149,7 +149,7 @@ Partial Public Class FormDatosCDCI
             i = InStr(1, linea, "<LatitudeLongitudeUnits>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<LatitudeLongitudeUnits>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Ulatlonstr = Ulatlonstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -158,7 +158,7 @@ Partial Public Class FormDatosCDCI
             i = InStr(1, linea, "<CoordinateOrder>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<CoordinateOrder>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Uordencoorstr = Uordencoorstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -167,7 +167,7 @@ Partial Public Class FormDatosCDCI
             i = InStr(1, linea, "<TemperatureUnits>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<TemperatureUnits>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Utemperaturastr = Utemperaturastr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -176,7 +176,7 @@ Partial Public Class FormDatosCDCI
             i = InStr(1, linea, "<PressureUnits>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<PressureUnits>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Upresionstr = Upresionstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -206,7 +206,7 @@ siguiente01:
             i = InStr(1, linea, "<Pressure>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<Pressure>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Lpresionstr = Lpresionstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -218,7 +218,7 @@ siguiente01:
             i = InStr(1, linea, "<Temperature>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<Temperature>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Ltemperaturastr = Ltemperaturastr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -227,7 +227,7 @@ siguiente01:
             i = InStr(1, linea, "<PPM>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<PPM>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Lppmstr = Lppmstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -237,7 +237,7 @@ siguiente01:
             i = InStr(1, linea, "<RefractionCoefficient>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<RefractionCoefficient>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Lkrefraccionstr = Lkrefraccionstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -265,7 +265,7 @@ siguiente01:
             i = InStr(1, linea, "<StationName>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<StationName>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Lestacionstr = Lestacionstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -274,7 +274,7 @@ siguiente01:
             i = InStr(1, linea, "<TheodoliteHeight>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<TheodoliteHeight>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Listr = Listr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -302,7 +302,7 @@ siguiente01:
             i = InStr(1, linea, "<PrismConstant>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<PrismConstant>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Lkprismastr = Lkprismastr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
@@ -312,7 +312,7 @@ siguiente01:
             i = InStr(1, linea, "<TargetHeight>", vbTextCompare)
             If Not i = 0 Then
                 i = i + Len("<TargetHeight>")
-                Do Until Mid(linea, i, 1) = "<"
+                Do Until i > Len(linea) OrElse Mid(linea, i, 1) = "<"
                     Lmstr = Lmstr & Mid(linea, i, 1)
                     i = i + 1
                 Loop
