@@ -31,7 +31,7 @@ Partial Public Class FormDatosCDCI
                 cont = cont + 6
                 ' The value must end in a "<" on the same line. A value split across lines is not
                 ' joined.
-                While Not (Mid(Linea, cont, 1) = "<")
+                While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                     Lnombrestr = Lnombrestr & Mid(Linea, cont, 1)
                     cont = cont + 1
                 End While
