@@ -126,12 +126,19 @@ Partial Public Class FormDatosCDCI
             If UCase(orde) = "DC" Then ejecutar_lista_procesos()
             If UCase(orde) = "JXL" Then ejecutar_lista_procesos_JXL()
 
-            guardar.Enabled = True
-            guardar.BackgroundImage = My.Resources.boto_1
-            guardar.ForeColor = Drawing.Color.White
-            aplicar.Enabled = True
-            aplicar.BackgroundImage = My.Resources.boto_1
-            aplicar.ForeColor = Drawing.Color.White
+            If ListaPtos_ACU.Count > 0 Then
+                guardar.Enabled = True
+                guardar.BackgroundImage = My.Resources.boto_1
+                guardar.ForeColor = Drawing.Color.White
+                aplicar.Enabled = True
+                aplicar.BackgroundImage = My.Resources.boto_1
+                aplicar.ForeColor = Drawing.Color.White
+            Else
+                guardar.Enabled = False
+                guardar.BackgroundImage = My.Resources.boto_3
+                aplicar.Enabled = False
+                aplicar.BackgroundImage = My.Resources.boto_3
+            End If
 
         End If
         ' This runs whether or not the dialog was accepted. Record 40 is read first and only cs3
@@ -201,6 +208,7 @@ Partial Public Class FormDatosCDCI
     Private Sub desmarcaTot_Click(sender As Object, e As EventArgs) Handles desmarcaTot.Click
         Dim j As Integer
         ' Needs GridPunt to have at least one row, because cell (1, 0) must exist.
+        If GridPunt.RowCount = 0 Then Exit Sub
         GridPunt.CurrentCell = GridPunt(1, 0)
         GridPunt.RowCount = ListaPtos_ACU.Count
         For j = 0 To ListaPtos_ACU.Count - 1
@@ -213,6 +221,7 @@ Partial Public Class FormDatosCDCI
 
     Private Sub marcaTot_Click(sender As Object, e As EventArgs) Handles marcaTot.Click
         Dim j As Integer
+        If GridPunt.RowCount = 0 Then Exit Sub
         GridPunt.CurrentCell = GridPunt(1, 0)
         GridPunt.RowCount = ListaPtos_ACU.Count
         For j = 0 To ListaPtos_ACU.Count - 1
@@ -511,6 +520,17 @@ Partial Public Class FormDatosCDCI
                 End If
             End If
         Next I
+        ' A run still open at the end of the list is closed the same way.
+        If estadentror Then
+            punteretes = punteretes + 1
+            letap = "_" & Chr(punteretes)
+            For I = punterobase To ListaPtos_ACU.Count - 1
+                Punto_ACU = ListaPtos_ACU.Item(I)
+                nombre2 = Punto_ACU.Npunto
+                Punto_ACU.Npunto = nombre2 & letap
+                ListaPtos_ACU.Item(I) = Punto_ACU
+            Next I
+        End If
 
     End Sub
 
