@@ -199,6 +199,7 @@ Partial Public Class FormDatosCDCI
                 ' so any nonzero result counts as found.
                 If InStr(1, cadena0, "</FieldBook>", CompareMethod.Text) Then
                     'salir de repeat while
+                    bndBloqueFieldbook = False
                     Exit Do
 
                 Else '/FieldBook
