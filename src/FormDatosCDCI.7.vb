@@ -157,7 +157,7 @@ Partial Public Class FormDatosCDCI
                     suma_media_DI = suma_media_DI + matVueltasDHraw(q, 1)
                 Next q
 
-                AH_media = suma_media_DI / j
+                AH_media = media_horizontal_gon(matVueltasDHraw, j)
                 suma_media_DI = 0
                 For q As Integer = 1 To j Step 1
                     suma_media_DI = suma_media_DI + matVueltasDHraw(q, 2)
@@ -177,7 +177,7 @@ Partial Public Class FormDatosCDCI
                     suma_media_DI = suma_media_DI + matVueltasDHinv(q, 1)
                 Next q
 
-                AH_Estacion = suma_media_DI / l
+                AH_Estacion = media_horizontal_gon(matVueltasDHinv, l)
 
                 suma_media_DI = 0
                 For q As Integer = 1 To l Step 1
@@ -207,7 +207,7 @@ Partial Public Class FormDatosCDCI
             ElseIf j = 0 And l <> 0 Then
                 Hs_media = AH_Estacion
             ElseIf j <> 0 And l <> 0 Then
-                Hs_media = (AH_media + AH_Estacion) / 2
+                Hs_media = media_horizontal_gon(New Double(,) {{0, 0, 0}, {0, AH_media, 0}, {0, AH_Estacion, 0}}, 2)
             End If
 
             If j <> 0 And l = 0 Then
@@ -250,6 +250,19 @@ Partial Public Class FormDatosCDCI
         Next 'Estacion
 
     End Sub
+
+    ' Mean direction in gon of mat(1..n, 1), taken on the circle so that readings on both sides
+    ' of 0 gon average correctly. The result lies in [0, 400).
+    Private Shared Function media_horizontal_gon(ByVal mat(,) As Double, ByVal n As Integer) As Double
+        Dim s, c As Double
+        For q As Integer = 1 To n
+            s = s + Math.Sin(mat(q, 1) * Math.PI / 200)
+            c = c + Math.Cos(mat(q, 1) * Math.PI / 200)
+        Next q
+        Dim m As Double = Math.Atan2(s, c) * 200 / Math.PI
+        If m < 0 Then m = m + 400
+        Return m
+    End Function
 
     Private Sub llenar_gridEst()
 
