@@ -46,16 +46,20 @@ Partial Public Class FormDatosCDCI
             lineas = 0
             numfichACU = FreeFile()
             FileOpen(numfichACU, nomfichACU, OpenMode.Input)
+            Try
 
             Do While Not EOF(numfichACU)
                 linea = LineInput(numfichACU)
 
                 ' Handlers for E0, E1 and 77 read further lines themselves. Those lines are not
-                ' seen by this loop or counted in lineas, so the progress value never exceeds
+                ' counted in lineas, so the progress value never exceeds
                 ' numEst.
                 Select Case Mid(linea, 1, 2)
                     Case "E0"
                         ProcesarEst(ListaEst, linea, numfichACU)
+                        If Mid(linea, 1, 2) = "D9" Then
+                            procesarPto(ListaPtos, listaOrig, linea, ListaEst)
+                        End If
                         lineas = lineas + 1
                     Case "E1"
                         ProcesarE1(ListaEst, linea, numfichACU)
@@ -71,7 +75,9 @@ Partial Public Class FormDatosCDCI
             Loop
 
             progreso1.Value = numEst
-            FileClose(numfichACU)
+            Finally
+                FileClose(numfichACU)
+            End Try
 
             ' A placeholder keyed "xx" is added at the end. The loop stops at Count - 1, so it
             ' never reaches a grid row, and it is removed by key afterwards.
@@ -212,6 +218,9 @@ Partial Public Class FormDatosCDCI
         ' The header line carries no reference, so reading moves on to the E1 line that holds the
         ' first backsight.
         Do While Mid(linea, 1, 2) <> "E1"
+            If EOF(numfichACU) Then
+                Exit Sub
+            End If
             linea = LineInput(numfichACU)
         Loop
 
@@ -233,7 +242,7 @@ Partial Public Class FormDatosCDCI
             EstacionACU.Altmira = Val(Trim(Mid(linea, 5, 16)))
             EstacionACU.KPrisma = Val(Trim(Mid(linea, 21, 16)))
             EstacionACU.OffsetPrisma = Val(Trim(Mid(linea, 37, 16)))
-        Else
+        ElseIf fila > 0 Then
             'Estacion no prismatica
             EstacionACU.Altmira = Lista(fila).AltMira
             EstacionACU.KPrisma = Lista(fila).KPrisma
@@ -276,8 +285,8 @@ Partial Public Class FormDatosCDCI
 
         EstacionACU = Nothing
         ' An E1 line is another reference taken from the same setup, so base, instrument height
-        ' and scale factor are copied from the last stored station.
-        fila = Lista.Count
+        ' and scale factor are copied from the current station.
+        fila = ObservacionActual
         'Cabecera de la estacion
         EstacionACU.BaseEst = Lista(fila).BaseEst
         EstacionACU.AlturaInst = Lista(fila).AlturaInst
@@ -290,6 +299,9 @@ Partial Public Class FormDatosCDCI
         EstacionACU.HZAngCI = Val(Trim(Mid(linea, 69, 16)))
 
         Do While Not (Mid(linea, 1, 2) = "77") And Not (Mid(linea, 1, 2) = "D9")
+            If EOF(numfichACU) Then
+                Exit Sub
+            End If
             linea = LineInput(numfichACU)
         Loop
         If Mid(linea, 1, 2) = "77" Then
