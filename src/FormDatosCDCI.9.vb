@@ -40,8 +40,8 @@ Partial Public Class FormDatosCDCI
             For c = 1 To Lista.Count
                 If Lista(c).BaseEst = EstacionACU.BaseEst And Lista(c).Referencia = EstacionACU.Referencia Then
                     ' Only these fields decide whether the setup matches an existing station.
-                    ' AcimutTeclado, HZAngCI, KPrisma and OffsetPrisma are not compared.
-                    flag = (Lista(c).AlturaInst = EstacionACU.AlturaInst And Lista(c).FactorEscala = EstacionACU.FactorEscala And Lista(c).AltMira = EstacionACU.Altmira And Lista(c).HZAngCD = EstacionACU.HZAngCD)
+                    ' AcimutTeclado and HZAngCI are not compared.
+                    flag = (Lista(c).AlturaInst = EstacionACU.AlturaInst And Lista(c).FactorEscala = EstacionACU.FactorEscala And Lista(c).AltMira = EstacionACU.Altmira And Lista(c).HZAngCD = EstacionACU.HZAngCD And Lista(c).KPrisma = EstacionACU.KPrisma And Lista(c).OffsetPrisma = EstacionACU.OffsetPrisma)
                     If flag Then
                         NumEstacion = c
                         Exit For
@@ -190,13 +190,15 @@ Partial Public Class FormDatosCDCI
         base = ListaIni(1).BasePto
         Dim ref As String
         ref = ListaIni(1).Referencia
+        Dim obs As Double
+        obs = Val(ListaIni(1).NObs)
         Dim flag As Boolean
 
-        ' Groups are runs of consecutive equal BasePto and Referencia, so ListaIni must already be
-        ' sorted for repeated readings to be averaged together.
+        ' Groups are runs of consecutive equal NObs, BasePto and Referencia, so ListaIni must
+        ' already be sorted for repeated readings to be averaged together.
         For c As Integer = 1 To ListaIni.Count
 
-            flag = (base = ListaIni(c).BasePto And ref = ListaIni(c).Referencia)
+            flag = (base = ListaIni(c).BasePto And ref = ListaIni(c).Referencia And obs = Val(ListaIni(c).NObs))
 
             If flag Then
 
@@ -235,6 +237,7 @@ Partial Public Class FormDatosCDCI
 
                 base = ListaIni(c).BasePto
                 ref = ListaIni(c).Referencia
+                obs = Val(ListaIni(c).NObs)
 
             End If
 
