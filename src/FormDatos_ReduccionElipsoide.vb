@@ -26,15 +26,15 @@ Public Class FormDatos_ReduccionElipsoide
     Private Sub formDadesIn1BtnAceptar_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles formDadesIn1BtnAceptar.Click
         Dim form4 As New FormCalTop
 
-        ' The zone comes from the list position, not the typed text. Items are added as 1 to 60,
-        ' so index 30 is zone 31, and with nothing selected this gives 0.
-        UtmFus = formDadesIn1CmbBoxFus.SelectedIndex + 1
+        ' The zone comes from the shown text, whether chosen from the list or typed. Items are
+        ' added as 1 to 60.
+        UtmFus = Val(formDadesIn1CmbBoxFus.Text)
         UtmHemisferi = formDadesIn1CmbBoxEmisferi.Text
 
         If formDadesIn1TxtCoordEstX.Text <> "" And formDadesIn1TxtCoordEstY.Text <> "" And formDadesIn1TxtCoordEstAlzada.Text <> "" And formDadesIn1TxtCoordPrisX.Text <> "" And formDadesIn1TxtCoordPrisY.Text <> "" And formDadesIn1TxtCoordPrisAlzada.Text <> "" Then
-            ' Only X and Y are compared, and as typed text before conversion. Heights are not
+            ' Only X and Y are compared, as converted values. Heights are not
             ' compared.
-            If formDadesIn1TxtCoordEstX.Text = formDadesIn1TxtCoordPrisX.Text And formDadesIn1TxtCoordEstY.Text = formDadesIn1TxtCoordPrisY.Text Then MsgBox("Les coordenades X i Y per l' estació i prisma no poden ser iguals", , "Atenció") : Exit Sub
+            If Val(PosaPunt(formDadesIn1TxtCoordEstX.Text)) = Val(PosaPunt(formDadesIn1TxtCoordPrisX.Text)) And Val(PosaPunt(formDadesIn1TxtCoordEstY.Text)) = Val(PosaPunt(formDadesIn1TxtCoordPrisY.Text)) Then MsgBox("Les coordenades X i Y per l' estació i prisma no poden ser iguals", , "Atenció") : Exit Sub
 
             ' Val takes only a period as decimal separator and returns 0 for text that does not
             ' start with a number.
