@@ -95,6 +95,7 @@ Public Class FormDescompactar
         '--------------------------abre los ficheros de entrada y salida---------------------------------
         numfichentra = FreeFile()
         FileOpen(numfichentra, nomfichtotin, OpenMode.Input)
+        Try
         numfichsale = FreeFile()
         ' Output mode creates the file or empties one that already exists.
         FileOpen(numfichsale, nomfichtotout, OpenMode.Output)
@@ -103,6 +104,8 @@ Public Class FormDescompactar
             comentario.Text = frase1
             ' Lets the labels and the bar repaint during a long run.
             Application.DoEvents()
+            ' Salir hides the form and closes both files, so the run stops here.
+            If Not Me.Visible Then Exit Sub
 
             ' LineInput drops the line end and PrintLine adds one, so each written piece lands on
             ' its own line.
@@ -121,6 +124,7 @@ Public Class FormDescompactar
 ' Each GoTo restarts the search for the next '<' from nl1, just past the last piece written, so
 ' text lying outside any tag is skipped.
 sp111:
+            If Not Me.Visible Then Exit Sub
             For nl11 = nl1 To nl
                 ' 60 is the character code of '<' and 62 that of '>'.
                 If Val(Asc(Mid(linea, nl11, 1))) = 60 Then
@@ -140,9 +144,9 @@ sp111:
                                 l2 = nl22
                                 ' Text after a tag runs to the next '>', which closes its end tag.
                                 ' For "<a>text</a><b>", l1 is 1, l2 stops at 11, and "<a>text</a>"
-                                ' is written whole. The line must hold that '>' somewhere after
-                                ' the text.
-                                Do Until Val(Asc(Mid(linea, l2 + 1, 1))) = 62
+                                ' is written whole. With no later '>' on the line, the piece runs
+                                ' to the line end.
+                                Do Until l2 >= nl - 1 OrElse Val(Asc(Mid(linea, l2 + 1, 1))) = 62
                                     l2 = l2 + 1
                                 Loop
                                 l2 = l2 + 1
@@ -151,6 +155,7 @@ sp111:
                                 lineasalida.Text = linea1
                                 Application.DoEvents()
                                 nl1 = l2 + 1
+                                If InStr(nl1, linea, "<") = 0 Then Exit For
                                 GoTo sp111
                             Else
                                 l2 = nl22
@@ -181,12 +186,17 @@ sp111:
                 End If
             Next nl22
             'fin de lectura de una linea
+            If Not Me.Visible Then Exit Sub
         Loop
         comentario.Text = frase3
         ' Puts the bar back at its minimum for the next run.
-        Me.Progres1.Value = 1
+        Me.Progres1.Value = Me.Progres1.Minimum
         FileClose(numfichentra)
         FileClose(numfichsale)
+        Finally
+            FileClose(numfichentra)
+            FileClose(numfichsale)
+        End Try
         vrespuesta = respuesta
         Call mensaje(frase4, "A", frase0, vrespuesta)
         respuesta = vrespuesta
