@@ -129,7 +129,7 @@ Partial Public Class FormEditCalGeo
                             If sin_error And cancela_destino = False And cancela_origen = False Then
                                 vcadena1 = frase11
                                 ventero2 = 1
-                                vcadena22 = textZona.Text
+                                vcadena22 = Zona_
                                 ventero3 = 1
                                 vcadena33 = textDatum.Text
 
@@ -138,48 +138,48 @@ Partial Public Class FormEditCalGeo
                                 ' If the dialog returns both values empty, the save is abandoned
                                 ' and nothing is written.
                                 If vcadena22 = "" And vcadena33 = "" Then Exit Sub
-                                textZona.Text = vcadena22
+                                rut_ponZona(vcadena22)
                                 textDatum.Text = vcadena33
 
                             ElseIf cancela_destino And cancela_origen = False Then
 
                                 vcadena1 = frase12
                                 ventero2 = 0
-                                vcadena22 = textZona.Text
+                                vcadena22 = Zona_
                                 ventero3 = 1
                                 vcadena33 = textDatum.Text
 
                                 FormcambioZonaDatum.ShowDialog()
 
                                 If vcadena22 = "" And vcadena33 = "" Then Exit Sub
-                                textZona.Text = vcadena22
+                                rut_ponZona(vcadena22)
                                 textDatum.Text = vcadena33
 
                             ElseIf cancela_destino = False And cancela_origen Then
                                 vcadena1 = frase13
                                 ventero2 = 1
-                                vcadena22 = textZona.Text
+                                vcadena22 = Zona_
                                 ventero3 = 0
                                 vcadena33 = textDatum.Text
 
                                 FormcambioZonaDatum.ShowDialog()
 
                                 If vcadena22 = "" And vcadena33 = "" Then Exit Sub
-                                textZona.Text = vcadena22
+                                rut_ponZona(vcadena22)
                                 textDatum.Text = vcadena33
 
                             ElseIf cancela_destino And cancela_origen Then
 
                                 vcadena1 = frase14
                                 ventero2 = 1
-                                vcadena22 = textZona.Text
+                                vcadena22 = Zona_
                                 ventero3 = 1
                                 vcadena33 = textDatum.Text
 
                                 FormcambioZonaDatum.ShowDialog()
 
                                 If vcadena22 = "" And vcadena33 = "" Then Exit Sub
-                                textZona.Text = vcadena22
+                                rut_ponZona(vcadena22)
                                 textDatum.Text = vcadena33
 
                             End If
@@ -417,6 +417,12 @@ saltoselipso:
             Close()
         End If
 
+    End Sub
+
+    Private Sub rut_ponZona(ByVal zona As String)
+        If comboProyec.Text = "Transversal Mercator" Then textZona.Text = zona
+        If comboProyec.Text = "Lambert (1SP)" Then textZona1sp.Text = zona
+        If comboProyec.Text = "Lambert (2SP)" Then textZona2sp.Text = zona
     End Sub
 
 End Class
