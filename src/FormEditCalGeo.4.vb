@@ -1093,7 +1093,7 @@ Partial Public Class FormEditCalGeo
 
                         'FalseN
                         textFalsoN2sp.Text = mattabla(posi, 10)
-                        textFalsoN1sp.BackColor = Color.White
+                        textFalsoN2sp.BackColor = Color.White
 
                         'FalseE
                         textFalsoE2sp.Text = mattabla(posi, 11)
@@ -1556,7 +1556,7 @@ Partial Public Class FormEditCalGeo
 
                         'FalseN
                         textFalsoN2sp.Text = mattabla(posi, 10)
-                        textFalsoN1sp.BackColor = Color.White
+                        textFalsoN2sp.BackColor = Color.White
 
                         'FalseE
                         textFalsoE2sp.Text = mattabla(posi, 11)
