@@ -75,9 +75,8 @@ Partial Public Class FormEditCalGeo
             DifElipsoide = True
         End If
 
-        ' Only a change from unchecked to checked is caught by this test. Unchecking UTM sets no
-        ' flag here.
-        If checkUTM.Checked And oriUTM = "no" Then
+        ' A change of the UTM check in either direction is caught by this test.
+        If (checkUTM.Checked And oriUTM = "no") Or (Not checkUTM.Checked And oriUTM = "si") Then
             DifProyeccion = True
         End If
 
@@ -535,7 +534,7 @@ Partial Public Class FormEditCalGeo
     Private Sub textYa_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles textYa.TextChanged
 
         ' Same mirroring as textXa_TextChanged, in the opposite direction.
-        If comboMetodo.Text = frase9 Or comboMetodo.Text = "Molodensky" And textYa.Focused Then
+        If (comboMetodo.Text = frase9 Or comboMetodo.Text = "Molodensky") And textYa.Focused Then
             textYde.Text = Format(Val(textYa.Text) * -1, "0.000")
             rutpunto(textYde.Text)
         End If
