@@ -12,9 +12,15 @@ Partial Public Class Formgraficalza
         If ventaalza.Width = 0 Or ventaalza.Height = 0 Then Exit Sub
         ' These blank images are in place before the early exits below, so the boxes show
         ' empty when there is nothing to draw.
+        ' Only the bitmaps these boxes show are released: bmp and bmp2 are shared, and another
+        ' graphic window may still show the ones it made.
+        If g IsNot Nothing Then g.Dispose()
+        If bmp IsNot Nothing And ventaalza.Image Is bmp Then bmp.Dispose()
         bmp = New Bitmap(ventaalza.Width, ventaalza.Height)
         g = Graphics.FromImage(bmp)
         ventaalza.Image = bmp
+        If g2 IsNot Nothing Then g2.Dispose()
+        If bmp2 IsNot Nothing And VentaFondo.Image Is bmp2 Then bmp2.Dispose()
         bmp2 = New Bitmap(VentaFondo.Width, VentaFondo.Height)
         g2 = Graphics.FromImage(bmp2)
         VentaFondo.Image = bmp2
@@ -124,13 +130,19 @@ Partial Public Class Formgraficalza
         If totmedio < 4 And alistLongi.Count = 0 Then Exit Sub
         ventaalza.BackColor = liFon
 
+        If g IsNot Nothing Then g.Dispose()
+        If bmp IsNot Nothing And ventaalza.Image Is bmp Then bmp.Dispose()
         bmp = New Bitmap(ventaalza.Width, ventaalza.Height)
         g = Graphics.FromImage(bmp)
         ventaalza.Image = bmp
+        If gmom IsNot Nothing Then gmom.Dispose()
         gmom = ventaalza.CreateGraphics()
+        If g2 IsNot Nothing Then g2.Dispose()
+        If bmp2 IsNot Nothing And VentaFondo.Image Is bmp2 Then bmp2.Dispose()
         bmp2 = New Bitmap(VentaFondo.Width, VentaFondo.Height)
         g2 = Graphics.FromImage(bmp2)
         VentaFondo.Image = bmp2
+        If gmom2 IsNot Nothing Then gmom2.Dispose()
         gmom2 = VentaFondo.CreateGraphics()
         ' Mode 0 returns to the home extents and records the resulting window and scale as the
         ' full-view reference.
@@ -327,7 +339,7 @@ Partial Public Class Formgraficalza
                 ' 1, 2, 5 series, or to whole thousands above 1000. A width of 1000 with 7
                 ' divisions gives 142.9, snapped to 200, and 3456 gives 3000.
                 kk3 = kkk1 / numdivx
-                If kk3 > 1000 Then
+                If kk3 >= 1000 Then
                     kk3 = Fix(kk3 / 1000)
                     kk3 = kk3 * 1000
                 ElseIf kk3 < 1000 And kk3 >= 100 Then
@@ -369,7 +381,7 @@ Partial Public Class Formgraficalza
                 ' The vertical step is snapped the same way from the window height and
                 ' numdivy.
                 kk4 = kkk2 / numdivy
-                If kk4 > 1000 Then
+                If kk4 >= 1000 Then
                     kk4 = Fix(kk4 / 1000)
                     kk4 = kk4 * 1000
                 ElseIf kk4 < 1000 And kk4 >= 100 Then
@@ -423,9 +435,9 @@ Partial Public Class Formgraficalza
                 End If
 
             End If
-            ' Lines are drawn only when the manual spacing is nonzero, even in automatic mode
-            ' where kk1 is the step in use. This also keeps a zero step from looping forever.
-            If gridxa <> 0 Then
+            ' Lines are drawn only when the step in use, kk1, is nonzero. This also keeps a
+            ' zero step from looping forever.
+            If kk1 <> 0 Then
                 Do
                     ' The step is added before drawing. Values still below the window are
                     ' skipped, and the loop ends at the far edge.
@@ -474,7 +486,7 @@ Partial Public Class Formgraficalza
                     pinta_texto22(xp2, yp2, xk2, yk2, 10)
                 Loop
             End If
-            If gridya <> 0 Then
+            If kk2 <> 0 Then
                 Do
                     areabey1 = areabey1 + kk2
                     If areabey1 < yminfijo Then
@@ -572,13 +584,16 @@ finrejilla:
             vertice = regM.malongi
             hasiatram1 = regM.mapenentra
             hasiatram2 = regM.mapensale
-            ' For the last record, ue and liata keep the values read for it on the previous
-            ' pass, so its segment shrinks to a point.
+            ' For the last record, ue and liata take its own values, so its segment shrinks
+            ' to a point.
             If c < postot Then
 
                 regM = alist(c + 1)
                 ue = regM.mapk
                 liata = regM.macota
+            Else
+                ue = cota
+                liata = longi
             End If
             xp = cota
             yp = longi
