@@ -484,7 +484,7 @@ Otraseccion:
                         regmediosecctu.setudista = Val(matplanstr(J + K, 2))
                         regmediosecctu.setucota = Val(matplanstr(J + K, 3))
                         regmediosecctu.setupendiente = CSng(Val(matplanstr(J + K, 4)))
-                        regmediosecctu.setuangulo = CSng(Val(matplanstr(J + K, 5)) / 0.9)
+                        regmediosecctu.setuangulo = CSng(Val(matplanstr(J + K, 5)))
                         regmediosecctu.seturadio = Val(matplanstr(J + K, 6))
                         regmediosecctu.setucomplement = Trim(matplanstr(J + K, 7))
                         totmedio = totmedio + 1
