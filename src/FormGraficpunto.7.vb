@@ -109,14 +109,15 @@ Partial Public Class formgraficpunto
         If zoom = 1 Then
             ' Zoom in trims a quarter of the width and height from each side, halving the view:
             ' 0..100 becomes 25..75.
+            xminant = xmin : yminant = ymin : xmaxant = xmax : ymaxant = ymax : escalaant = escala
             dx = (xmaxfijo - xminfijo) / 4 : dy = (ymaxfijo - yminfijo) / 4
             xmin = xminfijo + dx : xmax = xmaxfijo - dx : ymin = yminfijo + dy : ymax = ymaxfijo - dy
             calculo_tamaño_proporcional()
-            ' A result narrower than 0.05 units in either direction is refused and the drawing is
-            ' abandoned.
+            ' A result narrower than 0.05 units in either direction is refused and the previous
+            ' window and scale are restored.
             If xmaxventa - xminventa > 0.05 And ymaxventa - yminventa > 0.05 Then
                 xminfijo = xminventa : xmaxfijo = xmaxventa : yminfijo = yminventa : ymaxfijo = ymaxventa
-            Else : Exit Sub
+            Else : xmin = xminant : ymin = yminant : xmax = xmaxant : ymax = ymaxant : escala = escalaant
             End If
         End If
 
@@ -234,8 +235,8 @@ Partial Public Class formgraficpunto
                 End If
                 ' The start is the multiple of the spacing at or below the window edge; xminfijo
                 ' 1234.5 with spacing 100 gives 1200, so the first line drawn is 1300.
-                db = Fix(xminfijo / rxw) : db = Fix(db * rxw) : dg = rxw
-                da = Fix(yminfijo / rxw) : da = Fix(da * rxw) : dgy = rxw
+                db = Floor(xminfijo / rxw) : db = Floor(db * rxw) : dg = rxw
+                da = Floor(yminfijo / rxw) : da = Floor(da * rxw) : dgy = rxw
 
             ElseIf g2 <> 0 Then
                 dg = g2 : dgy = g2
@@ -376,6 +377,7 @@ salto:
                         ColorNoP1 = colortrazo : colorfondo = colortrazo
                         ' incrmed is the alpha value, so the background texts are drawn
                         ' semi-transparent.
+                        If pincelfondo IsNot Nothing Then pincelfondo.Dispose()
                         pincelfondo = New SolidBrush(Color.FromArgb(incrmed, colorfondo))
 
                         If tipofondo = "recta" Then
@@ -440,6 +442,9 @@ salto:
 salida:
         ' Temporary overlays are redrawn on every exit path, including the aborted one.
         Call rut_dibuja_NoPermanentes()
+        fuent.Dispose() : fuentnp.Dispose() : pen.Dispose()
+        pincelnombre.Dispose() : pincelcota.Dispose() : pincelcodigo.Dispose()
+        If pincelfondo IsNot Nothing Then pincelfondo.Dispose()
     End Sub
 
 End Class
