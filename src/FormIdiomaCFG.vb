@@ -1,8 +1,12 @@
 Public Class FormIdiomaCFG
     Dim AAboton As String
+    Dim cerrando As Boolean
     Private Sub FormIdiomaCFG_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Sends a close from the window frame through salir_Click, the save path.
-        salir.PerformClick()
+        If Not cerrando Then
+            cerrando = True
+            salir.PerformClick()
+        End If
     End Sub
     Private Sub FormIdiomaCFG_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
@@ -58,7 +62,10 @@ Public Class FormIdiomaCFG
         ' Runs after idioma is updated, so the menus are rebuilt in the new language.
         Idiomas_Menus()
 
-        Me.Close()
+        If Not cerrando Then
+            cerrando = True
+            Me.Close()
+        End If
 
     End Sub
     
