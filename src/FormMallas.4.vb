@@ -515,6 +515,7 @@ Partial Public Class FormMallas
 
             vgradoslon_c = textgradolon1.Text
             vminutoslon_c = textminlon1.Text
+            rutpunto(vminutoslon_c)
             vgradoslon = Val(vgradoslon_c)
             pteciomil = Val(vminutoslon_c)
             ' Degrees and decimal minutes: minutes "30.5" give 30 minutes and (0.5 × 60) = 30
@@ -530,6 +531,7 @@ Partial Public Class FormMallas
 
             vgradoslat_c = textgradolat1.Text
             vminutoslat_c = textminlat1.Text
+            rutpunto(vminutoslat_c)
             vgradoslat = Val(vgradoslat_c)
             pteciomil = Val(vminutoslat_c)
             vminutoslat = Math.Truncate(pteciomil)
@@ -546,6 +548,7 @@ Partial Public Class FormMallas
             End If
 
             vgradoslon_c = textgradolon1.Text
+            rutpunto(vgradoslon_c)
             decimalgradoslon = Val(vgradoslon_c)
             ' Math.Truncate rounds toward zero, so a negative input keeps its sign in every part.
             ' 40.5125 gives 40°, 30', 45". -3.5 gives -3°, -30', 0".
@@ -561,6 +564,7 @@ Partial Public Class FormMallas
             End If
 
             vgradoslat_c = textgradolat1.Text
+            rutpunto(vgradoslat_c)
             decimalgradoslat = Val(vgradoslat_c)
             vgradoslat = Math.Truncate(decimalgradoslat)
             decimalminutoslat = decimalgradoslat - vgradoslat
@@ -692,9 +696,9 @@ Partial Public Class FormMallas
         Dim caja As TextBox
         Dim texto As String
         If Combogrados1.Text = frase5 Then
-            ' In this format nothing is rewritten when both degree values are 0, and the boxes
-            ' keep their previous text.
-            If longrad = 0 And latgrad = 0 Then Exit Sub
+            ' In this format nothing is rewritten when every part of both coordinates is 0, and
+            ' the boxes keep their previous text.
+            If longrad = 0 And lonmin = 0 And lonseg = 0 And latgrad = 0 And latmin = 0 And latseg = 0 Then Exit Sub
             ' A minus sign on any part, as Math.Truncate leaves on every part of a negative
             ' decimal input, means west. The magnitudes are made positive and the sign moves to
             ' the hemisphere box.
