@@ -94,6 +94,7 @@ Partial Public Class FormMovimentT
         'en regmediosecctu se acumla la longitud a sumar
         numfich = FreeFile()
         FileOpen(numfich, nomsecciontot, OpenMode.Input)
+        Try
         ' The record length comes from the record variable and has to be known before the random
         ' file is opened.
         longsregmediosecctu = Len(regmediosecctu)
@@ -118,6 +119,7 @@ Partial Public Class FormMovimentT
         Do
             frase = LineInput(numfich)
             longfrase = Len(frase)
+            If longfrase = 0 Then Continue Do
             bucle = 1
             i = 0
             palabra1s = ""
@@ -218,6 +220,10 @@ Partial Public Class FormMovimentT
             End If
 
         Loop Until EOF(numfich)
+        Catch
+            FileClose(numfich)
+            Throw
+        End Try
 
 
         Dim filenumbers(0), filenumbers2(0) As Integer
