@@ -47,11 +47,12 @@ Partial Public Class FormMovimentT
         convereje.proceso.Text = "Leyendo fichero secciones. "
         repregraf.proceso.Text = "Leyendo fichero secciones. "
         '
+        Try
         Do
             linea = LineInput(numfichlect)
             nlinea = nlinea + 1
             '
-            If nlinea >= 3 Then
+            If nlinea >= 3 And Len(linea) > 0 Then
                 longi = Len(linea)
                 k = 1
                 j = 0
@@ -120,8 +121,9 @@ Partial Public Class FormMovimentT
 
             End If
         Loop While EOF(numfichlect) = False
-        '
+        Finally
         FileClose(numfichlect)
+        End Try
         '
         For j = 4 To totmedioplan - 1
             FileGet(numfichmedioplan, regmedioplan, j)
@@ -312,6 +314,20 @@ Partial Public Class FormMovimentT
                 y = regmedioplan.pyy
                 az = regmedioplan.paz
 
+                acimutmedio = 0.015
+
+                If x - acimutmedio < valorxp And valorxp < x + acimutmedio Then
+                    xbueno = True
+                Else
+                    xbueno = False
+                End If
+
+                If y - acimutmedio < valoryp And valoryp < y + acimutmedio Then
+                    ybueno = True
+                Else
+                    ybueno = False
+                End If
+
                 If xbueno = False Or ybueno = False Then
                     valtipo = "clotoide"
                     valpkini = pktraz
@@ -341,11 +357,11 @@ Partial Public Class FormMovimentT
         '***************************************************
         '
         Dim pkanterior As Double = -9999
-        ' Int truncates the typed interval. A value of 0 or a non-numeric entry falls back to 4
-        ' and is written back to the box.
+        ' Int truncates the typed interval. A value of 0 or less, or a non-numeric entry, falls
+        ' back to 4 and is written back to the box.
         Dim intervalo As Integer = Int(Val(textintervalo.Text))
         total = 0
-        If intervalo = 0 Then
+        If intervalo <= 0 Then
             textintervalo.Text = "4"
             intervalo = 4
         End If
