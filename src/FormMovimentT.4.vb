@@ -106,9 +106,13 @@ Partial Public Class FormMovimentT
 
         ' A new bitmap the size of the box is made on every redraw. Drawing goes to g, while gmom
         ' draws straight on the control.
+        Dim imgant As System.Drawing.Image = ventaplan.Image
+        If g IsNot Nothing Then g.Dispose()
+        If gmom IsNot Nothing Then gmom.Dispose()
         bmp = New Bitmap(ventaplan.Width, ventaplan.Height)
         g = Drawing.Graphics.FromImage(bmp)
         ventaplan.Image = bmp
+        If imgant IsNot Nothing Then imgant.Dispose()
         gmom = ventaplan.CreateGraphics()
 
         If zoom = 0 Then
@@ -131,6 +135,11 @@ Partial Public Class FormMovimentT
         End If
 
         If zoom = 1 Then
+            Dim xminant As Double = xmin
+            Dim yminant As Double = ymin
+            Dim xmaxant As Double = xmax
+            Dim ymaxant As Double = ymax
+            Dim escalaant As Double = escala
             ' A quarter of the accepted window is trimmed from each side, keeping the middle half.
             ' Example: x 0..400 becomes 100..300.
             distseg = (xmaxfijo - xminfijo) / 4
@@ -142,14 +151,19 @@ Partial Public Class FormMovimentT
 
             calculo_tamaño_proporcional()
 
-            ' A window narrower than 0.01 in either axis is not accepted, and nothing is drawn.
+            ' A window narrower than 0.01 in either axis is not accepted, and the previous extent
+            ' and scale are restored.
             If (xmaxventa - xminventa) > 0.01 And (ymaxventa - yminventa) > 0.01 Then
                 xminfijo = xminventa
                 xmaxfijo = xmaxventa
                 yminfijo = yminventa
                 ymaxfijo = ymaxventa
             Else
-                Exit Sub
+                xmin = xminant
+                ymin = yminant
+                xmax = xmaxant
+                ymax = ymaxant
+                escala = escalaant
             End If
         End If
 
