@@ -112,9 +112,13 @@ Partial Public Class FormMovimentT
         ventatu.BackColor = cc
         ' A new bitmap the size of the box is made on every call. g draws into it and gmom draws
         ' onto the screen.
+        If g IsNot Nothing Then g.Dispose()
+        If gmom IsNot Nothing Then gmom.Dispose()
+        Dim bmpant As Image = ventatu.Image
         bmp = New Bitmap(ventatu.Width, ventatu.Height)
         g = Graphics.FromImage(bmp)
         ventatu.Image = bmp
+        If bmpant IsNot Nothing Then bmpant.Dispose()
         gmom = ventatu.CreateGraphics()
 
         ' This takes the bounding box of the first totlimites rows of mattramos, with column 1 as
