@@ -360,11 +360,14 @@ Partial Public Class FormMovimentT
                 yyini = yyini + yyfin
             End If
 
-            ' An absolute final point is stored but does not move the current point.
+            ' An absolute final point is stored and also becomes the new current point.
             If tipo = "Línea F" Then
                 totlimites = totlimites + 1
                 mattramos(totlimites, 1) = xxfin
                 mattramos(totlimites, 2) = yyfin
+
+                xxini = xxfin
+                yyini = yyfin
             End If
 
             If tipo = "Arc CA" Then
@@ -526,6 +529,11 @@ Partial Public Class FormMovimentT
         longitraz = longaux
         Dim incre As Double
         incre = longaux / 30
+        If incre = 0 Then
+            xxxpos = xx1
+            yyypos = yy1
+            Exit Sub
+        End If
         Dim xxx2, yyy2 As Double
         Dim xxx1, yyy1 As Double
         xxx1 = xx1
