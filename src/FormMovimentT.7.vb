@@ -50,10 +50,14 @@ Partial Public Class FormMovimentT
         ' A new bitmap is made only for section 1. Later sections keep the same bitmap and
         ' graphics.
         If seccion = 1 Then
+            Dim bmpant As Image = ventatu.Image
+            If g IsNot Nothing Then g.Dispose()
+            If gmom IsNot Nothing Then gmom.Dispose()
             bmp = New Bitmap(ventatu.Width, ventatu.Height)
             g = Graphics.FromImage(bmp)
             ventatu.Image = bmp
             gmom = ventatu.CreateGraphics
+            If bmpant IsNot Nothing Then bmpant.Dispose()
         End If
 
 
@@ -90,12 +94,12 @@ Partial Public Class FormMovimentT
             If esc_x < esc_y Then
                 escala = esc_x
                 escala = Math.Abs(escala)
-                xcero = 20 + Math.Abs(xminsec) * escala
+                xcero = 20 - xminsec * escala
                 ycero = (altov - (Math.Abs(ymaxsec - yminsec) * escala)) / 2
             Else
                 escala = esc_y
                 escala = Math.Abs(escala)
-                xcero = (anchov - (Math.Abs(xmaxsec - xminsec) * escala)) / 2
+                xcero = (anchov - (Math.Abs(xmaxsec - xminsec) * escala)) / 2 - xminsec * escala
                 ycero = 20 + Math.Abs(yminsec) * escala
 
             End If
