@@ -87,20 +87,22 @@ Public Class FormMultiple
         fichero.Text = A
         canal = FreeFile()
         FileOpen(canal, A, OpenMode.Input)
+        Try
         ListBox1.Items.Clear()
 
-        ' The end-of-file test comes after the read, so the input file must hold at least one
-        ' line.
-        Do
+        ' The end-of-file test comes before the read, so an empty input file adds no lines.
+        Do While Not EOF(canal) ' Comprueba el final del archivo.
 
             A = LineInput(canal) 'Lee una fila de datos en un fichero secuencial.
             ListBox1.Items.Add(A)
 
-        Loop While Not EOF(canal) ' Comprueba el final del archivo.
+        Loop
 
+        Finally
         Dim canales1(0) As Integer
         canales1(0) = canal
         FileClose(canales1) 'Cierra un fichero abierto anteriormente con la sentencia Open.
+        End Try
 
         ' Leemos ORDEN DE LOS DATOS de dataconvert.cfg
         ' ********************************************
