@@ -103,6 +103,7 @@ Public Class FormMultiple5
         '       NO TOTALMENTE PROBADO este sistema , hay que tenerlo en cuenta.
 
         FileOpen(i, archivo, OpenMode.Input)
+        Try
 
         ListBox1.Items.Clear()
         ' LineInput runs before the EOF test, so at least one line is read. Every line goes into
@@ -155,8 +156,8 @@ Public Class FormMultiple5
                 ' 40º" gives 40 and "120º" gives 120. A value above 90 can only be longitude,
                 ' which fixes the order. Each deciding line overwrites tipoangulo, so the last one
                 ' wins.
-                lats = CInt(Mid(frase00, mail - 3, 3))
-                lons = CInt(Mid(frase00, grados100 - 3, 3))
+                lats = CInt(Val(Mid(frase00, Math.Max(1, mail - 3), mail - Math.Max(1, mail - 3))))
+                lons = CInt(Val(Mid(frase00, Math.Max(1, grados100 - 3), grados100 - Math.Max(1, grados100 - 3))))
                 If lats > 90 Then
                     prueba00 = True
                     tipoangulo = "LonLat"
@@ -169,7 +170,9 @@ Public Class FormMultiple5
                 End If
             End If
         Loop While Not EOF(i)
-        FileClose(i)
+        Finally
+            FileClose(i)
+        End Try
         contadortipo = 0
         tienecoma = False
         tienepuntos = False
@@ -582,7 +585,7 @@ Public Class FormMultiple5
                     End If
                 Else
                 End If
-                ComboformGeodesica.SelectedIndex = 0
+                If ComboformGeodesica.Items.Count > 0 Then ComboformGeodesica.SelectedIndex = 0
                 ' formats was read before Items.Clear, so this restores the earlier notation when
                 ' the rebuilt list still holds it. Otherwise the first entry stays selected.
                 For contador = 0 To ComboformGeodesica.Items.Count - 1
@@ -786,7 +789,7 @@ Public Class FormMultiple5
                                         Exit Do
                                     Else
                                         r22 = r22 + caracterot
-                                        interno(elem) = r22
+                                        If elem <= 9 Then interno(elem) = r22
                                         j = j + 1
                                         If j > la Then Exit Do
                                     End If
