@@ -108,6 +108,7 @@ Public Class FormMultiple8
         frase9 = leeretiqueta("Multiple_8", "frase9")
         frase10 = leeretiqueta("Multiple_8", "frase10")
         frase11 = leeretiqueta("Multiple_8", "frase11")
+        frase12 = leeretiqueta("Multiple_8", "frase12")
 
         'fin de las frases del programa
 
@@ -427,6 +428,7 @@ LOAD_ERR:
         Dim nomerr2 As String
         errores = Err.Number
         nomerr2 = Err.Description
+        If nf <> 0 Then FileClose(nf)
         If errores = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
