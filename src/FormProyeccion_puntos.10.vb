@@ -291,9 +291,9 @@ LEE_PLANTA:
             End If
 
             ' Second pass: works out each spiral's parameter from its neighbours. It starts at
-            ' record 5, so the element in record 4 keeps the parameter it was written with. It
+            ' record 4, the first element. It
             ' stops before the end record.
-            For registroteor = 5 To priREGISTROplanta - 1
+            For registroteor = 4 To priREGISTROplanta - 1
                 '               LEO EL SIGUIENTE
                 FileGet(pfich_processor1, intermedio_planta, registroteor - 1)
                 postradio = intermedio_planta.pradio
@@ -309,6 +309,18 @@ LEE_PLANTA:
                 parametro = intermedio_planta.pparam
                 tipo = intermedio_planta.ptipo
                 longitug = intermedio_planta.plongi
+
+                If registroteor = 4 And tipo = 3 Then
+                    If anterior = 1 Then
+                        posterior = 2
+                        postradio = radio
+                    End If
+
+                    If anterior = 2 Then
+                        posterior = 1
+                        postradio = 0
+                    End If
+                End If
 
                 If registroteor = priREGISTROplanta - 1 And tipo = 3 Then
                     If posterior = 1 Then
