@@ -23,12 +23,14 @@ Partial Public Class FormProyeccion_puntos
             Dim dangulo, radio1, radio2, Alfa As Double
             fid = FreeFile()
             FileOpen(fid, nomplantatot, OpenMode.Input)
+            Try
 
             ' The record length for the random file is taken from the structure, so every FileGet
             ' and FilePut here uses the same fixed layout.
             lr = Len(registro)
             f2 = FreeFile()
             FileOpen(f2, direccionbase & "\" & "intermedio.mpl", OpenMode.Random, OpenAccess.ReadWrite, , lr)
+            Try
 
 
             registro.ppk = 9
@@ -297,13 +299,17 @@ Dalanteposte:
                     alist.Add(elemento)
                 Next k
             End If
-            Dim otro(0) As Integer
-            otro(0) = fid
-            ' FileClose takes an array of file numbers. Each call closes one file.
-            FileClose(otro)
-
-            otro(0) = f2
-            FileClose(otro)
+            Finally
+                Dim otro(0) As Integer
+                otro(0) = f2
+                ' FileClose takes an array of file numbers. Each call closes one file.
+                FileClose(otro)
+            End Try
+            Finally
+                Dim otro(0) As Integer
+                otro(0) = fid
+                FileClose(otro)
+            End Try
         End If
     End Sub
 
