@@ -35,6 +35,7 @@ Partial Public Class FormProyeccion_puntos
             iq = FreeFile()
             ' Random-access file whose record length is the size of one regplan.
             FileOpen(iq, direccionbase & "\intermedio.mpl", OpenMode.Random, OpenAccess.ReadWrite, , itotplanta)
+            Try
             regplan.ppk = 9
             FilePut(iq, regplan, 1)
             ' Data records start at 4, because lw is incremented before each write. Record 1 holds
@@ -281,12 +282,14 @@ posterior:
                 Next cont
             End If
 
+            Finally
             ReDim ind(0)
             ind(0) = ij
             FileClose(ind)
             ReDim ind(0)
             ind(0) = iq
             FileClose(ind)
+            End Try
         End If
 
     End Sub
