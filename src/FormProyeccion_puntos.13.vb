@@ -24,6 +24,7 @@ Partial Public Class FormProyeccion_puntos
         'entrada del archivo inicial de planta
         If Checkplanta.Checked And Trim(nomplantatot) <> "" Then
             Dim vector(30) As String
+            Try
             'identificacion del formato
             nomplanta = Trim(nomplantatot)
             ' The format is chosen by the last three characters of the name, in any case. A name
@@ -201,9 +202,10 @@ Partial Public Class FormProyeccion_puntos
                             If regplanta.ptipo = 3 Then
                                 trazoant = "clotoide"
                             End If
-                        End If
+                        Else
                         radioanttraz = radiotraz
                         paramanttraz = 0
+                        End If
 
                         analiza_clotoide()
 
@@ -257,6 +259,9 @@ Partial Public Class FormProyeccion_puntos
                     i = 1 'posic 
                     kk = 0
                     dato = ""
+                    For c = 1 To 6
+                        vector(c) = ""
+                    Next c
                     Do  ' bucle para separar las unidades
                         letra1 = Mid(frase, i, 1) 'letra en consideracion de la posicion i
 
@@ -373,6 +378,7 @@ salto:
                     FileGet(fichero2, regplanta, c)
                     bail5 = regplanta.pradio
                     bail6 = regplanta.pparam
+                    longi = regplanta.plongi
                     'fijar el trazo 
 
                     If bail5 = 0 And bail6 = 0 Then posi = 1
@@ -465,6 +471,11 @@ salto:
             ' se cierra archivos 
             FileClose(fichero1)
             FileClose(fichero2)
+            Catch
+                If fichero1 <> 0 Then FileClose(fichero1)
+                If fichero2 <> 0 Then FileClose(fichero2)
+                Throw
+            End Try
         End If
         '***************************************************************************************************************
     End Sub
