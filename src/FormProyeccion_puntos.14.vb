@@ -26,6 +26,7 @@ Partial Public Class FormProyeccion_puntos
             ' differ.
             vartra = FreeFile()
             FileOpen(vartra, direccionbase & "\intermedio.mpl", OpenMode.Random, OpenAccess.ReadWrite, , lonid)
+            Try
 
             ' Record 1 is a header. Elements start at record 4, because numelem starts at 3 and is
             ' raised before each write.
@@ -335,8 +336,10 @@ Partial Public Class FormProyeccion_puntos
             End If
 
 
-            FileClose(totplantafich)
-            FileClose(vartra)
+            Finally
+                FileClose(totplantafich)
+                FileClose(vartra)
+            End Try
 
 
 
@@ -369,6 +372,7 @@ Partial Public Class FormProyeccion_puntos
             lonid = Len(elemplantatra)
             vartra = FreeFile()
             FileOpen(vartra, direccionbase & "\intermedio.mpl", OpenMode.Random, OpenAccess.ReadWrite, , lonid)
+            Try
 
             elemplantatra.ppk = 9
             FilePut(vartra, elemplantatra, 1)
@@ -713,8 +717,10 @@ Partial Public Class FormProyeccion_puntos
 
 
 
-            FileClose(totplantafich)
-            FileClose(vartra)
+            Finally
+                FileClose(totplantafich)
+                FileClose(vartra)
+            End Try
 
 
         Else
