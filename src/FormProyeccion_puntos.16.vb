@@ -29,6 +29,7 @@ Partial Public Class FormProyeccion_puntos
 
             arc0 = FreeFile()
             FileOpen(arc0, nomalzatot, OpenMode.Input)
+            Try
 
             ' The record size comes from the structure, so each slot number maps to one
             ' regismedioalza.
@@ -91,6 +92,7 @@ Partial Public Class FormProyeccion_puntos
                     GoTo salirel
                 End If
 
+                Array.Clear(palzado, 0, palzado.Length)
                 ip = 1
                 numpal = 0
                 palabraloc = ""
@@ -182,8 +184,10 @@ salirel:
                 cu3 = Trim(auxralza.columna3)
 
                 east = Val(cu1)
-                ' Columns 2 and 3 end with a one-character code that is stripped before Val.
-                ' An empty column makes Mid fail with a negative length.
+                ' Columns 2 and 3 end with a one-character code that is stripped before Val; a
+                ' trailing digit in column 2 counts as C. An empty column makes Mid fail with a
+                ' negative length.
+                If Asc(Mid(cu2, Len(cu2), 1)) >= 48 And Asc(Mid(cu2, Len(cu2), 1)) <= 57 Then cu2 = cu2 & "C"
                 cotaant = Val(Mid(cu2, 1, Len(cu2) - 1))
 
                 FileGet(arc1, auxralza, k1)
@@ -193,6 +197,7 @@ salirel:
                 cu3 = Trim(auxralza.columna3)
 
                 marr = Val(cu1)
+                If Asc(Mid(cu2, Len(cu2), 1)) >= 48 And Asc(Mid(cu2, Len(cu2), 1)) <= 57 Then cu2 = cu2 & "C"
                 mrr = Val(Mid(cu2, 1, Len(cu2) - 1))
                 vbas = Val(Mid(cu3, 1, Len(cu3) - 1))
 
@@ -202,6 +207,7 @@ salirel:
                 cu2 = Trim(auxralza.columna2)
 
                 val3 = Val(cu1)
+                If Asc(Mid(cu2, Len(cu2), 1)) >= 48 And Asc(Mid(cu2, Len(cu2), 1)) <= 57 Then cu2 = cu2 & "C"
                 cotasig = Val(Mid(cu2, 1, Len(cu2) - 1))
 
                 penanterior = (mrr - cotaant) / (marr - east) * 100
@@ -237,6 +243,7 @@ salirel:
                     cu3 = Trim(auxralza.columna3)
 
                     marr = Val(cu1)
+                    If Asc(Mid(cu2, Len(cu2), 1)) >= 48 And Asc(Mid(cu2, Len(cu2), 1)) <= 57 Then cu2 = cu2 & "C"
                     mrr = Val(Mid(cu2, 1, Len(cu2) - 1))
                     vbas = Val(Mid(cu3, 1, Len(cu3) - 1))
 
@@ -254,6 +261,7 @@ salirel:
                     ' A trailing digit counts as C, an elevation.
                     If Asc(letrasig2) >= 48 And Asc(letrasig2) <= 57 Then
                         letrasig2 = "C"
+                        cusig2 = cusig2 & "C"
                     End If
 
                     If letrasig2 = "C" Then
@@ -263,6 +271,7 @@ salirel:
 
                     If letrasig2 = "P" Then
                         pensale = Val(Mid(cusig2, 1, Len(cusig2) - 1))
+                        cotasig = pensale / 100 * (val3 - marr) + mrr
                     End If
 
                     FileGet(arc1, auxralza, 4)
@@ -299,6 +308,7 @@ salirel:
 
                     If Asc(letra2) >= 48 And Asc(letra2) <= 57 Then
                         letra2 = "C"
+                        cu2 = cu2 & "C"
                     End If
 
                     If letra2 = "C" Then
@@ -326,6 +336,7 @@ salirel:
 
                     If Asc(letrasig2) >= 48 And Asc(letrasig2) <= 57 Then
                         letrasig2 = "C"
+                        cusig2 = cusig2 & "C"
                     End If
 
                     If letrasig2 = "C" Then
@@ -513,8 +524,10 @@ salirel:
 
             End If
 
+            Finally
             FileClose(arc1)
             FileClose(arc0)
+            End Try
 
         End If
     End Sub
