@@ -28,6 +28,7 @@ Partial Public Class FormProyeccion_puntos
             Dim numtramini As Integer
             Dim numero, pos, Long_en_archivo, K As Integer
 
+            Try
             '        TRATAMIENTO RAS PARA CORREGIR LONGITUD DE ARCOS EN EXTRADOS E INTRADOS
             nombre = Trim(nomalzatot)
             '
@@ -111,8 +112,8 @@ DE:
                         alaux = 0
                         alturapen = 0
                         x1 = 0
-                        ' aaalza is not cleared between lines in this format. A line with fewer
-                        ' than eight fields keeps the later fields of the previous line.
+                        ' aaalza is cleared after each stored line in this format, so a line with
+                        ' fewer than eight fields reads its missing fields as empty.
                         For jj = 1 To 8
                             rutpunto(aaalza(jj))
                         Next
@@ -131,6 +132,9 @@ DE:
                         registroalza.columna2 = aaalza(3)
                         registroalza.columna3 = aaalza(5)
                         FilePut(randomfila_intermedio, registroalza, numtramini)
+                        For jj = 1 To 8
+                            aaalza(jj) = ""
+                        Next
                     End If
                     If Not EOF(fichero_datos1) Then
                     Else
@@ -719,9 +723,11 @@ BA:
                     alistalza.Add(elementoalza)
                 Next
             End If
+            Finally
             ' cierra archivos
             FileClose(randomfila_intermedio)
             FileClose(fichero_datos1)
+            End Try
         End If
     End Sub
 
