@@ -80,6 +80,9 @@ Partial Public Class FormProyeccion_puntos
           i = 1
           p = 0
           cadena0 = ""
+          For c = 1 To 9
+            linearecta(c) = ""
+          Next c
 leecar:
           car0 = Mid(linea0, i, 1)
           asccar0 = Asc(car0)
@@ -105,6 +108,9 @@ leetoken:
             If i <= longi Then
               GoTo leetoken
             End If
+          End If
+          If p = 0 Then
+            GoTo siguelinea
           End If
           apteclo = 0
           cot01 = 0
@@ -271,8 +277,12 @@ siguelinea:
             Exit For
           End If
         Next c
-        If j = 0 Then
+        If j <= 4 Then
           Call mensaje(frase19, "A", "Atención", respuesta)
+          Checkalzado.Checked = False
+          alzadocheck = False
+          nomalzado.Text = ""
+          nomalzado2tot = ""
           GoTo fincambiotodo
         End If
         For c = 4 To j - 1
