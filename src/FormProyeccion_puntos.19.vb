@@ -23,6 +23,7 @@ Partial Public Class FormProyeccion_puntos
             ReDim mividamed(40)
             n = FreeFile()
             FileOpen(n, nomalzatot, OpenMode.Input)
+            Try
             mnumlin = Len(elmatal)   ' Longitud
             e2 = FreeFile()
             ' Each random-access record is sized from the record structure, so every FileGet and
@@ -45,6 +46,7 @@ Partial Public Class FormProyeccion_puntos
                 If longitramot = 0 Then
                     Exit Do
                 End If
+                ReDim mividamed(40)
                 c = 1
                 canest = 0
                 tejeporas = ""
@@ -76,6 +78,7 @@ mientrascarac11:
                     End If
                     Exit Do
                 Loop
+                If canest = 0 Then Continue Do
                 kpk2 = 0
                 cota2 = 0
                 keso = 0
@@ -290,12 +293,16 @@ mientrascarac11:
                     alistalza.Add(elementoalza)
                 Next c
             End If
+            Finally
+            If e2 <> 0 Then
             ReDim elf(0)
             elf(0) = e2
             FileClose(elf)
+            End If
             ReDim elf(0)
             elf(0) = n
             FileClose(elf)
+            End Try
         End If
     End Sub
 End Class
