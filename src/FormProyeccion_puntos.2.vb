@@ -1,6 +1,8 @@
 Partial Public Class FormProyeccion_puntos
     Inherits System.Windows.Forms.Form
 
+    Private calculando As Boolean
+
     Private Sub FormProyeccion_puntos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Only the values 1 and 2 set the resource names used below.
         If formatover = 1 Then
@@ -151,6 +153,9 @@ Partial Public Class FormProyeccion_puntos
         Dim pkpista As Double
         Dim cotacalzada As Double
 
+        If calculando Then Exit Sub
+        calculando = True
+        Try
         ' The grid is cleared first so that a run stopped by finalizar leaves no old results.
         Datagrid1.RowCount = 0
 
@@ -219,6 +224,7 @@ Partial Public Class FormProyeccion_puntos
                 ' This lets the progress bar repaint during a long run, and it also lets other
                 ' user input be handled mid-loop.
                 Application.DoEvents()
+                If Me.IsDisposed OrElse Not Me.Visible Then Exit Sub
                 elementopun = alistpun.Item(contpun)
                 pkapoyoini = elementopun.punproX
                 pkapoyofin = elementopun.punproY
@@ -248,6 +254,7 @@ Partial Public Class FormProyeccion_puntos
             For contpun = 0 To totpuntos - 1
                 Progres.Value = contpun
                 Application.DoEvents()
+                If Me.IsDisposed OrElse Not Me.Visible Then Exit Sub
                 elementopun = alistpun.Item(contpun)
                 pkcalzada = elementopun.punpropk
                 dis = elementopun.punprodista
@@ -301,6 +308,9 @@ Partial Public Class FormProyeccion_puntos
         graficplan.BackgroundImage = My.Resources.ResourceManager.GetObject(AAgraficplan)
 
 salirr:
+        Finally
+            calculando = False
+        End Try
 
     End Sub
     Private Sub salir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles salir.Click
