@@ -23,7 +23,8 @@ Partial Public Class FormProyeccion_puntos
         '---------------------------------
 
         If (Checkalzado.Checked Or alzadocheck) And Not Trim(nomalzatot) = "" Then
-            ' Names are stored at indices 1 to 20 in file order; index 0 is not used.
+            ' Names are stored from index 1 in file order, past 20 as the array grows; index 0 is
+            ' not used.
             ReDim matnomalza(20)
 
             Dim nomext As String
@@ -61,11 +62,12 @@ Partial Public Class FormProyeccion_puntos
                         posicio = InStr(1, lineatxt, "name", CompareMethod.Text)
                         posicio = posicio + 6
                         Dim nomaux As String = ""
-                        Do While Mid(lineatxt, posicio, 1) <> """"
+                        Do While Mid(lineatxt, posicio, 1) <> """" And posicio <= Len(lineatxt)
                             nomaux = nomaux & Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
                         contaalza = contaalza + 1
+                        If contaalza > UBound(matnomalza) Then ReDim Preserve matnomalza(contaalza)
                         matnomalza(contaalza) = nomaux
                     End If
                 Loop
@@ -111,7 +113,7 @@ Partial Public Class FormProyeccion_puntos
                         posicio = InStr(1, lineatxt, "name", CompareMethod.Text)
                         posicio = posicio + 6
                         Dim nomaux As String = ""
-                        Do While Mid(lineatxt, posicio, 1) <> """"
+                        Do While Mid(lineatxt, posicio, 1) <> """" And posicio <= Len(lineatxt)
                             nomaux = nomaux & Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
