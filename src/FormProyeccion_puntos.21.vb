@@ -28,11 +28,13 @@ Partial Public Class FormProyeccion_puntos
 encontrado:
                 nfi1 = FreeFile()
                 FileOpen(nfi1, nomalzatot, OpenMode.Input)
+                Dim nu As Integer = 0
+                Try
                 Dim elementomedio As regismedioalza
                 ' The fixed record length comes from the structure, so every FileGet and FilePut
                 ' on this file must use regismedioalza.
                 Dim longmed As Integer = Len(elementomedio)
-                Dim nu As Integer = FreeFile()
+                nu = FreeFile()
                 'su estructura de apertura depende de si es alzado medio, dcho o izdo
                 FileOpen(nu, direccionbase + "\intermedio.maz", OpenMode.Random, OpenAccess.ReadWrite, , longmed)
                 ' Record 1 gets apk = 9. Records 2 and 3 stay unused, and elements start at record
@@ -224,8 +226,10 @@ encontrado:
                         alistalza.Add(elementoalza)
                     Next
                 End If
-                FileClose(nu)
-                FileClose(nfi1)
+                Finally
+                    If nu <> 0 Then FileClose(nu)
+                    FileClose(nfi1)
+                End Try
             End If
         End If
     End Sub
