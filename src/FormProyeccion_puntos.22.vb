@@ -29,6 +29,7 @@ Partial Public Class FormProyeccion_puntos
             ReDim col(20)
             ficheromaz = FreeFile()
             FileOpen(ficheromaz, nomalzatot, OpenMode.Input, OpenAccess.Default, OpenShare.Default)
+            Try
 
             longi = Len(regalzadoar)
             it1 = FreeFile()
@@ -54,6 +55,9 @@ Partial Public Class FormProyeccion_puntos
                 ElseIf Val(Mid(zz2, 1, 5)) = 999 Then
                     Exit Do
                 Else
+                    For j = 0 To 20
+                        col(j) = ""
+                    Next j
                     j = 1
                     longi1 = 0
                     zz1 = ""
@@ -319,8 +323,10 @@ L34:
                     alistalza.Add(elementoalza)
                 Next
             End If
-            FileClose(it1)
-            FileClose(ficheromaz)
+            Finally
+                If it1 <> 0 Then FileClose(it1)
+                FileClose(ficheromaz)
+            End Try
         End If
 
 
