@@ -244,7 +244,7 @@ etiqleesc2:
                 akv3 = alzado11.akv
 
                 ' The first record is the profile start. With no curve it only leaves on its own
-                ' grade, and etqlibre skips the end check below.
+                ' grade, and etqlibre skips the end check below unless the next record is the last.
                 If c = 4 Then
                     If akv2 = 0 Then
                         FileGet(aa, alzado11, c)
@@ -258,7 +258,7 @@ etiqleesc2:
                         alzado11.apkfintram = 0
                         FilePut(aa, alzado11, c)
                         kv4 = el1
-                        GoTo etqlibre
+                        If c <> idato - 1 Then GoTo etqlibre
                     End If
                     If akv2 <> 0 Then
                         ' A curve needs the next record to carry the same kv or none. Differing
