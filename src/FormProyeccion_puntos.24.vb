@@ -30,6 +30,7 @@ Partial Public Class FormProyeccion_puntos
                 ' The intermediate file holds fixed-length records sized to regismedioalza, so
                 ' record numbers index points directly.
                 FileOpen(file4a, direccionbase & "\intermedio.maz", OpenMode.Random, OpenAccess.ReadWrite, , recl)
+                Try
                 registroa.apk = 9
                 FilePut(file4a, registroa, 1)
                 'leyendo el archivo de texto alzado
@@ -48,6 +49,7 @@ Partial Public Class FormProyeccion_puntos
                             ii = ii + 1
                             ip = 1
                             k = 0
+                            ReDim car(30)
                             carac = ""    'carac anterior
                             ' Splits the line into tokens separated by spaces, commas or any
                             ' character below code 33; car(k) holds the k-th token, starting at 1.
@@ -255,6 +257,11 @@ Partial Public Class FormProyeccion_puntos
                 registroa.apkinitram = ar2
                 registroa.apkfintram = registroa.apk
                 FilePut(file4a, registroa, i)
+                Catch
+                    FileClose(file4a)
+                    FileClose(file4)
+                    Throw
+                End Try
             End If
 
             For iux = 4 To i
