@@ -65,7 +65,8 @@ Partial Public Class FormProyeccion_puntos
 
 
 
-            Do
+            Try
+            Do While Not EOF(l1)
 
 
                 regis = LineInput(l1)
@@ -225,7 +226,12 @@ Partial Public Class FormProyeccion_puntos
                     matvertice(i) = ""
                 Next
 
-            Loop While Not EOF(l1)
+            Loop
+            Catch
+                FileClose(l1)
+                FileClose(l2)
+                Throw
+            End Try
 
             ' tot is still 3 when no INICI line was found. Both files are closed and the process
             ' is flagged to end.
