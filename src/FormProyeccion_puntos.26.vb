@@ -75,6 +75,7 @@ Partial Public Class FormProyeccion_puntos
             ' Fixed-length records of Len(elementoalza2). The file is not emptied, so records
             ' beyond nc can remain from an earlier run; they are never read.
             FileOpen(handlerintermedio, direccionbase + "\intermedio.maz", OpenMode.Random, OpenAccess.ReadWrite, , tamanho)
+            Try
 
             elementoalza2.apk = 9
             FilePut(handlerintermedio, elementoalza2, 1)
@@ -97,6 +98,7 @@ Partial Public Class FormProyeccion_puntos
                     Else
                         If Trim(linea) = "END VERTICAL_ALIGNMENT" Then dentro = False
                         If dentro Then
+                            Array.Clear(vector, 0, vector.Length)
                             n1 = 1
                             buenodato = 0
                             cadena = ""
@@ -494,8 +496,10 @@ Start:
                 Next
             End If
 
-            FileClose(handlerintermedio)
-            FileClose(filehandler2)
+            Finally
+                FileClose(handlerintermedio)
+                FileClose(filehandler2)
+            End Try
         End If
     End Sub
 
