@@ -23,11 +23,14 @@ Partial Public Class FormProyeccion_puntos
         numfichentra1 = FreeFile()
         FileOpen(numfichentra1, nompuntostot, OpenMode.Input)
         totlineas1 = 0
-        Do  'Loop hasta el final del fichero.          
-            linea1 = LineInput(numfichentra1)
-            totlineas1 = totlineas1 + 1
-        Loop Until EOF(numfichentra1)
-        FileClose(numfichentra1)
+        Try
+            Do Until EOF(numfichentra1)  'Loop hasta el final del fichero.
+                linea1 = LineInput(numfichentra1)
+                totlineas1 = totlineas1 + 1
+            Loop
+        Finally
+            FileClose(numfichentra1)
+        End Try
 
         ''''''''BARRA DE PROGRESO'''''''''
         Progres.Minimum = 0
@@ -195,7 +198,7 @@ sig:
                     GoTo 200
                 Else
                     campoact = campoact + caractl
-                    campo(cif) = campoact
+                    If cif <= 10 Then campo(cif) = campoact
                 End If
                 cont2 = cont2 + 1
 
@@ -305,10 +308,15 @@ sig:
             If tipo1 = 1 Then
                 ' The straight is y = proN + proM*x; a1 and acci give the perpendicular through
                 ' the point, and xp2, yp2 is where the two lines cross.
-                a1 = (-1) / incr
-                acci = yypun - (a1 * xxpun)
-                xp2 = (denr - acci) / (a1 - incr)
-                yp2 = denr + (incr * xp2)
+                If incr = 0 Then
+                    xp2 = xxpun
+                    yp2 = denr
+                Else
+                    a1 = (-1) / incr
+                    acci = yypun - (a1 * xxpun)
+                    xp2 = (denr - acci) / (a1 - incr)
+                    yp2 = denr + (incr * xp2)
+                End If
 
                 ' The foot counts only inside the segment's box, with 0.001 tolerance, whichever
                 ' way the segment runs.
