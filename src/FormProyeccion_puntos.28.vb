@@ -142,7 +142,7 @@ Partial Public Class FormProyeccion_puntos
                         radioanttraz = radant
                         paramanttraz = 0.0#
                     End If
-                    If i = toteje - 1 Then
+                    If i = toteje - 2 Then
                         If tipoant = 1 Then
                             trazopos = "arco"
                             radiopostraz = rad1
