@@ -103,7 +103,7 @@ Partial Class FormProyeccion_puntos
             ' Padding happens only in space mode so the columns line up. The name is padded on the
             ' right to 6 characters and the numbers on the left to 11. For example, "12.5" gets 7
             ' leading spaces. Longer values are not cut, so they push the following columns out of
-            ' line. zz and valoralz are never padded.
+            ' line. valoralz is never padded.
             If opcionespasal.Checked = True Then
                 Do While Len(reg) < 6
                     reg = reg & " "
@@ -122,6 +122,9 @@ Partial Class FormProyeccion_puntos
                 Loop
                 Do While Len(z) < 11
                     z = " " & z
+                Loop
+                Do While Len(zz) < 11
+                    zz = " " & zz
                 Loop
                 Do While Len(dist) < 11
                     dist = " " & dist
@@ -177,7 +180,7 @@ Partial Class FormProyeccion_puntos
             halla_solo_nom2()
             ' This drops the last four characters, assuming a dot plus a three-letter extension.
             ' For example, "obra.txt" gives "obra".
-            nompuntsolo = Mid(solonom, 1, Len(solonom) - 4)
+            nompuntsolo = If(Len(solonom) >= 4, Mid(solonom, 1, Len(solonom) - 4), solonom)
             nomantmenu = nompuntostot
             halla_solo_path()
             caminopuntos = solopath
