@@ -238,6 +238,9 @@ Partial Public Class FormProyeccion_puntos
                     ' second to xstr.
                     ystr = ystr & Mid$(lineatxt, posicio, 1)
                     posicio = posicio + 1
+                    If posicio > Len(lineatxt) Then
+                        Exit Sub
+                    End If
                 End While
                 While Mid$(lineatxt, posicio, 1) = " "
                     posicio = posicio + 1
