@@ -96,15 +96,18 @@ Partial Public Class FormProyeccion_puntos
     ''' </summary>
     Private Sub procesa_linea_rxl(ByVal numfichasc As Integer)
 
-        ' This line is replaced by the loop's first read before any tag is checked, so the line
-        ' after the current one is never scanned.
+        Dim primeralinea As Boolean = True
+
+        ' This line is scanned by the loop's first pass before any further line is read.
         If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
 
         While True
 
             ' At end of file no new line is read and the last line is scanned again, so the loop
             ' ends only on a line containing "</Straight".
-            If Not EOF(numfichasc) Then
+            If primeralinea Then
+                primeralinea = False
+            ElseIf Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then Continue While
             End If
@@ -216,12 +219,16 @@ Partial Public Class FormProyeccion_puntos
 
         Dim radiofinstr As String = ""
 
-        ' As in procesa_linea_rxl, the line read here is overwritten before it is scanned.
+        Dim primeralinea As Boolean = True
+
+        ' As in procesa_linea_rxl, the line read here is scanned by the loop's first pass.
         If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
 
         While True
 
-            If Not EOF(numfichasc) Then
+            If primeralinea Then
+                primeralinea = False
+            ElseIf Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then Continue While
             End If
