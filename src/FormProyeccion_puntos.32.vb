@@ -27,8 +27,8 @@ Partial Public Class FormProyeccion_puntos
 
         Do
 TornaClotoideSalrxl:
-            ' The closing tag must be in the file. At end of file no new line is read, and
-            ' lineatxt keeps its last text.
+            ' The closing tag must be in the file. At end of file no new line is read, and the
+            ' loop ends.
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 ' Blank or whitespace-only lines are skipped, so every tag search below runs on a
@@ -36,6 +36,8 @@ TornaClotoideSalrxl:
                 If Trim(lineatxt) = "" Then
                     GoTo TornaClotoideSalrxl
                 End If
+            Else
+                Exit Do
             End If
 
             'Kilometro inicial
@@ -47,9 +49,9 @@ TornaClotoideSalrxl:
                 ' value character. With "<StartStation>1250.5</StartStation>" at column 1, posicio
                 ' becomes 15 and "1250.5" is read.
                 posicio = posicio + Len("<StartStation>")
-                ' Past the end of the line Mid returns an empty string, which never equals "<". So
-                ' the value and the "<" after it must be on the same line.
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                ' Past the end of the line Mid returns an empty string, so reading also stops at
+                ' the end of the line.
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pkstr = pkstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -69,17 +71,18 @@ TornaClotoideSalrxl:
             posicio = InStr(1, lineatxt, "<StartCoordinate>", CompareMethod.Text)
             If posicio <> 0 Then
                 ' North and East must be on the two lines right after the opening coordinate tag,
-                ' in that order. If North is missing, InStr gives 0 and posicio becomes 7, so
-                ' reading starts partway into whatever that line holds.
+                ' in that order. If North is missing, InStr gives 0 and no North value is read.
                 If Not EOF(numfichasc) Then
                     lineatxt = LineInput(numfichasc)
                 End If
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
-                posicio = posicio + Len("<North>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
-                    ystr = ystr + Mid(lineatxt, posicio, 1)
-                    posicio = posicio + 1
-                Loop
+                If posicio <> 0 Then
+                    posicio = posicio + Len("<North>")
+                    Do While Mid(lineatxt, posicio, 1) <> "<"
+                        ystr = ystr + Mid(lineatxt, posicio, 1)
+                        posicio = posicio + 1
+                    Loop
+                End If
                 If Not EOF(numfichasc) Then
                     lineatxt = LineInput(numfichasc)
                 End If
@@ -175,7 +178,7 @@ TornaClotoideSalrxl:
             End If
 
 
-            ' This is the only way out of the loop. Matching without ">" also accepts a longer
+            ' This is the normal way out of the loop. Matching without ">" also accepts a longer
             ' closing tag name that begins the same way.
             posicio = InStr(1, lineatxt, "</ExitSpiral", CompareMethod.Text)
 
@@ -210,6 +213,8 @@ TornaArcoRXL:
                 If Trim(lineatxt) = "" Then
                     GoTo TornaArcoRXL
                 End If
+            Else
+                Exit Do
             End If
 
             'Kilometro inicial
