@@ -33,11 +33,12 @@ Partial Public Class FormProyeccion_puntos
 
         cont = 1
         filas = 0
-        textos = texto
+        textos = texto.Replace(vbCr, " ").Replace(vbLf, " ").Replace(vbTab, " ")
         Do
             largo = Len(textos)
             ' Leading spaces and tabs (code 9) are stripped one character at a time. Empty text
-            ' raises an error from Asc before anything is read.
+            ' ends the loop before Asc is reached.
+            If textos = "" Then Exit Do
             c_ini = Asc(Mid(textos, 1, 1))
 
             If Mid(textos, 1, 1) = " " Or c_ini = 9 Then
@@ -53,9 +54,17 @@ Partial Public Class FormProyeccion_puntos
         Loop
 
         Do
-            ' A token is read only when a space follows it, so text after the last space is never
-            ' parsed.
+            ' A token ends at the next space; text after the last space is read as the final
+            ' token.
             c_fin = InStr(1, textos, " ", CompareMethod.Text)
+            If c_fin = 1 Then
+                textos = Mid(textos, 2)
+                Continue Do
+            End If
+            If c_fin = 0 And Len(textos) > 0 Then
+                c_fin = Len(textos) + 1
+                largo = c_fin
+            End If
 
 
             If c_fin <> 0 Then
@@ -223,7 +232,7 @@ Partial Public Class FormProyeccion_puntos
         '*********************************
         '*** Deformación lineal m ***
         '*********************************
-        Bi = AA * Sin(B1) + (AA ^ 3 / 3) * Sin(B1) * Cos(B1) ^ 2 * (1 + 3 * TT_2 ^ 2 + 2 * TT_2 ^ 4) + (AA ^ 5 / 15) * Sin(B1) * Cos(B1) ^ 4 * (2 - Tan(B1)) ^ 2
+        Bi = AA * Sin(B1) + (AA ^ 3 / 3) * Sin(B1) * Cos(B1) ^ 2 * (1 + 3 * TT_2 ^ 2 + 2 * TT_2 ^ 4) + (AA ^ 5 / 15) * Sin(B1) * Cos(B1) ^ 4 * (2 - Tan(B1) ^ 2)
 
         Bi_1 = (Bi * 180) / pi
         ' Point scale factor, returned through kk.
