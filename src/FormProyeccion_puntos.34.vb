@@ -116,7 +116,7 @@ Partial Public Class FormProyeccion_puntos
             x1 = (Xentra - falsoeste) / (nn1 * factorescala)
             lamda1gau2rad = lamdagaurad + (x1 - (((1 + 2 * tt1 + et12) * x1 ^ 3) / 6) + ((5 - 2 * et12 + 28 * tt1 - 3 * et12 ^ 2 + 8 * ep2 + 24 * tt1 ^ 2) * x1 ^ 5) / 120) / Cos(phi1)
             phi2gaurad = phi1 - (((nn1 * Tan(phi1)) / RR1) * ((x1 ^ 2 / 2) - ((5 + 3 * tt1 + 10 * et12 - 4 * et12 ^ 2 - 9 * ep2) * x1 ^ 4 / 24) + _
-            ((61 + 90 * tt1 + 298 * et12 + 45 * tt1 - 252 * ep2 - 3 * et12 ^ 2) * x1 ^ 6 / 720)))
+            ((61 + 90 * tt1 + 298 * et12 + 45 * tt1 ^ 2 - 252 * ep2 - 3 * et12 ^ 2) * x1 ^ 6 / 720)))
 
             longraddecsal = (lamda1gau2rad * 180) / PI
             latgraddecsal = (phi2gaurad * 180) / PI
@@ -127,7 +127,7 @@ Partial Public Class FormProyeccion_puntos
             dd = (longraddecsal - longraddecimales) * PI / 180
             tsm = (dd * Sin(phi2gaurad)) + _
             ((dd ^ 3) / 3) * Sin(phi2gaurad) * (Cos(phi2gaurad) ^ 2) * (1 + (3 * nn2 ^ 2) + (2 * nn2 ^ 4)) + _
-            ((dd ^ 5) / 15) * Sin(phi2gaurad) * (Cos(phi2gaurad) ^ 4) * (2 - Tan(phi2gaurad)) ^ 2
+            ((dd ^ 5) / 15) * Sin(phi2gaurad) * (Cos(phi2gaurad) ^ 4) * (2 - Tan(phi2gaurad) ^ 2)
 
             cm = (tsm * 180) / PI
             ' Truncate rounds toward zero, so a negative angle splits into all-negative parts:
