@@ -24,6 +24,7 @@ Partial Public Class FormProyeccion_puntos
 
         hand3 = FreeFile()
         FileOpen(hand3, nomplantatot, OpenMode.Input)
+        Try
 
         ' The random-access record length must equal the size of regismedioplanta, or FileGet and
         ' FilePut misalign.
@@ -64,6 +65,7 @@ Partial Public Class FormProyeccion_puntos
             If lon = 0 Then Continue Do
             ' busca 9 palabras
             numpal = 0
+            Array.Clear(trozo, 0, trozo.Length)
             ' desecha espacios o caracteres asci puntuación
             s = 1 : acum = ""
             Do
@@ -211,6 +213,8 @@ Partial Public Class FormProyeccion_puntos
             Next i
         End If
 
-        FileClose(hand3) : FileClose(ftrans)
+        Finally
+            FileClose(hand3) : If ftrans <> 0 Then FileClose(ftrans)
+        End Try
     End Sub
 End Class
