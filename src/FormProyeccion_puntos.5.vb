@@ -47,6 +47,8 @@ Partial Public Class FormProyeccion_puntos
         Dim tolo As Boolean
         Dim alinx11, alinx22 As Double
 
+        Try
+
 
         rutpla1 = Trim(nomplantatot)
         If UCase(Mid(rutpla1, Len(rutpla1) - 2, 3)) = "ALI" Then  '&& uso 11 07
@@ -507,6 +509,20 @@ Partial Public Class FormProyeccion_puntos
 salto1:
             Loop While Not EOF(cd1)
 
+            If ex1 <> 1 Then        'control para calcular el ultimo punto de la planta
+                FileGet(cd2, regmedioplanta, proceso)
+                regmedioplanta.ppk = regmedioplanta.ppk + regmedioplanta.plongi
+                regmedioplanta.pxx = 0
+                regmedioplanta.pyy = 0
+                regmedioplanta.paz = 0
+                regmedioplanta.pradio = 0
+                regmedioplanta.pparam = 0
+                regmedioplanta.ptipo = 0
+                regmedioplanta.plongi = 0
+                proceso = proceso + 1
+                FilePut(cd2, regmedioplanta, proceso)
+            End If
+
             ' Types come from the stored radius and parameter: both zero means straight, radius
             ' alone means arc, and any parameter means clothoid. The closing record is left as
             ' written.
@@ -662,8 +678,10 @@ salto1:
         End If
 
 
-        FileClose(cd1)
-        FileClose(cd2)
+        Finally
+            FileClose(cd1)
+            FileClose(cd2)
+        End Try
 
     End Sub
 
