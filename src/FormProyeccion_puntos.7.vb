@@ -45,6 +45,7 @@ Partial Public Class FormProyeccion_puntos
 
             codini = FreeFile()
             FileOpen(codini, nomplantatot, OpenMode.Input)
+            Try
 
             ' The record length is the size of the station structure, so every FilePut/FileGet
             ' below addresses whole records by number.
@@ -61,7 +62,7 @@ Partial Public Class FormProyeccion_puntos
             Dim totplantitam As Integer = 0
 
             z0 = ""
-            Do
+            Do Until EOF(codini)
                 For i = 1 To 9
                     Linplant(i) = ""
                 Next i
@@ -102,7 +103,7 @@ Partial Public Class FormProyeccion_puntos
                             cadena = cadena + car
                             ' The field is stored on every character, so the last field is kept
                             ' even when the line ends without a separator.
-                            Linplant(nc) = cadena
+                            If nc <= UBound(Linplant) Then Linplant(nc) = cadena
                             min = min + 1
                         Loop While min <= caracter
                     End If
@@ -148,7 +149,7 @@ L10:
                 FilePut(codmpl, auxmedplat, max_savepto)
                 '
 Siguiente:
-            Loop Until EOF(codini)
+            Loop
             '  ultima entrada en el fichero
 
 
@@ -281,9 +282,10 @@ Siguiente:
                 Next i
             End If
 
-            FileClose(codini)
-
-            FileClose(codmpl)
+            Finally
+                FileClose(codini)
+                If codmpl <> 0 Then FileClose(codmpl)
+            End Try
         End If
     End Sub
 End Class
