@@ -108,10 +108,11 @@ lee_unidades:
                 indice = 0
                 selecpuntos = ""
                 Dim eximplan As Boolean
-                Dim pkstrtot As String
+                Dim pkstrtot, pkstrsel As String
                 Dim pktot, radiotot As Double
                 Dim tipoanterior As Integer
                 pkstrtot = ""
+                pkstrsel = ""
                 Do While Not EOF(vfree)
                     lineatxt = LineInput(vfree) 'lee la siguiente línea
                     If InStr(1, lineatxt, "<Alignment ", CompareMethod.Text) <> 0 Then
@@ -141,6 +142,7 @@ lee_unidades:
                         If nombre_eje = vcadena1 Then
                             eximplan = True
                             ejes = nombre_eje
+                            pkstrsel = pkstrtot
                         Else
                             eximplan = False
                         End If
@@ -243,10 +245,10 @@ lee_unidades:
                             recordalza.ppk = pkt : recordalza.pxx = xc : recordalza.pyy = yc : recordalza.paz = azi : recordalza.pradio = radio : recordalza.pparam = param : recordalza.plongi = lon
                             recordalza.ptipo = 3 '25/03/2012
                             FilePut(vfreepla, recordalza, contaelementos)
-                            ' The chain continues from the spiral's own station and full length.
+                            ' The chain continues from the spiral record's station and length.
                             ' The next element therefore starts at the end of the whole spiral,
                             ' even when the 0.01 arc was split off.
-                            pktot = Val(pkstr) : cota = Val(longitudstr) : tipoanterior = 3 : radiotot = Val(radistr)
+                            pktot = pkt : cota = lon : tipoanterior = 3 : radiotot = Val(radistr)
                         End If
                         If InStr(1, lineatxt, "<Curve", CompareMethod.Text) <> 0 Then
                             ' busca el comienzo de un alineamiento curvo
@@ -285,6 +287,15 @@ lee_unidades:
                             ' FINAL DEL TRAMO RECTO
                             If unidades = "" Then azi = Val(azimutsalidastr) * 200 / pi
                             If unidades = "centesimal" Then azi = Val(azimutsalidastr)
+                            If unidades = "NOcentesimal" Then
+                                azi = Val(azimutsalidastr)
+                                aux = azi * (10 / 9)
+                                aux = aux - 400
+                                If aux < 0 Then aux = -aux
+                                aux = aux + 100
+                                If aux > 400 Then aux = aux - 400
+                                azi = aux
+                            End If
                             If tipoanterior = 1 Then
                                 azcon = azantsal
                             Else
@@ -348,7 +359,7 @@ lee_unidades:
                         FileGet(vfreepla, recordalza, c) : pkt = recordalza.ppk : lon = recordalza.plongi : azi = recordalza.paz : radio = recordalza.pradio : param = recordalza.pparam
                         ' registro inicial
                         If c = 4 Then
-                            pkt = Val(pkstrtot)
+                            pkt = Val(pkstrsel)
                             FileGet(vfreepla, recordalza, c)
                             recordalza.ppk = pkt : FilePut(vfreepla, recordalza, c)
                         End If
