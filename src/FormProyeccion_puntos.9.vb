@@ -102,7 +102,7 @@ plantaencontrada:
                         nombre = ""
                         ' The name ends only at a double quote or '<'. The closing text must
                         ' therefore be on the same line as <name>.
-                        Do While Mid(lineatxt, posicio, 1) <> Chr(34) And Mid(lineatxt, posicio, 1) <> "<" ' acumulamos hasta llegar al fin de el texto """" (cuando ponemos comillas dobles-en access-queremos imprimir este simbolo)
+                        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34) And Mid(lineatxt, posicio, 1) <> "<" ' acumulamos hasta llegar al fin de el texto """" (cuando ponemos comillas dobles-en access-queremos imprimir este simbolo)
                             nombre = nombre + Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
@@ -120,7 +120,11 @@ plantaencontrada:
             End If
         Loop
 
-        Stop
+        FileClose(archivoplanta)
+        FileClose(grabar_plantilla)
+        mensaje(frase27, "A", frase0, respuesta)
+        finalizar = True
+        Return
 carpeta1:
 
         'found identifica que tipo de estructura hay en el KML   found= True---> se puede leer lineStrings
