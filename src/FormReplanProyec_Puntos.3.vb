@@ -66,9 +66,8 @@ Partial Public Class FormReplanProyec_Puntos
         Me.BackColor = colorfons
         TrackBar1.BackColor = colorfons
 
-        ' From here to the end of the method every runtime error is skipped and the next statement
-        ' runs. A missing label, a bad grid cell or a failed file open or read never stops the
-        ' load.
+        ' From here to the intermediate file section every runtime error is skipped and the next
+        ' statement runs. A missing label or a bad grid cell never stops the load.
         On Error Resume Next
 
         ' Every phrase is reset to an empty string first. If a lookup below fails, its phrase
@@ -429,6 +428,7 @@ Partial Public Class FormReplanProyec_Puntos
         '/////////////////////////////////////////////////////////////
 
         'obrim fiche7ro mitjana eix en planta
+        On Error GoTo 0
         longitud = Len(regmedioplan)
         ' The file number is kept in a field so that salir_Click closes the same file. The file
         ' stays open for read and write while the form is open.
@@ -439,7 +439,7 @@ Partial Public Class FormReplanProyec_Puntos
 
         ' The ppk field of record 1 is taken as the point count. CInt rounds a fractional value to
         ' the nearest integer, with ties going to the even number (12.5 gives 12). A value outside
-        ' the Integer range fails, and that failure is skipped.
+        ' the Integer range fails, and that failure is raised.
         totmedioeje = CInt(regmedioplan.ppk)    'total de punts al final del fitxer
 
         'passar a fisic:
