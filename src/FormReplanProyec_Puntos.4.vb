@@ -492,14 +492,16 @@ recarga109:
         Exit Sub
 controlerr:
 
-        ' Errors other than 9 only record numerr and leave the routine.
+        ' Errors other than 9 record numerr, set finalizar and leave the routine.
         numerr = Err.Number
+        FileClose(numfichasc)
 
         If numerr = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
             Exit Sub
         Else
+            finalizar = True
         End If
 
     End Sub
@@ -551,9 +553,9 @@ controlerr:
 
         If dcota = 0 Then
 
-            graficgridpunt.Rows(7).Visible = False
+            graficgridpunt.Rows(6).Visible = False
         Else
-            graficgridpunt.Rows(7).Visible = True
+            graficgridpunt.Rows(6).Visible = True
         End If
 
         fila = 7
@@ -564,9 +566,9 @@ controlerr:
         codpuntoformat = Asc(dcodic)
 
         If Trim(dcodic) = "" Or codpuntoformat = 0 Then
-            graficgridpunt.Rows(8).Visible = False
+            graficgridpunt.Rows(7).Visible = False
         Else
-            graficgridpunt.Rows(8).Visible = True
+            graficgridpunt.Rows(7).Visible = True
         End If
 
         fila = 9
