@@ -137,6 +137,10 @@ Partial Public Class FormReplanProyec_Puntos
         ventapunt.BackColor = colfondo
         ' A new bitmap is made on every redraw and shown by ventapunt. Everything drawn through g
         ' lands in it and appears after Refresh.
+        ' Only the bitmap this box shows is released; other graphic windows may still show theirs.
+        Dim bmpant As Bitmap = If(ventapunt.Image Is Modul_variables.bmp, Modul_variables.bmp, Nothing)
+        Dim gant As Graphics = Modul_variables.g
+        If Modul_variables.gmom IsNot Nothing Then Modul_variables.gmom.Dispose()
         Modul_variables.bmp = New Bitmap(ventapunt.Width, ventapunt.Height)
         Modul_variables.g = Graphics.FromImage(Modul_variables.bmp)
         ventapunt.Image = Modul_variables.bmp
@@ -175,6 +179,13 @@ Partial Public Class FormReplanProyec_Puntos
                 yminfijo = yminventa
                 ymaxfijo = ymaxventa
             Else
+                If bmpant IsNot Nothing Then
+                    ventapunt.Image = bmpant
+                    Modul_variables.g.Dispose()
+                    Modul_variables.bmp.Dispose()
+                    Modul_variables.bmp = bmpant
+                    Modul_variables.g = gant
+                End If
                 Exit Sub
             End If
         End If
@@ -292,6 +303,8 @@ Partial Public Class FormReplanProyec_Puntos
         End If
         ' Zoom 7 puts back the zoom mode saved in zoomant.
         If Modul_variables.zoom = 7 Then Modul_variables.zoom = zoomant
+        If gant IsNot Nothing Then gant.Dispose()
+        If bmpant IsNot Nothing Then bmpant.Dispose()
 
         'dibuja la rejilla de coordenadas
         If rejilla Then
@@ -433,7 +446,7 @@ Partial Public Class FormReplanProyec_Puntos
         End If
 finrejilla:
         Modul_variables.palabra = ToolComboNP.Text
-        pkselec = 0
+        pkselec = Double.NaN
 
         'pintar los puntos
         For c = 1 To totmedio
@@ -455,7 +468,7 @@ finrejilla:
                 tipolinea = 1
             End If
             ' The selected point's station is remembered here, so that the axis element containing
-            ' it can be highlighted later. It stays 0 when no name matches.
+            ' it can be highlighted later. It stays NaN when no name matches, so no range holds it.
             If Trim(ToolComboNP.Text) = Trim(nompunto) Then pkselec = matvalpk_d_tip_Az_R_A(c, 0)
             ' Marker type 1 is an 8-pixel plus sign, type 2 is an 8-pixel X, and type 3 is a small
             ' circle of radius 2.
@@ -1713,10 +1726,12 @@ finmarca:
                             Modul_variables.yextremo1 = yp1
                             Modul_variables.yextremo1 = ventapunt.Height - Modul_variables.yextremo1 - 3
                             texto = "_ " & texto
+                            angulo = 0
                             If Modul_variables.xextremo1 > 0 And Modul_variables.xextremo1 < ventapunt.Width And Modul_variables.yextremo1 > 0 And Modul_variables.yextremo1 < ventapunt.Height Then
                                 Modul_grafic.DrawRotatedText(Modul_variables.g, fuentepuntos, pincelfig, texto, CInt(Modul_variables.xextremo1), CInt(Modul_variables.yextremo1), angulo)
                             End If
                         End If
+                        pincelfig.Dispose()
                         If Modul_variables.accion = 1009 Then
                             xp1 = MousePosition.X
                             yp1 = MousePosition.Y
