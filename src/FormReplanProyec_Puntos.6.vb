@@ -382,14 +382,16 @@ Partial Public Class FormReplanProyec_Puntos
                 dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
                 dinamicDist.Top = c1p + 20
                 dinamicDist.Left = d2p + 20
+            Else
+                dinamicDist.Visible = False
             End If
         End If
 
         If accion = 0 And accionmom = 0 Then
 
             If capturar = True Then
-                Dim pincelROJO2 As New Pen(Color.Red, 1)
-                Dim pincelTRANSPARENT2 As New Pen(Color.Orange, 1)
+                Dim pincelROJO2 As Pen = Pens.Red
+                Dim pincelTRANSPARENT2 As Pen = Pens.Orange
 
                 ventapunt.Refresh()
                 rut_buscarextremo_puntos_trazofondo(coordenadax, coordenaday, segXbuscar, segYbuscar, cadexte)
@@ -545,6 +547,7 @@ Partial Public Class FormReplanProyec_Puntos
                 Plambda_o_g = ""
                 latitud_min = ""
                 longitud_min = ""
+                comaPx = 1
 
                 'COMA PRIMERA
                 z = InStr(1, cadenaP, ",", CompareMethod.Text)
@@ -684,7 +687,7 @@ Partial Public Class FormReplanProyec_Puntos
         YYsal = ((dist_x_M - (coeficiente_a4 * incrementoladolong ^ 2) + (coeficiente_a8 * incrementoladolong ^ 4) - (coeficiente_a12 * incrementoladolong ^ 6) + (coeficiente_a16 * incrementoladolong ^ 8))) * k0
 
         'CALCULO DE LA CONVERGENCIA
-        convergencia_rad = incrementoladolong * Math.Sin(Latitud_radianes) + (incrementoladolong ^ 3) / 3 * Math.Sin(Latitud_radianes) * (Math.Cos(Latitud_radianes) ^ 2) * (1 + 3 * Tanlatitud_radianes ^ 2 + 2 * Tanlatitud_radianes ^ 4) + (incrementoladolong ^ 5) / 15 * Math.Sin(Latitud_radianes) * (Math.Cos(Latitud_radianes) ^ 4) * (2 - Math.Tan(Latitud_radianes)) ^ 2
+        convergencia_rad = incrementoladolong * Math.Sin(Latitud_radianes) + (incrementoladolong ^ 3) / 3 * Math.Sin(Latitud_radianes) * (Math.Cos(Latitud_radianes) ^ 2) * (1 + 3 * Tanlatitud_radianes ^ 2 + 2 * Tanlatitud_radianes ^ 4) + (incrementoladolong ^ 5) / 15 * Math.Sin(Latitud_radianes) * (Math.Cos(Latitud_radianes) ^ 4) * (2 - Math.Tan(Latitud_radianes) ^ 2)
         convergencia_grad = convergencia_rad * 180 / Pi
 
         'CALCULO COEFICIENTE DE REDUCCION DE ESCALA
