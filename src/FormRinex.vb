@@ -86,8 +86,8 @@ Public Class FormRinex
         reclen = Len(regfich)
         nf = FreeFile()
         ' Random-access file whose record length is the size of regisconfig. cs1, cs2 and cs3 all
-        ' live in record 60, which is read here and rewritten by rut_hallarutaPGMrinex and
-        ' rut_salir.
+        ' live in record 60, which is read here and rewritten by rut_hallarutaPGMrinex,
+        ' Convertir_Click and rut_salir.
         FileOpen(nf, direccionbase & "\" & "dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , reclen)
         FileGet(nf, regfich, 60)
 
@@ -193,6 +193,14 @@ Public Class FormRinex
                 End If
                 ' The folder from the dialog has no trailing backslash, so one is added.
                 caminoPRG = vcadena11 & "\"
+                ' Stored in cs3 of record 60 so the chosen folder is remembered next time.
+                Dim regPRG As New regisconfig()
+                Dim nfPRG As Integer = FreeFile()
+                FileOpen(nfPRG, direccionbase & "\" & "dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , Len(regPRG))
+                FileGet(nfPRG, regPRG, 60)
+                regPRG.cs3 = Trim(caminoPRG)
+                FilePut(nfPRG, regPRG, 60)
+                FileClose(nfPRG)
 
             Else
                 Exit Do
@@ -336,6 +344,10 @@ Public Class FormRinex
         xeta = Err.Number
         vnom = Err.Description
         Call mensaje(vnom, "A", frase0, respuesta)
+        Convertir.Enabled = True
+        Convertir.BackgroundImage = DirectCast(My.Resources.ResourceManager.GetObject(AAderecha), System.Drawing.Image)
+        Progress1.Value = 0
+        procesos.Text = ""
 
     End Sub
 
@@ -495,7 +507,8 @@ Public Class FormRinex
         Dim p2 As String
         Dim l As Integer
 
-        ' Names are stored from index 1, so at most 400 names from both patterns together fit.
+        ' Names are stored from index 1; the array grows when both patterns together exceed 400
+        ' names.
         cts = New String(400) {}
         j = 0
         Datagrid1.RowCount = 0
@@ -506,6 +519,7 @@ Public Class FormRinex
         Else
             Do While esta <> ""
                 j = j + 1
+                If j > UBound(cts) Then ReDim Preserve cts(j * 2)
                 cts(j) = esta
                 esta = Dir()
             Loop
@@ -515,6 +529,7 @@ Public Class FormRinex
         Else
             Do While esta <> ""
                 j = j + 1
+                If j > UBound(cts) Then ReDim Preserve cts(j * 2)
                 cts(j) = esta
                 esta = Dir()
             Loop
