@@ -21,7 +21,7 @@ Partial Public Class Formsecctunel
                     Exit For
                 Else
                     For d = c + 1 To totmedioTot
-                        If d = totmedioTot Then
+                        If d = totmedioTot And Mid(Trim(matfilasTot(d, 1)), 1, 1) <> "[" Then
                             ultre = totmedioTot
                             Exit For
                         Else
@@ -75,6 +75,13 @@ Partial Public Class Formsecctunel
     ''' </summary>
     Private Sub pinta_sec()
         Dim c, d As Integer
+        If g IsNot Nothing Then g.Dispose()
+        ' Only the bitmap this box shows is released: bmp is shared, and another graphic window
+        ' may still show the one it made.
+        If bmp IsNot Nothing And Me.ventagraf.Image Is bmp Then
+            Me.ventagraf.Image = Nothing
+            bmp.Dispose()
+        End If
         bmp = New Bitmap(Me.ventagraf.Width, Me.ventagraf.Height)
         g = Graphics.FromImage(bmp)
         Me.ventagraf.Image = bmp
@@ -488,6 +495,7 @@ Partial Public Class Formsecctunel
 
         ' Zero length or zero radius draws nothing.
         If longitrazo = 0 Or radiotrazo = 0 Then
+            xxxpos = xx1 : yyypos = yy1
             Exit Sub
         End If
         xtraz = xx1 : ytraz = yy1
