@@ -226,6 +226,9 @@ Partial Public Class FormasignaRot
             If av < 3 Then
                 Continue Do
             End If
+            If datocadena = "" Then
+                Continue Do
+            End If
             longi = Len(datocadena)
             fcar = 1
             reg2 = 0
@@ -419,7 +422,12 @@ L3:             'lectura de caracteres
 
         aux3 = carpetaselec.Text & "\" & aux4 & ".rot"
         reg2 = FreeFile()
-        FileOpen(reg2, aux3, OpenMode.Output)
+        Try
+            FileOpen(reg2, aux3, OpenMode.Output)
+        Catch
+            FileClose(reg1)
+            Throw
+        End Try
 
         ' Renaming is a line-by-line copy to the new name followed by deleting the old file. Both
         ' files are closed before Kill. An existing file with the new name is overwritten.
@@ -455,9 +463,14 @@ L3:             'lectura de caracteres
         If respuesta = "7" Then Return
         If respuesta = "6" Then
             aux1 = carpetaselec.Text & "\" & ListAsign.Text & ".rot"
-            If aux1 = "" Then
+            If Trim(ListAsign.Text) = "" Then
             Else
                 Kill(aux1)
+                If aux1 = nomasignatot Then
+                    nomasignatot = ""
+                    registro = -1
+                    cambios = False
+                End If
                 mensaje(frase14, "A", frase0, respuesta)
                 ListAsign.Text = ""
                 Call actualizar_ListAsign()
@@ -701,9 +714,8 @@ L3:             'lectura de caracteres
         Dim reg0 As Integer
         Dim regp As Integer
 
-        ' If there are no rows or no open file, this returns before the file is opened, leaving
-        ' the file on disk as it was.
-        If registro = -1 Then Return
+        ' If there is no open file, this returns before the file is opened, leaving the file on
+        ' disk as it was. With no rows the open file is rewritten empty.
         If nomasignatot = "" Then Return
 
         ' carga los datos en el archivo 
