@@ -240,10 +240,10 @@ Partial Public Class formconvereje
             Next
 
             ocup = 0
-            ' With no data record c stays 3, Maximum falls below Minimum, and setting Value to 4
-            ' raises an error.
+            ' With no data record c stays 3, so Maximum is kept at no less than 4 and Value can
+            ' still be set to 4.
             progreso1.Minimum = 4
-            progreso1.Maximum = c
+            progreso1.Maximum = Math.Max(c, 4)
             progreso1.Value = 4
             lonfile = Trim$(nomplanta2.Text) & ":"
             PrintLine(numfichasc2, lonfile)
