@@ -505,6 +505,7 @@ Public Class Formdxf_alza
                         FileClose(archivoleer)
                         FileClose(numfichdxf)
                         FileClose(numfichmediodxf)
+                        FileClose(numfichmediodxffondo)
                         Exit Sub
                     End If
                     If existerasante = True Then
@@ -630,6 +631,7 @@ Public Class Formdxf_alza
                     zz1min = matdibupla(1, 2)
                     xx1terreno = xx1min
                     zz1terreno = zz1min
+                    progresopun.Maximum = apunta
                     For contipla = 1 To apunta
                         progresopun.Value = contipla
                         xxpun1 = matdibupla(contipla, 1)
@@ -1893,13 +1895,10 @@ salto03:
 8000:
         num = Err.Number
         orden = Err.Description
-        ' Only error 75 is shown to the user, and FileClose with no arguments then closes every
-        ' file opened with FileOpen. Any other error number leaves the method with no message.
-        If num = 75 Then
-            mensaje(orden, "A", frase0, respuesta)
-            FileClose()
-        Else
-        End If
+        ' Every error is shown to the user, and FileClose with no arguments then closes every
+        ' file opened with FileOpen.
+        mensaje(orden, "A", frase0, respuesta)
+        FileClose()
     End Sub
     ''' <summary>
     ''' Picking a file sets the full path that generar_Click uses. Showing the short name in nomgen
