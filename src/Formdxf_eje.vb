@@ -281,6 +281,9 @@ Public Class Formdxf_eje
 
         ' ESCALAR divides by escala.
         If escala = 0 Then
+            FileClose(numbase)
+            FileClose(numfichdxf)
+            FileClose(cc)
             Call mensaje(frase2, "A", frase0, respuesta)
             Exit Sub
         End If
@@ -607,6 +610,7 @@ excp:
                     FileGet(cc, mediop, i)
                     ttt3 = mediop.ptipo
                     lonzom = mediop.plongi
+                    If lonzom = 0 Then ttt3 = 0
                     If ttt3 = 1 Then cuenta = cuenta + 1
                     If ttt3 = 2 Then cuenta = cuenta + 1
                     If ttt3 = 3 Then
@@ -837,7 +841,7 @@ excp2:
                         radio1 = mediop.pradio
                         lonzom = mediop.plongi
                         parame = mediop.pparam
-                        If tpt > 5 Then FileGet(cc, mediop, i + 1) 'Buscar siguiente punto
+                        FileGet(cc, mediop, i + 1) 'Buscar siguiente punto
                         pkmarca1 = mediop.ppk
                         xpun2 = mediop.pxx
                         ypun2 = mediop.pyy
