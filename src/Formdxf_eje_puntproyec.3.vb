@@ -155,6 +155,9 @@ Partial Public Class Formdxf_eje_puntproyec
             tamtexto = tamanio
             s = tamtexto
             If escala = 0 Then
+                FileClose(numfichbase)
+                FileClose(numfichdxf)
+                FileClose(numfich)
                 Modul_rutinas.mensaje(frase2, "A", frase0, Modul_variables.respuesta)
             Else
                 ' Grid spacings in drawing coordinates, used both as divisors and as loop
@@ -351,7 +354,7 @@ Partial Public Class Formdxf_eje_puntproyec
                             Next
                             If Modul_variables.dibupkp2 And Modul_variables.dibupkp3 Then
                                 pkactual = pkactual + Modul_variables.distanormales
-                                If pkactual < pkfinal Then Continue Do
+                                If pkactual < pkfinal And Modul_variables.distanormales > 0 Then Continue Do
                             End If
                             If Modul_variables.dibupkp2 And Not Modul_variables.dibupkp3 Then
                                 pkactual = pkactual + Modul_variables.distamaestras
@@ -609,7 +612,7 @@ Partial Public Class Formdxf_eje_puntproyec
                                     End If
                                     If Modul_variables.trazoant = "arco" Then
                                         Modul_variables.trazopos = "recta"
-                                        Modul_variables.radiopostraz = Modul_variables.radiotraz
+                                        Modul_variables.radiopostraz = 0
                                         Modul_variables.parampostraz = 0
                                     End If
                                 End If
@@ -621,6 +624,7 @@ Partial Public Class Formdxf_eje_puntproyec
                                 ' its start. Example: a 60 m clothoid gives Truncate(60) / 4 =
                                 ' 15 pieces of 4 m, and 1 m or less gives one piece.
                                 If longitud <= 1 Then numseg = 1 Else numseg = CInt(Math.Truncate(longitud) / 4)
+                                If numseg < 1 Then numseg = 1
                                 longseg = longitud / numseg
                                 Modul_variables.aztraz = az
                                 Modul_variables.radiotraz = radio1
@@ -660,7 +664,7 @@ Partial Public Class Formdxf_eje_puntproyec
                                 radio1 = matmedioplanta.pradio
                                 longi = matmedioplanta.plongi
                                 parametro = matmedioplanta.pparam
-                                If totregistros > 5 Then
+                                If totregistros >= 5 Then
                                     FileGet(numfich, matmedioplanta, i + 1)
                                 End If
                                 pk2 = matmedioplanta.ppk
@@ -1085,7 +1089,7 @@ Partial Public Class Formdxf_eje_puntproyec
                                 End If
                                 If Modul_variables.dibupkp2 And Modul_variables.dibupkp3 Then
                                     pkactual = pkactual + Modul_variables.distanormales
-                                    If pkactual < pkfinal Then Continue Do
+                                    If pkactual < pkfinal And Modul_variables.distanormales > 0 Then Continue Do
                                 End If
                                 If Modul_variables.dibupkp2 And Not Modul_variables.dibupkp3 Then
                                     pkactual = pkactual + Modul_variables.distamaestras
