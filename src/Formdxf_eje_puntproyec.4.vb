@@ -274,10 +274,10 @@ Partial Public Class Formdxf_eje_puntproyec
         linea = "AcDbEntity"
         PrintLine(numfichdxf, linea)
 
-        ' The layer here comes from the form field cap; the sscapa argument is never used.
+        ' The layer here comes from the sscapa argument.
         linea = 8
         PrintLine(numfichdxf, linea)
-        linea = cap
+        linea = sscapa
         PrintLine(numfichdxf, linea)
 
         linea = 100
@@ -338,7 +338,7 @@ Partial Public Class Formdxf_eje_puntproyec
 
         linea = 8
         PrintLine(numfichdxf, linea)
-        linea = cap
+        linea = sscapa
         PrintLine(numfichdxf, linea)
 
         linea = 100
