@@ -56,7 +56,7 @@ Partial Class Formdxf_eje_puntproyec
         PrintLine(numfichdxf, linea)
         linea = "8"
         PrintLine(numfichdxf, linea)
-        linea = cap
+        linea = sscapa
         PrintLine(numfichdxf, linea)
         linea = "100"
         PrintLine(numfichdxf, linea)
@@ -112,7 +112,7 @@ Partial Class Formdxf_eje_puntproyec
         PrintLine(numfichdxf, linea)
         linea = "8"
         PrintLine(numfichdxf, linea)
-        linea = cap
+        linea = sscapa
         PrintLine(numfichdxf, linea)
         linea = "100"
         PrintLine(numfichdxf, linea)
