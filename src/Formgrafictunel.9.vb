@@ -70,8 +70,8 @@ Partial Public Class Formgrafictunel
                             regmediosecctu.setudista = Val(matplanstr(iposplan + k, 2))
                             regmediosecctu.setucota = Val(matplanstr(iposplan + k, 3))
                             regmediosecctu.setupendiente = CSng(Val(matplanstr(iposplan + k, 4)))
-                            ' A value of 90 is stored as 100.
-                            regmediosecctu.setuangulo = CSng(Val(matplanstr(iposplan + k, 5)) / 0.9)
+                            ' The parser has already divided the angle by 0.9, so 90 arrives as 100.
+                            regmediosecctu.setuangulo = CSng(Val(matplanstr(iposplan + k, 5)))
                             regmediosecctu.seturadio = Val(matplanstr(iposplan + k, 6))
                             regmediosecctu.setucomplement = Trim(matplanstr(iposplan + k, 7))
                             totmedio = totmedio + 1
