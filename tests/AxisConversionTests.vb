@@ -309,6 +309,28 @@ Public Class AxisConversionTests
         Assert.Equal(4, File.ReadAllLines(Path.Combine(buena, "eje.ras")).Count(Function(l) l.Trim() <> ""))
     End Sub
 
+    ''' <summary>
+    ''' A SIERRASOFT plan whose straights are written without their radius and parameter reads
+    ''' as the same axis: a straight does not take them from the element before it.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaRectaSierrasoftSinRadioNiParametroNoLosTomaDelElementoAnterior()
+        Dim ida As String = Carpeta(), entera As String = Carpeta(), corta As String = Carpeta()
+        File.WriteAllText(Path.Combine(ida, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(ida, "eje.maz"), Alzado)
+        Convierte("DATACONVERT", "SIERRASOFT", Path.Combine(ida, "eje.mpl"), Path.Combine(ida, "eje.maz"))
+        Dim gdx As String = File.ReadAllText(Path.Combine(ida, "eje_pl.gdx"))
+        File.WriteAllText(Path.Combine(entera, "eje_pl.gdx"), gdx)
+        File.WriteAllText(Path.Combine(corta, "eje_pl.gdx"), gdx.Replace(",0.000,0.000;", ";"))
+        For Each sub1 As String In {entera, corta}
+            File.Copy(Path.Combine(ida, "eje_az.gdx"), Path.Combine(sub1, "eje_az.gdx"))
+            Convierte("SIERRASOFT", "DATACONVERT", Path.Combine(sub1, "eje_pl.gdx"), Path.Combine(sub1, "eje_az.gdx"))
+        Next
+        Dim filas = Numeros(Path.Combine(corta, "eje_pl.mpl"))
+        Assert.Equal(9, filas.Count)
+        Assert.Equal(File.ReadAllLines(Path.Combine(entera, "eje_pl.mpl")), File.ReadAllLines(Path.Combine(corta, "eje_pl.mpl")))
+    End Sub
+
     ''' <summary>InRoads sections on one line are unpacked first; the progress line says so.</summary>
     <Fact>
     Public Sub SeccionesInroadsCompactadasSeDesempaquetanConSuTexto()
