@@ -351,4 +351,24 @@ Public Class EditorTunnelTests
         Assert.Equal({"0.000  1.500  0.200  0.000", "200.000  -2.000  0.000  0.100"},
                      File.ReadAllLines(Path.Combine(carpeta, "ROT1.rot")).Select(Function(x) String.Join("  ", x.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray())
     End Sub
+
+    ' Every row deleted and the file saved: the rotations file is written again, empty.
+    <Fact>
+    Public Sub RotacionesBorradasTodasSeGuardanVacias()
+        Tuneles(Sub(m) Programa.DesdeMenu(Of FormasignaRot)(m.tunelrotacionesico,
+            Sub(r)
+                nombre = "ROT2"
+                Pulsa(r.nuevoAsign)
+                r.Textpk.Text = "0" : r.Textrotacion.Text = "1.5" : r.TextdistejeH.Text = "0.2" : r.TextdistejeV.Text = "0"
+                Pulsa(r.Boton1)
+                Pulsa(r.guardar)
+                r.grid1.ClearSelection()
+                r.grid1(0, 0).Selected = True
+                Pulsa(r.borrar)
+                Pulsa(r.guardar)
+                Pulsa(r.salir)
+                Assert.False(r.Visible)
+            End Sub))
+        Assert.Empty(File.ReadAllLines(Path.Combine(carpeta, "ROT2.rot")))
+    End Sub
 End Class
