@@ -331,6 +331,19 @@ Public Class AxisConversionTests
         Assert.Equal(File.ReadAllLines(Path.Combine(entera, "eje_pl.mpl")), File.ReadAllLines(Path.Combine(corta, "eje_pl.mpl")))
     End Sub
 
+    ''' <summary>
+    ''' A SIERRASOFT profile converted alone, with a row of more values than a row holds: the
+    ''' user is told, as with a plan.
+    ''' </summary>
+    <Fact>
+    Public Sub UnAlzadoSierrasoftSoloConDemasiadosValoresSeAvisa()
+        Dim raiz As String = Carpeta()
+        File.WriteAllText(Path.Combine(raiz, "eje_az.gdx"), "  VERTICAL_ALIGNMENT" & vbCrLf & "    0,0.000,100.000,0.000,1,2,3,4,5,6;" & vbCrLf & "  END VERTICAL_ALIGNMENT")
+        mensajes.Clear()
+        Convierte("SIERRASOFT", "DATACONVERT", "", Path.Combine(raiz, "eje_az.gdx"))
+        Assert.Contains(leeretiqueta("conver_ejes", "frase24"), mensajes)
+    End Sub
+
     ''' <summary>InRoads sections on one line are unpacked first; the progress line says so.</summary>
     <Fact>
     Public Sub SeccionesInroadsCompactadasSeDesempaquetanConSuTexto()
