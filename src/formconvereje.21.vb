@@ -409,9 +409,9 @@ salta:
 
 
             ' The bar counts records 4 to cont, and Value 4 must lie inside that range, so
-            ' cont must be at least 4.
+            ' the maximum is kept at no less than 4.
             progreso1.Minimum = 4
-            progreso1.Maximum = cont
+            progreso1.Maximum = Math.Max(cont, 4)
             progreso1.Value = 4
 
             For i = 4 To cont
