@@ -257,7 +257,7 @@ linea3:
                 FilePut(numfichmedio, med0, j)
             Next
             progreso1.Minimum = 4
-            progreso1.Maximum = numest
+            progreso1.Maximum = Math.Max(numest, 4)
             progreso1.Value = 4
             linsc = "* ES-"
             PrintLine(numfichasc2, linsc)
