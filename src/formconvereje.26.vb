@@ -403,7 +403,7 @@ Partial Public Class formconvereje
             Next
 
             progreso1.Minimum = 4
-            progreso1.Maximum = dat
+            progreso1.Maximum = Math.Max(dat, 4)
             progreso1.Value = 4
 
             reg0 = "*PLT1"
