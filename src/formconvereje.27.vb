@@ -204,7 +204,7 @@ NOgrab0:
             Next
             '+++++++++++++++++++++++++
             progreso1.Minimum = 4
-            progreso1.Maximum = numrecor3
+            progreso1.Maximum = Math.Max(numrecor3, 4)
             progreso1.Value = 4
             ' The PK origin is the PK of the first stored element.
             FileGet(numfichmedio, reg0, 4)
