@@ -148,7 +148,7 @@ a11:                            letra = Mid(aux2, q, 1) : ty2 = Asc(letra)
                 'ESCRIBIR EL TEXTO DEL MAPA:
 
                 progreso1.Minimum = 4
-                progreso1.Maximum = regiplanta
+                progreso1.Maximum = Math.Max(regiplanta, 4)
                 progreso1.Value = 4
                 aux2 = "Definición del trazado en planta de: " + nomplanta2.Text
                 PrintLine(numfichasc2, aux2)
