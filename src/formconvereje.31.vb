@@ -197,7 +197,7 @@ seguir_arreglar:
 
             ' The progress bar runs over record numbers 4 to c.
             progreso1.Minimum = 4
-            progreso1.Maximum = c
+            progreso1.Maximum = Math.Max(c, 4)
             progreso1.Value = 4
 
             dia_actual = Now
