@@ -187,7 +187,7 @@ INICIO2:
             i2 = 0
 
             progreso1.Minimum = 4
-            progreso1.Maximum = i
+            progreso1.Maximum = Math.Max(i, 4)
             progreso1.Value = 4
             nomfich = nomplanta2.Text
             ' Drops the last four characters, so "eje1.gdx" gives "eje1". A name shorter than four
