@@ -374,7 +374,7 @@ Partial Public Class formconvereje
             linea1 = vbTab & vbTab & "<name>Eje</name>"
             PrintLine(numfichgoog, linea1)
 
-            progreso1.Maximum = reg
+            progreso1.Maximum = Math.Max(reg, 4)
 
             ostr = ""
             xmin = 9999999
