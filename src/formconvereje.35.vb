@@ -197,7 +197,7 @@ esp:
                 FilePut(numfichmedio, registro, 4)
             End If
             progreso1.Minimum = 4
-            progreso1.Maximum = i
+            progreso1.Maximum = Math.Max(i, 4)
             progreso1.Value = 4
             ' Records 4 to i-1 are written; record i is not.
             For punto = 4 To i - 1
