@@ -378,7 +378,7 @@ Partial Public Class FormCalTop
                     primervalorPI = False
                     Exit Do
                 End If
-                If Not InStr(1, cadena0, "</FieldBook>", CompareMethod.Text) = 0 Then Exit Do
+                If Not InStr(1, cadena0, "</FieldBook>", CompareMethod.Text) = 0 Then primervalorPI = False : Exit Do
 
                 If InStr(1, cadena0, "<CoordinateSystemRecord ", CompareMethod.Text) <> 0 Then
                     sistemaJXL = ""
