@@ -658,9 +658,10 @@ Partial Public Class formconverpuntos
 
         If Trim(tipoGeoide) = "EGM08" Then
 
-            ' 10801 = 180·60 + 1 rows and 21600 = 360·60 columns.
+            ' 10801 = 180·60 + 1 rows and 21601 = 360·60 + 1 nodes across; the rows hold 21600
+            ' columns, so the node at 360° is column 1.
             nodosLat = 10801
-            nodosLon = 21600
+            nodosLon = 21601
 
         End If
 
@@ -731,6 +732,7 @@ Partial Public Class formconverpuntos
         latNodo2 = latA - ((p2NN - 1) * pasolongO)
         latNodo3 = latA - ((p1NN - 1) * pasolongO)
         latNodo4 = latA - ((p1NN - 1) * pasolongO)
+        If p3NN > 21600 Then p3NN = 1
 
         ' The grid is read only when the cell differs from the last call. Points in the same cell
         ' reuse the four stored node values.
