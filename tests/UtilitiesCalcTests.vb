@@ -528,6 +528,59 @@ Public Class UtilitiesCalcTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A JobXML field book cut short after an opening tag (its last line is "&lt;Name&gt;P2") is
+    ''' read up to its end: the complete reading, P1, is reduced.
+    ''' </summary>
+    <Fact>
+    Public Sub CalculoTopografico_libreta_JobXML_cortada_tras_una_etiqueta()
+        ReduceLibreta("libreta_cortada.jxl", Libreta.Substring(0, Libreta.IndexOf("<Name>P2") + Len("<Name>P2")),
+            Sub(f)
+                Assert.Equal(1, f.GridPunt.RowCount)
+                Assert.Equal("P1", CStr(f.GridPunt(2, 0).Value))
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' P1 read from E1 in both faces, near zero: 0.004 gon in face left, 199.999 gon in face right
+    ''' (399.999 reduced to face left). The station's mean direction in the summary is 0.0015 gon.
+    ''' </summary>
+    <Fact>
+    Public Sub CalculoTopografico_libreta_JobXML_en_ambas_caras_cerca_de_cero()
+        ReduceLibreta("libreta_caras.jxl", Libreta.Replace("<HorizontalCircle>90<", "<HorizontalCircle>0.0036<").Replace("<Name>P2<", "<Name>P1<") _
+            .Replace("<HorizontalCircle>180</HorizontalCircle>" & vbLf & "<VerticalCircle>90<", "<HorizontalCircle>179.9991</HorizontalCircle>" & vbLf & "<VerticalCircle>270<") _
+            .Replace("<EDMDistance>50.000<", "<EDMDistance>100.000<"),
+            Sub(f)
+                Assert.Equal(2, f.GridPunt.RowCount)
+                Assert.Equal(1, f.GridEst.RowCount)
+                Assert.Equal({"E1", "P1", "0.0015"}, {CStr(f.GridEst(0, 0).Value), CStr(f.GridEst(1, 0).Value), CStr(f.GridEst(5, 0).Value)})
+            End Sub)
+    End Sub
+
+    ''' <summary>Reduces the field book texto from the topographic calculation's file tab, then checks it.</summary>
+    Private Shared Sub ReduceLibreta(nombre As String, texto As String, comprueba As Action(Of FormCalTop))
+        Programa.Arrancar()
+        Dim fichero = direccionbase & "/" & nombre
+        File.WriteAllText(fichero, texto)
+        Try
+            Utilidad(Of FormCalTop)(Function(m) m.UtilCalTopo,
+                Sub(f)
+                    f.Combo1.SelectedIndex = 1
+                    f.TabControl1.SelectedIndex = 1
+                    f.ComboPais.SelectedItem = "Europa"
+                    f.ComboDatum.SelectedItem = "30/ED50"
+                    Privado(f, "nomfichACU", fichero)
+                    Privado(f, "terminacion", "jxl")
+                    Pulsa(f.calculaReduccionArchivo)
+                    comprueba(f)
+                    Pulsa(f.salir)
+                    Assert.False(f.Visible)
+                End Sub)
+        Finally
+            File.Delete(fichero)
+        End Try
+    End Sub
+
     ''' <summary>The raw readings of a field book fill both grids and are saved in the full format.</summary>
     <Fact>
     Public Sub DatosBrutos_libreta_a_rejillas_y_fichero()
