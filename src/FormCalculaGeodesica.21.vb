@@ -485,6 +485,7 @@ Partial Public Class FormCalculaGeodesica
         ' half. Example: X = -1, Y = 1 gives -45°, corrected to 135°.
         If Yentra > 0 And lonrad < 0 Then lonrad = lonrad + pi
         If Yentra < 0 And lonrad > 0 Then lonrad = lonrad - pi
+        If Yentra = 0 And Xentra < 0 Then lonrad = pi
 
         ' Latitude in one closed-form step from the auxiliary angle ppsallat, with no iteration;
         ' e1cuad is the first and e2cuad the second eccentricity squared.
