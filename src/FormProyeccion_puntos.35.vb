@@ -98,6 +98,7 @@ Partial Public Class FormProyeccion_puntos
         If Yentra > 0 And lon > 0 Or Yentra < 0 And lon < 0 Then lon = lon
         If Yentra > 0 And lon < 0 Then lon = lon + piconv
         If Yentra < 0 And lon > 0 Then lon = lon - piconv
+        If Yentra = 0 And Xentra < 0 Then lon = piconv
         latradio = Math.Atan((Zentra + E1 * B * Math.Sin(theta) ^ 3) / (P - A1 * A * Math.Cos(theta) ^ 3))
         yradio = lon * (180 / piconv)
 
