@@ -328,11 +328,20 @@ Partial Public Class FormCalculaGeodesica
             minutos = resto * 60
             segundosaux = Math.Truncate(minutos)
             segundosresto = minutos - segundosaux
+            If Math.Round(segundosresto * 60, 9) = 60 Then
+                segundosaux = segundosaux + 1
+                segundosresto = 0
+                If segundosaux = 60 Then
+                    segundosaux = 0
+                    deggrad = deggrad + 1
+                    stringdeggrad = Trim(Str(deggrad))
+                End If
+            End If
             stringmingrad = Trim(Str(segundosaux))
             Do While Len(stringmingrad) < 2
                 stringmingrad = "0" & stringmingrad
             Loop
-            segundos = segundosresto * 60
+            segundos = Math.Round(segundosresto * 60, 9)
             segundosaux = Math.Truncate(segundos)
             stringresto = Trim(Str(segundosaux))
             Do While Len(stringresto) < 2
@@ -361,6 +370,15 @@ Partial Public Class FormCalculaGeodesica
             minutos = resto * 60
             segundosaux = Math.Truncate(minutos)
             segundosresto = minutos - segundosaux
+            If Mid(Format(segundosresto, "0.00000000000"), 1, 1) = "1" Then
+                segundosaux = segundosaux + 1
+                segundosresto = 0
+                If segundosaux = 60 Then
+                    segundosaux = 0
+                    deggrad = deggrad + 1
+                    stringdeggrad = Trim(Str(deggrad))
+                End If
+            End If
             stringmingrad = Trim(Str(segundosaux))
             Do While Len(stringmingrad) < 2
                 stringmingrad = "0" & stringmingrad
