@@ -181,7 +181,7 @@ Partial Public Class FormCalculaGeodesica
 
             densidad = combogrados2.Text
             enseña_casillas_geodesica2(densidad)
-            rut_enseñadatos_geodesica2(vgrados2, vminutos2, vsegundos2, vgradosseg, vminutoslat, vsegundoslat, vhelip)
+            If seguir Then rut_enseñadatos_geodesica2(vgrados2, vminutos2, vsegundos2, vgradosseg, vminutoslat, vsegundoslat, vhelip)
         Else
             densidad = combogrados2.Text
             enseña_casillas_geodesica2(densidad)
