@@ -677,9 +677,8 @@ Partial Public Class FormCalculaGeodesica
 
         ' Datos en grados
         If Combogrados1.Text = frase3 Then
-            ' In decimal degrees the guard checks minutes and seconds instead. A value with no
-            ' fractional part on either axis is left as it is.
-            If lonmin = 0 And lonseg = 0 And latmin = 0 And latseg = 0 Then Exit Sub
+            ' In decimal degrees too the guard returns only when every part is zero.
+            If longrad = 0 And latgrad = 0 And lonmin = 0 And lonseg = 0 And latmin = 0 And latseg = 0 Then Exit Sub
             If longrad < 0 Or lonmin < 0 Or lonseg < 0 Then
                 If longrad < 0 Then longrad = -longrad
                 If lonmin < 0 Then lonmin = -lonmin
