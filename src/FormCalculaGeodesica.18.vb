@@ -39,9 +39,9 @@ Partial Public Class FormCalculaGeodesica
         If latmin < 0 And latmin2 < -60 Then latmin = latmin + 60 : latgrad = latgrad - 1
 
         If combogrados2.Text = frase1 Then
-            ' When both degree values are zero, nothing is written and the boxes keep their
+            ' When every part is zero on both axes, nothing is written and the boxes keep their
             ' earlier text.
-            If longrad = 0 And latgrad = 0 Then Exit Sub
+            If longrad = 0 And lonmin = 0 And lonseg = 0 And latgrad = 0 And latmin = 0 And latseg = 0 Then Exit Sub
             ' A minus sign on any part marks the coordinate as west. Every part is then shown as a
             ' magnitude, and the hemisphere is held in comboLon2 alone.
             If longrad < 0 Or lonmin < 0 Or lonseg < 0 Then
@@ -83,7 +83,7 @@ Partial Public Class FormCalculaGeodesica
             textHelip2.Text = Format(cotaelip, "0.000") : rutpunto(textHelip2.Text)
         End If
         If combogrados2.Text = frase2 Then
-            If longrad = 0 And latgrad = 0 Then Exit Sub
+            If longrad = 0 And lonmin = 0 And lonseg = 0 And latgrad = 0 And latmin = 0 And latseg = 0 Then Exit Sub
             If longrad < 0 Or lonmin < 0 Or lonseg < 0 Then
                 If longrad < 0 Then longrad = -longrad
                 If lonmin < 0 Then lonmin = -lonmin
