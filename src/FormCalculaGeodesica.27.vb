@@ -141,6 +141,7 @@ Partial Public Class FormCalculaGeodesica
         separador = separaINDesti
         comprobador1 = False
         comprobador2 = False
+        Try
         Do While Not EOF(b)
             f = f + 1
             primer = ""
@@ -196,7 +197,9 @@ Partial Public Class FormCalculaGeodesica
                 matprimerDesti(fila2, 1) = Trim(lin)
             End If
         Loop
-        FileClose(b)
+        Finally
+            FileClose(b)
+        End Try
 
         'hay que comprobar la longitud de los dos ficheros a calcular
         If filor < 4 Or fila2 < 4 Then 'hay que verificar si existe nombre, si no criterio B
