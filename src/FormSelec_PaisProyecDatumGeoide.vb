@@ -195,7 +195,7 @@ Public Class FormSelec_PaisProyecDatumGeoide
                 Hemisferio1 = Trim(mattabla(c, 2))
                 ' Only the first character is kept, and an empty column 2 gives "N". If no row
                 ' matches, Hemi11 keeps its previous value.
-                If Hemisferio1 <> "" Then Hemi11 = Mid(mattabla(c, 2), 1, 1) Else Hemi11 = "N"
+                If Hemisferio1 <> "" Then Hemi11 = Mid(Hemisferio1, 1, 1) Else Hemi11 = "N"
                 Exit For
             End If
         Next
