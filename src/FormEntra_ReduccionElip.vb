@@ -593,7 +593,7 @@ finbucle01:
             For i = 1 To totmattabla
                 If inip = 0 And mattabla(i, 1) = pais Then
                     inip = i
-                    GoTo sigue01
+                    If i < totmattabla Then GoTo sigue01
                 End If
                 If inip <> 0 And mattabla(i, 1) <> pais Then
                     finp = i - 1
