@@ -768,7 +768,7 @@ Public Class FormMultiple5
                         j = j + 1
                         If j > la Then Exit Do
                     Else
-                        If separador = "comas" And caracterot = "," Then
+                        If separador = "comas" And (caracterot = "," Or car < 32) Then
                             j = j + 1
                             If j > la Then Exit Do
                         Else
