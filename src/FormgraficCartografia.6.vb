@@ -89,7 +89,7 @@ Partial Public Class FormgraficCartografia
         E4 = (M - C2 * A ^ 2 + C4 * A ^ 4 - C6 * A ^ 6 + C8 * A ^ 8) * Huso
 
         'U Corrimiento de la base de la proyeccion UTM  en la componente Norte
-        U = A * Sin(Lon) + A ^ 3 / 3 * Sin(Lon) * Cos(Lon) ^ 2 * (1 + 3 * ni2 ^ 2 + 2 * ni2 ^ 4) + A ^ 5 / 15 * Sin(Lon) * Cos(Lon) ^ 4 * (2 - Tan(Lon)) ^ 2
+        U = A * Sin(Lon) + A ^ 3 / 3 * Sin(Lon) * Cos(Lon) ^ 2 * (1 + 3 * ni2 ^ 2 + 2 * ni2 ^ 4) + A ^ 5 / 15 * Sin(Lon) * Cos(Lon) ^ 4 * (2 - Tan(Lon) ^ 2)
         ' U is converted to degrees before the DMS split.
         U = (U * 180) / (pi)
 
