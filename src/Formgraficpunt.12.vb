@@ -250,7 +250,7 @@ Partial Public Class Formgraficpunt
         Yutm = (B0 - a2 * tet ^ 2 + a4 * tet ^ 4 - a6 * tet ^ 6 + a8 * tet ^ 8) * Deltam
         ' This is the meridian convergence in radians. It is returned as degrees, minutes and
         ' seconds through the same Fix split.
-        rl = tet * Sin(Lat_rad) + (tet ^ 3) / 3 * Sin(Lat_rad) * (Cos(Lat_rad) ^ 2) * (1 + 3 * eta2 ^ 2 + 2 * eta2 ^ 4) + (tet ^ 5) / 15 * Sin(Lat_rad) * (Cos(Lat_rad) ^ 4) * ((2 - Tan(Lat_rad)) ^ 2)     'RL está en RAD
+        rl = tet * Sin(Lat_rad) + (tet ^ 3) / 3 * Sin(Lat_rad) * (Cos(Lat_rad) ^ 2) * (1 + 3 * eta2 ^ 2 + 2 * eta2 ^ 4) + (tet ^ 5) / 15 * Sin(Lat_rad) * (Cos(Lat_rad) ^ 4) * (2 - Tan(Lat_rad) ^ 2)     'RL está en RAD
         wwradaux = (rl * 180) / Pi
         ' This is the point scale factor, which equals 0.9996 on the central meridian where tet is
         ' 0.
