@@ -168,7 +168,7 @@ Repi3:
         yutm = (arcomeridiano - t2 * dlon ^ 2 + t4 * dlon ^ 4 - t6 * dlon ^ 6 + t8 * dlon ^ 8) * factork0
 
         '   .............Convergencia.de.Meridianos
-        convergenciarad = dlon * Sin(latrad) + dlon ^ 3 / 3 * Sin(latrad) * Cos(latrad) ^ 2 * (1 + 3 * eta ^ 2 + 2 * eta ^ 4) + dlon ^ 5 / 15 * Sin(latrad) * Cos(latrad) ^ 4 * (2 - Tan(latrad)) ^ 2
+        convergenciarad = dlon * Sin(latrad) + dlon ^ 3 / 3 * Sin(latrad) * Cos(latrad) ^ 2 * (1 + 3 * eta ^ 2 + 2 * eta ^ 4) + dlon ^ 5 / 15 * Sin(latrad) * Cos(latrad) ^ 4 * (2 - Tan(latrad) ^ 2)
         convergenciagrad = convergenciarad * 180 / pi
 
         '   .............Factor.de.Escala
