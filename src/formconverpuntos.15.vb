@@ -483,7 +483,7 @@ Partial Public Class formconverpuntos
 
         Ycent = (arcomeridiano - coef2 * DELTA ^ 2 + coef4 * DELTA ^ 4 - coef6 * DELTA ^ 6 + coef8 * DELTA ^ 8) * k0
 
-        convergencia = DELTA * Math.Sin(Latalfa) + DELTA ^ 3 / 3 * Math.Sin(Latalfa) * Math.Cos(Latalfa) ^ 2 * (1 + 3 * JJ ^ 2 + 2 * JJ ^ 4) + DELTA ^ 5 / 15 * Math.Sin(Latalfa) * Math.Cos(Latalfa) ^ 4 * (2 - Math.Tan(Latalfa)) ^ 2
+        convergencia = DELTA * Math.Sin(Latalfa) + DELTA ^ 3 / 3 * Math.Sin(Latalfa) * Math.Cos(Latalfa) ^ 2 * (1 + 3 * JJ ^ 2 + 2 * JJ ^ 4) + DELTA ^ 5 / 15 * Math.Sin(Latalfa) * Math.Cos(Latalfa) ^ 4 * (2 - Math.Tan(Latalfa) ^ 2)
 
         convergenciagrad = convergencia * 180 / pi
 
