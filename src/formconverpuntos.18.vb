@@ -361,7 +361,7 @@ Partial Public Class formconverpuntos
             End If
 
             convergencia = difLon * Math.Sin(phi) + (difLon ^ 3 / 3) * Math.Sin(phi) * Math.Cos(phi) ^ 2 * (1 + 3 * etaP ^ 2 + 2 * etaP ^ 4) + _
-                (difLon ^ 5 / 15) * Math.Sin(phi) * Math.Cos(phi) ^ 4 * (2 - Math.Tan(phi)) ^ 2
+                (difLon ^ 5 / 15) * Math.Sin(phi) * Math.Cos(phi) ^ 4 * (2 - Math.Tan(phi) ^ 2)
 
             convergenciaGrad = convergencia * 180 / pi
 
