@@ -593,7 +593,7 @@ Partial Public Class formgraficpunto
         yy = (U - g1 * hu10 ^ 2 + g3 * hu10 ^ 4 - h0 * hu10 ^ 6 + h2 * hu10 ^ 8) * k
 
         ' Calculation of the meridian convergence and the scale factor at P
-        G = hu10 * Math.Sin(fi) + (hu10 ^ 3 / 3 * Math.Sin(fi) * Math.Cos(fi) ^ 2 * (1 + 3 * v ^ 2 + 2 * v ^ 4)) + (hu10 ^ 5 / 15 * Math.Sin(fi) * Math.Cos(fi) ^ 4 * (2 - Math.Tan(fi)) ^ 2)
+        G = hu10 * Math.Sin(fi) + (hu10 ^ 3 / 3 * Math.Sin(fi) * Math.Cos(fi) ^ 2 * (1 + 3 * v ^ 2 + 2 * v ^ 4)) + (hu10 ^ 5 / 15 * Math.Sin(fi) * Math.Cos(fi) ^ 4 * (2 - Math.Tan(fi) ^ 2))
         Gdeg = G * 180 / rad
         kk = k * (1 + hu10 ^ 2 / 2 * Math.Cos(fi) ^ 2 * (1 - Math.Tan(fi) ^ 2 + v ^ 2)) * (1 + hu10 ^ 2 / 2 * Math.Sin(fi) ^ 2)
 
