@@ -130,7 +130,7 @@ Partial Module Modul_rutinas
             ' must not be zero. The footpoint arc above also divides by it.
             dE = (Xentra - falsoeste) / ((v * factorescala))
             lonent = longcentragra + ((dE - ((1 + (2 * t20)) + n2) * Math.Pow(dE, 3) / 6) + ((5 - (2 * n2) + (28 * t20) - (3 * Math.Pow(n2, 2)) + (8 * ep2) + (24 * Math.Pow(t20, 2))) * Math.Pow(dE, 5) / 120)) / Math.Cos(latiso)
-            latent = latiso - (((v * Math.Tan(latiso)) / rho) * ((Math.Pow(dE, 2) / 2) - ((5 + ((3 * t20) + (10 * n2)) - (4 * Math.Pow(n2, 2)) - (9 * ep2)) * Math.Pow(dE, 4) / 24) + ((61 + (90 * t20) + (298 * n2) + (45 * t20) - (252 * ep2) - (3 * Math.Pow(n2, 2))) * Math.Pow(dE, 6) / 720)))
+            latent = latiso - (((v * Math.Tan(latiso)) / rho) * ((Math.Pow(dE, 2) / 2) - ((5 + ((3 * t20) + (10 * n2)) - (4 * Math.Pow(n2, 2)) - (9 * ep2)) * Math.Pow(dE, 4) / 24) + ((61 + (90 * t20) + (298 * n2) + (45 * Math.Pow(t20, 2)) - (252 * ep2) - (3 * Math.Pow(n2, 2))) * Math.Pow(dE, 6) / 720)))
             ffp = lonent * 180 / pi
             latent2 = latent * 180 / pi
             n4 = i * Math.Cos(latent)
@@ -138,7 +138,7 @@ Partial Module Modul_rutinas
             ' loncentragra are in degrees. The convergence and kk series use av with the final
             ' latitude latent.
             av = ((ffp - loncentragra) * pi) / 180
-            ww = av * Math.Sin(latent) + (Math.Pow(av, 3) / 3) * Math.Sin(latent) * Math.Pow(Math.Cos(latent), 2) * (1 + 3 * Math.Pow(n4, 2) + 2 * Math.Pow(n4, 4)) + (Math.Pow(av, 5) / 15) * Math.Sin(latent) * Math.Pow(Math.Cos(latent), 4) * Math.Pow((2 - Math.Tan(latent)), 2)
+            ww = av * Math.Sin(latent) + (Math.Pow(av, 3) / 3) * Math.Sin(latent) * Math.Pow(Math.Cos(latent), 2) * (1 + 3 * Math.Pow(n4, 2) + 2 * Math.Pow(n4, 4)) + (Math.Pow(av, 5) / 15) * Math.Sin(latent) * Math.Pow(Math.Cos(latent), 4) * (2 - Math.Pow(Math.Tan(latent), 2))
             ' Despite its name, wwsec is in degrees.
             wwsec = ww * 180 / pi
             ' Math.Truncate cuts toward zero, so a negative angle makes all three parts
