@@ -62,12 +62,12 @@ Partial Public Class formconvereje
             ' Divides by the footpoint's cosine, so it becomes unbounded as the footpoint nears a
             ' pole.
             lon1 = lon0 + (D1 - (1 + 2 * T1 + Q) * D1 ^ 3 / 6 + (5 - 2 * Q + 28 * T1 - 3 * (Q ^ 2) + 8 * ep2 + 24 * (T1 ^ 2)) * D1 ^ 5 / 120) / Math.Cos(Xprov2)
-            Slat = Xprov2 - Nlat * Math.Tan(Xprov2) / R1 * ((D1 ^ 2) / 2 - (5 + 3 * T1 + 10 * Q - 4 * (Q ^ 2) - 9 * ep2) * D1 ^ 4 / 24 + (61 + 90 * T1 + 298 * Q + 45 * T1 - 252 * ep2 - 3 * (Q ^ 2)) * D1 ^ 6 / 720)
+            Slat = Xprov2 - Nlat * Math.Tan(Xprov2) / R1 * ((D1 ^ 2) / 2 - (5 + 3 * T1 + 10 * Q - 4 * (Q ^ 2) - 9 * ep2) * D1 ^ 4 / 24 + (61 + 90 * T1 + 298 * Q + 45 * T1 ^ 2 - 252 * ep2 - 3 * (Q ^ 2)) * D1 ^ 6 / 720)
             longi = (lon1 * 180) / pi
             latt = (Slat * 180) / pi
             Nalfa = ep * Math.Cos(Slat)
             dlon = (longi - lon) * pi / 180
-            raiz = dlon * Math.Sin(Slat) + dlon ^ 3 / 3 * Math.Sin(Slat) * Math.Cos(Slat) ^ 2 * (1 + 3 * Nalfa ^ 2 + 2 * Nalfa ^ 4) + dlon ^ 5 / 15 * Math.Sin(Slat) * Math.Cos(Slat) ^ 4 * (2 - Math.Tan(Slat)) ^ 2
+            raiz = dlon * Math.Sin(Slat) + dlon ^ 3 / 3 * Math.Sin(Slat) * Math.Cos(Slat) ^ 2 * (1 + 3 * Nalfa ^ 2 + 2 * Nalfa ^ 4) + dlon ^ 5 / 15 * Math.Sin(Slat) * Math.Cos(Slat) ^ 4 * (2 - Math.Tan(Slat) ^ 2)
             gwlat = (raiz * 180) / pi
             wwgrad = Math.Truncate(gwlat)
             ' Math.Truncate rounds toward zero, so a negative angle gives all-negative parts:
