@@ -140,7 +140,7 @@ Partial Public Class formconverpuntos
             ' this value.
             d2le = (Xentra - falsoeste) / (nle * factorescala)
             lon2 = (lon1 + ((d2le - (((1 + (2 * t1le2) + n1le2) * (d2le ^ 3)) / 6) + (((5 - (2 * n1le2)) + (28 * t1le2) - (3 * (n1le2 ^ 2)) + (8 * cel) + (24 * (t1le2 ^ 2))) * (d2le ^ 5) / 120)) / (Cos(norte12))))
-            lat2 = (norte12 - ((nle * (Tan(norte12)) / d1le) * (((d2le ^ 2) / 2) - ((5 + (3 * t1le2) + (10 * n1le2) - (4 * (n1le2 ^ 2)) - (9 * cel)) * (d2le ^ 4) / 24) + ((61 + (90 * t1le2) + (298 * n1le2) + (45 * t1le2) - (252 * cel) - (3 * (n1le2 ^ 2))) * (d2le ^ 6) / 720))))
+            lat2 = (norte12 - ((nle * (Tan(norte12)) / d1le) * (((d2le ^ 2) / 2) - ((5 + (3 * t1le2) + (10 * n1le2) - (4 * (n1le2 ^ 2)) - (9 * cel)) * (d2le ^ 4) / 24) + ((61 + (90 * t1le2) + (298 * n1le2) + (45 * (t1le2 ^ 2)) - (252 * cel) - (3 * (n1le2 ^ 2))) * (d2le ^ 6) / 720))))
 
             lonfin = lon2 * 180 / pi
             latfin = lat2 * 180 / pi
@@ -149,7 +149,7 @@ Partial Public Class formconverpuntos
             ' Longitude difference from the central meridian, in radians, used by the convergence
             ' and scale series.
             lo1le = (lonfin - lon_central) * pi / 180
-            waz = lo1le * Sin(lat2) + (((lo1le ^ 3) / 3) * Sin(lat2) * (Cos(lat2) ^ 2) * (1 + (3 * (aahos ^ 2)) + (2 * (aahos ^ 4)))) + ((((lo1le ^ 5) / 15) * Sin(lat2) * (Cos(lat2) ^ 4)) * ((2 - (Tan(lat2))) ^ 2))
+            waz = lo1le * Sin(lat2) + (((lo1le ^ 3) / 3) * Sin(lat2) * (Cos(lat2) ^ 2) * (1 + (3 * (aahos ^ 2)) + (2 * (aahos ^ 4)))) + ((((lo1le ^ 5) / 15) * Sin(lat2) * (Cos(lat2) ^ 4)) * (2 - (Tan(lat2) ^ 2)))
             a2le = waz * 180 / pi
 
             ' Truncate splits negative angles into all-negative parts: −3.51 gives −3, −30 and
