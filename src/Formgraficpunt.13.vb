@@ -114,7 +114,7 @@ Partial Public Class Formgraficpunt
             p = ph - (((SFie * (Math.Tan(ph))) / CIAl) _
                         * (((SIAl ^ 2) / 2.0) - ((5.0 + (3.0 * TFie) + (10.0 * ETA2) - (4.0 * (ETA2 ^ 2)) _
                                                   - (9.0 * EL2_ELIP)) * (SIAl ^ 4) / 24.0) _
-                        + (((61.0 + (90.0 * TFie) + (298.0 * ETA2) + (45.0 * TFie) - (252.0 * EL2_ELIP)) _
+                        + (((61.0 + (90.0 * TFie) + (298.0 * ETA2) + (45.0 * (TFie ^ 2)) - (252.0 * EL2_ELIP)) _
                         - (3 * (ETA2 ^ 2))) * (SIAl ^ 6) / 720.0)))
             GLON0 = (WH * 180.0) / PI
             LO = (p * 180.0) / PI
