@@ -457,6 +457,26 @@ Public Class UtilitiesCalcTests
     End Sub
 
     ''' <summary>
+    ''' Degrees and decimal minutes typed with a decimal comma: the worked example's point,
+    ''' 1°43,075295'E 52°39,4542183'N, is still E 651409.903, N 313177.270.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_minutos_decimales_con_coma()
+        Geodesica(Sub(f)
+                      f.CheckDatum.Checked = False
+                      f.ComboPais.SelectedItem = "Reino Unido"
+                      Tipos(f, 1, 2)
+                      PuntoGeodesico(f, {"", "", ""}, "E", {"", "", ""}, "0")
+                      f.Combogrados1.SelectedIndex = 1
+                      f.textgradolon1.Text = "1" : f.textminlon1.Text = "43,075295"
+                      f.textgradolat1.Text = "52" : f.textminlat1.Text = "39,4542183"
+                      f.calcula_Iz_De.PerformClick()
+                      Assert.Equal({"651409.903", "313177.270"}, {f.textX2p.Text, f.textY2p.Text})
+                      f.Combogrados1.SelectedIndex = 0
+                  End Sub)
+    End Sub
+
+    ''' <summary>
     ''' A JobXML field book is reduced on the chosen datum and each reading gives the coordinates
     ''' of its point: P1, 100 m level at 100 gon from E1, is 100 m east of it.
     ''' </summary>
