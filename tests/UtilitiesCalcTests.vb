@@ -477,6 +477,25 @@ Public Class UtilitiesCalcTests
     End Sub
 
     ''' <summary>
+    ''' A geocentric point on the 180° meridian (Y 0, X negative) has longitude 180°, not 0°.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_geocentricas_en_el_meridiano_180()
+        Geodesica(Sub(f)
+                      f.CheckDatum.Checked = False
+                      Tipos(f, 0, 1)
+                      Dim elipsoide = {f.ComboElipso1, f.ComboElipso2}.Single(Function(c) c.Enabled)
+                      elipsoide.SelectedItem = "Internacional 1924"
+                      f.TextXecef1.Text = "-4500000"
+                      f.TextYecef1.Text = "0"
+                      f.TextZecef1.Text = "4500000"
+                      f.calcula_Iz_De.PerformClick()
+                      Assert.Equal(180.0, Val(f.Textgradolon2.Text))
+                      Assert.Equal({0.0, 0.0}, {Val(f.textminlon2.Text), Val(f.textseglon2.Text)})
+                  End Sub)
+    End Sub
+
+    ''' <summary>
     ''' A JobXML field book is reduced on the chosen datum and each reading gives the coordinates
     ''' of its point: P1, 100 m level at 100 gon from E1, is 100 m east of it.
     ''' </summary>
