@@ -40,7 +40,7 @@ Partial Public Class FormDatosCDCI
             cont = InStr(1, Linea, "<Code>", CompareMethod.Text)
             If Not (cont = 0) Then
                 cont = cont + 6
-                While Not (Mid(Linea, cont, 1) = "<")
+                While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                     Lcodicstr = Lcodicstr & Mid(Linea, cont, 1)
                     cont = cont + 1
                 End While
@@ -50,7 +50,7 @@ Partial Public Class FormDatosCDCI
             cont = InStr(1, Linea, "<Classification>", CompareMethod.Text)
             If Not (cont = 0) Then
                 cont = cont + 16
-                While Not (Mid(Linea, cont, 1) = "<")
+                While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                     Lclasestr = Lclasestr & Mid(Linea, cont, 1)
                     cont = cont + 1
                 End While
@@ -67,7 +67,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<HorizontalCircle>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 18
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             Lahstr = Lahstr & Mid(Linea, cont, 1)
                             cont = cont + 1
                         End While
@@ -76,7 +76,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<VerticalCircle>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 16
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             Lavstr = Lavstr & Mid(Linea, cont, 1)
                             cont = cont + 1
                         End While
@@ -86,7 +86,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<EDMDistance>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 13
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             Ldrstr = Ldrstr & Mid(Linea, cont, 1)
                             cont = cont + 1
                         End While
@@ -95,7 +95,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<Face>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 6
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             Lcarastr = Lcarastr & Mid(Linea, cont, 1)
                             cont = cont + 1
                         End While
@@ -113,7 +113,7 @@ Partial Public Class FormDatosCDCI
             cont = InStr(1, Linea, "<Pressure>", CompareMethod.Text)
             If Not (cont = 0) Then
                 cont = cont + 10
-                While Not (Mid(Linea, cont, 1) = "<")
+                While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                     Lpresionstr = Lpresionstr & Mid(Linea, cont, 1)
                     cont = cont + 1
                 End While
@@ -122,7 +122,7 @@ Partial Public Class FormDatosCDCI
             cont = InStr(1, Linea, "<Temperature>", CompareMethod.Text)
             If Not (cont = 0) Then
                 cont = cont + 13
-                While Not (Mid(Linea, cont, 1) = "<")
+                While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                     Ltemperaturastr = Ltemperaturastr & Mid(Linea, cont, 1)
                     cont = cont + 1
                 End While
@@ -139,7 +139,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<North>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 7
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             ' North goes to the Y field and East to the X field.
                             Lystr = Lystr & Mid(Linea, cont, 1)
                             cont = cont + 1
@@ -149,7 +149,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<East>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 6
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             Lxstr = Lxstr & Mid(Linea, cont, 1)
                             cont = cont + 1
                         End While
@@ -158,7 +158,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<Elevation>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 11
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             Lzstr = Lzstr & Mid(Linea, cont, 1)
                             cont = cont + 1
                         End While
@@ -181,7 +181,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<North>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 7
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             Lycalculadastr = Lycalculadastr & Mid(Linea, cont, 1)
                             cont = cont + 1
                         End While
@@ -190,7 +190,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<East>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 6
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             Lxcalculadastr = Lxcalculadastr & Mid(Linea, cont, 1)
                             cont = cont + 1
                         End While
@@ -199,7 +199,7 @@ Partial Public Class FormDatosCDCI
                     cont = InStr(1, Linea, "<Elevation>", CompareMethod.Text)
                     If Not (cont = 0) Then
                         cont = cont + 11
-                        While Not (Mid(Linea, cont, 1) = "<")
+                        While cont <= Len(Linea) AndAlso Not (Mid(Linea, cont, 1) = "<")
                             Lzcalculadastr = Lzcalculadastr & Mid(Linea, cont, 1)
                             cont = cont + 1
                         End While
