@@ -253,11 +253,11 @@ Partial Public Class FormDatosCDCI
 
         posicion = 0
         ' A setup counts as already recorded when base, reference, instrument height, scale
-        ' factor, target height and face CD angle all match exactly. A repeat is not added again;
-        ' ObservacionActual then points at the existing entry.
+        ' factor, target height, face CD angle, prism constant and offset all match exactly. A
+        ' repeat is not added again; ObservacionActual then points at the existing entry.
         For fila1 = 1 To Lista.Count
             If (Lista(fila1).BaseEst = EstacionACU.BaseEst) And (Lista(fila1).Referencia = EstacionACU.Referencia) Then
-                If (Lista(fila1).AlturaInst = EstacionACU.AlturaInst) And (Lista(fila1).FactorEscala = EstacionACU.FactorEscala) And (Lista(fila1).AltMira = EstacionACU.Altmira) And (Lista(fila1).HZAngCD = EstacionACU.HZAngCD) Then
+                If (Lista(fila1).AlturaInst = EstacionACU.AlturaInst) And (Lista(fila1).FactorEscala = EstacionACU.FactorEscala) And (Lista(fila1).AltMira = EstacionACU.Altmira) And (Lista(fila1).HZAngCD = EstacionACU.HZAngCD) And (Lista(fila1).KPrisma = EstacionACU.KPrisma) And (Lista(fila1).OffsetPrisma = EstacionACU.OffsetPrisma) Then
                     posicion = fila1
                     Exit For
                 End If
@@ -320,7 +320,7 @@ Partial Public Class FormDatosCDCI
         posicion = 0
         For fila1 = 1 To Lista.Count
             If (Lista(fila1).BaseEst = EstacionACU.BaseEst) And (Lista(fila1).Referencia = EstacionACU.Referencia) Then
-                If (Lista(fila1).AlturaInst = EstacionACU.AlturaInst) And (Lista(fila1).FactorEscala = EstacionACU.FactorEscala) And (Lista(fila1).AltMira = EstacionACU.Altmira) And (Lista(fila1).HZAngCD = EstacionACU.HZAngCD) Then
+                If (Lista(fila1).AlturaInst = EstacionACU.AlturaInst) And (Lista(fila1).FactorEscala = EstacionACU.FactorEscala) And (Lista(fila1).AltMira = EstacionACU.Altmira) And (Lista(fila1).HZAngCD = EstacionACU.HZAngCD) And (Lista(fila1).KPrisma = EstacionACU.KPrisma) And (Lista(fila1).OffsetPrisma = EstacionACU.OffsetPrisma) Then
                     posicion = fila1
                     Exit For
                 End If
