@@ -63,6 +63,9 @@ Partial Public Class FormDatosCDCI
                         lineas = lineas + 1
                     Case "E1"
                         ProcesarE1(ListaEst, linea, numfichACU)
+                        If Mid(linea, 1, 2) = "D9" Then
+                            procesarPto(ListaPtos, listaOrig, linea, ListaEst)
+                        End If
                         lineas = lineas + 1
                     Case "77"
                         procesar77(ListaEst, linea, numfichACU)
