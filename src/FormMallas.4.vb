@@ -638,6 +638,7 @@ Partial Public Class FormMallas
 
             vgradoslon_c = Textgradolon2.Text
             vminutoslon_c = textminlon2.Text
+            rutpunto(vminutoslon_c)
             vgradoslon = Val(vgradoslon_c)
             pteciomil = Val(vminutoslon_c)
             vminutoslon = Math.Truncate(pteciomil)
@@ -650,6 +651,7 @@ Partial Public Class FormMallas
             End If
             vgradoslat_c = textgradolat2.Text
             vminutoslat_c = textminlat2.Text
+            rutpunto(vminutoslat_c)
             vgradoslat = Val(vgradoslat_c)
             pteciomil = Val(vminutoslat_c)
             vminutoslat = Math.Truncate(pteciomil)
@@ -665,6 +667,7 @@ Partial Public Class FormMallas
                 Exit Sub
             End If
             vgradoslon_c = Textgradolon2.Text
+            rutpunto(vgradoslon_c)
             decimalgradoslon = Val(vgradoslon_c)
             vgradoslon = Math.Truncate(decimalgradoslon)
             decimalminutoslon = decimalgradoslon - vgradoslon
@@ -678,6 +681,7 @@ Partial Public Class FormMallas
             End If
 
             vgradoslat_c = textgradolat2.Text
+            rutpunto(vgradoslat_c)
             decimalgradoslat = Val(vgradoslat_c)
             vgradoslat = Math.Truncate(decimalgradoslat)
             decimalminutoslat = decimalgradoslat - vgradoslat
