@@ -762,7 +762,7 @@ Partial Public Class FormMallas
 
         End If
         If Combogrados1.Text = frase6 Then
-            If longrad = 0 And latgrad = 0 Then Exit Sub
+            If longrad = 0 And lonmin = 0 And lonseg = 0 And latgrad = 0 And latmin = 0 And latseg = 0 Then Exit Sub
             If longrad < 0 Or lonmin < 0 Or lonseg < 0 Then
                 If longrad < 0 Then longrad = -longrad
                 If lonmin < 0 Then lonmin = -lonmin
