@@ -13,9 +13,9 @@ Partial Public Class FormMallas
         ' The three display modes are exclusive and picked by matching the combo text against
         ' frase5, frase6 and frase7. A combo text matching none leaves the boxes unchanged.
         If combogrados2.Text = frase5 Then
-            ' A zero longitude and latitude in degrees is taken as "no point", and the boxes keep
-            ' their previous contents.
-            If longrad = 0.0 And latgrad = 0.0 Then Exit Sub
+            ' A longitude and latitude zero in every part are taken as "no point", and the boxes
+            ' keep their previous contents.
+            If longrad = 0.0 And lonmin = 0.0 And lonseg = 0.0 And latgrad = 0.0 And latmin = 0.0 And latseg = 0.0 Then Exit Sub
             ' Out-of-range degrees and minutes are shown as zero rather than rejected.
             If longrad < -360.0 Or longrad > 360.0 Then longrad = 0 'elimina posible error
             If lonmin < -60.0 Or lonmin > 60.0 Then lonmin = 0
@@ -31,7 +31,7 @@ Partial Public Class FormMallas
             Call rutpunto(textSeglat2.Text)
         End If
         If combogrados2.Text = frase6 Then
-            If longrad = 0.0 And latgrad = 0.0 Then Exit Sub
+            If longrad = 0.0 And lonmin = 0.0 And lonseg = 0.0 And latgrad = 0.0 And latmin = 0.0 And latseg = 0.0 Then Exit Sub
             If longrad < -360.0 Or longrad > 360.0 Then longrad = 0 'elimina posible error
             Textgradolon2.Text = Format(longrad, "000")
             ' Seconds are folded into decimal minutes, e.g. 30 min 36 s gives 30 + 36/60 = 30.6.
