@@ -798,14 +798,14 @@ Partial Public Class Formgraficpunt
 
                 End If
 
-                ' Start at the multiple of the spacing truncated toward zero. The loop adds
+                ' Start at the multiple of the spacing at or below the window edge. The loop adds
                 ' one step before drawing and skips lines below the window, so with xminfijo
                 ' 1234 and spacing 100 the first line is at 1300.
-                xinicial = Fix(xminfijo / gridxy)
-                xinicial = Fix(xinicial * gridxy)
+                xinicial = Math.Floor(xminfijo / gridxy)
+                xinicial = Math.Floor(xinicial * gridxy)
                 xavance = gridxy
-                yinicial = Fix(yminfijo / gridxy)
-                yinicial = Fix(yinicial * gridxy)
+                yinicial = Math.Floor(yminfijo / gridxy)
+                yinicial = Math.Floor(yinicial * gridxy)
                 yavance = gridxy
 
             Else
