@@ -313,11 +313,11 @@ Partial Public Class FormgraficCartografia
                     End If
                 End If
                 '-------
-                xorigen = Fix(xminfijo / draw)
-                xorigen = Fix(xorigen * draw)
+                xorigen = Math.Floor(xminfijo / draw)
+                xorigen = Math.Floor(xorigen * draw)
                 pasox = draw
-                yorigen = Fix(yminfijo / draw)
-                yorigen = Fix(yorigen * draw)
+                yorigen = Math.Floor(yminfijo / draw)
+                yorigen = Math.Floor(yorigen * draw)
                 pasoy = draw
             Else
                 If Not Modul_variables.gridxyp = Nothing Then
