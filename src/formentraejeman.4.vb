@@ -562,14 +562,14 @@ Partial Public Class formentraejeman
                 Else
                     GoTo finrejilla
                 End If
-                ' Fix truncates toward zero, so xminfijo 1234 with step 100 gives 1200. The loop
-                ' adds the step before drawing and skips lines below xminfijo, so the first line
-                ' drawn is 1300.
-                xxmin = Fix(xminfijo / pasogrid)
-                xxmin = Fix(xxmin * pasogrid)
+                ' Floor rounds down, so xminfijo 1234 with step 100 gives 1200. The loop adds the
+                ' step before drawing and skips lines below xminfijo, so the first line drawn is
+                ' 1300.
+                xxmin = Math.Floor(xminfijo / pasogrid)
+                xxmin = Math.Floor(xxmin * pasogrid)
                 difxx = pasogrid
-                ymin2 = Fix(yminfijo / pasogrid)
-                ymin2 = Fix(ymin2 * pasogrid)
+                ymin2 = Math.Floor(yminfijo / pasogrid)
+                ymin2 = Math.Floor(ymin2 * pasogrid)
                 difyy = pasogrid
             Else
                 If gridxyp <> 0 Then
