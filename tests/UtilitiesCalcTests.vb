@@ -685,6 +685,31 @@ Public Class UtilitiesCalcTests
     End Sub
 
     ''' <summary>
+    ''' A point read on both sides of 0 gon, at 359.99 and 0.03 degrees (399.9889 and 0.0333 gon),
+    ''' is averaged on the circle: 0.0111 gon, not half a circle away.
+    ''' </summary>
+    <Fact>
+    Public Sub DatosBrutos_lecturas_a_ambos_lados_de_cero_se_promedian_en_el_circulo()
+        Programa.Arrancar()
+        Dim respuestas = Contestador()
+        Dim fichero = direccionbase & "/libreta_cero.jxl"
+        File.WriteAllText(fichero, Libreta.Replace("<HorizontalCircle>90<", "<HorizontalCircle>359.99<").Replace("<Name>P2<", "<Name>P1<").Replace("<HorizontalCircle>180<", "<HorizontalCircle>0.03<"))
+        Try
+            Utilidad(Of FormDatosCDCI)(Function(m) m.utilBrutosCDCI,
+                Sub(f)
+                    Privado(f, "nomfichACU", fichero)
+                    Ejecuta(f, "ejecutar_lista_procesos_JXL")
+                    Assert.Equal(1, f.GridEst.RowCount)
+                    Assert.Equal("0.0111", CStr(f.GridEst(5, 0).Value))
+                    Pulsa(f.salir)
+                    Assert.False(f.Visible)
+                End Sub)
+        Finally
+            respuestas.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Each selected receiver file goes through the converter (the stand-in beside the program),
     ''' with the parameters of FormparamRinex; the converter's folder is asked for when the one
     ''' remembered does not hold it, and the observation files are listed.
@@ -725,6 +750,32 @@ Public Class UtilitiesCalcTests
         Dim obs = Directory.GetFiles(destino, "site0010.*").Single()
         Assert.Matches("\.\d\do$", obs)
         Assert.Contains(File.ReadAllLines(obs), Function(l) l.StartsWith("Topografo") And l.EndsWith("OBSERVER / AGENCY"))
+    End Sub
+
+    ''' <summary>More than 400 receiver files in the source folder are all listed.</summary>
+    <Fact>
+    Public Sub Rinex_mas_de_400_ficheros_del_receptor_se_listan()
+        Programa.Arrancar()
+        Dim origen = direccionbase & "/rinex_muchos"
+        If Directory.Exists(origen) Then Directory.Delete(origen, True)
+        Directory.CreateDirectory(origen)
+        For i = 1 To 401
+            File.WriteAllText(origen & "/site" & i.ToString("0000") & ".r27", "raw")
+        Next
+        Dim reg As New regisconfig
+        Dim n As Integer = FreeFile()
+        FileOpen(n, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , Len(reg))
+        FileGet(n, reg, 60)
+        reg.cs1 = origen
+        Microsoft.VisualBasic.FileSystem.FilePut(n, reg, 60)
+        FileClose(n)
+
+        Utilidad(Of FormRinex)(Function(m) m.utilRinex,
+            Sub(f)
+                Assert.Equal(401, f.Datagrid1.RowCount)
+                Pulsa(f.salir)
+                Assert.False(f.Visible)
+            End Sub)
     End Sub
 
 End Class
