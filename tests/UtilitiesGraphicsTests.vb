@@ -519,16 +519,31 @@ Public Class UtilitiesGraphicsTests
     Public Sub Grafico_de_landxml_compactado_lo_descompacta()
         ' A LandXML file on one line is taken as compacted; the user agrees to unpack it and
         ' FormDescompactar writes one tag per line.
-        Dim compacto = Fichero("compacto.xml", "<?xml version=""1.0""?><LandXML version=""1.2""><Alignments name=""P"">" &
-                               "<Alignment name=""EJE1"" length=""100"" staStart=""0""><CoordGeom></CoordGeom></Alignment></Alignments></LandXML>")
-        Dim salida = Path.Combine(Carpeta, "descompacto.xml")
+        Descompacta("compacto.xml", {"<?xml version=""1.0""?><LandXML version=""1.2""><Alignments name=""P"">" &
+                                     "<Alignment name=""EJE1"" length=""100"" staStart=""0""><CoordGeom></CoordGeom></Alignment></Alignments></LandXML>"},
+                    {"<?xml version=""1.0""?>", "<LandXML version=""1.2"">", "<Alignments name=""P"">",
+                     "<Alignment name=""EJE1"" length=""100"" staStart=""0"">", "<CoordGeom>", "</CoordGeom>",
+                     "</Alignment>", "</Alignments>", "</LandXML>"})
+        ' A file on two lines, the first ending with an element that holds text, is unpacked to the
+        ' end: each piece is written once.
+        Descompacta("compacto2.xml", {"<?xml version=""1.0""?><LandXML version=""1.2""><Alignments name=""P""><Alignment name=""EJE1"" length=""100"" staStart=""0""><CoordGeom><Line><Start>1000 1000</Start>",
+                                      "<End>1080 1060</End></Line></CoordGeom></Alignment></Alignments></LandXML>"},
+                    {"<?xml version=""1.0""?>", "<LandXML version=""1.2"">", "<Alignments name=""P"">",
+                     "<Alignment name=""EJE1"" length=""100"" staStart=""0"">", "<CoordGeom>", "<Line>", "<Start>1000 1000</Start>",
+                     "<End>1080 1060</End>", "</Line>", "</CoordGeom>", "</Alignment>", "</Alignments>", "</LandXML>"})
+    End Sub
+
+    ''' <summary>Opens the LandXML file nombre in the graphics, agrees to unpack it into "des" &amp; nombre and checks what is written.</summary>
+    Private Shared Sub Descompacta(nombre As String, lineas() As String, esperado() As String)
+        Dim compacto = Fichero(nombre, lineas)
+        Dim salida = Path.Combine(Carpeta, "des" & nombre)
         If File.Exists(salida) Then File.Delete(salida)
         Dim textos As New List(Of String)
         Dim hecho = False
         Graficos(Sub(f)
                      f.formatoeje.SelectedItem = "LANDXML"
                      nomjobtot = compacto
-                     Contestando(textos, Sub() f.nomjob4.Text = "compacto.xml",
+                     Contestando(textos, Sub() f.nomjob4.Text = nombre,
                                  otro:=Sub(d)
                                            Dim desc = TryCast(d, FormDescompactar)
                                            If desc Is Nothing Then Return
@@ -541,9 +556,7 @@ Public Class UtilitiesGraphicsTests
                  End Sub)
 
         Assert.Equal(3, textos.Count)
-        Assert.Equal({"<?xml version=""1.0""?>", "<LandXML version=""1.2"">", "<Alignments name=""P"">",
-                      "<Alignment name=""EJE1"" length=""100"" staStart=""0"">", "<CoordGeom>", "</CoordGeom>",
-                      "</Alignment>", "</Alignments>", "</LandXML>"}, File.ReadAllLines(salida))
+        Assert.Equal(esperado, File.ReadAllLines(salida))
     End Sub
 
 End Class
