@@ -156,7 +156,7 @@ carpeta1:
                     If posicio <> 0 Then                 'PRIMER NIVEL linestrings =nombre
                         posicio = posicio + 6
                         nombre = ""
-                        Do While Mid(lineatxt, posicio, 1) <> Chr(34) And Mid(lineatxt, posicio, 1) <> "<" ' acumulamos hasta llegar al fin de el texto """" (cuando ponemos comillas dobles-en access-queremos imprimir este simbolo)
+                        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34) And Mid(lineatxt, posicio, 1) <> "<" ' acumulamos hasta llegar al fin de el texto """" (cuando ponemos comillas dobles-en access-queremos imprimir este simbolo)
                             cabinaOne = cabinaOne + Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
@@ -203,7 +203,7 @@ conclusion1:
                     If posicio <> 0 Then                 'PRIMER NIVEL linestrings =nombre
                         posicio = posicio + 6
                         nombre = ""
-                        Do While Mid(lineatxt, posicio, 1) <> Chr(34) And Mid(lineatxt, posicio, 1) <> "<" ' acumulamos hasta llegar al fin de el texto """" (cuando ponemos comillas dobles-en access-queremos imprimir este simbolo)
+                        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34) And Mid(lineatxt, posicio, 1) <> "<" ' acumulamos hasta llegar al fin de el texto """" (cuando ponemos comillas dobles-en access-queremos imprimir este simbolo)
                             nombre = nombre + Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
@@ -246,7 +246,7 @@ carpeta2:
                     If posicio <> 0 Then                 'PRIMER NIVEL linestrings =nombre
                         posicio = posicio + 6
                         cabinaOne = ""
-                        Do While Mid(lineatxt, posicio, 1) <> Chr(34) And Mid(lineatxt, posicio, 1) <> "<" ' acumulamos hasta llegar al fin de el texto """" (cuando ponemos comillas dobles-en access-queremos imprimir este simbolo)
+                        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34) And Mid(lineatxt, posicio, 1) <> "<" ' acumulamos hasta llegar al fin de el texto """" (cuando ponemos comillas dobles-en access-queremos imprimir este simbolo)
                             cabinaOne = cabinaOne + Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
