@@ -108,6 +108,7 @@ Partial Public Class Formgrafictunel
         Const incrixx As Double = 30.0
         ' The arc is walked in 30 equal steps. A length of 60 gives steps of 2, ending at 60.
         incripas = longiti / incrixx
+        If incripas = 0 Then xxxpos = xx1 : yyypos = yy1 : Exit Sub
         Dim xa As Double, ya As Double, xb As Double, yb As Double
         xa = xx1 : ya = yy1
         longitraz = incripas
@@ -134,6 +135,7 @@ Partial Public Class Formgrafictunel
         longitraz = longiti
         Const incrixx As Double = 30.0
         incripas = longiti / incrixx
+        If incripas = 0 Then xxxpos = xtraz : yyypos = ytraz : Exit Sub
         Dim xa As Double, ya As Double, xb As Double, yb As Double, xp1 As Double, yp1 As Double, xp2 As Double, yp2 As Double
         xa = xtraz : ya = ytraz
         longitraz = incripas
