@@ -97,11 +97,10 @@ Partial Public Class formconvereje
                     contar = 1
                     contenido = 0
                     palabra = ""
+                    Array.Clear(campo, 0, campo.Length)
                     ' Splits on spaces, commas and control characters; word n goes to campo(n).
                     ' After a separator ends a word, the jump back to the outer loop leaves contar
-                    ' on that separator so the outer loop steps past it. campo is not cleared
-                    ' here, so a line with fewer words keeps the later fields of the previous
-                    ' line.
+                    ' on that separator so the outer loop steps past it.
                     Do
 1024:
                         caracter = Mid(leer, contar, 1)
