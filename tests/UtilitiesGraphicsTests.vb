@@ -284,6 +284,40 @@ Public Class UtilitiesGraphicsTests
                        Dim curva = Fichero("curva.plt", "*PLT", "0 1000 1000 0 0 0", "157.0796 1100 1100 100 100 0")
                        puntos = Fichero("puntos_curva.txt", "P1 1016.8508 1034.4415 0", "P2 1025.7538 1074.2462 0", "P3 1062.497 1090.5402 0")
                        Comprobar(Proyectar(f, curva, puntos, Path.Combine(Carpeta, "proy_curva.txt")), 39.27, 10, 78.54, -5, 117.81, 2)
+
+                       ' The same quarter circle, then 100 m straight east to (1200,1100). The
+                       ' straight's end line gives no radius or parameter, so the straight keeps
+                       ' none: a point t m along it and d m to its right lies at (1100 + t, 1100 - d),
+                       ' at chainage 157.080 + t.
+                       Dim curvarecta = Fichero("curva_recta.plt", "*PLT", "0 1000 1000 0 0 0", "157.0796 1100 1100 100 100 0", "257.0796 1200 1100 100")
+                       puntos = Fichero("puntos_curva_recta.txt", "P1 1120 1090 0", "P2 1150 1105 0", "P3 1180 1098 0")
+                       Comprobar(Proyectar(f, curvarecta, puntos, Path.Combine(Carpeta, "proy_curva_recta.txt")), 177.08, 10, 207.08, -5, 237.08, 2)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Proyeccion_landxml_eje_seguido_de_otro_eje()
+        ' The quarter circle of the test above as EJE1, starting at chainage 0, and after it in the
+        ' file an EJE2 that starts at 500. Chosen EJE1 keeps its own start.
+        Dim xml = Fichero("dos_ejes.xml", "<?xml version=""1.0""?>", "<LandXML version=""1.2"">", "<Units>",
+            "<Metric linearUnit=""meter"" angularUnit=""grads"" directionUnit=""grads""></Metric>", "</Units>",
+            "<Alignments name=""Prueba"">",
+            "<Alignment name=""EJE1"" length=""157.0796"" staStart=""0"">", "<CoordGeom>",
+            "<Curve rot=""cw"" length=""157.0796"" radius=""100"" dirStart=""0"" dirEnd=""100"" staStart=""0"">",
+            "<Start>1000 1000</Start>", "<Center>1000 1100</Center>", "<End>1100 1100</End>", "</Curve>",
+            "</CoordGeom>", "</Alignment>",
+            "<Alignment name=""EJE2"" length=""100"" staStart=""500"">", "<CoordGeom>",
+            "<Line dir=""59.0334"" length=""100"" staStart=""500"">", "<Start>1000 1000</Start>", "<End>1060 1080</End>", "</Line>",
+            "</CoordGeom>", "</Alignment>", "</Alignments>", "</LandXML>")
+        Dim puntos = Fichero("puntos_curva.txt", "P1 1016.8508 1034.4415 0", "P2 1025.7538 1074.2462 0", "P3 1062.497 1090.5402 0")
+        Proyeccion(Sub(f)
+                       Calcular(f, "LANDXML", xml, puntos, New List(Of String), eje:="EJE1")
+                       Dim esperado = {39.27, 10, 78.54, -5, 117.81, 2}
+                       Assert.Equal(3, f.Datagrid1.RowCount)
+                       For i = 0 To 2
+                           Assert.Equal(esperado(2 * i), Num(CStr(f.Datagrid1.Item(4, i).Value)), 2)
+                           Assert.Equal(esperado(2 * i + 1), Num(CStr(f.Datagrid1.Item(5, i).Value)), 2)
+                       Next
                    End Sub)
     End Sub
 
