@@ -284,9 +284,9 @@ Partial Public Class Formlistreplan
             halla_solo_nom2()
 
             ' Drops the last four characters, assuming a dot plus a three-letter extension.
-            ' Example: "salida.txt" becomes "salida". A name shorter than four characters makes
-            ' the length negative, and Mid throws.
-            nomgenerado = Mid(solonom, 1, Len(solonom) - 4)
+            ' Example: "salida.txt" becomes "salida". A name shorter than four characters is
+            ' kept whole.
+            nomgenerado = If(Len(solonom) >= 4, Mid(solonom, 1, Len(solonom) - 4), solonom)
             nomgen.Text = nomgentot
             cambios = True
         End If
