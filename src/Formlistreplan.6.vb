@@ -171,6 +171,7 @@ Partial Public Class Formlistreplan
         pposi = 3
         contpuntos = 0
         Dim vc3 As String  'para usarlo de dos maneras distintas.
+        Dim vc3sel As String = ""
         Dim longiguales As Boolean
         vc3 = ""
         Dim vc4 As String ' para usarlo de dos maneras distintas
@@ -210,6 +211,7 @@ Partial Public Class Formlistreplan
                 If vc4 = vcadena1 Then
                     longiguales = True
                     nomplanutilizado = vc4
+                    vc3sel = vc3
                 Else
                     longiguales = False
                 End If
@@ -677,7 +679,7 @@ Partial Public Class Formlistreplan
                 radioverdadero = regis.pradio
                 param1 = regis.pparam
                 If i = 4 Then
-                    pkini = Val(vc3)
+                    pkini = Val(vc3sel)
                     FileGet(vc2, regis, i)
                     regis.ppk = pkini
                     FilePut(vc2, regis, i)
