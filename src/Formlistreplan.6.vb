@@ -428,8 +428,8 @@ Partial Public Class Formlistreplan
                     regis.plongi = longiniciospiral
                     regis.ptipo = 3
                     FilePut(vc2, regis, pposi)
-                    penultimo = Val(pkstr)
-                    longit = Val(longitudstr)
+                    penultimo = ultimo
+                    longit = longiniciospiral
                     tipoCirculo = 3
                     radioverdadero = Val(radistr)
 
@@ -527,13 +527,19 @@ Partial Public Class Formlistreplan
                     parametrestr = ""
                     longitudstr = ""
 
-                    ' Only radians and grads are converted here. For any other unit,
-                    ' azimutcentesimales keeps the value of the last element.
+                    ' The exit azimuth is converted as the elements' azimuths are.
                     If unidades = "" Then
                         azimutcentesimales = Val(azimutsalidastr) * 200 / pi
                     End If
                     If unidades = "centesimal" Then
                         azimutcentesimales = Val(azimutsalidastr)
+                    End If
+                    If unidades = "NOcentesimal" Then
+                        Dim aa As Double = Val(azimutsalidastr) * 1.1111111111111112 - 400
+                        If aa < 0 Then aa = -aa
+                        aa = aa + 100
+                        If aa > 400 Then aa = aa - 400
+                        azimutcentesimales = aa
                     End If
 
                     ' Closing point record. After a line, the azimuth written is the line's start
