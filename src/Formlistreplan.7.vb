@@ -352,9 +352,10 @@ Partial Public Class Formlistreplan
             'busca los datos de varios registros  para insertar threeleconjunto o spiral y calcular el parametro correcto
             '*-----------------------------------------------------------------------------------------------------------------------*)
 
-            hola = 5 'empieza en el 5 por que si el primero es automaticamente threelenmedio entonces el tres ya esta bien
+            hola = 4
             ' Each record in the loop needs a neighbour on both sides. Record 4 has no element
-            ' before it, and record salto is the end point, so both are excluded.
+            ' before it, so a spiral there takes as its previous element the kind that the
+            ' following one is not. Record salto is the end point and is excluded.
             cambia = salto - 1
             While hola <= cambia
 
@@ -374,6 +375,9 @@ Partial Public Class Formlistreplan
                 param = regis.pparam
                 tipo = regis.ptipo
                 longitud = regis.plongi
+
+                If hola = 4 And tipo = 3 And tipopost = 2 Then tipoant = 1
+                If hola = 4 And tipo = 3 And tipopost = 1 Then tipoant = 2 : radioant = radio
 
                 If tipoant = 1 And tipo = 3 And tipopost = 2 Then
 
