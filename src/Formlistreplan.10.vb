@@ -172,9 +172,10 @@ loop1:          For cont = 1 To 7
                             If medio3.ptipo = 1 Then trazoant = "recta"
                             If medio3.ptipo = 2 Then trazoant = "arco"
                             If medio3.ptipo = 3 Then trazoant = "clotoide"
-                        End If
+                        Else
                         radioanttraz = radiotraz
                         paramanttraz = 0
+                        End If
 
                         analiza_clotoide()
 
@@ -226,6 +227,7 @@ loop1:          For cont = 1 To 7
                         pointer = 1
                         cont1 = 0
                         dato = ""
+                        Array.Clear(chorizo, 0, chorizo.Length)
 
                         'separa la palabra en los datos que la componen: posicion X, Y, Z, radio...,
                         'utilizando como separador un espacio, una coma o un caracter de menos de 33
@@ -341,6 +343,7 @@ salir1:
                     FileGet(unirec, medio3, cont)
                     radio = medio3.pradio
                     param = medio3.pparam
+                    long1 = medio3.plongi
                     ' Type 1 has no radius and no parameter, type 2 has a radius but no parameter,
                     ' and type 3 is any nonzero parameter.
                     If radio = 0 And param = 0 Then tipo = 1
