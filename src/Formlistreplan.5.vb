@@ -337,7 +337,7 @@ Partial Public Class Formlistreplan
         contpalab = 0
 
         cadequil = ""
-        Do
+        Do Until EOF(frect)
             For i = 1 To 9
                 cadedato(i) = ""
             Next i
@@ -388,7 +388,7 @@ debocaracter:
                     End If
                     ' Verifica si el siguente caracter es de tipo separador
                     cadequil = cadequil & cadeirnorte
-                    cadedato(i2) = cadequil
+                    If i2 <= UBound(cadedato) Then cadedato(i2) = cadequil
                     j = j + 1
                     If j <= Lreg Then GoTo debocaracter
                     Exit Do
@@ -432,7 +432,7 @@ siguiente_caracter:
             regplanta.plongi = valorlong
             FilePut(frec, regplanta, acumu)
 fin_de_linea:
-        Loop Until EOF(frect)
+        Loop
 
 
         'calcular longitudes entre plumas
