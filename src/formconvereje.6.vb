@@ -631,6 +631,21 @@ Partial Public Class formconvereje
                     proceso.Text = frase10
                     proceso.BackColor = colorfase1
 
+                    ' Without an end-point line, an end record is appended as in the ALI branch.
+                    If puntofinal <> 1 Then
+                        FileGet(numfichmedio, interm1, alineamientoanterior)
+                        interm1.ppk = interm1.ppk + interm1.plongi
+                        interm1.pxx = 0
+                        interm1.pyy = 0
+                        interm1.paz = 0
+                        interm1.pradio = 0
+                        interm1.pparam = 0
+                        interm1.ptipo = 0
+                        interm1.plongi = 0
+                        alineamientoanterior = alineamientoanterior + 1
+                        FilePut(numfichmedio, interm1, alineamientoanterior)
+                    End If
+
 2222:
                     ' Types are derived from the stored values: a parameter makes a clothoid, a
                     ' radius alone a circle, neither a straight. A clothoid has no radius in this
