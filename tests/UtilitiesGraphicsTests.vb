@@ -354,6 +354,30 @@ Public Class UtilitiesGraphicsTests
     End Sub
 
     <Fact>
+    Public Sub Proyeccion_alzado_CLIP_con_cotas_sin_letra()
+        ' A CLIP profile's elevation may come without its letter code: a trailing digit counts as
+        ' C and is kept. In the first profile the end is 101.5 at 100, a 1.5 % grade from 100 at 0;
+        ' in the second, 100.9, 101.0 at 50 and 102.1 at 100 are three vertices, not one grade.
+        Dim recta = Fichero("recta.plt", UtilitiesGraphicsTests.Recta)
+        Dim puntos = Fichero("puntos_recta.txt", "P1 1026 1007 0", "P2 1037 1034 0", "P3 1061.2 1043.4 0")
+        Dim t = vbTab
+        Dim perfiles = {Fichero("cota.alz", "*ALZ", "   0.0000," & t & "  100.000C," & t & "0R", " 100.0000," & t & "  101.5," & t & "0R"),
+                        Fichero("tres.alz", "*ALZ", "   0.0000," & t & "  100.9," & t & "0R", "  50.0000," & t & "  101.0," & t & "0R", " 100.0000," & t & "  102.1," & t & "0R")}
+        Dim esperado = {New Double() {100.375, 100.75, 101.125}, New Double() {100.95, 101.0, 101.55}}
+        For p = 0 To 1
+            Dim k = p
+            Proyeccion(Sub(f)
+                           Calcular(f, "CLIP", recta, puntos, New List(Of String), perfiles(k))
+                           Assert.Equal(3, f.Datagrid1.RowCount)
+                           For i = 0 To 2
+                               Assert.Equal(25.0 * (i + 1), Num(CStr(f.Datagrid1.Item(4, i).Value)), 2)
+                               Assert.Equal(esperado(k)(i), Num(CStr(f.Datagrid1.Item(9, i).Value)), 3)
+                           Next
+                       End Sub)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Proyeccion_landxml_elige_eje_y_rasante_con_acuerdo()
         ' Two alignments and two profiles; EJE2 is the quarter circle above, RAS1 rises 4 % to a
         ' vertex at 150 (106 m), with an 80 m vertical curve, and falls to 101 m at 257.0796.
