@@ -378,6 +378,30 @@ Public Class UtilitiesGraphicsTests
     End Sub
 
     <Fact>
+    Public Sub Proyeccion_landxml_con_mas_de_20_rasantes()
+        ' Every profile of the file is offered, here 21 on the quarter circle; RAS21 rises from 200
+        ' at 0 to 210 at 257.0796.
+        Dim lineas As New List(Of String) From {"<?xml version=""1.0""?>", "<LandXML version=""1.2"">",
+            "<Alignments name=""Prueba"">", "<Alignment name=""EJE2"" length=""157.0796"" staStart=""0"">", "<CoordGeom>",
+            "<Curve rot=""cw"" length=""157.0796"" radius=""100"" dirStart=""0"" dirEnd=""100"" staStart=""0"">",
+            "<Start>1000 1000</Start>", "<Center>1000 1100</Center>", "<End>1100 1100</End>", "</Curve>", "</CoordGeom>",
+            "<Profile name=""EJE2"">"}
+        For k = 1 To 21
+            lineas.AddRange({"<ProfAlign name=""RAS" & k & """>", "<PVI>0 200</PVI>", "<PVI>257.0796 210</PVI>", "</ProfAlign>"})
+        Next
+        lineas.AddRange({"</Profile>", "</Alignment>", "</Alignments>", "</LandXML>"})
+        Dim xml = Fichero("rasantes.xml", lineas.ToArray())
+        Dim puntos = Fichero("puntos_curva.txt", "P1 1016.8508 1034.4415 0")
+        Proyeccion(Sub(f)
+                       Calcular(f, "LANDXML", xml, puntos, New List(Of String), xml, "EJE2", "RAS21")
+                       Assert.Equal(Enumerable.Range(1, 21).Select(Function(k) "RAS" & k), matnomalza.Skip(1).Take(contaalza))
+                       Assert.Equal(1, f.Datagrid1.RowCount)
+                       Assert.Equal(39.27, Num(CStr(f.Datagrid1.Item(4, 0).Value)), 2)
+                       Assert.Equal(201.528, Num(CStr(f.Datagrid1.Item(9, 0).Value)), 2)
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Proyeccion_landxml_elige_eje_y_rasante_con_acuerdo()
         ' Two alignments and two profiles; EJE2 is the quarter circle above, RAS1 rises 4 % to a
         ' vertex at 150 (106 m), with an 80 m vertical curve, and falls to 101 m at 257.0796.
