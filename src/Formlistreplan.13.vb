@@ -44,6 +44,7 @@ Partial Public Class Formlistreplan
             lklklk = nomorigentotalza
             forigen = FreeFile()                                'Libre
             FileOpen(forigen, lklklk, OpenMode.Input)
+            Try
 
             longre = Len(reggla1)                               'regismedioalza
             numfichmedioalza = FreeFile()                       'intermedio.maz
@@ -95,6 +96,7 @@ Partial Public Class Formlistreplan
                 End If
 
                 'AQUI SE OBTIENEN LOS PARAMETROS LEIDOS LOS CUALES SE HAN DE UTILIZAR PARA CREAR EL SUBMODELO 
+                Array.Clear(elemento, 0, elemento.Length)
                 indice1 = 1
                 contpro = 0
                 tto1 = ""
@@ -159,6 +161,7 @@ mas_alzado1:
                 ttoalz2 = Trim(reggla1.columna2)
                 ttoalz3 = Trim(reggla1.columna3)
                 apk_1 = Val(ttoalz1)
+                If Asc(Mid(ttoalz2, Len(ttoalz2), 1)) >= 48 And Asc(Mid(ttoalz2, Len(ttoalz2), 1)) <= 57 Then ttoalz2 = ttoalz2 & "C"
                 acota_1 = Val(Mid(ttoalz2, 1, Len(ttoalz2) - 1))
 
                 FileGet(numfichmedioalza, reggla1, i)
@@ -166,6 +169,7 @@ mas_alzado1:
                 ttoalz2 = Trim(reggla1.columna2)
                 ttoalz3 = Trim(reggla1.columna3)
                 apk1 = Val(ttoalz1)
+                If Asc(Mid(ttoalz2, Len(ttoalz2), 1)) >= 48 And Asc(Mid(ttoalz2, Len(ttoalz2), 1)) <= 57 Then ttoalz2 = ttoalz2 & "C"
                 acota1 = Val(Mid(ttoalz2, 1, Len(ttoalz2) - 1))
                 acotaux = Val(Mid(ttoalz3, 1, Len(ttoalz3) - 1))
 
@@ -173,10 +177,11 @@ mas_alzado1:
                 ttoalz1 = Trim(reggla1.columna1)
                 ttoalz2 = Trim(reggla1.columna2)
                 apk_2 = Val(ttoalz1)
+                If Asc(Mid(ttoalz2, Len(ttoalz2), 1)) >= 48 And Asc(Mid(ttoalz2, Len(ttoalz2), 1)) <= 57 Then ttoalz2 = ttoalz2 & "C"
                 acota_2 = Val(Mid(ttoalz2, 1, Len(ttoalz2) - 1))
 
                 ' Grade in percent. The last character of the elevation text is a letter and is
-                ' cut off before Val.
+                ' cut off before Val; a trailing digit counts as C.
                 pend_previa = (acota1 - acota_1) / (apk1 - apk_1) * 100
                 pend_dos = (acota_2 - acota1) / (apk_2 - apk1) * 100
                 ' A middle point is dropped only when both grades agree to two decimals and its
@@ -205,6 +210,7 @@ mas_alzado1:
                     ttoalz3 = Trim(reggla1.columna3)
 
                     apk1 = Val(ttoalz1)
+                    If Asc(Mid(ttoalz2, Len(ttoalz2), 1)) >= 48 And Asc(Mid(ttoalz2, Len(ttoalz2), 1)) <= 57 Then ttoalz2 = ttoalz2 & "C"
                     acota1 = Val(Mid(ttoalz2, 1, Len(ttoalz2) - 1))
                     acotaux = Val(Mid(ttoalz3, 1, Len(ttoalz3) - 1))
 
@@ -218,13 +224,14 @@ mas_alzado1:
                     apk_2 = Val(ttoalz4)
                     ' A field ending in a digit is handled like a "C" field, an elevation. "P"
                     ' marks a grade in percent.
-                    If Asc(letra_ref_for) >= 48 And Asc(letra_ref_for) <= 57 Then letra_ref_for = "C"
+                    If Asc(letra_ref_for) >= 48 And Asc(letra_ref_for) <= 57 Then letra_ref_for = "C" : ttoalz5 = ttoalz5 & "C"
                     If letra_ref_for = "C" Then
                         acota_2 = Val(Mid(ttoalz5, 1, Len(ttoalz5) - 1))
                         pend_dos = (acota_2 - acota1) / (apk_2 - apk1) * 100
                     End If
                     If letra_ref_for = "P" Then
                         pend_dos = Val(Mid(ttoalz5, 1, Len(ttoalz5) - 1))
+                        acota_2 = pend_dos / 100 * (apk_2 - apk1) + acota1
                     End If
 
                     ' reggla1 still holds record 5, so record 4 is read again to keep its column
@@ -257,7 +264,7 @@ mas_alzado1:
                     letra_alt_ref = Mid(ttoalz3, Len(ttoalz3), 1)
                     apk1 = Val(ttoalz1)
                     acotaux = Val(Mid(ttoalz3, 1, Len(ttoalz3) - 1))
-                    If Asc(letra_ref) >= 48 And Asc(letra_ref) <= 57 Then letra_ref = "C"
+                    If Asc(letra_ref) >= 48 And Asc(letra_ref) <= 57 Then letra_ref = "C" : ttoalz2 = ttoalz2 & "C"
                     If letra_ref = "C" Then
                         acota1 = Val(Mid(ttoalz2, 1, Len(ttoalz2) - 1))
                         pend_uno = (acota1 - acota_1) / (apk1 - apk_1) * 100
@@ -276,7 +283,7 @@ mas_alzado1:
                     letra_ref_for = Mid(ttoalz5, Len(ttoalz5), 1)
                     letra_alt_ref_for = Mid(ttoalz6, Len(ttoalz6), 1)
                     apk_2 = Val(ttoalz4)
-                    If Asc(letra_ref_for) >= 48 And Asc(letra_ref_for) <= 57 Then letra_ref_for = "C"
+                    If Asc(letra_ref_for) >= 48 And Asc(letra_ref_for) <= 57 Then letra_ref_for = "C" : ttoalz5 = ttoalz5 & "C"
                     If letra_ref_for = "C" Then
                         acota_2 = Val(Mid(ttoalz5, 1, Len(ttoalz5) - 1))
                         pend_dos = (acota_2 - acota1) / (apk_2 - apk1) * 100
@@ -441,7 +448,10 @@ mas_alzado1:
                 Next i
 
             End If
+            Finally
             FileClose(numfichmedioalza)
+            FileClose(forigen)
+            End Try
 
         End If
 
