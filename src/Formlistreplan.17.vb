@@ -74,7 +74,7 @@ salirxml:
                                         puntra = InStr(1, lineatxt, "name", 1)
                                         puntra = puntra + 6
                                         Dim nomalzado As String = ""
-                                        Do While Mid(lineatxt, puntra, 1) <> Chr(34)
+                                        Do While Mid(lineatxt, puntra, 1) <> Chr(34) And puntra <= Len(lineatxt)
                                             nomalzado = nomalzado & Mid(lineatxt, puntra, 1)
                                             puntra = puntra + 1
                                         Loop
@@ -99,11 +99,12 @@ salirxml:
                             Dim puntra As Integer = InStr(1, lineatxt, "name", 1)
                             puntra = puntra + 6
                             Dim nomalzado As String = ""
-                            Do While Mid(lineatxt, puntra, 1) <> Chr(34)
+                            Do While Mid(lineatxt, puntra, 1) <> Chr(34) And puntra <= Len(lineatxt)
                                 nomalzado = nomalzado & Mid(lineatxt, puntra, 1)
                                 puntra = puntra + 1
                             Loop
                             contaalza = contaalza + 1
+                            If contaalza > UBound(matnomalza) Then ReDim Preserve matnomalza(contaalza)
                             matnomalza(contaalza) = nomalzado
                         End If
                     Loop
@@ -141,7 +142,7 @@ salirpun:
                         Dim puntra As Integer = InStr(1, lineatxt, "name", 1)
                         puntra = puntra + 6
                         Dim nomalzado As String = ""
-                        Do While Mid(lineatxt, puntra, 1) <> Chr(34)
+                        Do While Mid(lineatxt, puntra, 1) <> Chr(34) And puntra <= Len(lineatxt)
                             nomalzado = nomalzado & Mid(lineatxt, puntra, 1)
                             puntra = puntra + 1
                         Loop
