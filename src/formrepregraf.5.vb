@@ -49,7 +49,7 @@ Partial Public Class formrepregraf
                             ij = ij + 6
                             Dim nomalz As String
                             nomalz = ""
-                            Do While Mid(registroalza, ij, 1) <> Chr(34)
+                            Do While Mid(registroalza, ij, 1) <> Chr(34) And ij <= Len(registroalza)
                                 nomalz = nomalz & Mid(registroalza, ij, 1)
                                 ij = ij + 1
                             Loop
@@ -83,11 +83,12 @@ Partial Public Class formrepregraf
                     ij = ij + 6
                     Dim nomalz As String
                     nomalz = ""
-                    Do While Mid(registroalza, ij, 1) <> Chr(34)
+                    Do While Mid(registroalza, ij, 1) <> Chr(34) And ij <= Len(registroalza)
                         nomalz = nomalz & Mid(registroalza, ij, 1)
                         ij = ij + 1
                     Loop
                     contaalza = contaalza + 1
+                    If contaalza > UBound(matnomalza) Then ReDim Preserve matnomalza(contaalza)
                     matnomalza(contaalza) = nomalz
                 End If
 
