@@ -56,11 +56,12 @@ esLandXML:
                 ' line as the tag.
                 v1 = v1 + 6
                 nomalza = ""
-                Do Until Mid(lineatxt, v1, 1) = Chr(34)
+                Do Until Mid(lineatxt, v1, 1) = Chr(34) Or v1 > Len(lineatxt)
                     nomalza = nomalza & Mid(lineatxt, v1, 1)
                     v1 = v1 + 1
                 Loop
                 contaalza = contaalza + 1
+                If contaalza > UBound(matnomalza) Then ReDim Preserve matnomalza(contaalza)
                 matnomalza(contaalza) = nomalza
             End If
         Loop
@@ -112,7 +113,7 @@ esLandXML:
                 v1 = InStr(1, lineatxt, "name", vbTextCompare)
                 v1 = v1 + 6
                 nomalza = ""
-                Do Until Mid(lineatxt, v1, 1) = Chr(34)
+                Do Until Mid(lineatxt, v1, 1) = Chr(34) Or v1 > Len(lineatxt)
                     nomalza = nomalza & Mid(lineatxt, v1, 1)
                     v1 = v1 + 1
                 Loop
