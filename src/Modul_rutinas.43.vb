@@ -135,7 +135,7 @@ Partial Module Modul_rutinas
                     ssind12 = InStr(1, titulo, "name", CompareMethod.Text)
                     ssind12 = ssind12 + 6
                     sval2 = ""
-                    Do While Mid(titulo, ssind12, 1) <> Chr(34)
+                    Do While Mid(titulo, ssind12, 1) <> Chr(34) And ssind12 <= Len(titulo)
                         sval2 = sval2 + Mid(titulo, ssind12, 1)
                         ssind12 = ssind12 + 1
                     Loop
