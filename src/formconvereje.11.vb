@@ -766,7 +766,7 @@ Partial Public Class formconvereje
                         posicio = InStr(1, lineatxt, "name", CompareMethod.Text)
                         posicio = posicio + 6
                         nomperfil = ""
-                        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+                        Do Until Mid(lineatxt, posicio, 1) = Chr(34) Or posicio > Len(lineatxt)
                             nomperfil = nomperfil + Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
