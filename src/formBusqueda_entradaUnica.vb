@@ -288,7 +288,7 @@ sal1:               ' vamos tomando para tomar el nombre del alzado
                         variconta = InStr(1, lin, "name", CompareMethod.Text)
                         variconta = variconta + 6
                         nomalza = ""
-                        Do While Mid(lin, variconta, 1) <> Chr(34)
+                        Do While Mid(lin, variconta, 1) <> Chr(34) And variconta <= Len(lin)
                             nomalza = nomalza & Mid(lin, variconta, 1)
                             variconta = variconta + 1
                         Loop
@@ -316,7 +316,7 @@ sal2:
                     variconta = InStr(1, lin, "name", CompareMethod.Text)
                     variconta = variconta + 6
                     nomalza = ""
-                    Do While Mid(lin, variconta, 1) <> Chr(34)
+                    Do While Mid(lin, variconta, 1) <> Chr(34) And variconta <= Len(lin)
                         nomalza = nomalza & Mid(lin, variconta, 1)
                         variconta = variconta + 1
                     Loop
