@@ -439,6 +439,17 @@ Public Class UtilitiesGraphicsTests
                    End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Proyeccion_sobre_recta_este_oeste()
+        ' A straight heading due east (100 g) from (1000,1000): its slope is zero, and a point's
+        ' chainage is its X less 1000, its offset 1000 less its Y (right of the axis is south).
+        Proyeccion(Sub(f)
+                       Dim recta = Fichero("recta_este.plt", "*PLT", "0 1000 1000 100 0 0", "100 1100 1000 100 0 0")
+                       Dim puntos = Fichero("puntos_este.txt", "P1 1025 990 0", "P2 1050 1005 0", "P3 1075 998 0")
+                       Comprobar(Proyectar(f, recta, puntos, Path.Combine(Carpeta, "proy_este.txt")), 25, 10, 50, -5, 75, 2)
+                   End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- stake-out lists (Formlistreplan)
 
     ''' <summary>
