@@ -328,6 +328,7 @@ Public Class UtilitiesGraphicsTests
         Dim recta = Fichero("recta.plt", UtilitiesGraphicsTests.Recta)
         Dim puntos = Fichero("puntos_recta.txt", "P1 1026 1007 0", "P2 1037 1034 0", "P3 1061.2 1043.4 0")
         Dim vistos As New List(Of String)
+        Dim filas = ""
         Proyeccion(Sub(f)
                        Calcular(f, "CLIP", recta, puntos, New List(Of String))
                        ' Its Load calls DoEvents before the points are read, so the graphic is
@@ -340,6 +341,7 @@ Public Class UtilitiesGraphicsTests
                                              If d IsNot g OrElse Not mostrado Then Return
                                              mostrado = False
                                              Try
+                                                 filas = CStr(g.graficgridpunt.Rows(6).Visible) & " " & CStr(g.graficgridpunt.Rows(8).Visible)
                                                  For i = 1 To 2
                                                      vistos.Add(String.Join(" ", Enumerable.Range(0, 3).Select(Function(fila) Trim(CStr(g.graficgridpunt.Item(1, fila).Value)))))
                                                      g.ToolMasPerfil.PerformClick()
@@ -351,6 +353,8 @@ Public Class UtilitiesGraphicsTests
                                          End Sub)
                    End Sub)
         Assert.Equal({"P1 25.000 10.000", "P2 50.000 -5.000"}, vistos.ToArray())
+        ' P1 has Z 0 and no code: its elevation row (6) is hidden, the Projection heading (8) stays.
+        Assert.Equal("False True", filas)
     End Sub
 
     <Fact>
