@@ -357,10 +357,15 @@ Partial Public Class FormReplanProyec_Puntos
             If tipo2 = 1 Then
                 ' The perpendicular through the point has slope -1/m. xperp and yperp are where it
                 ' meets the line y = m x + n.
-                dx = -1 / m
-                dy = yypun - dx * xxpun
-                xperp = (n - dy) / (dx - m)
-                yperp = n + m * xperp
+                If m = 0 Then
+                    xperp = xxpun
+                    yperp = n
+                Else
+                    dx = -1 / m
+                    dy = yypun - dx * xxpun
+                    xperp = (n - dy) / (dx - m)
+                    yperp = n + m * xperp
+                End If
                 ' The foot must lie within both the x range and the y range of the segment, so
                 ' points beyond either end are not projected onto this line.
                 If (x0 <= xperp) And (xperp <= x2clot) Or (x0 >= xperp) And (xperp >= x2clot) Then
