@@ -253,10 +253,15 @@ Partial Public Class formentraejeman
             If elem1prototipo = 1 Then
                 'analiza el eje 1 recta como si fuese recta infinita(para saber el pk en caso de que la proyeccion ortogonal sea la recta y no sobre el extremo
 
-                acimuproyec1 = -1 / recta1M
-                banppendi = yypun - acimuproyec1 * xxpun
-                doscirX = (recta1N - banppendi) / (acimuproyec1 - recta1M)
-                doscirY = recta1N + recta1M * doscirX
+                If recta1M = 0 Then
+                    doscirX = xxpun
+                    doscirY = recta1N
+                Else
+                    acimuproyec1 = -1 / recta1M
+                    banppendi = yypun - acimuproyec1 * xxpun
+                    doscirX = (recta1N - banppendi) / (acimuproyec1 - recta1M)
+                    doscirY = recta1N + recta1M * doscirX
+                End If
                 If elem1X <= doscirX And doscirX <= elem1X2 Or elem1X >= doscirX And doscirX >= elem1X2 Then
                     If elem1Y <= doscirY And doscirY <= elem1Y2 Or elem1Y >= doscirY And doscirY >= elem1Y2 Then
                         dispun1 = Sqrt((xxpun - doscirX) ^ 2.0# + (yypun - doscirY) ^ 2.0#)
