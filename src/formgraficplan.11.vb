@@ -80,10 +80,15 @@ Partial Public Class formgraficplan
             If tipotraz = 1 Then
                 ' Foot of the perpendicular from the point to the line y = m·x + n, found by
                 ' intersecting it with a line of slope -1/m through the point.
-                PendienteObs = -1 / mtraz
-                nObs = yypun - PendienteObs * xxpun
-                xibs = (ntraz - nObs) / (PendienteObs - mtraz)
-                yibs = ntraz + mtraz * xibs
+                If mtraz = 0 Then
+                    xibs = xxpun
+                    yibs = ntraz
+                Else
+                    PendienteObs = -1 / mtraz
+                    nObs = yypun - PendienteObs * xxpun
+                    xibs = (ntraz - nObs) / (PendienteObs - mtraz)
+                    yibs = ntraz + mtraz * xibs
+                End If
                 ' The foot must lie within the box of the segment's two end points, so a point
                 ' whose perpendicular falls beyond either end does not project onto this straight.
                 If (xtrazo <= xibs And xibs <= xtraz2 Or xtrazo >= xibs And xibs >= xtraz2) And (ytrazo <= yibs And yibs <= ytraz2 Or ytrazo >= yibs And yibs >= ytraz2) Then
