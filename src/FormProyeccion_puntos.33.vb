@@ -78,6 +78,7 @@ Partial Public Class FormProyeccion_puntos
                 gra_aux = ""
                 min_aux = ""
                 seg_aux = ""
+                cont = 1
 
                 c_fin = InStr(1, texto_leer, ",", CompareMethod.Text)
                 If c_fin <> 0 Then
