@@ -471,6 +471,7 @@ Partial Public Class FormgraficCartografia
             Dim cadenalon As String = ""
             Dim cadenainc As String = ""
 
+            inicio = 1
             pos = InStr(1, cadena1, ",", vbTextCompare)
             If pos <> 0 Then
                 cadenalat = Mid(cadena1, 1, pos - 1)
