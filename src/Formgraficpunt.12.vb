@@ -96,6 +96,7 @@ Partial Public Class Formgraficpunt
                 fi = ""
                 lsur = ""
                 lat = ""
+                uno = 1
                 coma = InStr(1, lest, ",", CompareMethod.Text)
                 If coma <> 0 Then
                     fi = Mid(lest, 1, coma - 1)
