@@ -291,6 +291,7 @@ Partial Module Modul_rutinas
             longitud = ""
             latitud = ""
             gh = ""
+            cont2 = 1
             'coordenada longitud
             tabulador = InStr(1, datum, ",", CompareMethod.Text)
             If tabulador <> 0 Then
