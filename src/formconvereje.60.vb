@@ -44,6 +44,7 @@ Repi3:
 
             ' Each point is written as "lon,lat,h". The first field goes to column 1, the second
             ' to column 2 and the rest to column 3. Val turns a missing field into 0.
+            numlinea = 1
             zoneador = InStr(1, puntolatitud, ",", vbTextCompare)
             If zoneador <> 0 Then
                 puntolongitud = Mid(puntolatitud, 1, zoneador - 1)
