@@ -290,6 +290,7 @@ Partial Public Class formconverpuntos
                 xx = ""
                 yy = ""
                 zz = ""
+                inicioult = 1
                 posesp = InStr(1, contenidolinea, ",", vbTextCompare)
                 If posesp <> 0 Then
                     xx = Mid(contenidolinea, 1, posesp - 1)
