@@ -417,6 +417,7 @@ Partial Public Class formgraficpunto
                 ccad3 = ""
 
                 ' determina con coma
+                punto = 1
                 pos = InStr(1, cadena, ",", CompareMethod.Text)
                 If pos <> 0 Then
                     ccad = Mid(cadena, 1, pos - 1)
