@@ -1562,8 +1562,8 @@ noda:
                         End If
                         ' TEXTO CON ROTACION
                         If tipofondo = "texto_cota" Then
-                            ' texto_cota has no rotation of its own. It uses cara as left by the
-                            ' last texto or Mtexto element in this call, or 0 if none came before.
+                            ' texto_cota has no rotation of its own, so it is drawn level.
+                            cara = 0
                             referenciax = x_med1 - xmin
                             referenciay = y_med1 - ymin
                             xpunto1 = CSng(referenciax * escala + increx)
