@@ -525,6 +525,7 @@ dibuja_elementos:
 
                         yextremo1 = ventaplan.Height - yextremo1 - 3
                         texto1 = "_ " & texto1
+                        angle = 0
                         If xextremo1 > 0 And xextremo1 < ventaplan.Width And yextremo1 > 0 And yextremo1 < ventaplan.Height Then
                             DrawRotatedText(g, ff, bb1, texto1, xextremo1, yextremo1, angle)
 
