@@ -12,11 +12,6 @@ Partial Public Class Formlistreplan
         Dim ct As Integer
         Dim cifraint As Integer
 
-        ' This first line is read and then replaced at the top of the loop without being scanned,
-        ' so tags on it are never collected.
-        If (Not EOF(numfichasc)) Then
-            lineatxt = LineInput(numfichasc)
-        End If
         Do
             If (Not EOF(numfichasc)) Then
                 lineatxt = LineInput(numfichasc)
@@ -148,9 +143,6 @@ Partial Public Class Formlistreplan
         Dim radistr2 As String
         radistr2 = ""
         radistr1 = ""
-        If (Not EOF(numfichasc)) Then
-            lineatxt = LineInput(numfichasc)
-        End If
         Do
             If (Not EOF(numfichasc)) Then
                 lineatxt = LineInput(numfichasc)
