@@ -116,8 +116,6 @@ Partial Module Modul_rutinas
     Private Sub procesa_linea_rxl(ByVal numfichasc As Integer, ByVal lineatxt As String, ByRef pkstr As String, ByRef azimutstr As String, ByRef xstr As String, ByRef ystr As String, ByRef longitudstr As String, ByRef pkendstr As String, ByRef azimutsalidastr As String, ByRef xendstr As String, ByRef yendstr As String)
         Dim xmll As Integer
 
-        ' This first read drops one line before the loop begins.
-        If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
         Do
             If EOF(numfichasc) = False Then
                 lineatxt = LineInput(numfichasc)
@@ -222,7 +220,6 @@ flujo4:
         Dim radmp1 As String = ""
         Dim sd1 As String = ""
 
-        If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
         Do
             If EOF(numfichasc) = False Then
                 lineatxt = LineInput(numfichasc)
