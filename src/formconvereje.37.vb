@@ -313,10 +313,6 @@ Partial Public Class formconvereje
     ''' </summary>
     Private Sub procesa_linea_rxl()
 
-        ' Unless the file has ended, the loop replaces this line before it is examined.
-        If Not EOF(numfichasc) Then
-            lineatxt = LineInput(numfichasc)
-        End If
         Do
 
             If Not EOF(numfichasc) Then
