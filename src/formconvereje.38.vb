@@ -12,9 +12,6 @@ Partial Public Class formconvereje
     ''' single value. The exit spiral and arc readers fill the same fields.
     ''' </summary>
     Private Sub procesa_clotoide_entra_rxl()
-        ' This line is read before the loop. It is searched for tags only when no further line
-        ' remains, because otherwise the loop replaces it first.
-        If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
         Do While True
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
