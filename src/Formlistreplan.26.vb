@@ -297,6 +297,8 @@ Partial Public Class Formlistreplan
                 If (Trim(lineatxt) = "") Then
                     Continue Do
                 End If
+            Else
+                Exit Do
             End If
             ct = InStr(1, lineatxt, "<StartStation>", vbTextCompare)
             If (ct <> 0) Then
