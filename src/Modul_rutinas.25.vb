@@ -24,11 +24,12 @@ Partial Module Modul_rutinas
         ' passed over without being parsed.
         If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
         Do
-            ' At end of file no new line is read and the last line is scanned again on each pass.
-            ' The only way out is the closing-tag check.
+            ' At end of file no new line is read and the loop ends.
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then Continue Do
+            Else
+                Exit Do
             End If
             ' CompareMethod.Text makes tag matching case-insensitive.
             posmagna = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
@@ -160,6 +161,8 @@ Partial Module Modul_rutinas
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then Continue Do
+            Else
+                Exit Do
             End If
             posmagna = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If posmagna <> 0 Then
