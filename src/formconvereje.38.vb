@@ -176,6 +176,8 @@ siguiente:
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then GoTo siguiente
+            Else
+                Exit Do
             End If
 
             posicio = InStr(1, lineatxt, "<StartStation>", vbTextCompare)
@@ -308,6 +310,8 @@ siguiente:
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then GoTo siguiente
+            Else
+                Exit Do
             End If
 
             posicio = InStr(1, lineatxt, "<StartStation>", vbTextCompare)
