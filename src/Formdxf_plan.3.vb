@@ -376,7 +376,7 @@ otro0:
                     ' the whole block depends on dibupkp2.
                     If dibupkp2 And dibupkp3 Then
                         pki2 = pki2 + distanormales
-                        If pki2 < pkfin Then
+                        If pki2 < pkfin And distanormales > 0 Then
                             GoTo Bucle1
                         End If
                     End If
@@ -1226,7 +1226,7 @@ otro01:
 otro02:
                     If dibupkp2 And dibupkp3 Then
                         pki2 = pki2 + distanormales
-                        If pki2 < pkfin Then
+                        If pki2 < pkfin And distanormales > 0 Then
                             GoTo Bucle2
                         End If
                     End If
