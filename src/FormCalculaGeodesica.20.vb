@@ -518,8 +518,9 @@ Partial Public Class FormCalculaGeodesica
                 camino = solopath
                 nomfichentra.Text = nomentratot
                 vcadena1 = nomentratot
-                ' FormMultiple5 gets the file name, the combo1Archi text and the starting degree
-                ' format. vcadena3 is then read back as the chosen degree format.
+                ' FormMultiple5 gets the file name, the combo1Archi text and the geoid choice (it offers
+                ' the Z columns unless that is frase20). vcadena3 is then read back as the chosen
+                ' degree format.
                 vcadena2 = combo1Archi.Text
                 vcadena3 = ComboGeoideArchi.Text
                 FormMultiple5.ShowDialog()
