@@ -229,6 +229,9 @@ Public Class AxisGraphicsTests
         File.WriteAllText(Path.Combine(d, "eje.maz"), Alzado)
         Convierte("DATACONVERT", "MDT", Path.Combine(d, "eje.mpl"), Path.Combine(d, "eje.maz"), "",
             Sub(f)
+                ' A plan graphic left open keeps its picture while the profile is drawn.
+                Pulsa(f.graficplan2)
+                Dim gp = Abierta(Of formgraficplan)()
                 Pulsa(f.graficalza2)
                 Dim g = Abierta(Of Formgraficalza)()
 
@@ -239,7 +242,10 @@ Public Class AxisGraphicsTests
                 Assert.Equal("60.000", g.graficgridalza.Item(1, 4).Value)
                 Assert.Equal("120.000", g.graficgridalza.Item(1, 8).Value)
                 Assert.NotNull(g.ventaalza.Image)
+                gp.Refresh()
+                Application.DoEvents()
                 g.SalirToolStripMenuItem.PerformClick()
+                gp.SalirToolStripMenuItem.PerformClick()
             End Sub)
         t.Stop()
     End Sub
