@@ -117,6 +117,7 @@ Partial Public Class FormCalTop
         ' half.
         If (Yentra > 0 And incomf < 0) Then incomf = incomf + numpif
         If (Yentra < 0 And incomf > 0) Then incomf = incomf - numpif
+        If (Yentra = 0 And Xentra < 0) Then incomf = numpif
         zetaf = Atan((Zentra + mf * bf * (Sin(latetaf) ^ 3)) / (pif - ef * af * (Cos(latetaf) ^ 3)))
         eepesf = incomf * (180 / numpif)
         eepef = zetaf * (180 / numpif)
