@@ -357,11 +357,11 @@ Partial Public Class FormReplanProyec_Puntos
                 ' one step before drawing and skips values below the window. For example, a
                 ' minimum of 1234.5 with an interval of 50 starts at 1200 and draws the first line
                 ' at 1250.
-                xrej = Fix(xminfijo / intervalo)
-                xrej = Fix(xrej * intervalo)
+                xrej = Floor(xminfijo / intervalo)
+                xrej = Floor(xrej * intervalo)
                 incx = intervalo
-                yrej = Fix(yminfijo / intervalo)
-                yrej = Fix(yrej * intervalo)
+                yrej = Floor(yminfijo / intervalo)
+                yrej = Floor(yrej * intervalo)
                 incy = intervalo
             Else
                 If intervalorej <> 0 Then
