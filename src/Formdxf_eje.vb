@@ -466,7 +466,7 @@ excp:
                     ' With both kinds enabled, stations step by the normal spacing and masters are
                     ' picked out later; otherwise they step by the master spacing.
                     pkdibu = pkdibu + distanormales
-                    If pkdibu < pp4 Then
+                    If pkdibu < pp4 And distanormales > 0 Then
                         GoTo buspk_esp
                     End If
                 End If
@@ -1362,7 +1362,7 @@ salalbusc2:
 conti:
                     If dibupkp2 = True And dibupkp3 = True Then
                         pkdibu = pkdibu + distanormales
-                        If pkdibu < pp4 Then
+                        If pkdibu < pp4 And distanormales > 0 Then
                             GoTo busppk2
                         End If
                     End If
