@@ -241,12 +241,10 @@ inicllegi:
                             If regplanta.ptipo = 3 Then
                                 trazoant = "clotoide"
                             End If
+                        Else
+                            radioanttraz = radiotraz
+                            paramanttraz = 0
                         End If
-                        ' These replace the values just read from record c − 2, so
-                        ' analiza_clotoide gets the segment's own radius and a previous parameter
-                        ' of 0.
-                        radioanttraz = radiotraz
-                        paramanttraz = 0
                         'los datos de la coordenadas salida (xsal,ysal,azsal) se ha programado 
                         'que se llevan a cabo una estas "funciones"
                         analiza_clotoide()  'se calculan x, y, z salida de las clotoides
