@@ -430,8 +430,7 @@ Partial Public Class formconvereje
                     radiotraz = distanactu
                     paramtraz = paramactu
                     ' i is left over from the loop above and is at least 5 here, so this block
-                    ' always runs. Only trazoant from it reaches analiza_clotoide, because the
-                    ' next two lines overwrite the radius and parameter.
+                    ' always runs.
                     If i > 1 Then
                         FileGet(numfichmedio, moviment, total - 2)
                         radioanttraz = moviment.pradio
@@ -439,9 +438,10 @@ Partial Public Class formconvereje
                         If moviment.ptipo = 1 Then trazoant = "recta"
                         If moviment.ptipo = 2 Then trazoant = "arco"
                         If moviment.ptipo = 3 Then trazoant = "clotoide"
+                    Else
+                        radioanttraz = radiotraz
+                        paramanttraz = 0
                     End If
-                    radioanttraz = radiotraz
-                    paramanttraz = 0
                     Call analiza_clotoide()
                     FileGet(numfichmedio, moviment, total)
                     moviment.paz = azsal
