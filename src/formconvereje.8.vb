@@ -61,8 +61,8 @@ Partial Public Class formconvereje
         Dim pk1, x1, y1, az1, L1, r1, p1, z1, it1, ft1, t1, d1, izq1, der1 As String
         Dim tiposeccion, codisol, codis111, codis112, varcod, fichaux, zstr, estructstr As String
         Dim perfilizqstr, perfilderstr, escala, lineaxml As String
-        ' Any run-time error jumps to errores at the end, which reports only error 9 and
-        ' closes no files. Error 9 comes, for example, from a line with more than nine words
+        ' Any run-time error jumps to errores at the end, which reports it and closes
+        ' the open files. Error 9 comes, for example, from a line with more than nine words
         ' or from more than 15000 entries in the tables below.
         On Error GoTo errores
 
@@ -3433,8 +3433,8 @@ Partial Public Class formconvereje
 
         Exit Sub
 
-' Only error 9 (subscript out of range) gets message frase24. Any other error ends the method with
-' no message, and no file is closed here.
+' Only error 9 (subscript out of range) gets message frase24. Any other error is reported with its
+' description and sets finalizar. Either way the open converter files are closed.
 errores:        'Control d'errors
 14464:
         numerror = Err.Number
@@ -3442,7 +3442,15 @@ errores:        'Control d'errors
         If numerror = 9 Then
             Call mensaje(frase24, "A", frase0, respuesta)
         Else
+            Call mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If medioalzado <> 0 Then FileClose(medioalzado)
+        If numfichmomento <> 0 Then FileClose(numfichmomento)
+        If Numfichxml <> 0 Then FileClose(Numfichxml)
     End Sub
 
 End Class
