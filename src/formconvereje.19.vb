@@ -415,12 +415,17 @@ Partial Public Class formconvereje
 14464:
         numerr = Err.Number
         Select Case numerr
-            ' Error 9 is subscript out of range and shows frase24. Every other error ends the
-            ' routine without a message.
+            ' Error 9 is subscript out of range and shows frase24. Every other error is reported
+            ' with its description and sets finalizar. Either way the open converter files are closed.
             Case 9
                 mensaje(frase24, "A", frase0, respuesta)
             Case Else
+                mensaje(Err.Description, "A", frase0, respuesta)
+                finalizar = True
         End Select
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
     End Sub
 
 End Class
