@@ -344,6 +344,23 @@ Public Class AxisConversionTests
         Assert.Contains(leeretiqueta("conver_ejes", "frase24"), mensajes)
     End Sub
 
+    ''' <summary>
+    ''' An InRoads plan that can no longer be read is reported, and nothing is written from the
+    ''' working files of the conversion before.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaPlantaInroadsQueNoSePuedeLeerSeAvisaYNoSeConvierte()
+        Dim antes As String = Carpeta(), raiz As String = Carpeta()
+        File.WriteAllText(Path.Combine(antes, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(antes, "eje.maz"), Alzado)
+        Convierte("DATACONVERT", "MDT", Path.Combine(antes, "eje.mpl"), Path.Combine(antes, "eje.maz"))
+        mensajes.Clear()
+        Convierte("INROADS", "DATACONVERT", Path.Combine(raiz, "eje.xml"), Path.Combine(raiz, "eje.xml"))
+        Assert.Contains(mensajes, Function(m) m.Contains("eje.xml"))
+        Assert.DoesNotContain(leeretiqueta("conver_ejes", "frase100"), mensajes)
+        Assert.Empty(Directory.GetFiles(raiz))
+    End Sub
+
     ''' <summary>InRoads sections on one line are unpacked first; the progress line says so.</summary>
     <Fact>
     Public Sub SeccionesInroadsCompactadasSeDesempaquetanConSuTexto()
