@@ -79,12 +79,16 @@ Public Class FormCFG_3
     Dim AAcarpeta As String
     Dim AAcolorlineas As String
     Dim AAtipolineas As String
+    Dim cerrando As Boolean
 
 #End Region
 
     Private Sub FormCFG_3_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         ' Closing the window goes through Salir, so the save prompt and FileClose run here too.
-        salir.PerformClick()
+        If Not cerrando Then
+            cerrando = True
+            salir.PerformClick()
+        End If
     End Sub
 
     Private Sub FormCFG_3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -401,7 +405,10 @@ Public Class FormCFG_3
 
         ' The FileClose() above has no arguments, so it closes every file opened with FileOpen,
         ' intermediate.cod included.
-        Close()
+        If Not cerrando Then
+            cerrando = True
+            Close()
+        End If
 
     End Sub
 
