@@ -166,6 +166,35 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
+    Public Sub Codificacion_salir_sin_guardar_pregunta_una_sola_vez()
+        Programa.Arrancar()
+        File.WriteAllLines(Path.Combine(direccionbase, "codigos_salir.txt"), {"P1,EJES,2,7,BLQ1,"})
+        Dim preguntas As Integer = 0
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG_3)(m.confcodificacionico,
+                    Sub(f)
+                        AlAbrir(Of selec_cod)(Sub(s)
+                                                  s.nomASC.Text = direccionbase & "\codigos_salir.txt"
+                                                  s.nomCOD.Text = direccionbase & "\codigos_salir.cod"
+                                                  s.aceptar.PerformClick()
+                                              End Sub)
+                        f.importar.PerformClick()
+                        f.Textcodigo.Text = "TAL"
+                        Pulsa(f.insertar)
+                        ' No to the save question; a second one would be left waiting and fail the test.
+                        AlAbrir(Of Formmsgbox)(Sub(x)
+                                                   preguntas += 1
+                                                   x.boton2.PerformClick()
+                                               End Sub)
+                        Pulsa(f.salir)
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal(1, preguntas)
+    End Sub
+
+    <Fact>
     Public Sub Idioma_ingles_cambia_los_textos_de_los_formularios()
         Dim textos As String() = Nothing
         Programa.Arrancar()
