@@ -85,6 +85,7 @@ Public Class Form2iconos
         tunelasignacionesico.BackgroundImage = My.Resources.asignaciones_3
 
         formsignasec.ShowDialog()
+        formsignasec.Dispose()
         tunelasignacionesico.Enabled = True
         tunelasignacionesico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomtunelasigna)
 
@@ -99,6 +100,7 @@ Public Class Form2iconos
         tunelrotacionesico.BackgroundImage = My.Resources.rotacion_3
 
         maniprot.ShowDialog()
+        maniprot.Dispose()
         tunelrotacionesico.Enabled = True
         tunelrotacionesico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomtunelrota)
 
