@@ -111,6 +111,7 @@ Public Class Form3iconos
         utilgenMallas.Enabled = False
         utilgenMallas.BackgroundImage = My.Resources.generador_mallas_3
         formmallas.ShowDialog()
+        formmallas.Dispose()
         utilgenMallas.Enabled = True
         utilgenMallas.BackgroundImage = My.Resources.ResourceManager.GetObject(nomgenmallas)
     End Sub
@@ -121,6 +122,7 @@ Public Class Form3iconos
         UtilCalTopo.Enabled = False
         UtilCalTopo.BackgroundImage = My.Resources.poligonal_3
         formcaltop.ShowDialog()
+        formcaltop.Dispose()
         UtilCalTopo.Enabled = True
         UtilCalTopo.BackgroundImage = My.Resources.ResourceManager.GetObject(nomcaltopo)
     End Sub
@@ -131,6 +133,7 @@ Public Class Form3iconos
         utilproyeccion.Enabled = False
         utilproyeccion.BackgroundImage = My.Resources.perfiles_3
         formproyecpuntos.ShowDialog()
+        formproyecpuntos.Dispose()
         utilproyeccion.Enabled = True
         utilproyeccion.BackgroundImage = My.Resources.ResourceManager.GetObject(nomproyecpuntos)
     End Sub
@@ -152,6 +155,7 @@ Public Class Form3iconos
         utilcalgeo.Enabled = False
         utilcalgeo.BackgroundImage = My.Resources.calculadora_3
         formcalgeo.ShowDialog()
+        formcalgeo.Dispose()
         utilcalgeo.Enabled = True
         utilcalgeo.BackgroundImage = My.Resources.ResourceManager.GetObject(nomcalgeodesica)
     End Sub
@@ -162,6 +166,7 @@ Public Class Form3iconos
         utillistreplan.Enabled = False
         utillistreplan.BackgroundImage = My.Resources.listado_replanteo_3
         formlistareplanteo.ShowDialog()
+        formlistareplanteo.Dispose()
         utillistreplan.Enabled = True
         utillistreplan.BackgroundImage = My.Resources.ResourceManager.GetObject(nomlistareplanteo)
     End Sub
@@ -172,6 +177,7 @@ Public Class Form3iconos
         utilBrutosCDCI.Enabled = False
         utilBrutosCDCI.BackgroundImage = My.Resources.datos_brutos_3
         formBrutosCDCI.ShowDialog()
+        formBrutosCDCI.Dispose()
         utilBrutosCDCI.Enabled = True
         utilBrutosCDCI.BackgroundImage = My.Resources.ResourceManager.GetObject(nomdatosBrutos)
     End Sub
@@ -182,6 +188,7 @@ Public Class Form3iconos
         utilRinex.Enabled = False
         utilRinex.BackgroundImage = My.Resources.exportar_RNX_3
         formConvRinex.ShowDialog()
+        formConvRinex.Dispose()
         utilRinex.Enabled = True
         utilRinex.BackgroundImage = My.Resources.ResourceManager.GetObject(nomexportRinex)
     End Sub
