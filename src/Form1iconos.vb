@@ -1000,6 +1000,7 @@ error1:
             ayuda.BackgroundImage = My.Resources.dataconvert_3
             Panel1.Focus()
             x.ShowDialog()
+            x.Dispose()
 
         End If
 
