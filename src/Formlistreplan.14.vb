@@ -44,6 +44,7 @@ Partial Public Class Formlistreplan
 
             'asigno a la variable el nombre del fichero ?PEN.enty . Leemos y guardamos en el
             cadena_original = nomorigentotalza
+            Try
 
             ' The layout is chosen by the last three characters of the name, in any case. A name
             ' ending in neither RAS nor RES stores nothing, and posicion stays 0.
@@ -83,8 +84,8 @@ Partial Public Class Formlistreplan
                     cadena_divide = ""
                     ' Splits the line at spaces, commas and every character below code 33, so tabs
                     ' and runs of separators count as one break. Tokens go to lectura(1) upward.
-                    ' lectura is not cleared between lines, so a field missing from a short line
-                    ' keeps the previous line's value. More than 30 tokens do not fit in lectura.
+                    ' lectura is cleared after each stored line, so a field missing from a short
+                    ' line reads as empty. More than 30 tokens do not fit in lectura.
                     Do
                         caracter1 = Mid$(lectura_linea, cara_ini, 1)
                         ord_ascii = Asc(caracter1)
@@ -138,6 +139,9 @@ convierte_palabra:
                     leido.columna2 = lectura(3)
                     leido.columna3 = lectura(5)
                     FilePut(numfichmedioalza, leido, posicion)
+                    For i = 1 To 8
+                        lectura(i) = ""
+                    Next i
 
                 Loop Until (EOF(numero_fich_rasante)) = True
                 FileClose(numero_fich_rasante)
@@ -749,7 +753,12 @@ elimina_triangulos:
                 Next
             End If
 
+            Finally
+            If numero_fich_rasante <> 0 Then
             FileClose(numfichmedioalza)
+            FileClose(numero_fich_rasante)
+            End If
+            End Try
         End If
     End Sub
 
