@@ -77,6 +77,7 @@ Partial Public Class Formlistreplan
                         posenviada = 1
                         numpalabras = 0
                         unapalabra = ""
+                        ReDim partalzado(30)
                         Do
                             letra = Mid(linealeida, posenviada, 1)
                             ' Words are split on spaces and on any character below code 33, so
@@ -108,6 +109,7 @@ Partial Public Class Formlistreplan
                             Loop
                             If posenviada > longitudlinea Then Exit Do
                         Loop
+                        If numpalabras = 0 Then Continue Do
                         Dim longalzado As Double
                         Dim cotaalza As Double
                         Dim longiviejo As Double
