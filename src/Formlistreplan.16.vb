@@ -33,6 +33,7 @@ Partial Public Class Formlistreplan
             nomfich = nomorigentotalza
             nfich4 = FreeFile()
             FileOpen(nfich4, nomfich, OpenMode.Input)
+            Try
             ' The random file's record length is the size of regalzado, and every FileGet and
             ' FilePut goes through this one variable, so the record layout always matches.
             tam = Len(regalzado)
@@ -56,6 +57,7 @@ Partial Public Class Formlistreplan
                 posin = 1
                 j = 0
                 aaux = ""
+                ReDim vectordeaux(30)
 
 ' Fields are split on spaces, commas and control characters. vectordeaux(j) grows one character at
 ' a time and index 0 is never used.
@@ -77,6 +79,7 @@ cont:               caracter = Mid(linea, posin, 1)
                     posin = posin + 1
                     If posin <= byteleido Then GoTo cont
                 End If
+                If j = 0 Then Continue Do
 
                 mpk1 = 0
                 lee = 0
@@ -327,7 +330,10 @@ cont:               caracter = Mid(linea, posin, 1)
                     alistalza.Add(elementoalza)
                 Next au1
             End If
+            Finally
             FileClose(numfichmedioalza)
+            FileClose(nfich4)
+            End Try
         End If
     End Sub
 
