@@ -39,6 +39,7 @@ Finbreaklin:
 
         Dim NumFich1 As Integer = FreeFile()
         FileOpen(NumFich1, nombrear, OpenMode.Input)
+        Try
 
         Dim Len_Reg As Integer
 
@@ -293,7 +294,10 @@ Finbreaklin:
                 alistalza.Add(elementoalza)
             Next
         End If
+        Finally
         FileClose(numfichmedioalza)
+        FileClose(NumFich1)
+        End Try
 
     End Sub
 End Class
