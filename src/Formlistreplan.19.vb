@@ -20,6 +20,7 @@ Partial Public Class Formlistreplan
 			Dim fich_vmxroad As Integer
 			fich_vmxroad = FreeFile()
 			FileOpen(fich_vmxroad, nomorigentotalza, OpenMode.Input)
+			Try
 			Dim longitud_alzvmxroad As Integer
 			Dim pk As Double
 			longitud_alzvmxroad = Len(medioalzadovmxroad)
@@ -67,6 +68,7 @@ Partial Public Class Formlistreplan
 				pasovmxroad = 1
 				pasoalz_vmxroad = 0
 				pal_vmxroad = ""
+				ReDim legvmxroad(20)
 				'INICIO carga array con km y cotas 
 				While True
 					columna1vmxroad = Mid(linealzado, pasovmxroad, 1)
@@ -344,7 +346,10 @@ Partial Public Class Formlistreplan
 					alistalza.Add(elementoalza)
 				Next
 			End If
+			Finally
 			FileClose(numfichmedioalza)
+			FileClose(fich_vmxroad)
+			End Try
 		End If
 		
 	End Sub
