@@ -231,7 +231,7 @@ Partial Public Class Formlistreplan
 
                         FilePut(numfichmedioalza, reg3, c)
                         salidaantes = entra1
-                        Continue For
+                        If c <> uj - 1 Then Continue For
 
                     ElseIf radio1 <> 0 Then
                         ' Both records of a curve must carry the same value, or the second may
