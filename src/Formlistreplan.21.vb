@@ -25,6 +25,7 @@ Partial Public Class Formlistreplan
 
                 numfich = FreeFile()
                 FileOpen(numfich, cara, OpenMode.Input)   ' Abrir el fichero para su lectura.
+                Try
 
                 ' The random-access record length is the size of regismedioalza. Every FileGet and
                 ' FilePut below relies on that fixed length.
@@ -58,6 +59,7 @@ Partial Public Class Formlistreplan
                         ' holds the record length, which was only needed to open the file.
                         variab = 1
                         contad = 0
+                        ReDim vectorau(30)
 
                         cara3 = ""
 
@@ -457,9 +459,13 @@ Partial Public Class Formlistreplan
                 End If
 
 
+                Finally
                 Dim fich1(0) As Integer
                 fich1(0) = numfichmedioalza
                 FileClose(fich1)
+                fich1(0) = numfich
+                FileClose(fich1)
+                End Try
 
 
             End If
