@@ -37,7 +37,8 @@ Partial Public Class Formlistreplan
             Dim k As Integer
             Dim sigue As Boolean
 
-            Do
+            Try
+            Do While Not EOF(num_fichero)
                 a = LineInput(num_fichero)
                 a = Trim(a)
                 b = Len(a)
@@ -178,7 +179,12 @@ siguiente:
                 For k = 1 To 6
                     elementos(k) = ""
                 Next
-            Loop While Not EOF(num_fichero)
+            Loop
+            Catch
+                FileClose(numfichmedioalza)
+                FileClose(num_fichero)
+                Throw
+            End Try
             FileClose(num_fichero)
             ' cm is still 3 here only if no INICI line was read.
             If cm < 4 Then
