@@ -237,6 +237,7 @@ L20:
             numfich1 = FreeFile()
 
             FileOpen(numfich1, nomorigen, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+            Try
 
             num2 = Len(regmedio)
             numfichmedioalza = FreeFile()
@@ -267,6 +268,7 @@ L20:
                     End If
 
                     If curvvert = True Then
+                        Array.Clear(vec, 0, vec.Length)
                         iaux = 1
                         j = 0
                         car0 = ""
@@ -564,7 +566,10 @@ SIG1:
                     alistalza.Add(elementoalza)
                 Next
             End If
-            FileClose(numfichmedioalza)
+            Finally
+                FileClose(numfichmedioalza)
+                FileClose(numfich1)
+            End Try
 
         End If
     End Sub
