@@ -548,6 +548,24 @@ Public Class UtilitiesGraphicsTests
                      lineas.Skip(1).Select(Function(l) l.TrimEnd(","c)).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub Listado_alzado_MDT_con_una_linea_sin_kv()
+        ' A profile line may leave out its kv: the vertex at 100 has none, so it is a plain vertex
+        ' and not a curve with the kv of the line before.
+        Dim perfil = Fichero("perfil.mdt", "0 100 0", "50 101 500", "100 103")
+        Utilidad(Of Formlistreplan)(Function(m) m.utillistreplan,
+            Sub(f)
+                f.formatoini.Text = "MDT"
+                f.Checkalzado.Checked = True
+                Poner(f, "nomorigentotalza", perfil)
+                f.GetType().GetMethod("rut_formato_entrada_alzado", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+                Dim alzado = DirectCast(Leer(f, "alistalza"), ArrayList).Cast(Of regismatalza)().ToArray()
+                Assert.Equal({0.0, 500.0, 0.0}, alzado.Select(Function(a) a.makv))
+                Pulsa(f.salir)
+                Assert.False(f.Visible)
+            End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- graphics (formrepregraf)
 
     ''' <summary>Opens the graphics form from its icon, runs trabajo on it and leaves by its exit button.</summary>
