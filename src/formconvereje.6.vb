@@ -137,7 +137,8 @@ Partial Public Class formconvereje
             Dim campoasignado(30) As String
             ' This handler is armed only when the plan step runs, and from then on it covers the
             ' rest of the procedure. Error 9 (subscript out of range, e.g. a line with more than
-            ' 30 fields) shows frase24. Any other error ends the procedure with no message.
+            ' 30 fields) shows frase24. Any other error is reported and sets finalizar. Either way
+            ' the open converter files are closed.
             On Error GoTo 14464
             nombrecompletoplanta = Trim(nomplantatot)
             ' The last three characters of the file name pick the reader. ALI and RES are tried in
@@ -2921,10 +2922,18 @@ Partial Public Class formconvereje
         Exit Sub
 
 14464:
-        ' Only error 9 gets a message.
+        ' Error 9 gets frase24; any other error is reported with its description and sets
+        ' finalizar. Either way the open converter files are closed.
         coderror = Err.Number
         If coderror = 9 Then
             mensaje(frase24, "A", frase0, respuesta)
+        Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If numfich22 <> 0 Then FileClose(numfich22)
     End Sub
 End Class
