@@ -7,7 +7,7 @@ Partial Public Class formconvereje
     ''' intermedio.* files, reworked there, and written as fixed-column intermedio2.* text.
     ''' </summary>
     Private Sub entra_cartomap()
-        Dim indice, medicionesproy, codigo_error As Integer
+        Dim indice, medicionesproy, codigo_error, numficheroinde As Integer
         Dim descripcion_error As String
         Dim frase, ventcar As String
 
@@ -1121,7 +1121,6 @@ Partial Public Class formconvereje
             Dim elem1, indexacc, codigo As String
             Dim sentchar, sentle, espacio, codasc, carac11, posicionsuma, i, j As Integer
             Dim medicionesproy_x, pkcentro, compro_por_elem As Integer
-            Dim numficheroinde As Integer
             Dim sumaizquierda, sumaderecha, suma1 As String
             Dim a, b, c, d, e As String
 
@@ -1641,7 +1640,12 @@ errores:
         codigo_error = Err.Number
         descripcion_error = Err.Description
         ' Error 9 is subscript out of range, raised when a row has more fields than elem
-        ' holds. Any other error shows its own description.
+        ' holds. Any other error shows its own description and sets finalizar. Either way the
+        ' open converter files are closed.
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If numficheroinde <> 0 Then FileClose(numficheroinde)
         If codigo_error = 9 Then
             ventcar = "A"
             mensaje(frase24, ventcar, frase0, respuesta)
@@ -1649,6 +1653,7 @@ errores:
         Else
             ventcar = "A"
             mensaje(descripcion_error, ventcar, frase0, respuesta)
+            finalizar = True
             Exit Sub
         End If
 
