@@ -2028,10 +2028,20 @@ PROCESOPERA:
 
 error1:
         numerror = Err.Number
-        ' Only error 9, the runtime's subscript-out-of-range error, shows a message; any other
-        ' error leaves the procedure without one.
+        ' Error 9, the runtime's subscript-out-of-range error, shows frase24. Reading past the end
+        ' of a file, as an empty superelevation file does, leaves without a message so that the
+        ' other parts still convert. Any other error, such as a missing or unreadable file, is
+        ' reported with its description and sets finalizar. Either way the open files are closed.
         If numerror = 9 Then
             mensaje(frase24, "A", frase0, respuesta)
+        ElseIf Not TypeOf Err.GetException() Is System.IO.EndOfStreamException Then
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If numfichalzado <> 0 Then FileClose(numfichalzado)
+        If numfichmoment <> 0 Then FileClose(numfichmoment)
     End Sub
 End Class
