@@ -1026,10 +1026,18 @@ ptoimr:             'IMPRIMIMOS EN ASCI
         Exit Sub
 L5:
         ' Error 9 is subscript out of range, as when a line has more fields than the array holds.
+        ' Any other error is reported with its description and sets finalizar. Either way the
+        ' open converter files are closed.
         numfic = Err.Number
         If numfic = 9 Then
             mensaje(frase24, "A", frase0, respuesta)
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If numfic2 <> 0 Then FileClose(numfic2)
     End Sub
 End Class
