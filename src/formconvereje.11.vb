@@ -1701,15 +1701,21 @@ Partial Public Class formconvereje
         '***************************************** TRATAMIENTO DE ERRORES ***********************************************
         '****************************************************************************************************************
 14464:
-        ' Error 9 (subscript out of range) is reported with frase24. Any other error leaves
-        ' the method without a message.
+        ' Error 9 (subscript out of range) is reported with frase24. Any other error is reported
+        ' with its description and sets finalizar. Either way the open converter files are closed.
         n = Err.Number
         descerr = Err.Description
         If n = 9 Then
             mensaje(frase24, "A", frase0, respuesta)
         Else
-            Exit Sub
+            mensaje(descerr, "A", frase0, respuesta)
+            finalizar = True
         End If
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If numfichmedioalza <> 0 Then FileClose(numfichmedioalza)
+        If numfichmediosecc <> 0 Then FileClose(numfichmediosecc)
 
     End Sub
 
