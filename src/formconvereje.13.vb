@@ -18,7 +18,7 @@ Partial Public Class formconvereje
     ''' data records run from 4 to the last counter value.
     ''' </summary>
     Private Sub entra_protopo()
-        Dim c, d, d2, e, o, longr, longr2, kk, contalineas, lon, p3 As Integer
+        Dim c, d, d2, e, o, longr, longr2, kk, contalineas, lon, p3, numfich As Integer
         Dim pas1, pas2, pas3 As Integer
         Dim long1, pto, pkp, xp, yp, zp, radio1, param1, tipop As Double
         Dim radiop, paramp, radios, params, kno, kn As Double
@@ -1095,7 +1095,7 @@ final6:
 
             'fichero original sección .dat
             Dim crsp(8) As String
-            Dim contasecciones, pre, reg1, puntoseccion, numfich As Integer
+            Dim contasecciones, pre, reg1, puntoseccion As Integer
             Dim regismedioalza As regismedioalza
             Dim regismediosecc As regismediosecc
             Dim pk, cota, pk2, cota2, dis1, dis2, tra2, ran, kna2, anchunta2, pnp As Double
@@ -1485,14 +1485,21 @@ final10:
 
 errori:
         e = Err.Number
-        ' Only Err.Number 9 shows frase24. In the language that number is a subscript out of
+        ' Err.Number 9 shows frase24. In the language that number is a subscript out of
         ' range, which a line with more fields than crp or crsp can hold also raises. Every other
-        ' error ends the method without a message.
+        ' error is reported with its description and sets finalizar. Either way the open
+        ' converter files are closed.
         If e = 9 Then
 
             mensaje(frase24, "A", frase0, respuesta)        'se ha producido error por no encontrar el fichero
         Else 'no se trata de un error de tipo 9
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If numfich <> 0 Then FileClose(numfich)
 
     End Sub
 
