@@ -1470,10 +1470,19 @@ errorhtra:
 14464:
         ch = Err.Number
         ' Error 9 is subscript out of range, as when a line has more tokens than campos holds. Any
-        ' other error ends the method without a message.
+        ' other error is reported with its description and sets finalizar. Either way the open
+        ' converter files are closed.
         If ch = 9 Then
             Call mensaje(frase24, "A", frase0, respuesta)
+        Else
+            Call mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If ftmome <> 0 Then FileClose(ftmome)
+        If numfictemp <> 0 Then FileClose(numfictemp)
     End Sub
 
 End Class
