@@ -345,20 +345,23 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
-    ''' An InRoads plan that can no longer be read is reported, and nothing is written from the
-    ''' working files of the conversion before.
+    ''' A plan that can no longer be read, by the InRoads and by the MDT reader, is reported, and
+    ''' nothing is written from the working files of the conversion before.
     ''' </summary>
     <Fact>
     Public Sub UnaPlantaInroadsQueNoSePuedeLeerSeAvisaYNoSeConvierte()
-        Dim antes As String = Carpeta(), raiz As String = Carpeta()
+        Dim antes As String = Carpeta()
         File.WriteAllText(Path.Combine(antes, "eje.mpl"), Planta)
         File.WriteAllText(Path.Combine(antes, "eje.maz"), Alzado)
-        Convierte("DATACONVERT", "MDT", Path.Combine(antes, "eje.mpl"), Path.Combine(antes, "eje.maz"))
-        mensajes.Clear()
-        Convierte("INROADS", "DATACONVERT", Path.Combine(raiz, "eje.xml"), Path.Combine(raiz, "eje.xml"))
-        Assert.Contains(mensajes, Function(m) m.Contains("eje.xml"))
-        Assert.DoesNotContain(leeretiqueta("conver_ejes", "frase100"), mensajes)
-        Assert.Empty(Directory.GetFiles(raiz))
+        For Each caso As String() In {New String() {"INROADS", "eje.xml", "eje.xml"}, New String() {"MDT", "eje.eje", "eje.ras"}}
+            Dim raiz As String = Carpeta(), nombre = caso(1)
+            Convierte("DATACONVERT", "MDT", Path.Combine(antes, "eje.mpl"), Path.Combine(antes, "eje.maz"))
+            mensajes.Clear()
+            Convierte(caso(0), "DATACONVERT", Path.Combine(raiz, nombre), Path.Combine(raiz, caso(2)))
+            Assert.Contains(mensajes, Function(m) m.Contains(nombre))
+            Assert.DoesNotContain(leeretiqueta("conver_ejes", "frase100"), mensajes)
+            Assert.Empty(Directory.GetFiles(raiz))
+        Next
     End Sub
 
     ''' <summary>InRoads sections on one line are unpacked first; the progress line says so.</summary>
