@@ -152,11 +152,6 @@ Partial Public Class FormDatosCDCI
 
             If j > 1 Then
 
-                suma_media_DI = 0
-                For q As Integer = 1 To j Step 1
-                    suma_media_DI = suma_media_DI + matVueltasDHraw(q, 1)
-                Next q
-
                 AH_media = media_horizontal_gon(matVueltasDHraw, j)
                 suma_media_DI = 0
                 For q As Integer = 1 To j Step 1
@@ -172,10 +167,6 @@ Partial Public Class FormDatosCDCI
             End If
 
             If l > 1 Then
-                suma_media_DI = 0
-                For q As Integer = 1 To l Step 1
-                    suma_media_DI = suma_media_DI + matVueltasDHinv(q, 1)
-                Next q
 
                 AH_Estacion = media_horizontal_gon(matVueltasDHinv, l)
 
@@ -207,7 +198,7 @@ Partial Public Class FormDatosCDCI
             ElseIf j = 0 And l <> 0 Then
                 Hs_media = AH_Estacion
             ElseIf j <> 0 And l <> 0 Then
-                Hs_media = media_horizontal_gon(New Double(,) {{0, 0, 0}, {0, AH_media, 0}, {0, AH_Estacion, 0}}, 2)
+                Hs_media = media_horizontal_gon(New Double(,) {{0, 0}, {0, AH_media}, {0, AH_Estacion}}, 2)
             End If
 
             If j <> 0 And l = 0 Then
