@@ -125,6 +125,7 @@ Partial Public Class Formdxf_plan
         tama = Len(registraz)
         cuen4 = FreeFile()
         FileOpen(cuen4, direccionbase & "\intermedioDXF.mpl", OpenMode.Random, OpenAccess.ReadWrite, , tama)
+        Try
 
         ' cuen3 is the last record number used in the intermediate file.
         cuen3 = totmedioplandxf
@@ -531,13 +532,13 @@ Bucle:
                 FileGet(cuen4, registraz, cero)
                 tipo1 = registraz.ptipo
                 longi1 = registraz.plongi
-                If tipo1 = 1 Then
+                If tipo1 = 1 And longi1 <> 0 Then
                     cuenta = cuenta + 1
                 End If
-                If tipo1 = 2 Then
+                If tipo1 = 2 And longi1 <> 0 Then
                     cuenta = cuenta + 1
                 End If
-                If tipo1 = 3 Then
+                If tipo1 = 3 And longi1 <> 0 Then
                     If longi1 <= 1 Then
                         longitot = 1
                     Else
@@ -742,7 +743,7 @@ sigue0:
                     longi1 = registraz.plongi
                     param1 = registraz.pparam
 
-                    If cuen3 > 5 Then
+                    If cuen3 >= 5 Then
                         FileGet(cuen4, registraz, cero + 1)
                     End If
                     pkf1 = registraz.ppk
@@ -1372,6 +1373,14 @@ siguiente:
         If Not EOF(cuen2) Then
             GoTo Bucle
         End If
+        Catch ex As Exception
+            If cuen2 > 0 Then
+                FileClose(cuen2)
+            End If
+            FileClose(numfichdxf)
+            FileClose(cuen4)
+            Throw
+        End Try
         FileClose(cuen2)
         FileClose(numfichdxf)
         FileClose(cuen4)
