@@ -448,7 +448,7 @@ Partial Public Class Formdxf_plan
         linea = 330
         PrintLine(numfichdxf, linea)
 
-        linea = "22"
+        linea = "1F"
         PrintLine(numfichdxf, linea)
 
         ' 100	Class attribution
