@@ -872,7 +872,7 @@ Partial Public Class Formdxf_pun
                                 alinea = ""
                                 codpunto = Trim(matnomcod(d, 1))
                                 extraecuerpocodigo(codpunto, alinea)
-                                If Trim(alinea) = Trim(cc) Then
+                                If Trim(UCase(alinea)) = Trim(UCase(cc)) Then
                                     ss = ss + 1
                                 End If
                             Next
@@ -1112,7 +1112,7 @@ Partial Public Class Formdxf_pun
                                 valor = rar(x, 1)
                                 texblo = rar(x, 4)
                                 ' A block name starting with Chr(0) means no symbol.
-                                If Asc(Mid(texblo, 1, 1)) <> 0 Then
+                                If Trim(texblo) <> "" AndAlso Asc(Mid(texblo, 1, 1)) <> 0 AndAlso bloque_definido(texblo, arbloc, numbloques) Then
                                     x1 = coorxpun : y1 = coorypun : vcoory = v
 
                                     xx1e = x1 : yy1e = y1 : zz1e = vcoory
@@ -1914,7 +1914,7 @@ Partial Public Class Formdxf_pun
         Exit Sub
 5000:
         ' Error 53 is file not found. fich tells which file it was, and all files are closed after
-        ' the message. Any other error ends the method with no message.
+        ' the message. Any other error shows its description and closes all files too.
         Dim numerror As Integer
 
         numerror = Err.Number
@@ -1932,10 +1932,19 @@ Partial Public Class Formdxf_pun
             mensaje(frase7 & rutabloque, "A", frase0, respuesta)
             FileClose()
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            FileClose()
         End If
 
     End Sub
 #End Region
 
+    Private Function bloque_definido(ByVal nombre As String, ByVal bloques() As String, ByVal total As Integer) As Boolean
+        Dim k As Integer
+        For k = 1 To total
+            If bloques(k) <> "" AndAlso Trim(UCase(bloques(k))) = Trim(UCase(nombre)) Then Return True
+        Next
+        Return False
+    End Function
 
 End Class
