@@ -334,7 +334,7 @@ Partial Public Class Formdxf_pun
         depura_nombre(sscapa)
 
         incremento = incremento + 1
-        vertistr = Str(incremento)
+        vertistr = Trim(Str(incremento))
         linea = 0
         PrintLine(numfichdxf, linea)
         linea = "POLYLINE"
