@@ -22,7 +22,7 @@ Partial Public Class formentraalzaman
         Dim j As Integer
 
         If totmedio = 4 Then
-            FileGet(numfichmedio, regmedioalza, tt)
+            FileGet(numfichmedio, regmedioalza, 4)
             pdp = regmedioalza.apk
             y1 = regmedioalza.acota
             lado = regmedioalza.akv
@@ -40,7 +40,7 @@ Partial Public Class formentraalzaman
             regmedioalza.apkinitram = pdp
             regmedioalza.apkfintram = pdp
             '------------------------
-            FilePut(numfichmedio, regmedioalza, tt)
+            FilePut(numfichmedio, regmedioalza, 4)
             '-------------------------------
 
         ElseIf totmedio = 5 Then
