@@ -180,6 +180,7 @@ Partial Public Class Formentrasecman
         Dim lonreggtraza As Integer
         numfich = FreeFile()
         FileOpen(numfich, nomfichtaludtot, OpenMode.Input)
+        Try
         lonreggtraza = Len(regmediotalud)
         numfichmediotalud = FreeFile()
         ' The intermediate file stays open after loading. llenar_grid_talud reads from it, and it
@@ -192,7 +193,7 @@ Partial Public Class Formentrasecman
             fila = LineInput(numfich)
             contalocal = contalocal + 1
             'Las dos primeras filas son la cabecera del fichero
-            If contalocal = 1 Or contalocal = 2 Then
+            If contalocal = 1 Or contalocal = 2 Or Len(fila) = 0 Then
             Else
                 fil_long = Len(fila)
                 loc = 1
@@ -248,7 +249,9 @@ continua:
                 Next
             End If
         Loop Until EOF(numfich)
-        FileClose(numfich)
+        Finally
+            FileClose(numfich)
+        End Try
     End Sub
 
     Private Sub llenar_grid_talud()
@@ -321,13 +324,14 @@ continua:
         Dim palabra As String
         Dim I, N As Integer
         Dim regconfig As regisconfig
-        ' Any error in this routine is ignored and execution goes on with the next statement.
+        ' Errors in the grid selection below are ignored; file errors are reported.
         On Error Resume Next
         ' A row is added only to be selected and then removed, so the row count is the same
         ' afterwards.
         DataGrid3.RowCount = DataGrid3.RowCount + 1
         DataGrid3.Item(0, DataGrid3.RowCount - 1).Selected = True
         DataGrid3.RowCount = DataGrid3.RowCount - 1
+        On Error GoTo errorguardar
         numfich = FreeFile()
         FileOpen(numfich, nomfichtaludtot, OpenMode.Output)
         ' The two header lines match the two lines skipped when the file is read.
@@ -362,6 +366,10 @@ continua:
         cambiotalud = False
 
         generalista_taludes()
+        Exit Sub
+errorguardar:
+        FileClose(numfich)
+        MsgBox("No se pudo guardar el fichero de Talud.", MsgBoxStyle.Exclamation, "Atención.")
     End Sub
 
     Private Sub guardarcomtalud_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles guardarcomtalud.Click
@@ -369,7 +377,7 @@ continua:
         Dim palabra As String
         Dim I, N As Integer
         Dim regconfig As regisconfig
-        ' Any error in this routine is ignored and execution goes on with the next statement.
+        ' Errors before the file is written are ignored; file errors are reported.
         On Error Resume Next
         DataGrid3.RowCount = DataGrid3.RowCount + 1
         DataGrid3.Item(0, DataGrid3.RowCount - 1).Selected = True
@@ -392,6 +400,7 @@ continua:
         halla_solo_nom2()
         nomtalud.Text = solonom
 
+        On Error GoTo errorguardar
         numfich = FreeFile()
         FileOpen(numfich, nomfichtaludtot, OpenMode.Output)
         palabra = "Incr.Dist.   Incr.Cota "
@@ -423,18 +432,27 @@ continua:
         cambiotalud = False
 
         generalista_taludes()
+        Exit Sub
+errorguardar:
+        FileClose(numfich)
+        MsgBox("No se pudo guardar el fichero de Talud.", MsgBoxStyle.Exclamation, "Atención.")
     End Sub
 
     Private Sub Dibuja_talud()
         Dim contador As Integer
         Dim col, ren, x, y, lon, lat, longi, latgi As Single
-        ' Indices 1 to 30 are used: index 1 is the origin and each grid row adds one point, so at
-        ' most 29 rows fit.
-        Dim talud(30, 1) As Single
+        ' Indices 1 to RowCount + 1 are used: index 1 is the origin and each grid row adds one
+        ' point.
+        Dim talud(DataGrid3.RowCount + 1, 1) As Single
         Dim xmaxx, ymaxx, xminn, yminn As Single
+        Dim imagenanterior As Image = ventatalud.Image
+        ' g and gmom are shared: they are released only while they still draw this box's bitmap.
+        If imagenanterior Is bmp AndAlso g IsNot Nothing Then g.Dispose()
+        If imagenanterior Is bmp AndAlso gmom IsNot Nothing Then gmom.Dispose()
         bmp = New Bitmap(ventatalud.Width, ventatalud.Height)
         g = Graphics.FromImage(bmp)
         ventatalud.Image = bmp
+        If imagenanterior IsNot Nothing Then imagenanterior.Dispose()
         gmom = ventatalud.CreateGraphics()
         zoom = 0
         Dim filafin As Integer
@@ -570,11 +588,12 @@ continua:
     End Sub
 
     Private Sub DataGrid3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid3.Click
-        ' Only a mouse click on the grid sets the unsaved-changes flag that eligetalud checks.
+        ' A mouse click or a key press on the grid sets the unsaved-changes flag that eligetalud checks.
         cambiotalud = True
     End Sub
 
     Private Sub DataGrid3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGrid3.KeyDown
+        cambiotalud = True
 
     End Sub
 
@@ -587,19 +606,21 @@ continua:
     Private Sub borrartalud_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles borrartalud.Click
         Dim I As Integer
         Dim maxfila As Integer
+        Dim filaborrar As Integer = -1
         maxfila = DataGrid3.RowCount
-        ' The row is taken from the selected cell in column 1. If none is selected, filaactual
-        ' keeps its previous value.
+        ' The row is taken from the selected cell in any column. If none is selected, nothing is
+        ' deleted.
         For I = 0 To maxfila - 1
-            If DataGrid3(1, I).Selected Then
-                filaactual = I
+            If DataGrid3(0, I).Selected Or DataGrid3(1, I).Selected Or DataGrid3(2, I).Selected Then
+                filaborrar = I
             End If
         Next
+        If filaborrar < 0 Then Exit Sub
         DataGrid3.Item(0, DataGrid3.RowCount - 1).Selected = True
         ' Values are shifted up over the deleted row and the last row is dropped. A single row is
         ' reset to 0,0 instead, so the grid never becomes empty.
         If DataGrid3.RowCount > 1 Then
-            For I = filaactual To maxfila - 2
+            For I = filaborrar To maxfila - 2
                 DataGrid3.Item(0, I).Value = DataGrid3.Item(0, I + 1).Value
                 DataGrid3.Item(1, I).Value = DataGrid3.Item(1, I + 1).Value
             Next
