@@ -176,7 +176,7 @@ Partial Public Class Formentrasecman
             i = i + 1
 
 
-            If i = 1 Or i = 2 Then
+            If i = 1 Or i = 2 Or Len(linea) = 0 Then
             Else
                 largo = Len(linea)
                 letra = 1
@@ -356,6 +356,7 @@ Partial Public Class Formentrasecman
         Datagrid4.RowCount = Datagrid4.RowCount - 1
 
         nomfich = FreeFile()
+        Err.Clear()
         FileOpen(nomfich, nomfichcuntot, OpenMode.Output)
 
 
@@ -395,6 +396,10 @@ Partial Public Class Formentrasecman
 
         Next i
         FileClose(nomfich)
+        If Err.Number <> 0 Then
+            MsgBox("No se pudo guardar el fichero de Cuneta. " & Err.Description, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Atención.")
+            Exit Sub
+        End If
         MsgBox("Fichero de Cuneta guardado.", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Atención.")
         cambiocuneta = False
         Call generalista_cunetas()
@@ -442,6 +447,7 @@ Partial Public Class Formentrasecman
         nomcuneta.Text = solonom
 
         nomfichcun = FreeFile()
+        Err.Clear()
         FileOpen(nomfichcun, nomfichcuntot, OpenMode.Output)
 
 
@@ -477,6 +483,10 @@ Partial Public Class Formentrasecman
 
         Next i
         FileClose(nomfichcun)
+        If Err.Number <> 0 Then
+            MsgBox("No se pudo guardar el fichero de Cuneta. " & Err.Description, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Atención.")
+            Exit Sub
+        End If
         MsgBox("Fichero de Talud guardado.", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Atención.")
         cambiocuneta = False
         Call generalista_cunetas()
@@ -493,18 +503,22 @@ Partial Public Class Formentrasecman
         Dim y2 As Single
 
 
-        ' ch has indices 0 to 30 and point 1 is the origin, so this drawing takes at most 29 grid
-        ' rows.
-        Dim ch(30, 1) As Single
+        ' Point 1 is the origin and each grid row adds one point after it.
+        Dim ch(Datagrid4.RowCount + 1, 1) As Single
         Dim chh As Single
         Dim chhh As Single
         Dim cv As Single
         Dim cvv As Single
         Dim cvvv As Single
 
+        Dim imagenprevia As System.Drawing.Image = ventacuneta.Image
+        ' g and gmom are shared: they are released only while they still draw this box's bitmap.
+        If imagenprevia Is bmp AndAlso g IsNot Nothing Then g.Dispose()
+        If imagenprevia Is bmp AndAlso gmom IsNot Nothing Then gmom.Dispose()
         bmp = New System.Drawing.Bitmap(ventacuneta.Width, ventacuneta.Height)
         g = Graphics.FromImage(bmp)
         ventacuneta.Image = bmp
+        If imagenprevia IsNot Nothing Then imagenprevia.Dispose()
         gmom = ventacuneta.CreateGraphics()
         zoom = 0
 
