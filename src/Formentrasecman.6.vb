@@ -203,7 +203,7 @@ Partial Public Class Formentrasecman
             regmediomediana.Minclina = n5
             regmediomediana.Mposicun = n2
             FilePut(numfichmediomedi, regmediomediana, totmediomediana)
-            For c = 1 To 5
+            For c = 1 To 6
                 datos(c) = ""
             Next
         Loop Until EOF(numfichtot) = True
@@ -310,14 +310,15 @@ Partial Public Class Formentrasecman
         Dim c1, c6, c3, c4, c5, c2 As String
         Dim numerfich As Integer
         Dim regconfig As New regisconfig
-        ' With this, a failing step is skipped and execution goes on with the next statement, so
-        ' the confirmation message still shows.
+        ' Errors in the grid selection below are ignored. From the file on, a failing step jumps
+        ' to errorguardar, so the confirmation message only shows when the whole file was written.
         On Error Resume Next
         ' Adding a row, selecting it and removing it moves the selection off the current cell, so
         ' an edit still being typed is committed before the cells are read.
         Datagrid7.RowCount = Datagrid7.RowCount + 1
         Datagrid7.Item(0, Datagrid7.RowCount - 1).Selected = True
         Datagrid7.RowCount = Datagrid7.RowCount - 1
+        On Error GoTo errorguardar
         numerfich = FreeFile()
         ' Output mode replaces the whole file with the grid contents.
         FileOpen(numerfich, nomfichmeditot, OpenMode.Output)
@@ -386,6 +387,10 @@ Partial Public Class Formentrasecman
         FileClose(numerfich)
         MsgBox("Fichero de Medianas guardado.", MsgBoxStyle.Information, "Atención.")
         cambiomediana = False
+        Exit Sub
+errorguardar:
+        FileClose(numerfich)
+        MsgBox("No se pudo guardar el fichero de Medianas.", MsgBoxStyle.Critical, "Atención.")
     End Sub
 
 End Class
