@@ -40,6 +40,7 @@ Partial Public Class Formentrasecman
         numfila = FreeFile()
         ' Output mode creates the file or empties an existing one, so the whole table is rewritten
         ' on every save.
+        Err.Clear()
         FileOpen(numfila, nomfichmeditot, OpenMode.Output, OpenAccess.Default, OpenShare.Default, -1)
 
         tratalinea = "Nombre       Tipo          Profun. Dist.Eje Incli.Cun. Pos.Cun.Fija"
@@ -154,6 +155,10 @@ Partial Public Class Formentrasecman
         Next
 
         FileClose(numfila)
+        If Err.Number <> 0 Then
+            MsgBox("No se pudo guardar el fichero de Medianas.", MsgBoxStyle.Critical, "Atención.")
+            Exit Sub
+        End If
         MsgBox("Fichero de Medianas guardado.", MsgBoxStyle.Information, "Atención.")
         ' The table counts as saved only after the file is closed. Any later click on the grid
         ' sets the flag again.
@@ -186,6 +191,8 @@ Partial Public Class Formentrasecman
         Dim seccionescogida As String
         Dim almacencelda As DataGridViewCell
 
+        filaactualM = e.RowIndex
+
         ' Every value column is unlocked first. A type other than the three below therefore leaves
         ' all four editable, but any colours set by an earlier type stay as they were.
         Datagrid7.Item(2, filaactualM).ReadOnly = False
@@ -193,8 +200,7 @@ Partial Public Class Formentrasecman
         Datagrid7.Item(4, filaactualM).ReadOnly = False
         Datagrid7.Item(5, filaactualM).ReadOnly = False
 
-        ' The row handled is filaactualM as last set by a click, insert or delete, not e.RowIndex
-        ' from the event.
+        ' The row handled is filaactualM, taken from e.RowIndex of the event.
         seccionescogida = Datagrid7.Item(1, filaactualM).Value
 
         ' Low point: depth and distance are editable, the slope is locked as "X", and the position
