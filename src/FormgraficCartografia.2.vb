@@ -190,7 +190,7 @@ Partial Public Class FormgraficCartografia
     Private Sub cargar_fondoDXF()
         cargar_fondoDXF_matcapas(nomfondotot, alist, totcapas, matcapas)
         totmediofondo = alist.Count - 1
-        If totmediofondo Then
+        If totmediofondo >= -1 Then
             ' matcapas is read from index 1, while CheckList items are numbered from 0.
             For i = 1 To totcapas
                 CheckList.Items.Add(matcapas(i))
