@@ -35,7 +35,7 @@ Partial Public Class FormgraficCartografia
                         ' the next "<".
                         posicio = posicio + 6
                         cad = ""
-                        While Mid(fila, posicio, 1) <> Chr(34) And Mid(fila, posicio, 1) <> "<"
+                        While posicio <= Len(fila) And Mid(fila, posicio, 1) <> Chr(34) And Mid(fila, posicio, 1) <> "<"
                             cad = cad & Mid(fila, posicio, 1)
                             posicio = posicio + 1
                         End While
@@ -65,7 +65,7 @@ Partial Public Class FormgraficCartografia
                             If posicio <> 0 Then
                                 posicio = posicio + 7
                                 cadwidth = ""
-                                While Mid(fila, posicio, 1) <> Chr(34) And Mid(fila, posicio, 1) <> "<"
+                                While posicio <= Len(fila) And Mid(fila, posicio, 1) <> Chr(34) And Mid(fila, posicio, 1) <> "<"
                                     cadwidth = cadwidth & Mid(fila, posicio, 1)
                                     posicio = posicio + 1
                                 End While
@@ -178,16 +178,16 @@ Partial Public Class FormgraficCartografia
 
         ' This is the highest index in alist, not the number of segments.
         totmediofondo = alist.Count - 1
-        If totmediofondo <> 0 Then
+        If totmediofondo >= 0 Then
             ' Layers are added from 1 to match matcapas, but they are ticked by list index from 0.
             For c = 1 To totcapas
                 CheckList.Items.Add(matcapas(c))
             Next
+            ' Every listed layer starts ticked, so the whole map is shown at first.
+            For c = 0 To totcapas - 1
+                CheckList.SetItemChecked(c, True)
+            Next
         End If
-        ' Every listed layer starts ticked, so the whole map is shown at first.
-        For c = 0 To totcapas - 1
-            CheckList.SetItemChecked(c, True)
-        Next
         Cursor.Current = Cursors.Default
         FileClose(numfichasc)
     End Sub
