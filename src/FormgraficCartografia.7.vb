@@ -222,7 +222,7 @@ pasiva:
                             ' block at label 420.
                             If inicio + encon > totpuntos Then GoTo 420
                             vreg = CType(alist.Item(inicio + encon), regisfondo)
-                            If capaanterior = vreg.fcapa And xx1ante = vreg.fx1 And yy1ante = vreg.fy1 Then
+                            If vreg.ftipo = "recta" And capaanterior = vreg.fcapa And xx1ante = vreg.fx1 And yy1ante = vreg.fy1 Then
                                 xx1ante = vreg.fx2
                                 yy1ante = vreg.fy2
                                 zz1ante = vreg.fz2
