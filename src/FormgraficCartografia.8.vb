@@ -349,6 +349,7 @@ Partial Public Class FormgraficCartografia
         ' after FormCFG closes and shows any changed settings.
         vcadena4 = "planta"
         nuevoform.ShowDialog()
+        nuevoform.Dispose()
         dibuja_fondo()
     End Sub
 End Class
