@@ -76,13 +76,12 @@ Partial Public Class FormgraficCartografia
             arraycapas(total_Capas, 1) = matcapas(j)
             arraycapas(total_Capas, 2) = 7 ' COLOR BLANCO
 70:     Next j
-        ' From here on, totcapas holds the distinct count. The layer check list below also loops
-        ' up to this value.
-        totcapas = total_Capas
+        ' From here on, total_Capas holds the distinct count. The shared totcapas keeps its value
+        ' for the layer check list and later exports.
 
         ' MODIFICACION DE NOMBRE DE CAPAS PARA CUMPLIR REGLAS AUTOCAD
 
-        For J = 1 To totcapas
+        For J = 1 To total_Capas
             cap = arraycapas(J, 1)
             nombrecap = cap
             ' DEPURA_NOMBRE reads and writes the shared field nombrecap, so the name has to be
@@ -128,7 +127,7 @@ Partial Public Class FormgraficCartografia
                         PrintLine(numfichdxf, linea)
                     Next j
                     ' INTRODUCCION DE CAPAS NUEVAS
-                    For j = 1 To totcapas
+                    For j = 1 To total_Capas
                         ' Each new layer gets a handle one above the previous one, so the first is
                         ' written from 501, the second from 502, and so on.
                         incremento = incremento + 1
@@ -370,7 +369,7 @@ Partial Public Class FormgraficCartografia
 
         FileClose(numfi)
         FileClose(numfichdxf)
-        FileClose(nfich)
+        If nfich <> 0 Then FileClose(nfich)
         ToolProgres1.Value = 0
 
         mensaje(frase4, "A", frase0, respuesta)
