@@ -183,8 +183,8 @@ Public Class FormgraficCartografiaAlza
         TrackBar1.BackColor = colorfons
 
         ' From here to the end of Load, any error, including one raised inside the profile
-        ' loading, resumes at the next statement instead of stopping the form.
-        On Error Resume Next
+        ' loading, is reported and then resumes at the next statement instead of stopping the form.
+        On Error GoTo errorcarga
         frase0 = ""
         frase1 = ""
         frase2 = ""
@@ -356,6 +356,11 @@ Public Class FormgraficCartografiaAlza
         ToolInfo4.Text = ""
         dinamicDist.Text = ""
         dinamicDist.Visible = False
+        Exit Sub
+
+errorcarga:
+        mensaje(Err.Description, "A", frase0, respuesta)
+        Resume Next
 
     End Sub
 
@@ -453,8 +458,8 @@ PRUETRA:
             Loop While Not EOF(numfiorig)
             FileClose(numfiorig)
             ToolProceso1.Text = " "
-            ' Segments are built only when there are three or more points.
-            If cuentafi > 2 Then
+            ' Segments are built only when there are two or more points.
+            If cuentafi > 1 Then
 
                 For cuenta = 1 To cuentafi - 1
                     X0 = tabladorig(cuenta, 0)
@@ -557,6 +562,7 @@ PRUETRA:
         If finalizar = True Then
             finalizar = False
             SalirToolStripMenuItem.PerformClick()
+            Exit Sub
         End If
 
         tipodatos(1) = tipodatosal(1)
@@ -575,6 +581,7 @@ PRUETRA:
         numele = 0
         cuentafi = 0
 
+        Try
         Do
             For cuenta = 1 To 9
                 aaaa(cuenta) = ""
@@ -599,12 +606,12 @@ PRUETRA:
                 letra = Mid(cadena, cuenta1, 1)
                 asc1 = Asc(letra)
                 ' Space and tab modes treat any character below code 33 as a separator. Comma mode
-                ' skips only commas between fields, but a space or control character still ends a
-                ' field.
+                ' skips commas, spaces and control characters between fields, and a space or
+                ' control character still ends a field.
                 If (terminac = "espacios" Or terminac = "tab") And (letra = " " Or asc1 < 33) Then
                     cuenta1 = cuenta1 + 1
                     If cuenta1 <= longitud Then Continue Do
-                ElseIf terminac = "comas" And letra = "," Then
+                ElseIf terminac = "comas" And (letra = "," Or letra = " " Or asc1 < 33) Then
                     cuenta1 = cuenta1 + 1
                     If cuenta1 <= longitud Then Continue Do
                 Else
@@ -656,8 +663,9 @@ PRUETRA:
             tabladorig(cuentafi, 3) = Ydato
 
         Loop While Not EOF(numfichasc)
-
-        FileClose(numfichasc)
+        Finally
+            FileClose(numfichasc)
+        End Try
 
         If cuentafi > 1 Then
 
@@ -678,7 +686,7 @@ PRUETRA:
             End If
         End If
 
-        If cuentafi > 2 Then
+        If cuentafi > 1 Then
             For cuenta = 1 To cuentafi - 1
                 X0 = tabladorig(cuenta, 0)
                 Y0 = tabladorig(cuenta, 1)
@@ -869,13 +877,7 @@ PRUETRA:
 
         ' This first pair of bitmaps clears both picture boxes even when the extent checks below
         ' exit before anything is drawn.
-        bmp = New Bitmap(ventaalza.Width, ventaalza.Height)
-        g = Graphics.FromImage(bmp)
-        ventaalza.Image = bmp
-
-        bmp2 = New Bitmap(VentaFondo.Width, VentaFondo.Height)
-        g2 = Graphics.FromImage(bmp2)
-        VentaFondo.Image = bmp2
+        rut_nuevos_lienzos()
 
         Dim longitud As Integer
         longitud = Len(regis2)
@@ -962,17 +964,14 @@ PRUETRA:
 
         ventaalza.BackColor = colorfondov
 
-        bmp = New Bitmap(ventaalza.Width, ventaalza.Height)
-        g = Graphics.FromImage(bmp)
-        ventaalza.Image = bmp
+        rut_nuevos_lienzos()
         ' gmom draws straight onto the screen, so anything drawn with it is wiped by the next
         ' Refresh. rut_dibuja_NoPermanentes at the end repaints the rubber band and the measure
         ' line.
+        If gmom IsNot Nothing Then gmom.Dispose()
         gmom = ventaalza.CreateGraphics
 
-        bmp2 = New Bitmap(VentaFondo.Width, VentaFondo.Height)
-        g2 = Graphics.FromImage(bmp2)
-        VentaFondo.Image = bmp2
+        If gmom2 IsNot Nothing Then gmom2.Dispose()
         gmom2 = VentaFondo.CreateGraphics
 
         ' zoom chooses how the view is refitted: 0 is full extent, 1 zoom in, 2 zoom out, 3
@@ -1066,6 +1065,8 @@ PRUETRA:
 
             escalaantx = escalax
             escalaanty = escalay
+            Dim increantx As Double = increx
+            Dim increanty As Double = increy
 
             ' The corners come from the two clicks of a window zoom in ventaalza_MouseDown.
             xmin = cxxmin
@@ -1089,6 +1090,10 @@ PRUETRA:
                 ymax = yy1
                 escalax = escalaantx
                 escalay = escalaanty
+                increx = increantx
+                increy = increanty
+                increxx = increx
+                increyy = increy
             End If
         End If
 
@@ -1316,7 +1321,7 @@ PRUETRA:
             End If
             ' Steps through lines until it passes the right edge. A line exactly on the right edge
             ' is not drawn.
-            If gridxa <> Nothing Then
+            If xgrida <> Nothing Then
                 While 1 = 1
                     aaa = aaa + xgrida
                     If aaa < xminfijo Then Continue While
@@ -1514,6 +1519,27 @@ A2:
         ' Repaints the temporary overlays after the full redraw.
         rut_dibuja_NoPermanentes()
 
+    End Sub
+
+    ''' <summary>
+    ''' Gives both picture boxes new bitmaps and releases the previous bitmaps and their Graphics.
+    ''' </summary>
+    Private Sub rut_nuevos_lienzos()
+        Dim imagant As Image = ventaalza.Image
+        Dim imagant2 As Image = VentaFondo.Image
+
+        If g IsNot Nothing Then g.Dispose()
+        bmp = New Bitmap(ventaalza.Width, ventaalza.Height)
+        g = Graphics.FromImage(bmp)
+        ventaalza.Image = bmp
+
+        If g2 IsNot Nothing Then g2.Dispose()
+        bmp2 = New Bitmap(VentaFondo.Width, VentaFondo.Height)
+        g2 = Graphics.FromImage(bmp2)
+        VentaFondo.Image = bmp2
+
+        If imagant IsNot Nothing Then imagant.Dispose()
+        If imagant2 IsNot Nothing Then imagant2.Dispose()
     End Sub
 
     Private Sub FormgraficCartografiaAlza_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
@@ -1820,6 +1846,7 @@ A2:
             anc = xt2 - xt1
 
             ventaalza.Refresh()
+            If pmom IsNot Nothing Then pmom.Dispose()
             pmom = pp
             gmom.DrawRectangle(pp, xt1, yt1, anc, alt)
         End If
@@ -1870,6 +1897,8 @@ A2:
 
 
             End If
+            pp.Dispose()
+            ppmag.Dispose()
 
         End If
         If accionmom = 2012 Then
@@ -1941,6 +1970,7 @@ A2:
             ' Straight-line length in world units, combining chainage and elevation.
             distanciamedida = Math.Sqrt((cxx2mom - cxx3mom) ^ 2 + (cyy2mom - cyy3mom) ^ 2)
 
+            If pmom IsNot Nothing Then pmom.Dispose()
             pmom = pp
             gmom.DrawLine(pp, xt1_1, yt1_1, xt2_1, yt2_1)
             ToolInfo1.Text = Format(anc1, "0.000")
@@ -1953,6 +1983,7 @@ A2:
                 dinamicDist.Top = yt2_1 + 20
                 dinamicDist.Left = xt2_1 + 20
             End If
+            ppmag.Dispose()
 
         End If
 
@@ -2005,6 +2036,7 @@ A2:
 
 
                 End If
+                pp.Dispose()
 
             End If
 
