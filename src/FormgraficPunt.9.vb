@@ -20,9 +20,11 @@ Partial Public Class Formgraficpunt
         While True
             If EOF(numfichasc) <> True Then
                 lineatxt = LineInput(numfichasc)
-                ' Blank lines are skipped only while input remains. At end of file the last line
-                ' is examined again.
+                ' Blank lines are skipped only while input remains. At end of file the scan
+                ' stops.
                 If Trim(lineatxt) = "" Then Continue While
+            Else
+                Exit While
             End If
 
             ' CompareMethod.Text makes the tag match case-insensitive. The value must be followed
@@ -156,6 +158,8 @@ Partial Public Class Formgraficpunt
             If EOF(numfichasc) <> True Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then Continue While
+            Else
+                Exit While
             End If
 
             posicio = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
@@ -314,8 +318,8 @@ Partial Public Class Formgraficpunt
             posicio = posicio + 1
         Loop
 
-        ' The loop ends only on an exact match, including the eight leading spaces.
-        Do Until lineatxt = "        </HorizontalLine>"
+        ' The loop ends on the closing tag, whatever whitespace surrounds it.
+        Do Until lineatxt.Trim() = "</HorizontalLine>"
             lineatxt = LineInput(numfichasc)
             ' The start tag must begin at column 11, after ten spaces. 12 is Len("<Start style"),
             ' and 10 below is Len("<End style").
@@ -399,7 +403,7 @@ Partial Public Class Formgraficpunt
             radioiniciostr = Trim("-" & radioiniciostr)
         End If
 
-        Do Until lineatxt = "        </HorizontalSpiral>"
+        Do Until lineatxt.Trim() = "</HorizontalSpiral>"
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 11, 12) = "<Start style" Then
                 procesa_hz_startstyle()
