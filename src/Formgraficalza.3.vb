@@ -7,6 +7,7 @@ Partial Public Class Formgraficalza
         Dim vef As Integer
 
         Dim resls As regisconfig
+        Dim errcarga As String = ""
 
         '--------------------------------
         ' dades del format en que es mostra el software
@@ -73,8 +74,8 @@ Partial Public Class Formgraficalza
 
         ' Every statement after this point carries on past a failure, so a label that cannot be
         ' read or a model routine that fails leaves the form open with whatever was set up to
-        ' then.
-        On Error Resume Next
+        ' then. The first failure is shown to the user once loading ends.
+        On Error GoTo fallocarga
 
         ' These resets keep each text empty, rather than holding a value from an earlier load of
         ' this instance, when its leeretiqueta call below fails and is skipped.
@@ -390,6 +391,11 @@ Partial Public Class Formgraficalza
         dinamicDist.Text = ""
         dinamicDist.Visible = False
 
+        If errcarga <> "" Then mensaje(errcarga, "A", frase0, respuesta)
+        Exit Sub
+fallocarga:
+        If errcarga = "" Then errcarga = Err.Description
+        Resume Next
     End Sub
 
     ''' <summary>
