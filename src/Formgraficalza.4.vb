@@ -56,6 +56,9 @@ Partial Public Class Formgraficalza
                 Continue Do 'Quita cabecera
             End If
             longreg = Len(reg)
+            If longreg = 0 Then
+                Continue Do
+            End If
 
             'SEPARACION EN PALABRAS
             'SEPARADAS POR " "
