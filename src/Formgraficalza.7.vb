@@ -230,6 +230,8 @@ Partial Public Class Formgraficalza
                     End If
                 End If
             End If
+            plunariomom.Dispose()
+            plunariomompend.Dispose()
         End If
         'calculo en modo momentáneo de distancia y pendiente entre dos puntos
         If accionmom = 2012 Then
@@ -692,7 +694,7 @@ Partial Public Class Formgraficalza
                 ' when the tag is written exactly that way on the line right after
                 ' "<IntersectionPoint>". Any attribute or space inside the tag shifts the start.
                 i = i + 9
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     ' pkstr and cotastr are appended to and never cleared here, so the caller has
                     ' to empty them before each call or values from earlier points run together.
                     pkstr &= Mid(lineatxt, i, 1)
@@ -706,7 +708,7 @@ Partial Public Class Formgraficalza
                 ' 11 is the length of "<Elevation>", and the elevation tag must sit on the line
                 ' right after the station line.
                 i += 11
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     cotastr &= Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
