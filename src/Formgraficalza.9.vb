@@ -9,7 +9,7 @@ Partial Public Class Formgraficalza
         Do While Mid(lineatxt, posicio, 1) = " "
             posicio = posicio + 1
         Loop
-        Do While Mid(lineatxt, posicio, 1) <> " "
+        Do While Mid(lineatxt, posicio, 1) <> " " And posicio <= Len(lineatxt)
             pkstr = pkstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -70,6 +70,7 @@ Partial Public Class Formgraficalza
 
         fichfondo = FreeFile()
         FileOpen(fichfondo, nomfondotot, OpenMode.Input)
+        Try
         z = 0
         control = 0
         lnuevo = 0
@@ -81,6 +82,7 @@ Partial Public Class Formgraficalza
             ' The first two lines of the file are skipped, and every later line gives one point.
             If l < 3 Then Continue Do
             nument = Len(palabr)
+            If nument = 0 Then Continue Do
             c = 1
             ndo = 0
             d = ""
@@ -125,9 +127,11 @@ sigcaracter:
                 descr(c) = ""
             Next
         Loop While Not EOF(fichfondo)
+        Finally
         ReDim matriz(0)
         matriz(0) = fichfondo
         FileClose(matriz)
+        End Try
         ' Segments are built only from at least three points. Each consecutive pair becomes one
         ' line with z 0, thickness 15 and color 30.
         If z > 2 Then
