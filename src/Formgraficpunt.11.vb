@@ -274,6 +274,9 @@ Partial Public Class Formgraficpunt
                 While Mid(lineatxt, posicio, 1) <> " "
                     xstr = xstr & Mid(lineatxt, posicio, 1)
                     posicio += 1
+                    If posicio > Len(lineatxt) Then
+                        Exit Sub
+                    End If
                 End While
                 'Saltem els espais
                 While Mid(lineatxt, posicio, 1) = " "
@@ -316,6 +319,9 @@ Partial Public Class Formgraficpunt
                 While Mid(lineatxt, posicio, 1) <> " " And Mid(lineatxt, posicio, 1) <> "<"
                     xstr = xstr & Mid(lineatxt, posicio, 1)
                     posicio += 1
+                    If posicio > Len(lineatxt) Then
+                        Exit Sub
+                    End If
                 End While
                 'Saltem els espais
                 While Mid(lineatxt, posicio, 1) = " "
@@ -362,6 +368,9 @@ Partial Public Class Formgraficpunt
                 While Mid(lineatxt, posicio, 1) <> " "
                     xendstr = xendstr & Mid(lineatxt, posicio, 1)
                     posicio += 1
+                    If posicio > Len(lineatxt) Then
+                        Exit Sub
+                    End If
                 End While
                 'Saltem els espais
                 While Mid(lineatxt, posicio, 1) = " "
@@ -404,6 +413,9 @@ Partial Public Class Formgraficpunt
                 While Mid(lineatxt, posicio, 1) <> " "
                     xendstr = xendstr & Mid(lineatxt, posicio, 1)
                     posicio += 1
+                    If posicio > Len(lineatxt) Then
+                        Exit Sub
+                    End If
                 End While
                 'Saltem els espais
                 While Mid(lineatxt, posicio, 1) = " "
