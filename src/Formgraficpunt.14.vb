@@ -129,6 +129,9 @@ Partial Public Class Formgraficpunt
         If (Yentra < 0) And (LAMDA > 0) Then
             LAMDA = LAMDA - grinra
         End If
+        If (Yentra = 0) And (Xentra < 0) Then
+            LAMDA = grinra
+        End If
 
         'Consecuentemente calcula las tres coordenadas geodésicas equivalentes.
         PHI1 = Atan((Zentra + E2 * facElipB * (Sin(er)) ^ 3) / (RP - E1 * facElipA * (Cos(er)) ^ 3))
