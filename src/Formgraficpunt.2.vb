@@ -95,9 +95,9 @@ Partial Public Class Formgraficpunt
             salir.Text = "Exit"
 
             frase0 = "Warning"
-            frase1 = "Type:"
-            frase2 = "PK:"
-            frase3 = "         START"
+            frase1 = "PN:"
+            frase2 = "Elevation:"
+            frase3 = "Code"
             frase4 = "coordinate X (m):"
             frase5 = "coordinate Y (m):"
 
@@ -316,10 +316,10 @@ Partial Public Class Formgraficpunt
         Panel3.Width = ventapunt.Width
         Panel3.Height = 31
 
-        ' Panel2 takes its position and width from ventaplan, not ventapunt.
-        Panel2.Top = 22 + ventaplan.Height + 28 + 1
+        ' Panel2 takes its position and width from ventapunt.
+        Panel2.Top = 22 + ventapunt.Height + 28 + 1
         Panel2.Left = 27
-        Panel2.Width = ventaplan.Width
+        Panel2.Width = ventapunt.Width
 
         TrackBar1.Left = 3
         TrackBar1.Width = Panel3.Width - 6
