@@ -206,7 +206,7 @@ L155:           aabuscar = LineInput(numfichasc)
             pnt = pnt + 1
             lon1 = Len(aabuscar)
 
-            If lon1 = 0 Then GoTo L66
+            If lon1 = 0 Then GoTo sigfich2
             posnumcar = 1
             N2 = 0
             cad4 = ""
@@ -259,6 +259,7 @@ L2034:          nomcod = 0
             matvalxyz(totmedio, 1) = valor2
             matvalxyz(totmedio, 2) = valor3
 
+sigfich2:
             For N2 = 1 To 10
                 vdos(N2) = " "
             Next N2
@@ -266,8 +267,10 @@ L2034:          nomcod = 0
             If EOF(numfichasc) = False Then GoTo L155
         End If
 
-L66:        If totmedio = 3 Then
+L66:        If totmedio = 0 Then
             mensaje(frase10, "A", frase0, respuesta)
+            FileClose(numfichasc)
+            FileClose(numfichmedio)
             finalizar = True
             Exit Sub
         End If
@@ -280,6 +283,7 @@ L66:        If totmedio = 3 Then
 ' a message.
 errores:
         errors = Err.Number
+        FileClose(numfichasc)
 
         If errors = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
@@ -465,8 +469,10 @@ L180:                               valor3lx = ""
 
         End If
 
-L1000:      If totmedio = 3 Then
+L1000:      If totmedio = 0 Then
             mensaje(frase10, "A", frase0, respuesta)
+            FileClose(numfichasc)
+            FileClose(numfichmedio)
             finalizar = True
             Exit Sub
         End If
