@@ -66,7 +66,7 @@ Partial Public Class Formgraficpunt
                             ' quote or "<", so "<name>Base</name>" gives "Base".
                             posic = posic + 6
                             carpeta1 = ""
-                            Do While Not (Mid(linest, posic, 1) = """") And Not (Mid(linest, posic, 1) = "<")
+                            Do While posic <= Len(linest) And Not (Mid(linest, posic, 1) = """") And Not (Mid(linest, posic, 1) = "<")
                                 carpeta1 = carpeta1 & Mid(linest, posic, 1)
                                 posic = posic + 1
                             Loop
@@ -106,7 +106,7 @@ Partial Public Class Formgraficpunt
                         If posic <> 0 Then
                             posic = posic + 6
                             carpeta1 = ""
-                            Do While Not (Mid(linest, posic, 1) = """") And Not (Mid(linest, posic, 1) = "<")
+                            Do While posic <= Len(linest) And Not (Mid(linest, posic, 1) = """") And Not (Mid(linest, posic, 1) = "<")
                                 carpeta1 = carpeta1 & Mid(linest, posic, 1)
                                 posic = posic + 1
                             Loop
@@ -146,7 +146,7 @@ Partial Public Class Formgraficpunt
                         If posic <> 0 Then
                             posic = posic + 6
                             nompunto = ""
-                            Do While Not (Mid(linest, posic, 1) = """") And Not (Mid(linest, posic, 1) = "<")
+                            Do While posic <= Len(linest) And Not (Mid(linest, posic, 1) = """") And Not (Mid(linest, posic, 1) = "<")
                                 nompunto = nompunto & Mid(linest, posic, 1)
                                 posic = posic + 1
                             Loop
@@ -160,6 +160,9 @@ Partial Public Class Formgraficpunt
                                 carpetis = False
                                 GoTo 66
                             End If
+                            If InStr(1, linest, "</Placemark>", CompareMethod.Text) <> 0 Then
+                                GoTo 166
+                            End If
                             If InStr(1, linest, "<Point>", CompareMethod.Text) <> 0 Then
                                 Do While Not EOF(numfichasc)
                                     linest = LineInput(numfichasc)
@@ -172,7 +175,7 @@ Partial Public Class Formgraficpunt
                                         ' "<" goes to the conversion routine.
                                         posic = posic + 13
                                         coordenadas = ""
-                                        Do While Not (Mid(linest, posic, 1) = """") And Not (Mid(linest, posic, 1) = "<")
+                                        Do While posic <= Len(linest) And Not (Mid(linest, posic, 1) = """") And Not (Mid(linest, posic, 1) = "<")
                                             coordenadas = coordenadas & Mid(linest, posic, 1)
                                             posic = posic + 1
                                         Loop
@@ -192,8 +195,8 @@ Partial Public Class Formgraficpunt
                                         matvalxyz(totmedio, 0) = x
                                         matvalxyz(totmedio, 1) = y
                                         matvalxyz(totmedio, 2) = z
+                                        GoTo 166
                                     End If
-                                    GoTo 166
                                 Loop
                                 Exit Do
                             End If
@@ -206,6 +209,7 @@ Partial Public Class Formgraficpunt
 66:
         ' frase10 warns that the chosen folder held no placemark with coordinates.
         If totmedio = 3 Then
+            FileClose(numfichasc)
             mensaje(frase10, "A", frase0, respuesta)
             finalizar = True
             Exit Sub
@@ -215,6 +219,7 @@ Partial Public Class Formgraficpunt
         Exit Sub
 L4:
         errg = Err.Number
+        FileClose(numfichasc)
         If errg = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
