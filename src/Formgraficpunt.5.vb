@@ -419,12 +419,12 @@ Partial Public Class Formgraficpunt
                             If pos <> 0 Then
                                 'Hemos encontrado el campo que buscábamos
                                 'Se lee el número
-                                'Demarcamos las dobles comillas en los atributos 
+                                'Demarcamos las comillas en los atributos 
                                 pos = pos + 6
                                 nom = ""
+                                datsal = Mid(linea, pos - 1, 1)
 
-
-                                Do Until Mid(linea, pos, 1) = Chr(34)
+                                Do Until pos > Len(linea) Or Mid(linea, pos, 1) = datsal
                                     nom = nom & Mid(linea, pos, 1)
                                     pos = pos + 1
                                 Loop
@@ -432,15 +432,16 @@ Partial Public Class Formgraficpunt
 
                             'Hemos encontrado el campo que buscábamos
                             'Se lee el código
-                            'Demarcamos las dobles comillas en los atributos
+                            'Demarcamos las comillas en los atributos
                             pos = InStr(1, linea, "code", CompareMethod.Text)
                             ' If a point has no code attribute, codigo keeps the previous point's
                             ' code. nom behaves the same way for name.
                             If pos <> 0 Then
                                 codigo = ""
                                 pos = pos + 6
+                                datsal = Mid(linea, pos - 1, 1)
 
-                                Do Until Mid(linea, pos, 1) = Chr(34)
+                                Do Until pos > Len(linea) Or Mid(linea, pos, 1) = datsal
                                     codigo = codigo & Mid(linea, pos, 1)
                                     pos = pos + 1
                                 Loop
@@ -809,6 +810,11 @@ Partial Public Class Formgraficpunt
                         GoTo 4105
                     End If
 
+                    pos = InStr(1, linea, "</Placemark>", CompareMethod.Text)
+                    If pos <> 0 Then
+                        GoTo 4070
+                    End If
+
                     ' Only the first "<coordinates>" line inside the first Point of each Placemark
                     ' is used. Adding 13 skips that tag.
                     pos = InStr(1, linea, "<Point>", CompareMethod.Text)
@@ -866,9 +872,10 @@ Partial Public Class Formgraficpunt
 
 4105:
         ' A count of 3 is the empty marker set for Google Earth.
-        If totmedio = 3 Then
+        If Trim(modelofin) = "Google Earth" And totmedio = 3 Then
             'La variable contador va a ser el indicativo de que no se han leido puntos
             mensaje(frase10, "A", frase0, respuesta)
+            FileClose(numfichasc)
             finalizar = True
             Exit Sub
         End If
@@ -877,15 +884,18 @@ Partial Public Class Formgraficpunt
         FileClose(numfichmedio)
         Exit Sub
 
-' Only error 9, an index past an array bound, gets a message and sets finalizar. Any other error
-' returns silently.
+' Error 9, an index past an array bound, is reported with frase12. Any other error is reported
+' with its description. Both set finalizar.
 Err:
         e = Err.Number
 
         If e = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
-            finalizar = True
+        Else
+            mensaje(Err.Description, "A", frase0, respuesta)
         End If
+        finalizar = True
+        FileClose(numfichasc)
 
         Exit Sub
     End Sub
