@@ -110,17 +110,15 @@ Partial Public Class Formgraficpunt
                 ventapunt.Enabled = True
                 ventapunt.Refresh() ' refresca el orden z del objeto y los elimina
             Else
+                coordenadax = (e.X - increx) / escala + xmin
+                coordenaday = ((ventapunt.Height - e.Y - 3) - increy) / escala + ymin
                 cxx3 = coordenadax 'para que no haga ningun movimiento previo 23/07/12
                 cyy3 = coordenaday
-                xxxx2 = cxx4 - cxx3
-                yyyy2 = cyy4 - cyy3
                 cxx4 = cxx3
                 cyy4 = cyy3
-                ventapunt.Cursor = Cursors.Cross
-                accion = 0
+                xxxx2 = cxx4 - cxx3
+                yyyy2 = cyy4 - cyy3
                 zoom = 4
-                dibuja_puntos()
-                ventapunt.Refresh()
             End If
         End If
 
@@ -170,6 +168,7 @@ Partial Public Class Formgraficpunt
             ' The repaint clears the previous rectangle, so only the current one stays visible.
             ventapunt.Refresh()
             gmom.DrawRectangle(mipluma, xx1, yy1, anch, alt)
+            mipluma.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -234,6 +233,7 @@ Partial Public Class Formgraficpunt
         Panel1.Focus()
         vcadena4 = "planta"
         GOBR.ShowDialog()
+        GOBR.Dispose()
         dibuja_puntos()
     End Sub
 
@@ -265,10 +265,12 @@ Partial Public Class Formgraficpunt
         ' The line just after the current position is read and discarded before scanning starts.
         If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc) 'Line 1
         Do While True
-            ' At end of file lineatxt keeps its last value and the same line is scanned again.
+            ' At end of file the scan stops.
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc) 'Line 1
                 If Trim(lineatxt) = "" Then Continue Do
+            Else
+                Exit Do
             End If
             ' InStr with CompareMethod.Text ignores case. Each offset equals its tag length:
             ' "<Length>125.5</Length>" gives position 1, plus 8 is 9, the '1'.
@@ -277,7 +279,7 @@ Partial Public Class Formgraficpunt
                 posicio += 14
                 ' The value must be followed by "<" on the same line. Mid past the end returns "",
                 ' which never equals "<".
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     pkstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -354,8 +356,7 @@ Partial Public Class Formgraficpunt
                 Loop
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
             End If
-            ' The loop ends only on a line containing "</Straight". Without that line it never
-            ' exits.
+            ' The loop ends on a line containing "</Straight", or at end of file.
             posicio = InStr(1, lineatxt, "</Straight", CompareMethod.Text)
             If posicio <> 0 Then Exit Do
         Loop
