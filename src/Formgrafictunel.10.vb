@@ -58,6 +58,9 @@ Partial Public Class Formgrafictunel
         ' Leaving here keeps the previous image, since the bitmap has not yet been replaced.
         If totcortes = 0 Then Exit Sub
         ventatu.BackColor = colaxis1
+        If g IsNot Nothing Then g.Dispose()
+        If gmom IsNot Nothing Then gmom.Dispose()
+        If bmp IsNot Nothing AndAlso ventatu.Image Is bmp Then bmp.Dispose()
         bmp = New Bitmap(ventatu.Width, ventatu.Height)
         g = Graphics.FromImage(bmp)
         ventatu.Image = bmp
@@ -240,7 +243,7 @@ Partial Public Class Formgrafictunel
                 ' a power of ten. Example: side 37 with gridxy 5 gives 7.4, which becomes 5. Above
                 ' 1000 it is truncated to a multiple of 1000 (3700 becomes 3000).
                 grids = ladomin / gridxy
-                If grids > 1000 Then
+                If grids >= 1000 Then
                     grids = Fix(grids / 1000)
                     grids = grids * 1000
                 ElseIf grids < 1000 And grids >= 100 Then
