@@ -361,7 +361,7 @@ Partial Public Class Formgrafictunel
         posicortes = iniposicortes
         zoom = 0
 
-        posicortes = 1
+        posicortes = iniposicortes
 
 
         actualiza_lista_datos()
@@ -443,6 +443,7 @@ Partial Public Class Formgrafictunel
         ' modal, so the redraw below picks up the changes.
         vcadena4 = "seccion"
         presencia2.ShowDialog()
+        presencia2.Dispose()
 
         dibuja_seccion()
 
