@@ -238,6 +238,8 @@ Partial Public Class Formgrafictunel
                 End If
 
             End If
+            lapizo.Dispose()
+            lapizr.Dispose()
         End If
 
         If accionmom = 2012 Then
@@ -284,9 +286,12 @@ Partial Public Class Formgrafictunel
             ' 999999.999 for display.
             pendporc = 100 * alto / ancho
             If pendporc > 999999 Then pendporc = 999999.999
+            If pendporc < -999999 Then pendporc = -999999.999
             distanciamedida = Sqrt((cxx2mom - cxx3mom) ^ 2 + (cyy2mom - cyy3mom) ^ 2)
+            If pmom IsNot Nothing Then pmom.Dispose()
             pmom = lapizo
             gmom.DrawLine(lapizo, cxxf1, cyyf1, cxxf2, cyyf2)
+            lapizr.Dispose()
 
             ToolInfo1.Text = Format(ancho, "0.000")
             ToolInfo2.Text = Format(alto, "0.000")
@@ -328,6 +333,7 @@ Partial Public Class Formgrafictunel
                     dinamicDist.Visible = False
 
                 End If
+                lapizr.Dispose()
             End If
         End If
 
@@ -648,6 +654,7 @@ Partial Public Class Formgrafictunel
             Dim textolinea As String
             car = LineInput(numfich)
             longituni = Len(car)
+            If longituni = 0 Then Continue Do
             contbarra = 1
             contador = 0
             textolinea = ""
