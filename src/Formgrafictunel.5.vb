@@ -409,17 +409,17 @@ Partial Public Class Formgrafictunel
         Dim regalzamedio As New regismedioalza
         D0 = True
         control = False
-        If totmedioalza <> 0 Then
+        If totmedioalza > 3 Then
             FileGet(numfichmedioalza, regalzamedio1, 4)
             regalzamedio = regalzamedio1
             pk0 = regalzamedio.apk
         End If
-        If totmedioalza <> 0 Then
+        If totmedioalza > 3 Then
             FileGet(numfichmedioalza, regalzamedio1, totmedioalza)
             regalzamedio = regalzamedio1
             pk2 = regalzamedio.apk
         End If
-        If totmedioalza = 0 Then
+        If totmedioalza <= 3 Then
             cotaseccion = 9999
         Else
             If pkbus < pk0 Or pkbus > pk2 Then
@@ -521,6 +521,8 @@ Partial Public Class Formgrafictunel
                 If Trim(lineatxt) = "" Then
                     Continue Do
                 End If
+            Else
+                Exit Do
             End If
             posicion = InStr(1, lineatxt, "<IntersectionPoint>", CompareMethod.Text)
             If posicion <> 0 Then
