@@ -18,6 +18,8 @@ read_again:
       If Not EOF(numfichasc) Then
         lineatxt = LineInput(numfichasc)
         If Trim(lineatxt) = "" Then GoTo read_again
+      Else
+        Exit While
       End If
 
       ' CompareMethod.Text makes the tag matching case-insensitive.
@@ -33,11 +35,13 @@ read_again:
         ' InStr returns the position of "<", so adding the 9 characters of "<Station>" lands on
         ' the value's first character. For "  <Station>120.5</Station>", InStr gives 3 and the
         ' value starts at 12. Characters are copied until the next "<".
-        I = I + 9
-        While Mid(lineatxt, I, 1) <> "<"
-          pkstr = pkstr + Mid(lineatxt, I, 1)
-          I = I + 1
-        End While
+        If I <> 0 Then
+          I = I + 9
+          While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
+            pkstr = pkstr + Mid(lineatxt, I, 1)
+            I = I + 1
+          End While
+        End If
 
         If Not EOF(numfichasc) Then
           lineatxt = LineInput(numfichasc)
@@ -143,7 +147,7 @@ read_again:
         End While
       End If
 
-      ' The loop only ends on the closing VerticalParabola tag. Every tag met before it is
+      ' The loop ends on the closing VerticalParabola tag or at end of file. Every tag met before it is
       ' appended in turn.
       I = InStr(1, lineatxt, "</VerticalParabola", CompareMethod.Text)
       If I <> 0 Then
@@ -167,6 +171,8 @@ read_again:
       If Not EOF(numfichasc) Then
         lineatxt = LineInput(numfichasc)
         If Trim(lineatxt) = "" Then GoTo read_again
+      Else
+        Exit While
       End If
       I = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
       If I <> 0 Then
@@ -236,10 +242,12 @@ read_again2:
 
       If Not EOF(numfichasc) Then
         lineatxt = LineInput(numfichasc)
+      Else
+        Exit Sub
       End If
       I = InStr(1, lineatxt, "<Name>", CompareMethod.Text)
+      nombre = ""
       If I <> 0 Then
-        nombre = ""
         I = I + 6
         While Mid(lineatxt, I, 1) <> "<"
           nombre = nombre + Mid(lineatxt, I, 1)
@@ -251,8 +259,8 @@ read_again2:
         lineatxt = LineInput(numfichasc)
       End If
       I = InStr(1, lineatxt, "<Used>", CompareMethod.Text)
+      usado = ""
       If I <> 0 Then
-        usado = ""
         I = I + 6
         While Mid(lineatxt, I, 1) <> "<"
           usado = usado + Mid(lineatxt, I, 1)
