@@ -42,7 +42,7 @@ Leer:
 
 
         ' numfichasc must refer to a file already opened for input. When end of file is reached,
-        ' lineatxt keeps the line read before it.
+        ' the method returns.
         If Not EOF(numfichasc) = True Then
             lineatxt = LineInput(numfichasc)
 
@@ -50,6 +50,8 @@ Leer:
             If Trim(lineatxt) = "" Then
                 GoTo Leer
             End If
+        Else
+            Exit Sub
         End If
 
         ' The closing record tag is tested first, before any element tag. Opening tags are matched
@@ -141,7 +143,8 @@ Leer:
                 ini = ""
                 fin = ""
                 Do
-                    If Not EOF(numfichasc) = True Then lineatxt = LineInput(numfichasc)
+                    If EOF(numfichasc) = True Then Exit Sub
+                    lineatxt = LineInput(numfichasc)
 
                     pos = InStr(1, lineatxt, "<HorizontalDistance>", CompareMethod.Text)
                     If pos <> 0 Then
