@@ -29,6 +29,7 @@ Partial Public Class Formlistreplan
         ' Each record is one whole regismedioplanta. Changing that structure changes the layout of
         ' intermedio.mpl.
         FileOpen(colintermedio, direccionbase & "\intermedio.mpl", OpenMode.Random, OpenAccess.ReadWrite, OpenShare.Default, longplanta)
+        Try
         elemplanta.ppk = 9
         FilePut(colintermedio, elemplanta, 1)
         ' Record 1 holds ppk = 9. Segment records start at 4 because j is incremented before every
@@ -185,8 +186,10 @@ labelmio1:
         sumaPKstring = Format(sumaPK, "0.000")
         PKfin.Text = sumaPKstring
 
+        Finally
         FileClose(colorigen)
         FileClose(colintermedio)
+        End Try
     End Sub
     Private Sub entra_planta_SIERRASOFT()
         Dim elemplanta As regismedioplanta
@@ -346,8 +349,9 @@ labelmio1:
                 If elemplanta.ptipo = 1 Then trazoant = "recta"
                 If elemplanta.ptipo = 2 Then trazoant = "arco"
                 If elemplanta.ptipo = 3 Then trazoant = "clotoide"
+            Else
+                radioanttraz = radiotraz : paramanttraz = 0
             End If
-            radioanttraz = radiotraz : paramanttraz = 0
             analiza_clotoide()
             FileGet(colintermedio, elemplanta, j)
             elemplanta.paz = azsal
@@ -357,6 +361,8 @@ labelmio1:
         If j <= 4 Then
             mensaje(frase27 + nomplanta.Text, "A", frase0, respuesta)
             finalizar = True
+            FileClose(colorigen)
+            FileClose(colintermedio)
             Exit Sub
         End If
         If j > 4 Then
