@@ -46,6 +46,7 @@ Partial Public Class Formlistreplan
             ' Record 1 holds the ppk marker, records 2 and 3 stay unused, and points start at
             ' record 4 because k begins at 3.
             FileOpen(L, direccionbase & "\intermedio.mpl", OpenMode.Random, OpenAccess.ReadWrite, , tamreg)
+            Try
             t.ppk = 9
             FilePut(L, t, 1)
             k = 3
@@ -57,6 +58,10 @@ Partial Public Class Formlistreplan
                     'no tenet en cuenta las dos primeras lineas
                 Else
                     longu = Len(cadena2)
+                    If longu = 0 Then
+                        GoTo Line1
+                    End If
+                    Array.Clear(aux, 0, aux.Length)
                     i = 1
                     j = 0
                     elcodigo = ""
@@ -187,8 +192,10 @@ Line1:
             pkpunto = t.ppk
             cadena = Format(pkpunto, "0.000")
             PKfin.Text = cadena
-            FileClose(ch)
-            FileClose(L)
+            Finally
+                FileClose(ch)
+                FileClose(L)
+            End Try
         End If
     End Sub
 
@@ -348,6 +355,10 @@ Line1:
 
                 FileClose(numfichorigen)
 
+                If alist.Count = 0 Then
+                    finalizar = True
+                    Exit Sub
+                End If
                 '4 calculamos los PK's
                 totpun = alist.Count - 1
                 ' The first point is the chainage origin.
