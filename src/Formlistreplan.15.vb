@@ -328,7 +328,7 @@ Partial Public Class Formlistreplan
                     End If
                 Next
 
-                If regtempmedalza = 0 Then
+                If regtempmedalza = 3 Then
                     mensaje(frase25, "A", frase0, respuesta)
                     FileClose(numfichmedioalza)
                     Exit Sub
@@ -420,6 +420,7 @@ abreinroads:
                 Dim anchoregalz As Integer
                 Dim posicont As Integer
                 Dim vertical As Boolean
+                Dim cierreunico As Boolean
                 Dim unpk1 As Double
                 Dim volskv As String
 
@@ -558,6 +559,7 @@ abreinroads:
                             ' built from that element's end station and elevation so the
                             ' profile has two points.
                             If regtempmedalza = 4 Then
+                                cierreunico = True
                                 rutpunto(pkendstr)
                                 rutpunto(cotaendstr)
                                 regtempmedalza = regtempmedalza + 1
@@ -743,6 +745,7 @@ repasa2:
                         Dim pendalza21 As Double
                         pendalza21 = (cotaaletra - resultaalzado) * 100 / (pkalza1 - pkalza)
                         pendalza21 = Math.Round(pendalza21, 4)
+                        If i = regtempmedalza And cierreunico Then pendalza21 = 0.0
                         sal1alza = pendalza21
                         pendienteviejo = sal1alza
                         FileGet(numfichmedioalza, tempmedalza, i)
@@ -750,7 +753,7 @@ repasa2:
                         tempmedalza.apensale = pendienteviejo
                         FilePut(numfichmedioalza, tempmedalza, i)
                     End If
-                    If i = regtempmedalza And i <> 4 Then
+                    If i = regtempmedalza And i <> 4 And Not cierreunico Then
                         FileGet(numfichmedioalza, tempmedalza, i)
                         pkalza = tempmedalza.apk
                         resultaalzado = tempmedalza.acota
@@ -792,6 +795,7 @@ repasa2:
             If regtempmedalza <= 4 Then
                 mensaje(frase27 & nomalzado.Text, "A", frase0, respuesta)
                 finalizar = True
+                If regtempmedalza <> 0 Then FileClose(numfichmedioalza)
                 Exit Sub
             End If
 
