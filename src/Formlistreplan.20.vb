@@ -37,6 +37,7 @@ Partial Public Class Formlistreplan
             Dim direccflo, radio As Double
             Dim trozo As String
             Dim asciilet As Integer
+            Try
             Do
                 linea = LineInput(numficheroalza)
                 i = i + 1
@@ -134,6 +135,10 @@ Partial Public Class Formlistreplan
                     trocos(j) = ""
                 Next
             Loop While Not EOF(numficheroalza)
+            Catch
+                FileClose(numficheroalza, numfichmedioalza)
+                Throw
+            End Try
 
             ' FileClose takes an array of file numbers.
             Dim q(0) As Integer
