@@ -355,6 +355,7 @@ siguiente:
             ' With only the start record there is nothing to convert.
             If cm <= 4 Then
                 mensaje(frase27 & nomalzado.Text, "A", frase0, respuesta)
+                FileClose(numfichmedioalza)
                 finalizar = True
                 Exit Sub
             End If
