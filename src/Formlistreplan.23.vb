@@ -17,6 +17,7 @@ Partial Public Class Formlistreplan
             nomorigen = nomorigentotalza
             numfich1 = FreeFile()
             FileOpen(numfich1, nomorigen, OpenMode.Input)
+            Try
             num2 = Len(regmedioalza)
             numfichmedioalza = FreeFile()
 
@@ -32,8 +33,8 @@ Partial Public Class Formlistreplan
             Do
                 linea = LineInput(numfich1)
                 sp = sp + 1
-                ' The first line of the file is a header and is skipped.
-                If sp < 2 Then
+                ' The first line of the file is a header and is skipped, and so are blank lines.
+                If sp < 2 Or Len(linea) = 0 Then
                 Else
                     num0 = Len(linea)
                     i = 1
@@ -106,6 +107,10 @@ L20:
                 Next
             End If
             FileClose(numfichmedioalza)
+            Finally
+                FileClose(numfich1)
+                FileClose(numfichmedioalza)
+            End Try
         End If
     End Sub
 
