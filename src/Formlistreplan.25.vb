@@ -97,11 +97,13 @@ Partial Public Class Formlistreplan
         Loop
 
         j = InStr(1, lineatxt, "constant", vbTextCompare)
-        j += 10
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
-            parametrestr = parametrestr & Mid(lineatxt, j, 1)
-            j += 1
-        Loop
+        If j <> 0 Then
+            j += 10
+            Do While Mid(lineatxt, j, 1) <> Chr(34)
+                parametrestr = parametrestr & Mid(lineatxt, j, 1)
+                j += 1
+            Loop
+        End If
 
         ' The opening line is checked first, then each new line. Start and End children fill the
         ' coordinate fields.
@@ -156,11 +158,13 @@ Partial Public Class Formlistreplan
         Loop
 
         j = InStr(1, lineatxt, "staStart", vbTextCompare)
-        j += 10
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
-            pkstr = pkstr & Mid(lineatxt, j, 1)
-            j += 1
-        Loop
+        If j <> 0 Then
+            j += 10
+            Do While Mid(lineatxt, j, 1) <> Chr(34)
+                pkstr = pkstr & Mid(lineatxt, j, 1)
+                j += 1
+            Loop
+        End If
         If Trim(orientacion) = "ccw" Then radistr = Trim("-" & radistr)
 
         Do While InStr(1, lineatxt, "</Curve>", vbTextCompare) = 0
@@ -185,19 +189,29 @@ Partial Public Class Formlistreplan
             ' The loop ends only on a line that begins with exactly eight spaces and "</". The
             ' closing tag must sit at that indentation.
             Do While Mid(lineatxt, 1, 10) <> "        </"
-                lineatxt = LineInput(numfichasc)
-                j = 1
+                ' If the line closes with "</Start>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</Start>") Then
+                    j = InStr(j, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    j = 1
+                End If
                 Do While Mid(lineatxt, j, 1) = " "
                     j += 1
                 Loop
                 Do While Mid(lineatxt, j, 1) <> " "
+                    If Mid(lineatxt, j, 1) = "<" Then Exit Sub
                     ystr = ystr & Mid(lineatxt, j, 1)
                     j += 1
+                    If j > Len(lineatxt) Then
+                        Exit Sub
+                    End If
                 Loop
                 Do While Mid(lineatxt, j, 1) = " "
                     j += 1
                 Loop
                 Do While Mid(lineatxt, j, 1) <> " "
+                    If Mid(lineatxt, j, 1) = "<" Then Exit Sub
                     xstr = xstr & Mid(lineatxt, j, 1)
                     j += 1
                     ' Reaching the end of the line leaves the routine. A point with only two
@@ -210,6 +224,7 @@ Partial Public Class Formlistreplan
                     j += 1
                 Loop
                 Do While Mid(lineatxt, j, 1) <> " "
+                    If Mid(lineatxt, j, 1) = "<" Then Exit Sub
                     zstr = zstr & Mid(lineatxt, j, 1)
                     j += 1
                     If j > Len(lineatxt) Then
@@ -285,6 +300,7 @@ Partial Public Class Formlistreplan
                     j += 1
                 Loop
                 Do While Mid(lineatxt, j, 1) <> " "
+                    If Mid(lineatxt, j, 1) = "<" Then Exit Sub
                     yendstr = yendstr & Mid(lineatxt, j, 1)
                     j += 1
                     If j > Len(lineatxt) Then
