@@ -129,6 +129,9 @@ Partial Public Class Formlistreplan
             If (ct <> 0) Then
                 Exit Do
             End If
+            If (EOF(numfichasc)) Then
+                Exit Do
+            End If
         Loop
     End Sub
 
@@ -273,6 +276,9 @@ Partial Public Class Formlistreplan
 
             ct = InStr(1, lineatxt, "</EntrySpiral", vbTextCompare)
             If (ct <> 0) Then
+                Exit Do
+            End If
+            If (EOF(numfichasc)) Then
                 Exit Do
             End If
         Loop
@@ -422,6 +428,9 @@ Partial Public Class Formlistreplan
             ' on the same line.
             ct = InStr(1, lineatxt, "</ExitSpiral", vbTextCompare)
             If (ct <> 0) Then
+                Exit Do
+            End If
+            If (EOF(numfichasc)) Then
                 Exit Do
             End If
         Loop
