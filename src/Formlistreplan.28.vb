@@ -17,6 +17,8 @@ Partial Public Class Formlistreplan
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then GoTo 1
+            Else
+                Exit Do
             End If
 
             ' The comparison argument 1 makes the tag search ignore case.
@@ -30,7 +32,7 @@ Partial Public Class Formlistreplan
                 ' 9 is the length of "<Station>"; 11, 9 and 10 below are the lengths of the other
                 ' tags.
                 i = i + 9
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     pkstr = pkstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
@@ -79,6 +81,8 @@ Partial Public Class Formlistreplan
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then GoTo 1
+            Else
+                Exit Do
             End If
 
             i = InStr(1, lineatxt, "<IntersectionPoint>", 1)
@@ -288,7 +292,7 @@ Partial Public Class Formlistreplan
             stri = "PK_" & Trim(pkstr)
             If radio = 0 And param = 0 Then geocod = 1
             If radio <> 0 And param = 0 Then geocod = 2
-            If radio <> 0 And param <> 0 Then geocod = 3
+            If param <> 0 Then geocod = 3
             puntopro.punproNP = strj
             puntopro.punproX = nume
             puntopro.punproY = longit
