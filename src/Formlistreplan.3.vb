@@ -84,14 +84,14 @@ Partial Public Class Formlistreplan
                 ' Collects every distinct pk boundary of the profile elements into alist: segment
                 ' start, element pk and segment end. pkif carries the previous segment end, so a
                 ' boundary shared by consecutive elements is added once. On the first pass pkif is
-                ' still 0.
+                ' still 0 and is not compared.
                 alist.Clear()
                 For c = 0 To alistalza.Count - 1
                     elementoalza = alistalza.Item(c)
                     pki = elementoalza.mapk
                     pkiini = elementoalza.mapkinitram
                     pkifi = elementoalza.mapkfintram
-                    If pkiini <> pki And pkiini <> pkif Then
+                    If pkiini <> pki And (c = 0 Or pkiini <> pkif) Then
                         elemento.mpunN = 0
                         elemento.mpunpk = pkiini
                         elemento.mpunX = 0
@@ -111,7 +111,7 @@ Partial Public Class Formlistreplan
                         elemento.mpunlocalizacion = 1
                         alist.Add(elemento)
                     End If
-                    If pki <> pkif Then
+                    If c = 0 Or pki <> pkif Then
                         elemento.mpunN = 0
                         elemento.mpunpk = pki
                         elemento.mpunX = 0
@@ -153,12 +153,13 @@ Partial Public Class Formlistreplan
                     End If
                     pkif = pkifi
                 Next
+                totpun = alist.Count - 1
 
                 npaso = 0
                 alist2.Clear()
                 valor = Val(interpola.Text)
                 ' With multiplo, stations fall on multiples of valor instead of start-plus-steps.
-                If multiplo.Checked = False Then
+                If multiplo.Checked = False Or valor <= 0 Then
                     pki = pkinialza
                 Else
                     If multiplo.Checked = True Then
@@ -182,18 +183,18 @@ Partial Public Class Formlistreplan
                         End If
                         If valcero < 0 Then
                             ' For a negative start the loop walks down from 0 and takes the first
-                            ' multiple strictly below PKini. Example: PKini -125, valor 20 → -140;
-                            ' PKini -120 also gives -140.
+                            ' multiple not above PKini. Example: PKini -125, valor 20 → -140;
+                            ' PKini -120 gives -120.
                             For pki = 0 To Val(PKini.Text) - valor Step -valor
-                                If pki < Val(PKini.Text) Then
+                                If pki <= Val(PKini.Text) Then
                                     parallamp = pki
                                     Exit For
                                 End If
                             Next
                         End If
-                        ' The real start gets its own station unless it already lies on the grid.
-                        ' The grid then continues at parallamp + valor. Example: 125 → 125, 140,
-                        ' 160, ...
+                        ' The real start gets its own station unless it already lies on the grid,
+                        ' where the grid starts at parallamp itself. Otherwise it continues at
+                        ' parallamp + valor. Example: 125 → 125, 140, 160, ...; 120 → 120, 140, ...
                         If pkinialza <> parallamp Then
                             npaso = npaso + 1
                             elemento.mpunN = npaso
@@ -215,13 +216,13 @@ Partial Public Class Formlistreplan
                             elemento.mpunlocalizacion = 1
                             alist2.Add(elemento)
                         End If
-                        pki = parallamp + valor
+                        If pkinialza = parallamp Then pki = parallamp Else pki = parallamp + valor
                     End If
                 End If
 
                 ' Adds one station per pass. Once the next step would pass pkfinalza, the end
                 ' itself is added once and the loop exits. Example: 0 to 50 step 20 gives 0, 20,
-                ' 40, 50. The loop ends only because valor is positive.
+                ' 40, 50. A valor that is not positive lists the start alone.
                 Do
                     npaso = npaso + 1
                     elemento.mpunN = npaso
@@ -242,7 +243,7 @@ Partial Public Class Formlistreplan
                     elemento.mpuncodigo = ""
                     elemento.mpunlocalizacion = 1
                     alist2.Add(elemento)
-                    If pki + valor <= pkfinalza Then
+                    If valor > 0 And pki + valor <= pkfinalza Then
                         pki = pki + valor
                     Else
                         If pki <> pkfinalza And pki + valor > pkfinalza Then
@@ -497,7 +498,7 @@ Partial Public Class Formlistreplan
                         ' If both lines agree to four decimals, the segments are treated as
                         ' collinear. The vertex then keeps segment c's offset start instead of
                         ' solving an intersection.
-                        If Math.Abs(Math.Round(a1, 4)) = Math.Abs(Math.Round(a2, 4)) And Math.Abs(Math.Round(b1, 4)) = Math.Abs(Math.Round(b2, 4)) Then
+                        If Math.Round(a1, 4) = Math.Round(a2, 4) And Math.Round(b1, 4) = Math.Round(b2, 4) Then
                             valx = x1pen : valy = y1pen
                         Else
                             ' The intersection of the two offset lines is the corner of the offset
@@ -867,6 +868,7 @@ Partial Public Class Formlistreplan
                 Next c
             End If
         End If
+        alist3.Clear()
         If checksingulares.Checked = True And checkintervalo.Checked = False Then
             alist3.Clear()
             npaso = 0
@@ -1338,13 +1340,13 @@ repe100:
             z1peng = elemento.mpunz
             radio = elemento.mpunradio
             paral = elemento.mpunparam
-            ' The Z written for both the axis and the offset point is the profile elevation from
-            ' hallar_cota_rasante, not the plan z.
+            ' With a profile checked or polyline input, the Z written for both the axis and the
+            ' offset point is the profile elevation from hallar_cota_rasante, not the plan z.
             If checkalzado.Checked = True Or Trim(formatoini.Text) = "POLILINEA" Then
                 hallar_cota_rasante(pki, cotalzada)
+                zv = cotalzada
+                z1peng = cotalzada
             End If
-            zv = cotalzada
-            z1peng = cotalzada
             elemento.mpunzdespla = zv
             elemento.mpunz = z1peng
             alist3.Item(c) = elemento
