@@ -263,7 +263,7 @@ labelsalecuadraletra:
                         interm = Math.Sqrt(dist1rect * mm)
                     End If
                     'miramos si hay alguno tipo (3,4) con grados negativos
-                    If radioval < rad1 Then
+                    If Math.Abs(radioval) < Math.Abs(rad1) Then
                         mm = Math.Abs(rad1)
                         rmenor = Math.Abs(radioval)
                         ' Same formula taken against the previous curve's radius. When both tests
@@ -309,6 +309,8 @@ labelsalecuadraletra:
         If contaprimerpunto <= 4 Then
             mensaje(frase27 & nomplanta.Text, "A", frase0, respuesta)
             finalizar = True
+            FileClose(filesCSV)
+            FileClose(fileinter)
         Else
             If contaprimerpunto > 4 Then
                 For i = 4 To contaprimerpunto
