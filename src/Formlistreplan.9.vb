@@ -46,7 +46,7 @@ Partial Public Class Formlistreplan
         contp = 3
         longt = 0
         cadena = ""
-        Do
+        Do While Not EOF(archi1)
             ' Clearing the fields means that values missing from a short line read as empty, and
             ' Val turns them into 0.
             For p = 1 To 9
@@ -119,6 +119,7 @@ otri2:
                     discorepo = discor(7)
                     pradioo = Val(discor(8))
                     pparam = Val(discor(9))
+                    k = 0
                     For ini1 = 1 To Len(pdisco1)
                         If (Mid(pdisco1, ini1, 1)) = "+" Then
                             k = ini1
@@ -128,7 +129,7 @@ otri2:
 
                     ' The station is written with a plus sign, e.g. "2+345.678", and removing it
                     ' gives 2345.678. k is the position of the last "+".
-                    cadena1 = Mid(pdisco1, 1, k - 1) : cadena2 = Mid(pdisco1, k + 1, Len(pdisco1) - k) : cadena = cadena1 & cadena2
+                    cadena1 = Mid(pdisco1, 1, Math.Max(k - 1, 0)) : cadena2 = Mid(pdisco1, k + 1, Len(pdisco1) - k) : cadena = cadena1 & cadena2
                     ppk = Val(cadena)
 
                     contp = contp + 1
@@ -143,7 +144,7 @@ otri2:
                     FilePut(arch, pplanta, contp)
                 End If
             End If
-        Loop While Not EOF(archi1)
+        Loop
 
         Dim contpr As Integer
         ' The last record is the end point and is not classified.
@@ -288,6 +289,8 @@ otri2:
         If contp <= 4 Then
             mensaje(frase27 & nomplanta.Text, "A", frase0, respuesta)
             finalizar = True
+            FileClose(archi1)
+            FileClose(arch)
             Exit Sub
         Else
             If contp > 4 Then
