@@ -171,7 +171,11 @@ Public Class Formprueba2
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        cargarCarpetas(TextBox1.Text)
+        Try
+            cargarCarpetas(TextBox1.Text)
+        Catch ex As System.IO.DirectoryNotFoundException
+            MessageBox.Show(ex.Message, "Error")
+        End Try
     End Sub
 
     Public Sub cargarCarpetas(ByVal rutaRaiz As String)
@@ -187,7 +191,7 @@ Public Class Formprueba2
 
             cargarSubcarpetas(rutaRaiz, raizTree)
         Else
-            ' Button1_Click does not catch this.
+            ' Button1_Click catches this and shows a message.
             Throw New System.IO.DirectoryNotFoundException()
         End If
     End Sub
@@ -206,9 +210,9 @@ Public Class Formprueba2
         ' twice.
         If nodoTree.Nodes.Count = 0 Then
 20:
-            ' A path containing a dot anywhere is not enumerated. This is how file nodes are
-            ' skipped, and it applies to folders with dotted paths as well.
-            If InStr(rutaRaiz, ".", vbTextCompare) = 0 Then
+            ' Only an existing folder path is enumerated. This is how file nodes are
+            ' skipped.
+            If IO.Directory.Exists(rutaRaiz) Then
                 For Each rut1 In My.Computer.FileSystem.GetDirectories(rutaRaiz)
                     anchopath = rut1.LastIndexOf(IO.Path.PathSeparator)
                     nombre = ""
@@ -313,12 +317,11 @@ Public Class Formprueba2
         Dim sourcePath As String
         Dim destPath As String
 
-        ' Connected before the Try, so a connection failure is not caught by the handler below.
-        rapi.Connect()
-
         sourcePath = Trim(txtCopySource.Text)
         destPath = Trim(txtCopyDestination.Text)
         Try
+            ' Connected inside the Try, so a connection failure is caught by the handler below.
+            rapi.Connect()
 
             If txtCopySource.Text = "" Or txtCopyDestination.Text = "" Then
                 MessageBox.Show("You must provide both a source and destination file.", "Missing File Information")
@@ -347,6 +350,8 @@ Public Class Formprueba2
         Catch err As Exception
             MessageBox.Show("The following error occurred copying the file -" & _
             err.Message, "Copy Error")
+        Finally
+            rapi.Disconnect()
         End Try
 
     End Sub
@@ -396,6 +401,7 @@ Public Class Formprueba2
     Private Sub LoadTreeView()
 
         ppcFileView.ShowPlusMinus = True
+        ppcFileView.Nodes.Clear()
 
         Try
             m_rapi.Connect(True, 10)
@@ -532,6 +538,7 @@ Public Class Formprueba2
 
     Private Sub Button4_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.Click
         ' Requires a selected node; SelectedNode is Nothing otherwise.
+        If ppcFileView.SelectedNode Is Nothing Then Exit Sub
         Label1.Text = ppcFileView.SelectedNode.FullPath
     End Sub
 
