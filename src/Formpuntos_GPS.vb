@@ -302,15 +302,15 @@ Public Class Formpuntos_GPS
             sh = Math.Abs(minutos1)
             sb1 = Math.Abs(segundos1)
             ' Absolute values are formatted, and the hemisphere letter comes from the sign of the
-            ' degrees; "O" marks west.
+            ' packed value; "O" marks west.
             NSEO = Format(sb, "00") + "º " + Format(sc, "00") + "' " + Format(sv, "00.000000") + """ "
-            If grados >= 0 Then
+            If Latitud >= 0 Then
                 NSEO = NSEO + "N"
             Else
                 NSEO = NSEO + "S"
             End If
             NOSE = Format(sv2, "00") + "º " + Format(sh, "00") + "' " + Format(sb1, "00.000000") + """ "
-            If grados1 >= 0 Then
+            If Longitud >= 0 Then
                 NOSE = NOSE + "E"
             Else
                 NOSE = NOSE + "O"
@@ -346,13 +346,15 @@ Public Class Formpuntos_GPS
         Exit Sub
 1:      k = Err.Number
         ' Error 9 comes from more than 10000 accepted points or more than 30 fields on a line.
-        ' Only that error is reported and sets finalizar; any other error just leaves the routine.
+        ' That error shows frase2; any other error shows its description. Both set finalizar.
         If k = 9 Then
             mensaje(frase2, "A", frase0, respuesta)
             finalizar = True
         Else
-            Exit Sub
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
+        FileClose(numfichmedio)
     End Sub
     Private Sub rut_llenargrid()
         Dim i, k As Integer
@@ -413,6 +415,7 @@ Public Class Formpuntos_GPS
         ' Str puts a leading space before positive numbers; Trim removes it so the last-two-digit
         ' split lands on the minutes.
         cade0 = Trim(Str(GradMin))
+        If Len(cade0) < 2 Then cade0 = "0" + cade0
         cade1 = Mid(cade0, 1, Len(cade0) - 2)
         cade2 = Mid(cade0, Len(cade0) - 1, 2)
         tt = GGMMmmmm - GradMin
@@ -745,6 +748,7 @@ Public Class Formpuntos_GPS
         If longit = 0 Then Exit Sub
         For k = longit To 1 Step -1
             letra = Mid(nombrecort1, k, 1)
+            If letra = "\" Or letra = "/" Then Exit For
             If letra = "." Then
                 posipuntoascii = k
                 Exit For
