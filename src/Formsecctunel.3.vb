@@ -118,6 +118,7 @@ Partial Public Class Formsecctunel
                 matfilasTot(cajtexto, 1) = "[" + Trim(capnueva) + "]"
             End If
         Next
+        cambios = True
         actualizar_listaCap()
     End Sub
 
@@ -134,7 +135,7 @@ Partial Public Class Formsecctunel
         If respuesta = "6" Then
             ' 6 = SI
             ficherosec = carpetaselec.Text + "\" + ListSec.Text + ".sec"
-            If ficherosec <> "" Then
+            If Trim(ListSec.Text) <> "" Then
                 Kill(ficherosec)
                 mensaje(frase14, "A", frase0, respuesta)
                 ListSec.Text = ""
@@ -166,6 +167,7 @@ Partial Public Class Formsecctunel
         If respuesta = "6" Then
             ' 6 = SI
             ' Buscar las secciones cuya capa coincide
+            busqueda1 = -1
             For cajtexto = 0 To totmedioTot
                 If Trim(matfilasTot(cajtexto, 1)) = Trim(ListCap.Text) Then
                     busqueda1 = cajtexto
@@ -174,18 +176,21 @@ Partial Public Class Formsecctunel
                         Exit For
                     End If
                     For cajtexto2 = cajtexto + 1 To totmedioTot
-                        If cajtexto2 = totmedioTot Then
-                            busqueda2 = totmedioTot
-                            Exit For
-                        End If
                         If Mid(Trim(matfilasTot(cajtexto2, 1)), 1, 1) = "[" Then
                             busqueda2 = cajtexto2 - 1
+                            Exit For
+                        End If
+                        If cajtexto2 = totmedioTot Then
+                            busqueda2 = totmedioTot
                             Exit For
                         End If
                     Next
                     Exit For
                 End If
             Next
+            If busqueda1 = -1 Or Trim(ListCap.Text) = "" Then
+                Exit Sub
+            End If
 
             ' borrar las secciones en matfilastot
             cajtexto = busqueda1 - 1
@@ -299,11 +304,11 @@ Partial Public Class Formsecctunel
         ' other order an update would also add a row.
         If Boton1.Text = frase11 Then
             ' Si no hay entradas en algún campo, colocar cero
-            If Val(TextH.Text) = 0 Then TextH.Text = "0"
-            If Val(TextV.Text) = 0 Then TextV.Text = "0"
-            If Val(TextP.Text) = 0 Then TextP.Text = "0"
-            If Val(TextAng.Text) = 0 Then TextAng.Text = "0"
-            If Val(TextR.Text) = 0 Then TextR.Text = "0"
+            If Val(Replace(TextH.Text, ",", ".")) = 0 Then TextH.Text = "0"
+            If Val(Replace(TextV.Text, ",", ".")) = 0 Then TextV.Text = "0"
+            If Val(Replace(TextP.Text, ",", ".")) = 0 Then TextP.Text = "0"
+            If Val(Replace(TextAng.Text, ",", ".")) = 0 Then TextAng.Text = "0"
+            If Val(Replace(TextR.Text, ",", ".")) = 0 Then TextR.Text = "0"
             ' rutina_punto works on the shared palabra variable, so each field is copied in,
             ' converted and copied back.
             palabra = TextH.Text
