@@ -188,7 +188,7 @@ Partial Public Class Formsecctunel
                 l2 = Len(l1)
                 If c1 = 1 Then
                     If Len(l1) < 3 Then
-                        l1 = l1 + "  "
+                        l1 = l1 + "   "
                     End If
                     If Mid(l1, Len(l1) - 2, 3) = "_V2" Then
                         Ver = 2
@@ -245,7 +245,7 @@ sigue5:
                     Dim ang2 As String = ""
                     Dim radio1 As String = ""
                     'Lec punto 1
-                    For i = 1 To 7
+                    For i = 1 To 8
                         palabra = palabra1(i)
                         rutina_punto()
                         palabra1(i) = palabra
