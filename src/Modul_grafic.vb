@@ -81,13 +81,16 @@ Module Modul_grafic
         ' Any endpoint beyond 982000000 or below -982000000 on either axis skips the whole
         ' segment. No clipping is attempted.
         If x1 > 982000000 Or x2 > 982000000 Or y1 > 982000000 Or y2 > 982000000 Then
+            milapiz.Dispose()
             Exit Sub
         End If
         If x1 < -982000000 Or x2 < -982000000 Or y1 < -982000000 Or y2 < -982000000 Then
+            milapiz.Dispose()
             Exit Sub
         End If
 
         g.DrawLine(milapiz, x1, y1, x2, y2)
+        milapiz.Dispose()
 
     End Sub
     ''' <summary>
@@ -127,7 +130,7 @@ Module Modul_grafic
         End If
         If pintatipolinea = 1 Or pintatipolinea = 100 Then
             milapiz2.DashStyle = Drawing.Drawing2D.DashStyle.Solid
-        Else
+        ElseIf dashvalues2(0) > 0 Then
             milapiz2.DashStyle = Drawing.Drawing2D.DashStyle.Custom
             milapiz2.DashPattern = dashvalues2
         End If
@@ -140,9 +143,11 @@ Module Modul_grafic
 
         ' Only the centre is range-checked, so a circle with a huge radio is still drawn.
         If x1 > 982000000 Or y1 > 982000000 Then
+            milapiz.Dispose() : milapiz2.Dispose() : milapiz3.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
         If x1 < -982000000 Or y1 < -982000000 Then
+            milapiz.Dispose() : milapiz2.Dispose() : milapiz3.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
         ' The outline uses milapiz, which keeps the default solid style at width 1.
@@ -151,6 +156,7 @@ Module Modul_grafic
         Else
             g.FillEllipse(mibrocha, x, y, ancho, alto)
         End If
+        milapiz.Dispose() : milapiz2.Dispose() : milapiz3.Dispose() : mibrocha.Dispose()
 
     End Sub
     ''' <summary>
@@ -323,7 +329,7 @@ Module Modul_grafic
         End If
         If pintatipolinea = 1 Then
             milapiz2.DashStyle = Drawing.Drawing2D.DashStyle.Solid
-        Else
+        ElseIf dashvalues2(0) > 0 Then
             milapiz2.DashStyle = Drawing.Drawing2D.DashStyle.Custom
             milapiz2.DashPattern = dashvalues2
         End If
@@ -416,15 +422,18 @@ Module Modul_grafic
         x2 = xextremo2
         y2 = yextremo2
         If x1 > 982000000 Or x2 > 982000000 Or y1 > 982000000 Or y2 > 982000000 Then
+            myFont.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
         If x1 < -982000000 Or x2 < -982000000 Or y1 < -982000000 Or y2 < -982000000 Then
+            myFont.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
 
         ' DrawString places the top-left corner of the text at the given point. Subtracting 14 (8
         ' + 4 + 2) lifts the text above the anchor instead of hanging it below.
         g.DrawString(cadenatext, myFont, mibrocha, x1, y1 - 8 - 4 - 2)
+        myFont.Dispose() : mibrocha.Dispose()
 
 
     End Sub
@@ -552,6 +561,7 @@ Module Modul_grafic
         ' The file stays open until an ENDSEC inside ENTITIES, or the end of the outer loop,
         ' reaches FileClose.
         FileOpen(filenumfondo, nomfondotot, OpenMode.Input)
+        Try
         Cursor.Current = Cursors.WaitCursor
 
 
@@ -705,7 +715,7 @@ noloescribash44x:
                                 Do While Not EOF(filenumfondo)
                                     lin = LineInput(filenumfondo)
                                     lin2 = LineInput(filenumfondo)
-                                    If Trim(lin) = "0" And lin2 = "SEQEND" Then
+                                    If Trim(lin) = "0" And lin2 = "SEQEND" And activauno = True Then
                                         GoTo sali4
                                     End If
                                     If Trim(lin) = "62" Then
@@ -745,8 +755,7 @@ noloescribash44x:
 
                                     ' A vertex's 70 flag writes the segment from (x1, y1) to (x2,
                                     ' y2). The end point then becomes the start of the next
-                                    ' segment. z1 is not shifted, so every segment keeps the first
-                                    ' vertex's Z as its start height.
+                                    ' segment, its Z included.
                                     If Trim(lin) = "70" And activauno = False Then
                                         regfondo.factivado = True
                                         regfondo.ftipo = "recta"
@@ -764,6 +773,7 @@ noloescribash44x:
                                         alist.Add(regfondo)
                                         x1 = x2
                                         y1 = y2
+                                        z1 = z2
                                         GoTo sali42
                                     End If
                                     ' A vertex that carries no 70 is written when the next VERTEX
@@ -786,6 +796,7 @@ noloescribash44x:
                                         alist.Add(regfondo)
                                         x1 = x2
                                         y1 = y2
+                                        z1 = z2
                                         Continue Do
                                     End If
                                     If Trim(lin) = "0" And lin2 = "SEQEND" And activauno = False Then
@@ -919,7 +930,7 @@ noloescribash44jp:
                                         GoTo sali5
                                     End If
 
-                                    ' Pairs with code 10 or 42 (bulge) skip the write below. Any
+                                    ' Pairs with code 10, 40, 41 (widths) or 42 (bulge) skip the write below. Any
                                     ' other code, normally the 20 that completes a vertex, writes
                                     ' the segment from the previous vertex.
                                     If Trim(lin) = "10" Then
@@ -930,7 +941,7 @@ noloescribash44jp:
                                     If Trim(lin) = "20" Then
                                         y2 = Val(lin2)
                                     End If
-                                    If Trim(lin) = "42" Then
+                                    If Trim(lin) = "40" Or Trim(lin) = "41" Or Trim(lin) = "42" Then
                                         GoTo sali9d
 
                                     End If
@@ -1123,9 +1134,8 @@ noloescribash2:
                                 z1 = Val(lin2)
                             End If
                             If Trim(lin) = "1" Then
-                                ' Val keeps only a leading number, so "12.5 m" is stored as "12.5"
-                                ' and text without a leading number is stored as "0".
-                                cadenatext = Val(lin2)
+                                ' The text is kept as read, so "12.5 m" is stored as "12.5 m".
+                                cadenatext = lin2
                             End If
 
                             ' Code 50 is the rotation in degrees. Only TEXT sets frotacion.
@@ -1211,7 +1221,7 @@ noloescribash2t:
                                 z1 = Val(lin2)
                             End If
                             If Trim(lin) = "1" Then
-                                cadenatext = Val(lin2)
+                                cadenatext = lin2
                             End If
 
                             If Trim(lin) = "11" Then
@@ -1398,7 +1408,9 @@ sali44:
         Loop
 
 sali:
-        FileClose(filenumfondo)
+        Finally
+            FileClose(filenumfondo)
+        End Try
     End Sub
 
 
