@@ -102,6 +102,8 @@ Module Modul_reduccioElipsoide
         ' gradians clockwise from north: 100 gon with 50 m moves X by +50 and leaves Y unchanged.
         UtmPrismaX = UtmEstacioXVal + distanciaReduidaGlobal * Math.Sin(AzimutVal * numPi / 200)
         UtmPrismaY = UtmEstacioYVal + distanciaReduidaGlobal * Math.Cos(AzimutVal * numPi / 200)
+        UtmPrismaXVal = UtmPrismaX
+        UtmPrismaYVal = UtmPrismaY
     End Sub
 
     ''' <summary>
