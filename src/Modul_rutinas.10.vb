@@ -670,6 +670,7 @@ Partial Module Modul_rutinas
         End If
 
         'segunda pasada para calcular long tramos
+        If i2 <= 4 And fich2 <> 0 Then FileClose(fich1) : FileClose(fich2)
         If i2 <= 4 Then tramoacp1 = "A" : mensaje(frase29, tramoacp1, frase0, respuesta) : finalizar = True : Exit Sub ' se fué todo a planta
         If i2 > 4 Then
             For K = 4 To i2
@@ -705,6 +706,8 @@ Partial Module Modul_rutinas
 error1:
 14464:  res = Err.Number
         If res = 9 Then tramoacp1 = "A" : mensaje(frase24, tramoacp1, frase0, respuesta)
+        If fich1 <> 0 Then FileClose(fich1)
+        If fich2 <> 0 Then FileClose(fich2)
         Exit Sub
     End Sub
 
