@@ -330,6 +330,10 @@ siguiente:
             actualplan = "A"
             mensaje(mensajeok, actualplan, Msg, respuesta)
             finalizar = True
+            FileClose(fich1)
+            FileClose(fich2)
+            totinterPlan = c
+            sserror = mensajeok
 
             Exit Sub
 
@@ -391,6 +395,10 @@ siguiente:
 err_raise:
         Dim Number As Integer
         Number = Err().Number
+        sserror = Err().Description
+        totinterPlan = 0
+        If fich1 <> 0 Then FileClose(fich1)
+        If fich2 <> 0 Then FileClose(fich2)
 
         ' en esta sección analizamos los posibles errores que se puedan producir
         If Number = 9 Then
