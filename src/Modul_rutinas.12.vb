@@ -494,14 +494,24 @@ siguetratalanco1:
 
                             ' End record. Its azimuth is azimutinc when the last element gave no
                             ' end direction. Otherwise it is the line's own azimuth after a line,
-                            ' or the converted end direction after an arc or spiral. Only the
-                            ' radians and grads conversions are applied here.
+                            ' or the converted end direction after an arc or spiral. The
+                            ' radians, grads and decimal-degree conversions are applied here.
                             If dataAux2 = "" Then
                                 vpkinc = azimutinc
                             Else
 
                                 If ssproyecto = "" Then incx = Val(dataAux2) * 200 / pi
                                 If ssproyecto = "centesimal" Then incx = Val(dataAux2)
+
+                                If ssproyecto = "NOcentesimal" Then
+                                    incx = Val(dataAux2)
+                                    incy = incx * 1.1111111111111112
+                                    incy = incy - 400
+                                    If incy < 0 Then incy = -incy
+                                    incy = incy + 100
+                                    If incy > 400 Then incy = incy - 400
+                                    incx = incy
+                                End If
 
                                 If procesargc = 1 Then vpkinc = vparam Else vpkinc = incx
                             End If
@@ -611,6 +621,7 @@ siguetratalanco1:
             ' set. This is also reached when the file name does not end in XML, since numpunto
             ' then keeps its initial 0.
             If numpunto <= 4 Then
+                If filenum <> 0 Then FileClose(ficheroTemp) : FileClose(filenum)
                 mensaje(frase29, "A", rotulo100, respuesta)
                 finalizar = True
             Else
