@@ -31,7 +31,7 @@ Partial Module Modul_rutinas
         Dim tipoplan1 As Integer
 
         ' Any runtime error jumps to 14464. Only error 9 (subscript out of range) shows a message.
-        ' Every other error ends the routine silently, leaving totinterPlan and sserror unset.
+        ' Every other error returns its description in sserror, with totinterPlan set to 0.
         On Error GoTo 14464
 
         tex_cabe1 = leeretiqueta("conver_ejes", "frase0")
@@ -166,6 +166,8 @@ Partial Module Modul_rutinas
             ' vcadena5 holds the chosen path name. Blank means the user cancelled.
             caden1a = vcadena5
             If Trim(caden1a) = "" Then
+                FileClose(fichero1)
+                FileClose(fichero2)
                 Exit Sub
             End If
 
@@ -380,8 +382,11 @@ Partial Module Modul_rutinas
             Case 9 ' Malos datos de entrada
                 mensaje(tex_cabe2, "A", tex_cabe1, respuesta)
             Case Else
-
+                totinterPlan = 0
+                sserror = Err.Description
         End Select
+        If fichero1 > 0 Then FileClose(fichero1)
+        If fichero2 > 0 Then FileClose(fichero2)
 
     End Sub
 End Module
