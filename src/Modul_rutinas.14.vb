@@ -52,7 +52,7 @@ Partial Module Modul_rutinas
             Exit Sub
         End If
 
-        ' This check reads nomjobtot, not fichPlan, and conversion goes on to ok whether or not
+        ' This check reads nomjobtot, not fichPlan, and conversion goes on to ok only when
         ' "<TrimbleTunnel" is found.
         If modelofin = "TRIMBLE TUNEL (TXL)" Then
             w = FreeFile()
@@ -65,6 +65,9 @@ Partial Module Modul_rutinas
                 End If
             Loop
             FileClose(w)
+            mensaje(frase55, "A", frase0, respuesta)
+            finalizar = True
+            Exit Sub
         End If
 
 ok:
@@ -406,6 +409,9 @@ Err_Handler:
         ' Only error 9 (subscript out of range) shows a message; any other error returns without
         ' changing totinterPlan or sserror.
         nerr = Err.Number
+        On Error Resume Next
+        If w <> 0 Then FileClose(w)
+        If k <> 0 Then FileClose(k)
         If nerr = 9 Then
             mensaje(frase24, "A", frase0, respuesta)
         End If
