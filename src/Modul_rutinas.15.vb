@@ -255,7 +255,7 @@ L1:
                         rlongi = longi * rparam / (rradio - rparam)
                         param = Math.Sqrt(rlongi * rradio)
                     End If
-                    If (radio < radioini) Then
+                    If (Math.Abs(radio) < Math.Abs(radioini)) Then
                         rradio = Math.Abs(radioini)
                         rparam = Math.Abs(radio)
                         rlongi = longi * rparam / (rradio - rparam)
@@ -302,6 +302,8 @@ L1:
             mensaje(frase29, car, frase0, resp)
             respuesta = resp
             finalizar = True
+            FileClose(nfichero)
+            FileClose(contrec)
             Exit Sub
         End If
 
@@ -353,6 +355,8 @@ L1:
 
 error_handler: 
 		kepselect = Err.Number
+		If nfichero <> 0 Then FileClose(nfichero)
+		If contrec <> 0 Then FileClose(contrec)
 		Select Case kepselect
 			' Error 9 (subscript out of range) is the only one reported to the user. Any other
 			' error leaves silently.
