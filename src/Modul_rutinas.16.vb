@@ -119,14 +119,19 @@ Partial Module Modul_rutinas
             rtipo = Val(pxyz(9))
 
             'para quitar el punto decimal y arreglar el pk
+            pbd = 0
             For c = 1 To Len(punt)
                 ' pbd ends at the last "+", so chainage "1+250.000" becomes "1250.000" and Val
                 ' gives 1250.
                 If Mid(punt, c, 1) = "+" Then pbd = c
             Next c
-            primero = Mid(punt, 1, pbd - 1)
-            nombre = Mid(punt, pbd + 1, Len(punt) - pbd)
-            cadena = primero + nombre
+            If pbd > 0 Then
+                primero = Mid(punt, 1, pbd - 1)
+                nombre = Mid(punt, pbd + 1, Len(punt) - pbd)
+                cadena = primero + nombre
+            Else
+                cadena = punt
+            End If
 
             pk = Val(cadena)
 
@@ -241,6 +246,8 @@ Partial Module Modul_rutinas
         If nptoMal <= 4 Then
             mensaje(sfrase29, "A", relleno, respuesta)
             finalizar = True
+            FileClose(chfPlan)
+            FileClose(chnum)
             Exit Sub
         End If
 
@@ -290,7 +297,11 @@ Partial Module Modul_rutinas
             Case 9
                 mensaje(sfrase24, "A", relleno, respuesta)
             Case Else
+                sserror = Err.Description
+                totinterPlan = 0
         End Select
+        If chfPlan <> 0 Then FileClose(chfPlan)
+        If chnum <> 0 Then FileClose(chnum)
     End Sub
 
 End Module
