@@ -282,6 +282,8 @@ NEXREDL:    'recorremos todas las lineas
                 ' A first line without *PLT ends the routine at once, leaving totinterPlan and
                 ' sserror as they were.
                 If nlinea = 1 And Mid(linea, 1, 4) <> "*PLT" Then
+                    FileClose(archtemp)
+                    FileClose(archinter)
                     Exit Sub
                 Else
                     If nlinea = 1 And Mid(linea, 1, 4) = "*PLT" Then
@@ -551,6 +553,8 @@ NEXP:
             textoerr = "A"
             Call mensaje(ssfrase29, textoerr, ssfrase0, respuesta)
             finalizar = True
+            If archtemp <> 0 Then FileClose(archtemp)
+            If archinter <> 0 Then FileClose(archinter)
             Exit Sub
         End If
 
@@ -599,6 +603,8 @@ Err_converplan_de_PROTOPO:
         ' Only error 9, subscript out of range, shows a message; any other error returns silently.
         ' Either way sserror and totinterPlan keep their incoming values.
         numerr = Err.Number
+        If archtemp <> 0 Then FileClose(archtemp)
+        If archinter <> 0 Then FileClose(archinter)
         If numerr = 9 Then
             textoerr = "A"
             Call mensaje(ssfrase24, textoerr, ssfrase0, respuesta)
