@@ -361,12 +361,16 @@ recogido:
 peliclave:
         errores = Err.Number
 
-        ' Only error 9 (subscript out of range) shows a message. Any other error ends the routine
-        ' silently.
+        ' Only error 9 (subscript out of range) shows a message. Any other error returns its
+        ' description in sserror.
         If errores = 9 Then
             tipomensaje = "A"
             mensaje(mensaje2, tipomensaje, mensaje1, respuesta)
+        Else
+            sserror = Err.Description
         End If
+        If intere > 0 Then FileClose(intere)
+        If canalsalida1 > 0 Then FileClose(canalsalida1)
 
     End Sub
 
@@ -449,8 +453,8 @@ peliclave:
 
         'Rutina que entra en el trazado en planta
         For cont = 1 To 9
-            ' The words are cleared once, before any line is read. After that, each line
-            ' overwrites only as many words as it has.
+            ' The words are cleared before any line is read, and again before each element
+            ' line is split.
             palabras(cont) = ""
         Next
 
@@ -483,6 +487,10 @@ peliclave:
             'mientras trazado sea verdadero
             GoTo recogido
 recopilador2:
+
+            For cont = 1 To 9
+                palabras(cont) = ""
+            Next
 
             j = 1
             nvariables = 0
@@ -600,6 +608,9 @@ recogido:
                 ' radius are written back unchanged.
                 If tipob = 1 And tipnue = 3 And tipoc = 2 Then
                     radionue = radioc
+                End If
+                If tipob = 2 And tipnue = 3 And tipoc = 1 Then
+                    radionue = radiob
                 End If
                 If tipob = 2 And tipnue = 3 And tipoc = 2 Then
                     If radiob > 0 And radioc > 0 Or radiob < 0 And radioc < 0 Then
@@ -765,12 +776,16 @@ recogido:
 peliclave:
         errores = Err.Number
 
-        ' Only error 9 (for example, a tenth word on a line) shows a message. Any other error ends
-        ' the routine silently.
+        ' Only error 9 (for example, a tenth word on a line) shows a message. Any other error
+        ' returns its description in sserror.
         If errores = 9 Then
             tipomensaje = "A"
             mensaje(mensaje2, tipomensaje, mensaje1, respuesta)
+        Else
+            sserror = Err.Description
         End If
+        If intere > 0 Then FileClose(intere)
+        If canalsalida1 > 0 Then FileClose(canalsalida1)
 
     End Sub
 
