@@ -117,7 +117,7 @@ nueva1:
         Do
 100:
 
-            If xxx(q, 0) <> 80 And xxx(q + 1, 0) <> 37 And xxx(q + 2, 0) <> 38 Then
+            If xxx(q, 0) <> 80 Or xxx(q + 1, 0) <> 37 Or xxx(q + 2, 0) <> 38 Then
                 If q + 3 > totplan Then GoTo final ''no existe el inicio de un trazado con los pts 80,37,38
                 q += 1
 
@@ -149,7 +149,7 @@ INICIO:
 200:
 
         If q + 2 > totplan Then GoTo final1 ''NO EXISTE UN RECUADRO COMPLETO PPK, PXX, PYY
-        If xxx(q, 0) <> 80 And xxx(q + 1, 0) <> 37 And xxx(q + 2, 0) <> 38 Then
+        If xxx(q, 0) <> 80 Or xxx(q + 1, 0) <> 37 Or xxx(q + 2, 0) <> 38 Then
             If q + 3 > totplan Then GoTo final ''ESTAMOS EN LA ULTIMA LINEA DEL TRAMO, NO PUEDE SER DEL GEODIMETER
             q = q + 1
             GoTo INICIO
@@ -174,6 +174,7 @@ INICIO:
                 parampla.pradio = 0
                 parampla.pparam = 0
                 parampla.plongi = 0
+                parampla.ptipo = 0
                 FilePut(regist, parampla, cont)
                 GoTo final
             End If
@@ -368,7 +369,7 @@ final:  ''AQUI ACABA EL ANALISIS Y LECTURA. NOS VAMOS AL CALCULO Y CONTRUCCION D
             If mode = 1 Then
 
                 'aquí calculo el acimut
-                If (pxx1 <> xclo) And (pyy1 <> yclo) Then
+                If (pxx1 <> xclo) Or (pyy1 <> yclo) Then
                     ''prueba de calculo de acimut desde xxx
                     Call halla_angulo_centesimal(pxx1, pyy1, xclo, yclo, az1)
 
@@ -521,6 +522,9 @@ final:  ''AQUI ACABA EL ANALISIS Y LECTURA. NOS VAMOS AL CALCULO Y CONTRUCCION D
         If cont <= 4 Then ''caso no hay ni clotoides ni curvas
             mensaje(errr, "A", respue, respuesta)
             finalizar = True
+            FileClose(regist)
+            totinterPlan = cont
+            sserror = errr
             Exit Sub
 
         ElseIf cont > 4 Then
@@ -587,8 +591,10 @@ fallo:
             mensaje(Caption, "A", respue, respuesta)
 
         Else
-
+            sserror = Err.Description
         End If
+        If fichpla <> 0 Then FileClose(fichpla)
+        If regist <> 0 Then FileClose(regist)
     End Sub
 
 End Module
