@@ -252,7 +252,7 @@ buscapunto:
     Sub halla_terminacion()
         Dim i As Integer
         For i = Len(nomantmenu) To 1 Step -1
-            If Mid(nomantmenu, i, 1) = "\" Then termin = ""
+            If Mid(nomantmenu, i, 1) = "\" Then termin = "" : Exit Sub
             If Mid(nomantmenu, i, 1) = "." Then
                 termin = Mid(nomantmenu, i + 1, Len(nomantmenu) - i)
                 Exit Sub
@@ -264,7 +264,7 @@ buscapunto:
     Sub halla_solo_terminacion(ByVal nombrecompleto As String, ByRef terminacion As String)
         Dim i As Integer
         For i = Len(nombrecompleto) To 1 Step -1
-            If Mid(nombrecompleto, i, 1) = "\" Then terminacion = ""
+            If Mid(nombrecompleto, i, 1) = "\" Then terminacion = "" : Exit Sub
             If Mid(nombrecompleto, i, 1) = "." Then
                 terminacion = Mid(nombrecompleto, i + 1, Len(nombrecompleto) - i)
                 Exit Sub
@@ -343,7 +343,7 @@ buscapunto:
         If lineaeje > 1 And acl(lineaeje) <> 0 Then
             tp(lineaeje) = "clr"
             tipalin(lineaeje) = "Clotoide"
-            trazoant = "cls"
+            trazoant = "clr"
         End If
         sumat1 = lineaeje
 
