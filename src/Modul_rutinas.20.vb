@@ -45,6 +45,9 @@ Partial Module Modul_rutinas
 				GoTo sigue
 			End If
 			longi = Len(variable7)
+			If longi = 0 Then
+				GoTo sigue
+			End If
 			col = 1
 			coma = 0
             acumula = ""
@@ -82,6 +85,7 @@ recorre_palab:
 				rutina_punto()
 				ccc(i) = palabra
 			Next 
+			tipoplan = 0
 			If Trim(ccc(1)) = "rec" Then
 				tipoplan = 1
 			End If
@@ -109,12 +113,21 @@ recorre_palab:
 sigue: 
 		Loop 
 		FileClose(fune)
+		FileClose(col1)
 		' This is the last record number, not the element count: three elements give 6.
 		totinterPlan = linea
 		sserror = ""
 		Exit Sub
 error1: 
 		errores = Err.Number
+		sserror = Err.Description
+		totinterPlan = 0
+		If fune <> 0 Then
+			FileClose(fune)
+		End If
+		If col1 <> 0 Then
+			FileClose(col1)
+		End If
 		If errores = 9 Then
 			mensaje(frase24, "A", frase0, respuesta)
 		End If
