@@ -136,7 +136,7 @@ Partial Module Modul_rutinas
                 xant = xx
                 yant = yy
                 pkant = pk
-            Else
+            ElseIf codpadre = "STRAIGHT" Or codpadre = "ARC" Or codpadre = "SPIRAL" Then
                 ' Only a STRAIGHT as the first element takes chainage and coordinates from START.
                 ' Later elements get chainage = previous chainage + previous length, and
                 ' coordinates stay 0 until the end points are computed.
@@ -287,6 +287,10 @@ Partial Module Modul_rutinas
                     If regisdatos.ptipo = 1 Then trazoant = "recta"
                     If regisdatos.ptipo = 2 Then trazoant = "arco"
                     If regisdatos.ptipo = 3 Then trazoant = "clotoide"
+                Else
+                    trazoant = ""
+                    radioanttraz = 0
+                    paramanttraz = 0
                 End If
                 If v5 <> registroplan - 1 Then
                     FileGet(fichtempPlanta, regisdatos, v5 + 1)
@@ -471,7 +475,12 @@ ERRORCAP:
         ' Error 9 is subscript out of range. Only that error shows a message here.
         If v6 = 9 Then
             mensaje(longi_cerod, "A", tit1, respuesta)
+        Else
+            sserror = Err.Description
+            totinterPlan = 0
         End If
+        If fichplanta > 0 Then FileClose(fichplanta)
+        If fichtempPlanta > 0 Then FileClose(fichtempPlanta)
     End Sub
 
     Private Sub procesa_linea_Inroads(ByVal numfichasc As Integer, lineatxt As String, ByRef longitudstr As String, ByRef azimutstr As String, ByRef pkstr As String, ByRef xstr As String, ByRef ystr As String, ByRef pkendstr As String, ByRef xendstr As String, ByRef yendstr As String)
