@@ -77,10 +77,11 @@ Partial Module Modul_rutinas
             punteromem = punteromem + 1
         Loop
 
-        ' The sign follows the turn, and a falling azimuth gives a negative radius. For example,
+        ' The sign follows the turn, and a falling azimuth (in radians, taken the short way round
+        ' through zero) gives a negative radius. For example,
         ' start 1.20 and end 1.05 turn "250" into "-250". Here both the chosen radius and the
         ' start radius carry the sign.
-        If Val(azimutsalidastr) < Val(azimutstr) Then
+        If Math.Sin(Val(azimutsalidastr) - Val(azimutstr)) < 0 Then
             radistr = Trim("-" & radistr)
             radioiniciostr = Trim("-" & radioiniciostr)
         End If
