@@ -208,6 +208,7 @@ Partial Module Modul_rutinas
             ' The loop ends only on a line containing "</Straight".
             xmll = InStr(1, lineatxt, "</Straight", CompareMethod.Text)
             If xmll <> 0 Then Exit Do
+            If EOF(numfichasc) Then Exit Do
 flujo4:
         Loop
     End Sub
@@ -321,6 +322,7 @@ flujo4:
             ' The loop ends only on a line containing "</EntrySpiral".
             xmll = InStr(1, lineatxt, "</EntrySpiral", CompareMethod.Text)
             If xmll <> 0 Then Exit Do
+            If EOF(numfichasc) Then Exit Do
 flujo4:
         Loop
     End Sub
