@@ -290,9 +290,9 @@ Partial Module Modul_rutinas
                     ' off the following straight below.
                     lcuerda = Sqrt(((xxorigen - x) ^ 2 + (yyorigen - yp) ^ 2))
 
-                    ' The length of record ultinter is overwritten with the distance to the arc
-                    ' start.
-                    FileGet(numfichmedio, regismpl, ultinter)
+                    ' The length of the last output record is overwritten with the distance to the
+                    ' arc start.
+                    FileGet(planmpl, regismpl, lordenlstr)
 
                     anteracum = regismpl.ppk
 
@@ -304,14 +304,14 @@ Partial Module Modul_rutinas
                     '********************************************
                     '   grabar longitud recta
                     regismpl.plongi = lrecta
-                    FilePut(numfichmedio, regismpl, ultinter)
+                    FilePut(planmpl, regismpl, lordenlstr)
 
                     '*************************************************
                     lstrini = 2 * pii * camposhapes
                     ' This reduces to R * Lu. For al = 100 that is 0.01 * pi/2, about 0.0157.
                     larco = lstrini * Lu / (2 * pii)
                     '********************************************************
-                    ultinter = ultinter + 1
+                    lordenlstr = lordenlstr + 1
                     acumppoints = anteracum + lrecta
 
                     regismpl.ppk = acumppoints
@@ -336,7 +336,7 @@ Partial Module Modul_rutinas
                     End If
 
                     regismpl.pradio = camposhapes
-                    FilePut(numfichmedio, regismpl, ultinter)
+                    FilePut(planmpl, regismpl, lordenlstr)
 
                     ' The current straight now starts at the arc end, with chainage and length
                     ' changed to match.
