@@ -59,6 +59,7 @@ Partial Module Modul_rutinas
     ' Random mode does not truncate, so slots left from an earlier, longer run can remain; the
     ' loops below read only up to Cont_punt.
     FileOpen(numfichinterPlan, direccionbase & "\intermedio3.mpl", OpenMode.Random, OpenAccess.ReadWrite, , longireg1)
+    Try
 
     'exportamos la parte del intermedio que nos interesa
     numfichplan = FreeFile()
@@ -387,7 +388,7 @@ Partial Module Modul_rutinas
         If iimedio = (Cont_punt - 1) Then
           If tipomedant = 1 Then
             tipomedsig = 2
-            radmedsig = radmed
+            radmedsig = radiofirma
           End If
           If tipomedant = 2 Then
             tipomedsig = 1
@@ -623,6 +624,12 @@ Partial Module Modul_rutinas
 
     ' Shown only when the whole file was written; rejected sequences exit before this.
     mensaje(Titterm, "A", titulneg1, respuesta)
+
+    Catch
+      FileClose(numfichplan)
+      FileClose(numfichinterPlan)
+      Throw
+    End Try
 
   End Sub
 
