@@ -351,8 +351,10 @@ linea500:
                 End If
 
                 ' Azimuths are in grads, with 400 to a full turn. Example: 50 grads times pi/200
-                ' is 0.785398 rad. Delta is kept positive whichever way the arc turns.
+                ' is 0.785398 rad. Delta is measured the way the arc turns, across 400/0 too.
                 delta = aux_azim2 - aux_azim
+                If aux_inter1 < 0 Then delta = -delta
+                If delta < 0 Then delta += 400
                 delta = delta * pi / 200
                 If delta < 0 Then delta = -delta
                 s_delta = Format(delta, "0.000000000")
@@ -825,7 +827,10 @@ linea500:
                     angconvert = angcir
                     conver_pi_cen()
                     angulo = angconvert * pi / 200
-                    If aux_inter1 > 0 Then angulo += pi
+                    If aux_inter1 > 0 Then
+                        angulo += pi
+                        If angulo > 2 * pi Then angulo -= 2 * pi
+                    End If
                 End If
 
                 If tipo_plano = 3 Then
@@ -903,15 +908,15 @@ linea500:
                 rutpunto(s_dir_tang_fin)
                 s_dir_tang_fin = Chr(34) + s_dir_tang_fin + Chr(34)
 
-                ' The clothoid starts at the straight end: this start after a straight, or the end
+                ' The clothoid starts at this start after a straight or spiral, or at the end
                 ' point before a straight or spiral.
-                If tipo_plano = 1 And tipo_curva1 = 3 Then x_clot = xx
+                If (tipo_plano = 1 Or tipo_plano = 3) And tipo_curva1 = 3 Then x_clot = xx
                 If (curva_aux = 1 Or curva_aux = 3) And tipo_curva1 = 3 Then x_clot = xp_cir
                 s_clot_x = Format(x_clot, "0.000000")
                 rutpunto(s_clot_x)
                 s_clot_x = Chr(34) + s_clot_x + Chr(34)
 
-                If tipo_plano = 1 And tipo_curva1 = 3 Then y_clot = yy
+                If (tipo_plano = 1 Or tipo_plano = 3) And tipo_curva1 = 3 Then y_clot = yy
                 If (curva_aux = 1 Or curva_aux = 3) And tipo_curva1 = 3 Then y_clot = yp_cir
                 s_clot_y = Format(y_clot, "0.000000")
                 rutpunto(s_clot_y)
@@ -947,8 +952,8 @@ linea500:
             End If
 
             ' T, C and S stand for record types 1, 2 and 3, as previous type followed by current
-            ' type. On the first element tipo_plano is 0, so none match and the lines at 896 to
-            ' 904 set the start type.
+            ' type. On the first element tipo_plano is 0, so none match and the pos_lee1 = 4
+            ' checks below set the start type.
             If tipo_plano = 1 And tipo_curva1 = 1 Then frase_tipo = Chr(34) + "TT" + Chr(34)
             If tipo_plano = 2 And tipo_curva1 = 1 Then frase_tipo = Chr(34) + "CT" + Chr(34)
             If tipo_plano = 3 And tipo_curva1 = 1 Then frase_tipo = Chr(34) + "ST" + Chr(34)
