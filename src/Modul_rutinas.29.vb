@@ -52,6 +52,7 @@ Partial Module Modul_rutinas
 
         Dim nomjob As String = ""
         halla_solo_nombre(fichPlan, nomjob)
+        nomjob = System.Security.SecurityElement.Escape(nomjob)
 
         geomSpiType = ""
         spiralstyle = ""
@@ -243,12 +244,12 @@ Partial Module Modul_rutinas
             ' This is the same reversal rule, applied between this element and the next one. It
             ' drives the spiral's end tangent and gives it end radius INF.
             If tipo_act = 3 And tipo_sg = 2 And ((radio_act > 0 And radio_sg < 0) Or (radio_act < 0 And radio_sg > 0)) Then
-                geomSpiType = Chr(34) & "ST" & Chr(34)
+                spiralstyle = Chr(34) & "ST" & Chr(34)
                 tipo_sg = 1
                 longi_sg = 0.001
                 radio_sg = 0
             ElseIf tipo_act = 2 And tipo_sg = 3 And ((radio_act > 0 And radio_sg < 0) Or (radio_act < 0 And radio_sg > 0)) Then
-                geomSpiType = Chr(34) & "CT" & Chr(34)
+                spiralstyle = Chr(34) & "CT" & Chr(34)
                 tipo_sg = 1
                 longi_sg = 0.001
                 radio_sg = 0
