@@ -412,7 +412,7 @@ Partial Module Modul_rutinas
                 pki6 = paramtraz ^ 2 / Math.Abs(pki5) 'intermedia
                 ll = longitraz
                 t = (ll ^ 2) / ((paramtraz ^ 2) * 2) / 0.01570796327
-                pko = pki : pkff = pki + ll
+                pko = pki + ll : pkff = pko : pkc = pki
                 If paramtraz < 0 Then
                     azo = aztraz + t
                 Else
