@@ -76,7 +76,7 @@ Partial Module Modul_rutinas
         ' so ToArgb reads FF 00 00 FF, which KML takes as opaque red.
         colorinvert = Color.FromArgb(b3, b2, b1)
 
-        Dim careal As Double
+        Dim careal As Integer
         careal = colorinvert.ToArgb
 
         lalinin2 = Hex(careal)
@@ -145,8 +145,8 @@ Partial Module Modul_rutinas
             End If
         Next
 
-        ' If no ellipsoid row matches nombreelipsoide, execution falls through to Stop. Otherwise
-        ' the jump skips it.
+        ' If no ellipsoid row matches nombreelipsoide, execution falls through to the error exit.
+        ' Otherwise the jump skips it.
         For k = 1 To totmattablaelipsoides
             If mattablaelipsoides(k, 1) = nombreelipsoide Then
                 facElipALocal = Val(mattablaelipsoides(k, 2))
@@ -155,7 +155,8 @@ Partial Module Modul_rutinas
             End If
         Next
 
-        Stop
+        sserror = "Elipsoide no encontrado: " + nombreelipsoide
+        Exit Sub
 
 elipsoidelocal:
         regisini = totinterPlan
@@ -237,22 +238,26 @@ elipsoidelocal:
             ' created it, so an abort leaves an empty file behind.
             If mmElat1 <> 0d And gelon2 <> 0d And mnefind1 <> 0d Then
                 Call mensaje(etiqueta, "A", qabeta, respuesta)
+                FileClose(numerofich)
                 FileClose(f)
                 FileClose(numfichmedio)
                 Exit Sub
             ElseIf mmElat1 = 0d And gelat1 = 0d And gelon2 <> 0d And mnefind1 <> 0d Then
                 Call mensaje(etiqueta2, "A", qabeta, respuesta)
+                FileClose(numerofich)
                 FileClose(f)
                 FileClose(numfichmedio)
                 Exit Sub
             Else
                 If mmElat1 <> 0d And gelon2 <> 0d And (mnefind1 = 0d And gelat31 = 0d) Then
                     Call mensaje(etiqueta3, "A", qabeta, respuesta)
+                    FileClose(numerofich)
                     FileClose(f)
                     FileClose(numfichmedio)
                     Exit Sub
                 ElseIf mmElat1 = 0d And gelat1 = 0d And gelon2 <> 0d And (mnefind1 = 0d And gelat31 = 0d) Then
                     Call mensaje(etiqueta4, "A", qabeta, respuesta)
+                    FileClose(numerofich)
                     FileClose(f)
                     FileClose(numfichmedio)
                     Exit Sub
@@ -466,9 +471,9 @@ elipsoidelocal:
                 ypostraz = registroficplan.pyy
                 azpostraz = registroficplan.paz
 
-                ' When k equals regisini-1, the following element is not read from the file. It is
+                ' When k equals regisfin-1, the following element is not read from the file. It is
                 ' assumed instead: an arc after a straight, or a straight after an arc.
-                If k <> regisini - 1 Then
+                If k <> regisfin - 1 Then
 
                     If registroficplan.ptipo = 1 Then trazopos = "recta"
                     If registroficplan.ptipo = 2 Then trazopos = "arco"
