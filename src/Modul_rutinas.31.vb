@@ -104,13 +104,17 @@ Partial Module Modul_rutinas
                     longitraz = longi
                     radiotraz = radio
                     paramtraz = param
-                    If i > 1 Then
+                    If i > 4 Then
                         FileGet(numfichmedio, regismedio1, i - 1)
                         radioanttraz = regismedio1.pradio
                         paramanttraz = regismedio1.pparam
                         If regismedio1.ptipo = 1 Then trazoant = "recta"
                         If regismedio1.ptipo = 2 Then trazoant = "arco"
                         If regismedio1.ptipo = 3 Then trazoant = "clotoide"
+                    Else
+                        trazoant = "recta"
+                        radioanttraz = 0
+                        paramanttraz = 0
                     End If
                     ' Record i + 1 exists for every i in this loop. At the last element it is read
                     ' for radius and parameter only.
@@ -170,7 +174,6 @@ Partial Module Modul_rutinas
                                 longi2 = paramtraz ^ 2 / Math.Abs(radiopostraz)
                                 longcalc = longi1 + longitraz
                                 If longcalc - 0.01 > longi2 Or longcalc + 0.01 < longi2 Then
-                                    Stop
                                     mensaje("PK: " & Str(pktraz) & frase2, "A", frase1, respuesta)
                                 End If
                             End If
