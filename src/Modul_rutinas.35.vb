@@ -165,7 +165,8 @@ Partial Module Modul_rutinas
         End If
 
         'al haber movido los datos hay que recoger de nuevo los datos principales
-        For i = 4 To numsal 'numero de filas a buscar a continuaci
+        i = 4
+        Do While i <= numsal 'numero de filas a buscar a continuaci
             FileGet(numfich, regis1, i)
             pk = regis1.ppk
             xx = regis1.pxx
@@ -242,7 +243,8 @@ Partial Module Modul_rutinas
                 End If
             End If
 
-        Next i
+            i = i + 1
+        Loop
         ' When the last element is an arc, a closing straight of 0.001 is added after it. The
         ' final point is placed 0.001 further on in both station and X.
         FileGet(numfich, regis1, numsal - 1)
@@ -307,6 +309,7 @@ Partial Module Modul_rutinas
             End If
         Next i
         FileClose(fich)
+        FileClose(numfich)
         nivel = "A"
         nivel2 = respuesta
         mensaje(lin, nivel, lin1, nivel2)
