@@ -140,8 +140,12 @@ Partial Module Modul_rutinas
             e4 = InStr(1, palabra, ".", 1)          'punto 
             If e1 <> 0 And e2 <> 0 And e3 <> 0 Then
                 strgrados = Trim(Mid(palabra, 1, e1 - 1))
-                strminutos = Trim(Mid(palabra, e1 + 1, e2 - e1 - 1))
-                strsegundos = Trim(Mid(palabra, e2 + 1, e3 - e2 - 1))
+                If e2 = e3 Then
+                    strsegundos = Trim(Mid(palabra, e1 + 1, e3 - e1 - 1))
+                Else
+                    strminutos = Trim(Mid(palabra, e1 + 1, e2 - e1 - 1))
+                    strsegundos = Trim(Mid(palabra, e2 + 1, e3 - e2 - 1))
+                End If
             End If
             If e1 <> 0 And e2 <> 0 And e3 = 0 Then
                 strgrados = Mid(palabra, 1, e1 - 1)
