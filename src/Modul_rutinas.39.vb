@@ -116,6 +116,7 @@ Partial Module Modul_rutinas
 
                 If len1 = 0 Then GoTo Delete2
 
+                ReDim vec(10)
                 poslinea = 1
                 seny = 0
                 cad = ""
@@ -162,6 +163,8 @@ Partial Module Modul_rutinas
                 regmedioalza.apkfintram = 0
                 regmedioalza.columna1 = vec(1)
                 regmedioalza.columna2 = vec(2)
+                ' An elevation without its code letter ends in a digit and counts as "C".
+                If VB.Right(VB.Trim(vec(2)), 1) Like "#" Then regmedioalza.columna2 = VB.Trim(vec(2)) & "C"
                 regmedioalza.columna3 = vec(3)
 
                 FilePut(dat, regmedioalza, reg2m1)
@@ -182,21 +185,21 @@ Delete2:
             pk1 = VB.Val(alza1)
             ' Columns 2 and 3 end in a code letter. Dropping the last character leaves the number
             ' for Val.
-            cota1 = VB.Val(VB.Mid(alza2, 1, VB.Len(alza2) - 1))
+            If i = 5 Then cota1 = VB.Val(VB.Mid(alza2, 1, VB.Len(alza2) - 1))
             FileGet(dat, regmedioalza, i)
 
             alza1 = VB.Trim(regmedioalza.columna1)
             alza2 = VB.Trim(regmedioalza.columna2)
             alza3 = VB.Trim(regmedioalza.columna3)
             pk2 = VB.Val(alza1)
-            cota2 = VB.Val(VB.Mid(alza2, 1, VB.Len(alza2) - 1))
+            If VB.Right(alza2, 1) = "P" Then cota2 = VB.Val(VB.Mid(alza2, 1, VB.Len(alza2) - 1)) / 100 * (pk2 - pk1) + cota1 Else cota2 = VB.Val(VB.Mid(alza2, 1, VB.Len(alza2) - 1))
             longi2 = VB.Val(VB.Mid(alza3, 1, VB.Len(alza3) - 1))
             FileGet(dat, regmedioalza, i + 1)
 
             alza1 = VB.Trim(regmedioalza.columna1)
             alza2 = VB.Trim(regmedioalza.columna2)
             pk3 = VB.Val(alza1)
-            cota3 = VB.Val(VB.Mid(alza2, 1, VB.Len(alza2) - 1))
+            If VB.Right(alza2, 1) = "P" Then cota3 = VB.Val(VB.Mid(alza2, 1, VB.Len(alza2) - 1)) / 100 * (pk3 - pk2) + cota2 Else cota3 = VB.Val(VB.Mid(alza2, 1, VB.Len(alza2) - 1))
             ' BUSCO TRES PUNTOS SEGUIDOS EN UNA RECTA
             'No hay vertical entre dos pkes.-
             pendanterior = (cota2 - cota1) / (pk2 - pk1) * 100
@@ -220,6 +223,8 @@ Delete2:
                 ' previous point.
                 i = i - 1
 
+            Else
+                cota1 = cota2
             End If
         Next i
 
@@ -255,6 +260,7 @@ Delete2:
 
                 If cad3 = "P" Then
                     pendsale1 = VB.Val(VB.Mid(alzasig2, 1, VB.Len(alzasig2) - 1))
+                    cota3 = pendsale1 / 100 * (pk3 - pk2) + cota2
                 End If
 
                 FileGet(dat, regmedioalza, 4)
@@ -326,6 +332,7 @@ Delete2:
                 End If
                 ' The curve length comes from the code letter that ends column 3. T doubles the
                 ' value, so T = 75 gives L = 150.
+                longi1 = 0
                 If cad2 = "T" Then
                     longi1 = 2 * VB.Val(VB.Mid(alza3, 1, VB.Len(alza3) - 1))
                 End If
@@ -527,6 +534,8 @@ errorAlza:
         ' fields on a line) is reported. In every case sserror and totinterAlza are left as the
         ' caller passed them.
         erro = Err.Number
+        If file > 0 Then FileClose(file)
+        If dat > 0 Then FileClose(dat)
 
         '5-5-2017
         If erro = 9 Then
