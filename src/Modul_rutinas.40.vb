@@ -101,6 +101,7 @@ Partial Module Modul_rutinas
                 ' them counts as one separator. For example, "12.5,,  3" gives campos(1) =
                 ' "12.5" and campos(2) = "3". A line with more than 30 fields raises error 9.
                 k = 0
+                Array.Clear(campos, 0, campos.Length)
                 scadena2 = ""
                 Do Until j > L1
 
@@ -833,6 +834,8 @@ Partial Module Modul_rutinas
             mensaje(mens3, "A", mens1, respuesta)
             finalizar = True
 
+            If fileno <> 0 Then FileClose(fileno)
+            If filen <> 0 Then FileClose(filen)
             Exit Sub
         End If
 
@@ -865,6 +868,9 @@ Partial Module Modul_rutinas
             Case 9
                 mensaje(mens2, "A", mens1, respuesta)
         End Select
+        sserror = Err.Description
+        If fileno <> 0 Then FileClose(fileno)
+        If filen <> 0 Then FileClose(filen)
 
 
     End Sub
