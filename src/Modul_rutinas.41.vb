@@ -54,6 +54,9 @@ Partial Module Modul_rutinas
                     p = 1
                     w = 0
                     l2 = ""
+                    For z = 0 To 9
+                        frase(z) = ""
+                    Next
                     Do
                         leecaracter:
                         letra = Mid(ln, p, 1)
@@ -82,6 +85,7 @@ Partial Module Modul_rutinas
                     Loop
                     escribelin:
                     ' w es el número de campos leidos en ln.
+                    If w = 0 Then Continue Do
                     scot = 0 : y = 0 : lar = 0 : rctra = 0 : rctre = 0 : rintram = 0 : rfintram = 0
                     For z = 1 To 5
                         rutpunto(frase(z))
@@ -736,6 +740,7 @@ Partial Module Modul_rutinas
         If contrec > 4 Then
             vt = 0
             For z = 4 To contrec
+                If z > contrec Then Exit For
                 If z <> contrec Then
                     FileGet(f4, reg_med_alza, z + 1)
                     vt1 = reg_med_alza.akv
@@ -759,6 +764,9 @@ Partial Module Modul_rutinas
                         FilePut(f4, reg_med_alza, u - 1)
                     Next
                     contrec = contrec - 1
+                    FileGet(f4, reg_med_alza, z - 1)
+                    vt = reg_med_alza.akv
+                    z = z - 1
                 Else
                     If z = contrec - 1 And vt <> 0 And v = 0 And vt1 = 0 Then 'ultimo tramo sin curva
                         vt = v
@@ -780,6 +788,8 @@ seguirc:
         Exit Sub
 2:
         r1 = Err.Number
+        If f3 > 0 Then FileClose(f3)
+        If f4 > 0 Then FileClose(f4)
         ' Error 9 is subscript out of range, for example a text line with more than nine fields.
         If r1 = 9 Then
             'mensaje la operación ha causado overflow. intente una cantidad menor
@@ -787,6 +797,8 @@ seguirc:
             Exit Sub
 
         Else
+            sserror = Err.Description
+            finalizar = True
          
         End If
     End Sub
