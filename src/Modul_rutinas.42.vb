@@ -90,6 +90,9 @@ Partial Module Modul_rutinas
             posi = 1
             numCampo = 0
             campo = ""
+            For c = 1 To UBound(campos)
+                campos(c) = ""
+            Next c
             Do While posi <= longLinea
                 caracter = Mid(linea, posi, 1)
                 codAscii = Asc(caracter)
@@ -405,6 +408,11 @@ herra1:
 err_codigo:
 
         numError = Err.Number
+        sserror = Err.Description
+        If sserror = "" Then sserror = CStr(numError)
+        totinterAlza = 0
+        If numFichAlza <> 0 Then FileClose(numFichAlza)
+        If numFichInter <> 0 Then FileClose(numFichInter)
 
         ' Error 9 is subscript out of range, which here comes from a line with too many fields.
         If numError = 9 Then
