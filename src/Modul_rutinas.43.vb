@@ -484,6 +484,8 @@ Partial Module Modul_rutinas
 14464:
         ' Error 9 is subscript out of range, and it is the only code reported to the user.
         ncod = Err.Number
+        If fichero <> 0 Then FileClose(fichero)
+        If fichero1 <> 0 Then FileClose(fichero1)
         Select Case ncod
             Case 9
                 mensaje(titulo24, "A", titulo1a, respuesta)
