@@ -115,6 +115,7 @@ Partial Module Modul_rutinas
                 Do While Mid(lineatxt, cont, 1) <> " "
                     ystr = ystr & Mid(lineatxt, cont, 1)
                     cont += 1
+                    If cont > Len(lineatxt) Then Exit Sub
                 Loop
                 Do While Mid(lineatxt, cont, 1) = " "
                     cont += 1
@@ -273,21 +274,23 @@ Partial Module Modul_rutinas
         texto2 = texto
         Do
             len_cadena_entrada = Len(texto2)
-            ' Strips leading spaces and tabs. Empty or all-blank text makes Asc raise an error on
-            ' the empty string.
+            ' Strips leading spaces and tabs. Empty or all-blank text leaves nothing to read.
+            If Len(texto2) = 0 Then Exit Do
             cont3 = Asc(Mid(texto2, 1, 1))
             If Mid(texto2, 1, 1) <> " " And cont3 <> 9 Then Exit Do
             texto2 = Mid(texto2, 2, len_cadena_entrada - 1)
         Loop
         Do While 1
             tabulador = InStr(1, texto2, " ", CompareMethod.Text)
-            ' A tuple is stored only when a space follows it, so a final tuple without a trailing
-            ' space is not read.
-            If tabulador = 0 Then Exit Do
+            ' A final tuple without a trailing space runs to the end of the text.
+            If tabulador = 0 Then
+                If Len(texto2) = 0 Then Exit Do
+                tabulador = Len(texto2) + 1
+            End If
             datum = Mid(texto2, 1, tabulador - 1)
-            ' The length measured before the loop is still big enough, because Mid returns the
-            ' rest of the string when asked for more.
-            texto2 = Mid(texto2, tabulador + 1, len_cadena_entrada - tabulador)
+            texto2 = Mid(texto2, tabulador + 1)
+            ' Two spaces in a row leave an empty tuple, which is no point.
+            If Len(datum) = 0 Then Continue Do
             longitud = ""
             latitud = ""
             gh = ""
