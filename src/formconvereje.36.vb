@@ -58,9 +58,9 @@ Partial Public Class formconvereje
             azimutsalidastr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
-        ' An exit bearing smaller than the entry bearing marks the turn direction; both radii are
-        ' then made negative by a leading minus sign.
-        If Val(azimutsalidastr) < Val(azimutstr) Then
+        ' An exit bearing below the entry bearing (in radians, taken the short way round through
+        ' zero) marks the turn direction; both radii are then made negative by a leading minus sign.
+        If Math.Sin(Val(azimutsalidastr) - Val(azimutstr)) < 0 Then
             radistr = Trim("-" + radistr)
             radioiniciostr = Trim("-" + radioiniciostr)
         End If
