@@ -57,9 +57,10 @@ Partial Public Class FormProyeccion_puntos
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
-        ' A smaller end direction than start direction gives both radii a leading minus. For
-        ' example, 1.20 then 1.10 turns "250" into "-250".
-        If Val(azimutsalidastr) < Val(azimutstr) Then
+        ' A smaller end direction than start direction (in radians, taken the short way round
+        ' through zero) gives both radii a leading minus. For example, 1.20 then 1.10 turns "250"
+        ' into "-250".
+        If Math.Sin(Val(azimutsalidastr) - Val(azimutstr)) < 0 Then
             radistr = Trim("-" + radistr)
             radioiniciostr = Trim("-" + radioiniciostr)
         End If
