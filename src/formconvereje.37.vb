@@ -122,7 +122,7 @@ Partial Public Class formconvereje
                 Do While Mid(lineatxt, posicio, 1) <> " "
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
-
+                    If posicio > Len(lineatxt) Then Exit Sub
                 Loop
                 Do While Mid(lineatxt, posicio, 1) = " "
 
