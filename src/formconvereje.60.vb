@@ -22,21 +22,24 @@ Repi3:
         ' Leading spaces and tabs (character code 9) are stripped one at a time until the text
         ' starts with a point.
         totalitem = Len(pl)
-        crador = Asc(Mid(pl, 1, 1))
+        If totalitem = 0 Then crador = 0 Else crador = Asc(Mid(pl, 1, 1))
 
         If Mid(pl, 1, 1) = " " Or crador = 9 Then
             pl = Mid(pl, 2, totalitem - 1)
             GoTo Repi3
         End If
 
-        ' Points are separated by single spaces, and only a point followed by a space is read.
-        ' Text after the last space is left unparsed.
+        ' Points are separated by spaces; the last point runs to the end of the text.
         Do
             zoneador = InStr(1, pl, " ", vbTextCompare)
-            If zoneador = 0 Then Exit Do
+            If zoneador = 0 Then
+                If Len(pl) = 0 Then Exit Do
+                zoneador = Len(pl) + 1
+            End If
 
             puntolatitud = Mid(pl, 1, zoneador - 1)
-            pl = Mid(pl, zoneador + 1, totalitem - zoneador)
+            pl = Mid(pl, zoneador + 1)
+            If Len(puntolatitud) = 0 Then Continue Do
 
             puntolongitud = ""
             latitud = ""
