@@ -271,10 +271,11 @@ Partial Public Class formconverpuntos
         'Tratamiento de la cadena
         cadenaentra = texto
         ' A trailing space lets the last entry be found by the same space search as the others.
-        If Mid(cadenaentra, Len(cadenaentra), 1) <> " " Then cadenaentra = cadenaentra & " "
+        If Strings.Right(cadenaentra, 1) <> " " Then cadenaentra = cadenaentra & " "
 
         Do
             lonentra = Len(cadenaentra)
+            If lonentra = 0 Then Exit Do
             letraent = Asc(Mid(cadenaentra, 1, 1))
             ' Leading spaces and tabs (code 9) are dropped so the first entry does not come out
             ' empty.
@@ -287,6 +288,7 @@ Partial Public Class formconverpuntos
             If posesp <> 0 Then
                 contenidolinea = Mid(cadenaentra, 1, posesp - 1)
                 cadenaentra = Mid(cadenaentra, posesp + 1, lonentra - posesp)
+                If contenidolinea = "" Then Continue Do
                 xx = ""
                 yy = ""
                 zz = ""
