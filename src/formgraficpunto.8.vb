@@ -388,11 +388,12 @@ Partial Public Class formgraficpunto
         cadena2 = texto
 
         ' TRATAMIENTO DE LA CADENA (DESCARTE DE ESPACIOS Y TABULADORES INICIALES)
-        If Mid(cadena2, Len(cadena2), 1) <> " " Then
+        If Strings.Right(cadena2, 1) <> " " Then
             cadena2 = cadena2 & " "
         End If
         Do
             longcad = Len(cadena2)
+            If longcad = 0 Then Exit Do
             caracter = Asc(Mid(cadena2, 1, 1))
             If Mid(cadena2, 1, 1) = " " Or caracter = 9 Then
                 cadena2 = Mid(cadena2, 2, longcad - 1)
@@ -411,6 +412,7 @@ Partial Public Class formgraficpunto
                 ' longcad is the length after trimming. Since cadena2 only gets shorter, longcad -
                 ' pos always reaches the end of what remains.
                 cadena2 = Mid(cadena2, pos + 1, longcad - pos)
+                If cadena = "" Then Continue Do
 
                 ccad = ""
                 ccad2 = ""
