@@ -515,14 +515,14 @@ Partial Public Class FormReplanProyec_Puntos
 
         ' The token loop below only picks up text that ends in a space, so this trailing space
         ' makes the last token count.
-        If Mid(texto_cadau, Len(texto_cadau), 1) <> " " Then texto_cadau = texto_cadau & " "
+        If Strings.Right(texto_cadau, 1) <> " " Then texto_cadau = texto_cadau & " "
 
-        ' Strips leading spaces and tabs. texto must hold at least one character that is neither,
-        ' because the first character is always read and passed to Asc.
+        ' Strips leading spaces and tabs; empty or all-blank text leaves nothing to read.
         Do While True
 
             letra = Mid(texto_cadau, 1, 1)
             legret = Len(texto_cadau)
+            If legret = 0 Then Exit Do
             m = Asc(letra)
             If letra <> " " And m <> 9 Then Exit Do
             texto_cadau = Mid(texto_cadau, 2, legret - 1)
@@ -536,13 +536,14 @@ Partial Public Class FormReplanProyec_Puntos
         '****--------REPRESENTACION DE LOS DATOS EN UNA MATRIZ
         Do While True
 
-            ' Tokens are split at every single space, so two spaces in a row give an empty token
-            ' that still adds a row of zeros. Tabs between tokens do not separate them.
+            ' Tokens are split at every single space; the empty token of two spaces in a row is
+            ' skipped. Tabs between tokens do not separate them.
             z = InStr(1, texto_cadau, " ", CompareMethod.Text)
             If z <> 0 Then
 
                 cadenaP = Mid(texto_cadau, 1, z - 1)
                 texto_cadau = Mid(texto_cadau, z + 1, legret - z)
+                If cadenaP = "" Then Continue Do
 
                 Plambda_o_g = ""
                 latitud_min = ""
