@@ -105,13 +105,12 @@ Partial Public Class formconvereje
 
             k = 0
 
-            ' j moves forward only while none of positions j, j + 1 and j + 2 carries its code
-            ' (80, 37, 38), and it stops as soon as any one matches. With fewer than six lines
-            ' this step is skipped and parsing starts at j = 0.
+            ' j moves forward until positions j, j + 1 and j + 2 carry their codes (80, 37, 38).
+            ' With fewer than six lines this step is skipped and parsing starts at j = 0.
             If contador >= 6 Then
                 j = 1
                 Do
-                    If asc(j, 0) <> 80 And asc(j + 1, 0) <> 37 And asc(j + 2, 0) <> 38 Then
+                    If asc(j, 0) <> 80 Or asc(j + 1, 0) <> 37 Or asc(j + 2, 0) <> 38 Then
                         If j + 3 <= contador Then
                             j = j + 1
                         Else
@@ -145,7 +144,7 @@ Partial Public Class formconvereje
             ' and consumes 4. 81 gives ptipo 3 with pparam and consumes 4. Any other code stops
             ' the parse without writing that element.
             Do While j + 2 <= contador
-                If asc(j, 0) <> 80 And asc(j + 1, 0) <> 37 And asc(j + 2, 0) <> 38 Then
+                If asc(j, 0) <> 80 Or asc(j + 1, 0) <> 37 Or asc(j + 2, 0) <> 38 Then
                     If j + 3 <= contador Then
                         j = j + 1
                     Else
