@@ -12,6 +12,8 @@ Public Class EditorTunnelTests
     Private nombre As String = ""
     Private fichero As String = ""
     Private responderNo As Boolean
+    ''' <summary>The file type the file dialog is set to (1 = first), when not 0.</summary>
+    Private filtro As Integer
     Private WithEvents reloj As New Timer With {.Interval = 200}
 
     Public Sub New()
@@ -48,6 +50,9 @@ Public Class EditorTunnelTests
                 DirectCast(f, FormSelec_2).textentrada.Text = nombre
                 DirectCast(f, FormSelec_2).aceptar.PerformClick()
             ElseIf f.Modal AndAlso f.GetType().FullName.Contains("CommonDialog") Then
+                For Each c As Control In f.Controls
+                    If filtro > 0 AndAlso c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDownList Then DirectCast(c, ComboBox).SelectedIndex = filtro - 1
+                Next
                 For Each c As Control In f.Controls
                     If c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = fichero
                 Next
@@ -165,6 +170,24 @@ Public Class EditorTunnelTests
                 Assert.Equal(0.001, Celda(f.Datagrid1, 5, 2), 4)
                 Pulsa(f.SalirToolStripMenuItem)
                 Assert.False(f.Visible)
+            End Sub))
+    End Sub
+
+    ' An MDT plan of one point is refused, and its files are closed again: the next import reads.
+    <Fact>
+    Public Sub TrasUnaPlantaMdtDeUnPuntoLaSiguienteSeImporta()
+        Dim corta = Path.Combine(carpeta, "corta.eje"), buena = Path.Combine(carpeta, "buena.eje")
+        File.WriteAllText(corta, "0.000 1000.000 2000.000 50.000 0.000 0.000")
+        File.WriteAllLines(buena, {"0.000 1000.000 2000.000 50.000 0.000 0.000", "100.000 1070.710678 2070.710678 50.000 0.000 0.000", "250.000 1176.776695 2176.776695 50.000 0.000 0.000"})
+        filtro = 4
+        responderNo = True
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                fichero = corta : Pulsa(f.ImportarToolStripMenuItem)
+                fichero = buena : Pulsa(f.ImportarToolStripMenuItem)
+                Assert.Equal(3, f.Datagrid1.RowCount)
+                Assert.Equal(150, Celda(f.Datagrid1, 5, 1), 3)
+                Pulsa(f.SalirToolStripMenuItem)
             End Sub))
     End Sub
 
