@@ -49,6 +49,13 @@ Public Class EditorTunnelTests
             ElseIf TypeOf f Is FormSelec_2 Then
                 DirectCast(f, FormSelec_2).textentrada.Text = nombre
                 DirectCast(f, FormSelec_2).aceptar.PerformClick()
+            ElseIf TypeOf f Is formBusqueda_entradaUnica Then
+                Dim b = DirectCast(f, formBusqueda_entradaUnica)
+                b.Checkplan.Checked = True
+                b.listplan.SelectedIndex = 0
+                b.aceptar.PerformClick()
+            ElseIf TypeOf f Is FormSelec_4 Then
+                DirectCast(f, FormSelec_4).aceptar.PerformClick()
             ElseIf f.Modal AndAlso f.GetType().FullName.Contains("CommonDialog") Then
                 For Each c As Control In f.Controls
                     If filtro > 0 AndAlso c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDownList Then DirectCast(c, ComboBox).SelectedIndex = filtro - 1
@@ -187,6 +194,26 @@ Public Class EditorTunnelTests
                 fichero = buena : Pulsa(f.ImportarToolStripMenuItem)
                 Assert.Equal(3, f.Datagrid1.RowCount)
                 Assert.Equal(150, Celda(f.Datagrid1, 5, 1), 3)
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+    End Sub
+
+    ' A Google Earth path whose coordinates end without a space keeps its last point.
+    <Fact>
+    Public Sub UnaLineaDeGoogleEarthConservaSuUltimoPunto()
+        Dim kml = Path.Combine(carpeta, "eje.kml")
+        File.WriteAllLines(kml, {"<?xml version=""1.0"" encoding=""UTF-8""?>", "<kml xmlns=""http://www.opengis.net/kml/2.2"">", "<Document>", "<Folder>", "<name>Ejes</name>",
+            "<Placemark>", "<name>Eje</name>", "<LineString>", "<coordinates>", vbTab & "-3.700000,40.400000,0 -3.699000,40.400000,0 -3.698000,40.401000,0", "</coordinates>",
+            "</LineString>", "</Placemark>", "</Folder>", "</Document>", "</kml>"})
+        filtro = 6
+        responderNo = True
+        ' As at the start: the path search of Google Earth files does not clear the profile and
+        ' section counts that other jobs' searches leave (formBusqueda_entradaUnica_Load).
+        contaalza = 0 : contasecc = 0
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                fichero = kml : Pulsa(f.ImportarToolStripMenuItem)
+                Assert.Equal(3, f.Datagrid1.RowCount)
                 Pulsa(f.SalirToolStripMenuItem)
             End Sub))
     End Sub
