@@ -461,6 +461,10 @@ elipsoidelocal:
                     If registroficplan.ptipo = 2 Then trazoant = "arco"
                     If registroficplan.ptipo = 3 Then trazoant = "clotoide"
 
+                Else
+                    trazoant = "recta"
+                    radioanttraz = 0d
+                    paramanttraz = 0d
                 End If
 
                 FileGet(numerofich, registroficplan, k + 1)
