@@ -37,8 +37,8 @@ Partial Module Modul_rutinas
                 ' The offset is the tag's length. For "  <StartStation>120.5</StartStation>",
                 ' InStr gives 3, so the value starts at 17.
                 posmagna = posmagna + 14
-                ' The value must end on the same line, at the next "<".
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                ' The value is read up to the next "<" or the end of the line.
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     pkstr = pkstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -46,7 +46,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 14
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     azimutstr = azimutstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -57,15 +57,15 @@ Partial Module Modul_rutinas
             If posmagna <> 0 Then
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posmagna = InStr(1, lineatxt, "<North>", CompareMethod.Text)
-                posmagna = posmagna + 7
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                If posmagna = 0 Then posmagna = Len(lineatxt) + 1 Else posmagna = posmagna + 7
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     ystr = ystr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posmagna = InStr(1, lineatxt, "<East>", CompareMethod.Text)
-                posmagna = posmagna + 6
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                If posmagna = 0 Then posmagna = Len(lineatxt) + 1 Else posmagna = posmagna + 6
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     xstr = xstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -78,7 +78,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<Direction>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 11
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     direccionstr = direccionstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -86,7 +86,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 8
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     longitudstr = longitudstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -95,7 +95,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<StartRadius>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 13
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     radistr = radistr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -103,7 +103,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 12
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     pkendstr = pkendstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -111,7 +111,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 12
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     azimutsalidastr = azimutsalidastr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -122,15 +122,15 @@ Partial Module Modul_rutinas
             If posmagna <> 0 Then
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posmagna = InStr(1, lineatxt, "<North>", CompareMethod.Text)
-                posmagna = posmagna + 7
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                If posmagna = 0 Then posmagna = Len(lineatxt) + 1 Else posmagna = posmagna + 7
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     yendstr = yendstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posmagna = InStr(1, lineatxt, "<East>", CompareMethod.Text)
-                posmagna = posmagna + 6
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                If posmagna = 0 Then posmagna = Len(lineatxt) + 1 Else posmagna = posmagna + 6
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     xendstr = xendstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -167,7 +167,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 14
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     pkstr = pkstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -175,7 +175,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 14
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     azimutstr = azimutstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -184,15 +184,15 @@ Partial Module Modul_rutinas
             If posmagna <> 0 Then
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posmagna = InStr(1, lineatxt, "<North>", CompareMethod.Text)
-                posmagna = posmagna + 7
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                If posmagna = 0 Then posmagna = Len(lineatxt) + 1 Else posmagna = posmagna + 7
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     ystr = ystr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posmagna = InStr(1, lineatxt, "<East>", CompareMethod.Text)
-                posmagna = posmagna + 6
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                If posmagna = 0 Then posmagna = Len(lineatxt) + 1 Else posmagna = posmagna + 6
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     xstr = xstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -201,7 +201,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<Direction>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 11
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     direccionstr = direccionstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -209,7 +209,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 8
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     longitudstr = longitudstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -218,7 +218,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<Radius>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 8
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     radistr = radistr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -226,7 +226,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 12
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     pkendstr = pkendstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -234,7 +234,7 @@ Partial Module Modul_rutinas
             posmagna = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posmagna <> 0 Then
                 posmagna = posmagna + 12
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     azimutsalidastr = azimutsalidastr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
@@ -243,15 +243,15 @@ Partial Module Modul_rutinas
             If posmagna <> 0 Then
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posmagna = InStr(1, lineatxt, "<North>", CompareMethod.Text)
-                posmagna = posmagna + 7
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                If posmagna = 0 Then posmagna = Len(lineatxt) + 1 Else posmagna = posmagna + 7
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     yendstr = yendstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posmagna = InStr(1, lineatxt, "<East>", CompareMethod.Text)
-                posmagna = posmagna + 6
-                While Mid(lineatxt, posmagna, 1) <> "<"
+                If posmagna = 0 Then posmagna = Len(lineatxt) + 1 Else posmagna = posmagna + 6
+                While posmagna <= Len(lineatxt) AndAlso Mid(lineatxt, posmagna, 1) <> "<"
                     xendstr = xendstr & Mid(lineatxt, posmagna, 1)
                     posmagna = posmagna + 1
                 End While
