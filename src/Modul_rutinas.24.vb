@@ -125,10 +125,9 @@ Partial Module Modul_rutinas
             xmll = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If Not xmll = 0 Then
                 ' Adding 14, the length of "<StartStation>", moves to the first character of the
-                ' value. The value is then copied up to the next "<", so the opening tag, the
-                ' value and the closing tag must sit on one line.
+                ' value. The value is then copied up to the next "<" or the end of the line.
                 xmll = xmll + 14
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     pkstr = pkstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -136,7 +135,7 @@ Partial Module Modul_rutinas
             xmll = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 14
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     azimutstr = azimutstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -147,15 +146,15 @@ Partial Module Modul_rutinas
                 ' after that, in this fixed order. North goes to ystr and East to xstr.
                 If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
                 xmll = InStr(1, lineatxt, "<North>", CompareMethod.Text)
-                xmll = xmll + 7
-                While Mid(lineatxt, xmll, 1) <> "<"
+                If xmll = 0 Then xmll = Len(lineatxt) + 1 Else xmll = xmll + 7
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     ystr = ystr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
                 If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
                 xmll = InStr(1, lineatxt, "<East>", CompareMethod.Text)
-                xmll = xmll + 6
-                While Mid(lineatxt, xmll, 1) <> "<"
+                If xmll = 0 Then xmll = Len(lineatxt) + 1 Else xmll = xmll + 6
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     xstr = xstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -165,7 +164,7 @@ Partial Module Modul_rutinas
             xmll = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 8
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     longitudstr = longitudstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -174,7 +173,7 @@ Partial Module Modul_rutinas
             xmll = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 12
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     pkendstr = pkendstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -182,7 +181,7 @@ Partial Module Modul_rutinas
             xmll = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 12
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     azimutsalidastr = azimutsalidastr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -191,15 +190,15 @@ Partial Module Modul_rutinas
             If Not xmll = 0 Then
                 If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
                 xmll = InStr(1, lineatxt, "<North>", CompareMethod.Text)
-                xmll = xmll + 7
-                While Mid(lineatxt, xmll, 1) <> "<"
+                If xmll = 0 Then xmll = Len(lineatxt) + 1 Else xmll = xmll + 7
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     yendstr = yendstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
                 If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
                 xmll = InStr(1, lineatxt, "<East>", CompareMethod.Text)
-                xmll = xmll + 6
-                While Mid(lineatxt, xmll, 1) <> "<"
+                If xmll = 0 Then xmll = Len(lineatxt) + 1 Else xmll = xmll + 6
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     xendstr = xendstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -229,7 +228,7 @@ flujo4:
             xmll = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 14
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     pkstr = pkstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -237,7 +236,7 @@ flujo4:
             xmll = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 14
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     azimutstr = azimutstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -246,15 +245,15 @@ flujo4:
             If Not xmll = 0 Then
                 If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
                 xmll = InStr(1, lineatxt, "<North>", CompareMethod.Text)
-                xmll = xmll + 7
-                While Mid(lineatxt, xmll, 1) <> "<"
+                If xmll = 0 Then xmll = Len(lineatxt) + 1 Else xmll = xmll + 7
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     ystr = ystr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
                 If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
                 xmll = InStr(1, lineatxt, "<East>", CompareMethod.Text)
-                xmll = xmll + 6
-                While Mid(lineatxt, xmll, 1) <> "<"
+                If xmll = 0 Then xmll = Len(lineatxt) + 1 Else xmll = xmll + 6
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     xstr = xstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -264,7 +263,7 @@ flujo4:
             If Not xmll = 0 Then
                 ' Adding 11 is the length of both "<Direction>" and "<EndRadius>".
                 xmll = xmll + 11
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     direccionstr = direccionstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -272,7 +271,7 @@ flujo4:
             xmll = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 8
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     longitudstr = longitudstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -280,7 +279,7 @@ flujo4:
             xmll = InStr(1, lineatxt, "<EndRadius>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 11
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     radistr = radistr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -288,7 +287,7 @@ flujo4:
             xmll = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 12
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     pkendstr = pkendstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -296,7 +295,7 @@ flujo4:
             xmll = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If Not xmll = 0 Then
                 xmll = xmll + 12
-                While Mid(lineatxt, xmll, 1) <> "<"
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     azimutsalidastr = azimutsalidastr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
@@ -305,15 +304,15 @@ flujo4:
             If Not xmll = 0 Then
                 If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
                 xmll = InStr(1, lineatxt, "<North>", CompareMethod.Text)
-                xmll = xmll + 7
-                While Mid(lineatxt, xmll, 1) <> "<"
+                If xmll = 0 Then xmll = Len(lineatxt) + 1 Else xmll = xmll + 7
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     yendstr = yendstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
                 If EOF(numfichasc) = False Then lineatxt = LineInput(numfichasc)
                 xmll = InStr(1, lineatxt, "<East>", CompareMethod.Text)
-                xmll = xmll + 6
-                While Mid(lineatxt, xmll, 1) <> "<"
+                If xmll = 0 Then xmll = Len(lineatxt) + 1 Else xmll = xmll + 6
+                While xmll <= Len(lineatxt) AndAlso Mid(lineatxt, xmll, 1) <> "<"
                     xendstr = xendstr & Mid$(lineatxt, xmll, 1)
                     xmll = xmll + 1
                 End While
