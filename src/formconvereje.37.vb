@@ -325,7 +325,7 @@ Partial Public Class formconvereje
             posicio = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 14
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkstr = pkstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
 
@@ -334,7 +334,7 @@ Partial Public Class formconvereje
             posicio = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 14
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
 
@@ -349,7 +349,7 @@ Partial Public Class formconvereje
                 End If
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
 
@@ -360,7 +360,7 @@ Partial Public Class formconvereje
                 End If
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xstr = xstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
 
@@ -375,7 +375,7 @@ Partial Public Class formconvereje
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 8
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
 
@@ -384,7 +384,7 @@ Partial Public Class formconvereje
             posicio = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 12
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkendstr = pkendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
 
@@ -393,7 +393,7 @@ Partial Public Class formconvereje
             posicio = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 12
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutsalidastr = azimutsalidastr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
 
@@ -407,7 +407,7 @@ Partial Public Class formconvereje
                 End If
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     yendstr = yendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
 
@@ -418,7 +418,7 @@ Partial Public Class formconvereje
                 End If
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xendstr = xendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
 
@@ -428,9 +428,10 @@ Partial Public Class formconvereje
 
                 End If
             End If
-            ' Only a closing Straight tag ends the loop.
+            ' A closing Straight tag or the end of the file ends the loop.
             posicio = InStr(1, lineatxt, "</Straight", CompareMethod.Text)
             If posicio <> 0 Then Exit Do
+            If EOF(numfichasc) Then Exit Do
 
 
         Loop
