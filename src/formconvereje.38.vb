@@ -27,9 +27,9 @@ Partial Public Class formconvereje
                 ' character of the value. For example, a tag at column 5 gives posicio 19.
                 posicio = posicio + 14
 
-                ' The value must end with "<" on the same line. Mid returns one character per
-                ' step, and the "<" of the closing tag stops the copy.
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                ' Mid returns one character per step, and the "<" of the closing tag or the end
+                ' of the line stops the copy.
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkstr = pkstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -40,7 +40,7 @@ Partial Public Class formconvereje
                 ' 14 is also the length of "<StartAzimuth>".
                 posicio = posicio + 14
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -55,7 +55,7 @@ Partial Public Class formconvereje
                 ' 7 is the length of "<North>", so posicio lands on the first digit of the
                 ' northing.
                 posicio = posicio + 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -64,7 +64,7 @@ Partial Public Class formconvereje
                 posicio = InStr(1, lineatxt, "<East>", vbTextCompare)
                 ' 6 is the length of "<East>".
                 posicio = posicio + 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xstr = xstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -81,7 +81,7 @@ Partial Public Class formconvereje
             If posicio <> 0 Then
                 ' 11 is the length of "<Direction>".
                 posicio = posicio + 11
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     direccionstr = direccionstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -91,7 +91,7 @@ Partial Public Class formconvereje
             If posicio <> 0 Then
                 ' 8 is the length of "<Length>".
                 posicio = posicio + 8
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -102,7 +102,7 @@ Partial Public Class formconvereje
             posicio = InStr(1, lineatxt, "<EndRadius>", vbTextCompare)
             If posicio <> 0 Then
                 posicio = posicio + 11
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     radistr = radistr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -113,7 +113,7 @@ Partial Public Class formconvereje
                 ' 12 is the length of "<EndStation>".
                 posicio = posicio + 12
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkendstr = pkendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -125,7 +125,7 @@ Partial Public Class formconvereje
                 ' separate from the start azimuth.
                 posicio = posicio + 12
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutsalidastr = azimutsalidastr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -138,7 +138,7 @@ Partial Public Class formconvereje
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", vbTextCompare)
                 posicio = posicio + 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     yendstr = yendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -146,7 +146,7 @@ Partial Public Class formconvereje
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", vbTextCompare)
                 posicio = posicio + 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xendstr = xendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -157,9 +157,10 @@ Partial Public Class formconvereje
             End If
 
             ' The closing tag is matched without its ">", so any closing tag whose name starts
-            ' with EntrySpiral ends the block. The loop has no other exit.
+            ' with EntrySpiral ends the block, as does the end of the file.
             posicio = InStr(1, lineatxt, "</EntrySpiral", vbTextCompare)
             If posicio <> 0 Then Exit Do
+            If EOF(numfichasc) Then Exit Do
 
 siguiente:
 
@@ -184,7 +185,7 @@ siguiente:
             If posicio <> 0 Then
                 posicio = posicio + 14
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkstr = pkstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -194,7 +195,7 @@ siguiente:
             If posicio <> 0 Then
                 posicio = posicio + 14
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -205,7 +206,7 @@ siguiente:
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", vbTextCompare)
                 posicio = posicio + 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -213,7 +214,7 @@ siguiente:
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", vbTextCompare)
                 posicio = posicio + 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xstr = xstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -224,7 +225,7 @@ siguiente:
             posicio = InStr(1, lineatxt, "<Direction>", vbTextCompare)
             If posicio <> 0 Then
                 posicio = posicio + 11
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     direccionstr = direccionstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -233,7 +234,7 @@ siguiente:
             posicio = InStr(1, lineatxt, "<Length>", vbTextCompare)
             If posicio <> 0 Then
                 posicio = posicio + 8
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -243,7 +244,7 @@ siguiente:
             If posicio <> 0 Then
                 ' 13 is the length of "<StartRadius>".
                 posicio = posicio + 13
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     radistr = radistr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -253,7 +254,7 @@ siguiente:
             If posicio <> 0 Then
                 posicio = posicio + 12
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkendstr = pkendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -263,7 +264,7 @@ siguiente:
             If posicio <> 0 Then
                 posicio = posicio + 12
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutsalidastr = azimutsalidastr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -274,7 +275,7 @@ siguiente:
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", vbTextCompare)
                 posicio = posicio + 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     yendstr = yendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -282,7 +283,7 @@ siguiente:
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", vbTextCompare)
                 posicio = posicio + 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xendstr = xendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -318,7 +319,7 @@ siguiente:
             If posicio <> 0 Then
                 posicio = posicio + 14
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkstr = pkstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -328,7 +329,7 @@ siguiente:
             If posicio <> 0 Then
                 posicio = posicio + 14
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -339,7 +340,7 @@ siguiente:
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", vbTextCompare)
                 posicio = posicio + 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -347,7 +348,7 @@ siguiente:
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", vbTextCompare)
                 posicio = posicio + 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xstr = xstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -358,7 +359,7 @@ siguiente:
             posicio = InStr(1, lineatxt, "<Direction>", vbTextCompare)
             If posicio <> 0 Then
                 posicio = posicio + 11
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     direccionstr = direccionstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -367,7 +368,7 @@ siguiente:
             posicio = InStr(1, lineatxt, "<Length>", vbTextCompare)
             If posicio <> 0 Then
                 posicio = posicio + 8
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -377,7 +378,7 @@ siguiente:
             If posicio <> 0 Then
                 ' 8 is the length of "<Radius>", the same as "<Length>".
                 posicio = posicio + 8
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     radistr = radistr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -387,7 +388,7 @@ siguiente:
             If posicio <> 0 Then
                 posicio = posicio + 12
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkendstr = pkendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -397,7 +398,7 @@ siguiente:
             If posicio <> 0 Then
                 posicio = posicio + 12
 
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutsalidastr = azimutsalidastr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -408,7 +409,7 @@ siguiente:
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", vbTextCompare)
                 posicio = posicio + 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     yendstr = yendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -416,7 +417,7 @@ siguiente:
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", vbTextCompare)
                 posicio = posicio + 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xendstr = xendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -424,8 +425,8 @@ siguiente:
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
             End If
 
-            ' Without the ">", this matches any closing tag whose name starts with Arc. The loop
-            ' has no other exit.
+            ' Without the ">", this matches any closing tag whose name starts with Arc. The end
+            ' of the file is the loop's other exit, at the top.
             posicio = InStr(1, lineatxt, "</Arc", vbTextCompare)
             If posicio <> 0 Then Exit Do
 
