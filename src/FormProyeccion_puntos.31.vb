@@ -103,8 +103,7 @@ Partial Public Class FormProyeccion_puntos
 
         While True
 
-            ' At end of file no new line is read and the last line is scanned again, so the loop
-            ' ends only on a line containing "</Straight".
+            ' The loop ends on a line containing "</Straight" or at the end of the file.
             If primeralinea Then
                 primeralinea = False
             ElseIf Not EOF(numfichasc) Then
@@ -119,7 +118,7 @@ Partial Public Class FormProyeccion_puntos
                 ' 14 is the length of "<StartStation>", and each offset below is likewise the
                 ' length of its own tag.
                 posicio = posicio + 14
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     pkstr = pkstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -128,7 +127,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 14
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -141,14 +140,14 @@ Partial Public Class FormProyeccion_puntos
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + 7
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + 6
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     xstr = xstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -160,7 +159,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 8
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -169,7 +168,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 12
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     pkendstr = pkendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -178,7 +177,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 12
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     azimutsalidastr = azimutsalidastr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -189,14 +188,14 @@ Partial Public Class FormProyeccion_puntos
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + 7
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     yendstr = yendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + 6
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     xendstr = xendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -207,6 +206,7 @@ Partial Public Class FormProyeccion_puntos
             ' segment.
             posicio = InStr(1, lineatxt, "</Straight", CompareMethod.Text)
             If posicio <> 0 Then Exit While
+            If EOF(numfichasc) Then Exit While
         End While
 
     End Sub
@@ -236,7 +236,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 14
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     pkstr = pkstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -245,7 +245,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 14
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -256,14 +256,14 @@ Partial Public Class FormProyeccion_puntos
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + 7
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + 6
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     xstr = xstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -274,7 +274,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<Direction>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 11
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     direccionstr = direccionstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -283,7 +283,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 8
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -292,7 +292,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<EndRadius>", CompareMethod.Text) '<EndRadius>80.000</EndRadius>
             If posicio <> 0 Then
                 posicio = posicio + 11
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     radistr = radistr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -301,7 +301,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 12
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     pkendstr = pkendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -310,7 +310,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 12
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     azimutsalidastr = azimutsalidastr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -321,14 +321,14 @@ Partial Public Class FormProyeccion_puntos
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + 7
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     yendstr = yendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + 6
-                While Not Mid(lineatxt, posicio, 1) = "<"
+                While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = "<"
                     xendstr = xendstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -337,6 +337,7 @@ Partial Public Class FormProyeccion_puntos
 
             posicio = InStr(1, lineatxt, "</EntrySpiral", CompareMethod.Text)
             If posicio <> 0 Then Exit While
+            If EOF(numfichasc) Then Exit While
         End While
 
     End Sub
