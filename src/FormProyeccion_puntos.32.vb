@@ -61,7 +61,7 @@ TornaClotoideSalrxl:
             posicio = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<StartAzimuth>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -78,7 +78,7 @@ TornaClotoideSalrxl:
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 If posicio <> 0 Then
                     posicio = posicio + Len("<North>")
-                    Do While Mid(lineatxt, posicio, 1) <> "<"
+                    Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                         ystr = ystr + Mid(lineatxt, posicio, 1)
                         posicio = posicio + 1
                     Loop
@@ -88,7 +88,7 @@ TornaClotoideSalrxl:
                 End If
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + Len("<East>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     xstr = xstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -103,7 +103,7 @@ TornaClotoideSalrxl:
             posicio = InStr(1, lineatxt, "<Direction>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<Direction>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     direccionstr = direccionstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -113,7 +113,7 @@ TornaClotoideSalrxl:
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<Length>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -124,7 +124,7 @@ TornaClotoideSalrxl:
             posicio = InStr(1, lineatxt, "<StartRadius>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<StartRadius>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     radistr = radistr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -135,7 +135,7 @@ TornaClotoideSalrxl:
             posicio = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<EndStation>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pkendstr = pkendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -145,7 +145,7 @@ TornaClotoideSalrxl:
             posicio = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<EndAzimuth>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -159,7 +159,7 @@ TornaClotoideSalrxl:
                 End If
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + Len("<North>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     yendstr = yendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -168,7 +168,7 @@ TornaClotoideSalrxl:
                 End If
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + Len("<East>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     xendstr = xendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -221,7 +221,7 @@ TornaArcoRXL:
             posicio = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<StartStation>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pkstr = pkstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -231,7 +231,7 @@ TornaArcoRXL:
             posicio = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<StartAzimuth>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -245,7 +245,7 @@ TornaArcoRXL:
                 End If
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + Len("<North>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     ystr = ystr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -254,7 +254,7 @@ TornaArcoRXL:
                 End If
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + Len("<East>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     xstr = xstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -267,7 +267,7 @@ TornaArcoRXL:
             posicio = InStr(1, lineatxt, "<Direction>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<Direction>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     direccionstr = direccionstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -277,7 +277,7 @@ TornaArcoRXL:
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<Length>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -288,7 +288,7 @@ TornaArcoRXL:
             posicio = InStr(1, lineatxt, "<Radius>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<Radius>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     radistr = radistr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -299,7 +299,7 @@ TornaArcoRXL:
             posicio = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<EndStation>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pkendstr = pkendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -309,7 +309,7 @@ TornaArcoRXL:
             posicio = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<EndAzimuth>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -323,7 +323,7 @@ TornaArcoRXL:
                 End If
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + Len("<North>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     yendstr = yendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -332,7 +332,7 @@ TornaArcoRXL:
                 End If
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + Len("<East>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     xendstr = xendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
