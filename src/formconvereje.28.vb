@@ -301,6 +301,8 @@ inicioplanta:
                     azsiguiente = azm
                 End If
                 angdelta = azsiguiente - azactual
+                If radioactual < 0 Then angdelta = -angdelta
+                If angdelta < 0 Then angdelta = angdelta + 400
                 angdelta = angdelta * pi / 200
                 If angdelta < 0 Then angdelta = -angdelta
                 deltastr = Format(angdelta, "0.000000000")
