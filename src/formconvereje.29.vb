@@ -57,7 +57,7 @@ reinicio1:
 
             ' Drops the last four characters of nomjob4.Text, so "eje1.pln" gives "eje1". Text
             ' shorter than four characters makes Mid throw.
-            nom = Mid(nomjob4.Text, 1, Len(nomjob4.Text) - 4)
+            nom = System.Security.SecurityElement.Escape(Mid(nomjob4.Text, 1, Len(nomjob4.Text) - 4))
             Do
 
                 ln = LineInput(numfichasc)
@@ -981,7 +981,7 @@ salto4:
             cont = 0
 
 
-            nom = Mid(nomjob4.Text, 1, Len(nomjob4.Text) - 4)
+            nom = System.Security.SecurityElement.Escape(Mid(nomjob4.Text, 1, Len(nomjob4.Text) - 4))
             Do
                 tramaz = LineInput(numfichasc)
                 cont = cont + 1
@@ -1159,7 +1159,7 @@ salto10:
             pini = 3
             cont = 0
             fila = 0
-            nom = Mid(nomjob4.Text, 1, Len(nomjob4.Text) - 4)
+            nom = System.Security.SecurityElement.Escape(Mid(nomjob4.Text, 1, Len(nomjob4.Text) - 4))
             ' Unlike the other files, this one has no header line to skip.
             Do
                 ln = LineInput(numfichasc)
