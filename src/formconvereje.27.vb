@@ -414,12 +414,12 @@ NOgrab0:
                 If tipo1 = 3 Then
                     ' When the spiral is the second-to-last record, the next record's type and
                     ' radius are replaced. After a straight, the spiral is taken to run into
-                    ' an arc of its own radius; that radius is absolute, so the code is 7.
+                    ' an arc of its own signed radius, which picks code 7 or 4.
                     ' After an arc, it is taken to run into a straight.
                     If k = numrecor3 - 1 Then
                         If tipo2 = 1 Then
                             tipo3 = 2
-                            radp4 = radp1
+                            radp4 = radp3
                         End If
                         If tipo2 = 2 Then
                             tipo3 = 1
