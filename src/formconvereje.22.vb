@@ -997,9 +997,8 @@ Partial Public Class formconvereje
                         longitraz = longi
                         radiotraz = radio
                         paramtraz = param
-                        ' ind is never below 4, so this test always passes and the previous
-                        ' record is always read.
-                        If ind > 1 Then
+                        ' A first spiral (ind = 4) follows no element: it starts from a straight.
+                        If ind > 4 Then
                             FileGet(numfichmedio, regis, ind - 1)
                             radioanttraz = regis.pradio
                             paramanttraz = regis.pparam
@@ -1012,6 +1011,10 @@ Partial Public Class formconvereje
                             If regis.ptipo = 3 Then
                                 trazoant = "clotoide"
                             End If
+                        Else
+                            trazoant = "recta"
+                            radioanttraz = 0
+                            paramanttraz = 0
                         End If
                         FileGet(numfichmedio, regis, ind + 1)
                         radiopostraz = regis.pradio
