@@ -211,13 +211,17 @@ Partial Public Class formentraejeman
                 radiotraz = radio
                 paramtraz = paramet
 
-                If bucle > 1 Then
+                If bucle > 4 Then
                     FileGet(numfichmedio, regmedioplan, bucle - 1)
                     radioanttraz = regmedioplan.pradio
                     paramanttraz = regmedioplan.pparam
                     If regmedioplan.ptipo = 1 Then trazoant = "recta"
                     If regmedioplan.ptipo = 2 Then trazoant = "arco"
                     If regmedioplan.ptipo = 3 Then trazoant = "clotoide"
+                Else
+                    trazoant = "recta"
+                    radioanttraz = 0
+                    paramanttraz = 0
                 End If
 
                 FileGet(numfichmedio, regmedioplan, bucle + 1)
