@@ -272,9 +272,10 @@ salta:
                 FilePut(numfichmedio, regmedioplanta, 5)
             End If
 
-            ' The For limit is evaluated once, so records added by a split inside this loop
-            ' raise cont but are not reached by this pass.
-            For i = 4 To cont
+            ' The limit is read on each pass, so records added by a split inside this loop are
+            ' reached too.
+            i = 4
+            Do While i <= cont
 
                 FileGet(numfichmedio, regmedioplanta, i)
                 pkinipla = regmedioplanta.ppk
@@ -371,7 +372,8 @@ salta:
                     End If
                 End If
 
-            Next
+                i = i + 1
+            Loop
 
             ' When the element before the last record is an arc, the last record becomes a
             ' straight of length 0.001. A closing record of type 0 is then appended 0.001
