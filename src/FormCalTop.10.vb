@@ -137,8 +137,12 @@ Partial Public Class FormCalTop
             If indicegra <> 0 And indicemin1 <> 0 And indicemin2 <> 0 Then
 
                 wgrados = Trim(Mid(palabra, 1, indicegra - 1))
-                wminutos = Trim(Mid(palabra, indicegra + 1, indicemin1 - 1 - indicegra))
-                wsegundos = Trim(Mid(palabra, indicemin1 + 1, indicemin2 - 1 - indicemin1))
+                If indicemin1 = indicemin2 Then
+                    wsegundos = Trim(Mid(palabra, indicegra + 1, indicemin2 - 1 - indicegra))
+                Else
+                    wminutos = Trim(Mid(palabra, indicegra + 1, indicemin1 - 1 - indicegra))
+                    wsegundos = Trim(Mid(palabra, indicemin1 + 1, indicemin2 - 1 - indicemin1))
+                End If
 
             End If
 
