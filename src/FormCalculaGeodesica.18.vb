@@ -420,7 +420,8 @@ Partial Public Class FormCalculaGeodesica
         ' The recognised shapes are degrees-minutes-seconds, degrees-minutes, degrees only, or a
         ' bare number taken as degrees. Any other mix of marks leaves all three parts at 0.
         If ori <> 0 And barra <> 0 And barra2 <> 0 Then
-            grad = Trim(Mid(palabra, 1, ori - 1)) : min = Trim(Mid(palabra, ori + 1, barra - 1 - ori)) : seg = Trim(Mid(palabra, barra + 1, barra2 - 1 - barra))
+            grad = Trim(Mid(palabra, 1, ori - 1))
+            If barra = barra2 Then seg = Trim(Mid(palabra, ori + 1, barra2 - 1 - ori)) Else min = Trim(Mid(palabra, ori + 1, barra - 1 - ori)) : seg = Trim(Mid(palabra, barra + 1, barra2 - 1 - barra))
         End If
         ' Without a seconds mark, anything after the minutes mark is ignored and seconds stay 0.
         If ori <> 0 And barra <> 0 And barra2 = 0 Then
