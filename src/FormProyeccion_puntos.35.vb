@@ -249,8 +249,12 @@ ByRef paralelo1seg As Double, ByRef paralelo2grad As Double, ByRef paralelo2min 
             pos4 = InStr(1, palabra, ".", vbTextCompare)
             If pos1 <> 0 And pos2 <> 0 And pos3 <> 0 Then
                 cadena1 = Trim(Mid(palabra, 1, pos1 - 1))
-                cadena2 = Trim(Mid(palabra, pos1 + 1, pos2 - 1 - pos1))
-                cadena3 = Trim(Mid(palabra, pos2 + 1, pos3 - 1 - pos2))
+                If pos2 = pos3 Then
+                    cadena3 = Trim(Mid(palabra, pos1 + 1, pos3 - 1 - pos1))
+                Else
+                    cadena2 = Trim(Mid(palabra, pos1 + 1, pos2 - 1 - pos1))
+                    cadena3 = Trim(Mid(palabra, pos2 + 1, pos3 - 1 - pos2))
+                End If
             End If
             If pos1 <> 0 And pos2 <> 0 And pos3 = 0 Then
                 cadena1 = Mid(palabra, 1, pos1 - 1)
