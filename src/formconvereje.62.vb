@@ -238,8 +238,12 @@ Partial Public Class formconvereje
 
         If posg <> 0 And posm <> 0 And poss <> 0 Then
             auxg = Trim(Mid(palabra, 1, posg - 1))
-            auxm = Trim(Mid(palabra, posg + 1, posm - 1 - posg))
-            auxs = Trim(Mid(palabra, posm + 1, poss - 1 - posm))
+            If posm = poss Then
+                auxs = Trim(Mid(palabra, posg + 1, poss - 1 - posg))
+            Else
+                auxm = Trim(Mid(palabra, posg + 1, posm - 1 - posg))
+                auxs = Trim(Mid(palabra, posm + 1, poss - 1 - posm))
+            End If
         End If
 
         If posg <> 0 And posm <> 0 And poss = 0 Then
