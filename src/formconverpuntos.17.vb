@@ -294,8 +294,12 @@ Partial Public Class formconverpuntos
         p4 = InStr(1, palabra, ".", CompareMethod.Text)
         If Not p1 = 0 And Not p2 = 0 And Not p3 = 0 Then
             Gbuscada = Trim(Mid(palabra, 1, p1 - 1))
-            Mbuscada = Trim(Mid(palabra, p1 + 1, p2 - 1 - p1))
-            Sbuscada = Trim(Mid(palabra, p2 + 1, p3 - 1 - p2))
+            If p2 = p3 Then
+                Sbuscada = Trim(Mid(palabra, p1 + 1, p3 - 1 - p1))
+            Else
+                Mbuscada = Trim(Mid(palabra, p1 + 1, p2 - 1 - p1))
+                Sbuscada = Trim(Mid(palabra, p2 + 1, p3 - 1 - p2))
+            End If
         End If
 
         If Not p1 = 0 And Not p2 = 0 And p3 = 0 Then
