@@ -516,6 +516,8 @@ lineaincorrecta1:
                 ' them. The numeric fields are filled in by the later passes.
                 registromedio.columna1 = campo(1)
                 registromedio.columna2 = campo(2)
+                ' An elevation without its code letter ends in a digit and counts as "C".
+                If Trim(campo(2)) Like "*#" Then registromedio.columna2 = Trim(campo(2)) & "C"
                 registromedio.columna3 = campo(3)
                 FilePut(numfichmedio, registromedio, contpk)
 
@@ -533,19 +535,19 @@ lineavacia:
                 nivele = Val(origen1)
                 ' The last character is dropped before Val, so a column needs at least one
                 ' character.
-                rasante1 = Val(Mid(origen2, 1, Len(origen2) - 1))
+                If contador = 5 Then rasante1 = Val(Mid(origen2, 1, Len(origen2) - 1))
                 FileGet(numfichmedio, registromedio, contador)
                 origen1 = Trim(registromedio.columna1)
                 origen2 = Trim(registromedio.columna2)
                 origen3 = Trim(registromedio.columna3)
                 nivel1 = Val(origen1)
-                rasante2 = Val(Mid(origen2, 1, Len(origen2) - 1))
+                If origen2 Like "*P" Then rasante2 = Val(Mid(origen2, 1, Len(origen2) - 1)) / 100 * (nivel1 - nivele) + rasante1 Else rasante2 = Val(Mid(origen2, 1, Len(origen2) - 1))
                 valortasas = Val(Mid(origen3, 1, Len(origen3) - 1))
                 FileGet(numfichmedio, registromedio, contador + 1)
                 origen1 = Trim(registromedio.columna1)
                 origen2 = Trim(registromedio.columna2)
                 nivel2 = Val(origen1)
-                rasante3 = Val(Mid(origen2, 1, Len(origen2) - 1))
+                If origen2 Like "*P" Then rasante3 = Val(Mid(origen2, 1, Len(origen2) - 1)) / 100 * (nivel2 - nivel1) + rasante2 Else rasante3 = Val(Mid(origen2, 1, Len(origen2) - 1))
                 tangente1 = (rasante2 - rasante1) / (nivel1 - nivele) * 100
                 tangente2 = (rasante3 - rasante2) / (nivel2 - nivel1) * 100
                 ' Needs both neighbours, so the first and last vertex are never removed.
@@ -560,7 +562,7 @@ lineavacia:
                     contpk = contpk - 1
                     contador = contador - 1
                 Else
-
+                    rasante1 = rasante2
                 End If
 838:
             Next contador
@@ -592,6 +594,7 @@ lineavacia:
 
                     If letra1 = "P" Then 'no hay rasante y se usa la tangente para introducir la rasante
                         tangente2 = Val(Mid(destino2, 1, Len(destino2) - 1))
+                        rasante3 = (tangente2 / 100) * (nivel2 - nivel1) + rasante2
                     End If
 
                     FileGet(numfichmedio, registromedio, 4)
@@ -651,6 +654,7 @@ lineavacia:
                     ' tangent length, so L = 2T (30 → 60). R is a radius, so L = R·|Δg|/100 (2000
                     ' with -1 % to +2 % → 60). F is a mid-ordinate, so L = 8F/|Δg| (0.5 with a 3 %
                     ' change → 133.33).
+                    tasas = 0
                     If letra = "T" Then 'hay valor de tasas en tangentes
                         tasas = 2 * Val(Mid(origen3, 1, Len(origen3) - 1))
                     End If
