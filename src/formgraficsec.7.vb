@@ -109,6 +109,7 @@ Partial Public Class formgraficsec
                 cualpalabra = 1
                 cod1 = 0
                 fiju = ""
+                ReDim campo(10)
 
 buscaitem1:
                 simbolo = Mid(linea, cualpalabra, 1)
@@ -174,6 +175,8 @@ seguir1:
 
                 registroalza.columna1 = campo(1)
                 registroalza.columna2 = Trim(campo(2))
+                ' An elevation without its code letter ends in a digit and counts as "C".
+                If Trim(campo(2)) Like "*#" Then registroalza.columna2 = Trim(campo(2)) & "C"
                 registroalza.columna3 = Trim(campo(3))
 
                 FilePut(numfichmedioalza, registroalza, totmedioalza)
@@ -218,6 +221,7 @@ salta:
                     End If
                     If porc1b = "P" Then
                         longitseg = Val(Mid(porc1, 1, Len(porc1) - 1))
+                        cota = longitseg / 100 * (pksig - pk) + cotaact
                     End If
 
                     FileGet(numfichmedioalza, registroalza, 4)
@@ -281,6 +285,7 @@ salta:
                     End If
 
                     ' "T" gives a tangent length, and the curve is twice that long.
+                    longibus = 0.0#
                     If praso2 = "T" Then longibus = 2 * Val(Mid(n2, 1, Len(n2) - 1))
                     ' "R" gives a radius, so the length is L = R·|Δg|. Example: R 2000 with grades
                     ' 2 and -1 gives 2000·0.03 = 60.
