@@ -12,7 +12,7 @@ Partial Public Class formconvereje
         Dim vcolor1a, vcolor2a As System.Drawing.Color
         Dim vcolor1re, vcolor1v, vcolor1az As Byte
         Dim varc, vagc, vazc As Integer
-        Dim valinin1, valinin2, valor8 As Double
+        Dim valinin1, valinin2 As Double, valor8 As Integer
         Dim hexvcolor2, vancholine As String
         Dim vpais, vproyec, vdato As String
         Dim k, j, i As Integer
