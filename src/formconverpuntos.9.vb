@@ -14,7 +14,7 @@ Partial Public Class formconverpuntos
         Dim v As Integer
         Dim a As Integer
 
-        Dim en As Double
+        Dim en As Integer
         Dim hexa As String
 
         Dim frase As String
