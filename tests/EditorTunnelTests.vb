@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Xml.Linq
 
 ''' <summary>
 ''' Axis editors (Form5iconos) and tunnels (Form2iconos): each job started from its menu icon as a
@@ -152,6 +153,29 @@ Public Class EditorTunnelTests
                 Assert.False(f.Visible)
             End Sub))
         Assert.Equal("500.000000", Lineas(fichero)(6)(1))
+    End Sub
+
+    ' A plan exported as LandXML under a name with "&" is still XML, with that name.
+    <Fact>
+    Public Sub EjeExportadoALandxmlConAmpersandEnElNombre()
+        Dim xml = Path.Combine(carpeta, "eje&1.xml")
+        fichero = xml
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                f.oppkini.Checked = True
+                f.Textpk.Text = "0" : f.Textx.Text = "1000" : f.Texty.Text = "2000" : f.Textacimut.Text = "50"
+                Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                f.opcircu.Checked = True : f.Textrad.Text = "300" : f.Textlon.Text = "80" : Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "120" : Pulsa(f.insertar)
+                f.dialogoguarda.FilterIndex = 5
+                Pulsa(f.ExportarToolStripMenuItem)
+                fichero = Path.Combine(carpeta, "eje_amp.mpl")
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+        Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
+        Assert.Equal("eje&1", XDocument.Load(xml).Descendants(ns + "Alignment").Single().@name)
     End Sub
 
     ' After a clothoid, asking for another one is questioned; the Yes puts a short straight
