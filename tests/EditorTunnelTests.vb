@@ -178,6 +178,34 @@ Public Class EditorTunnelTests
         Assert.Equal("eje&1", XDocument.Load(xml).Descendants(ns + "Alignment").Single().@name)
     End Sub
 
+    ' InRoads gives each arc the angle it turns: 30 grads across north (380 to 10), and 250 grads
+    ' for a hairpin.
+    <Fact>
+    Public Sub EjeExportadoAInroadsDaElAnguloDeCadaArco()
+        Dim xml = Path.Combine(carpeta, "eje_n.xml")
+        fichero = xml
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                f.oppkini.Checked = True
+                f.Textpk.Text = "0" : f.Textx.Text = "1000" : f.Texty.Text = "2000" : f.Textacimut.Text = "380"
+                Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                f.opcircu.Checked = True : f.Textrad.Text = "200" : f.Textlon.Text = "94.247780" : Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                f.opcircu.Checked = True : f.Textrad.Text = "100" : f.Textlon.Text = "392.699082" : Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                f.dialogoguarda.FilterIndex = 3
+                Pulsa(f.ExportarToolStripMenuItem)
+                fichero = Path.Combine(carpeta, "eje_n.mpl")
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+        Dim arcos = XDocument.Load(xml).Descendants().Where(Function(x) x.Name.LocalName = "HorizontalCircle").Select(Function(x) Val(x.@delta) * 200 / Math.PI).ToArray()
+        Assert.Equal(2, arcos.Length)
+        Assert.Equal(30, arcos(0), 3)
+        Assert.Equal(250, arcos(1), 3)
+    End Sub
+
     ' After a clothoid, asking for another one is questioned; the Yes puts a short straight
     ' between them, which the next click inserts.
     <Fact>
