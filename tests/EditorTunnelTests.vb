@@ -301,6 +301,23 @@ Public Class EditorTunnelTests
             End Sub))
     End Sub
 
+    ' A CLIP profile whose elevations come without their letter is imported whole, to the
+    ' last digit: three vertices, not one grade.
+    <Fact>
+    Public Sub AlzadoClipConCotasSinLetraImportado()
+        fichero = Path.Combine(carpeta, "tres.alz")
+        File.WriteAllLines(fichero, {"*ALZ", "   0.0000," & vbTab & "  100.9," & vbTab & "0R", "  50.0000," & vbTab & "  101.0," & vbTab & "0R", " 100.0000," & vbTab & "  102.1," & vbTab & "0R"})
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                f.dialogoalza.FilterIndex = 1
+                Pulsa(f.ImportarToolStripMenuItem)
+                Dim g = f.Datagrid1
+                Assert.Equal({100.9, 101.0, 102.1}, Enumerable.Range(0, g.RowCount).Select(Function(i) Celda(g, 1, i)).ToArray())
+                fichero = Path.Combine(carpeta, "tres.maz")
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+    End Sub
+
     ' A new plan saved into another folder of the user's: the profile editor's New then saves
     ' into that folder (the one record 41 keeps), not into the one the plan was started from.
     <Fact>
