@@ -174,7 +174,7 @@ salirel:
             FileClose(arc0)
 
             ' Starting at 5 means record 4, the first point, is never removed. This pass reads
-            ' column 2 of every record as an elevation followed by one trailing letter.
+            ' column 2 as an elevation, or as a grade from the previous point when it ends in P.
             For k1 = 5 To nl - 1 'deja paso de moldeo 1 libre en el kk = 4
 
                 FileGet(arc1, auxralza, k1 - 1)
@@ -188,7 +188,7 @@ salirel:
                 ' trailing digit in column 2 counts as C. An empty column makes Mid fail with a
                 ' negative length.
                 If Asc(Mid(cu2, Len(cu2), 1)) >= 48 And Asc(Mid(cu2, Len(cu2), 1)) <= 57 Then cu2 = cu2 & "C"
-                cotaant = Val(Mid(cu2, 1, Len(cu2) - 1))
+                If k1 = 5 Then cotaant = Val(Mid(cu2, 1, Len(cu2) - 1))
 
                 FileGet(arc1, auxralza, k1)
 
@@ -198,7 +198,7 @@ salirel:
 
                 marr = Val(cu1)
                 If Asc(Mid(cu2, Len(cu2), 1)) >= 48 And Asc(Mid(cu2, Len(cu2), 1)) <= 57 Then cu2 = cu2 & "C"
-                mrr = Val(Mid(cu2, 1, Len(cu2) - 1))
+                If cu2 Like "*P" Then mrr = Val(Mid(cu2, 1, Len(cu2) - 1)) / 100 * (marr - east) + cotaant Else mrr = Val(Mid(cu2, 1, Len(cu2) - 1))
                 vbas = Val(Mid(cu3, 1, Len(cu3) - 1))
 
                 FileGet(arc1, auxralza, k1 + 1)
@@ -208,7 +208,7 @@ salirel:
 
                 val3 = Val(cu1)
                 If Asc(Mid(cu2, Len(cu2), 1)) >= 48 And Asc(Mid(cu2, Len(cu2), 1)) <= 57 Then cu2 = cu2 & "C"
-                cotasig = Val(Mid(cu2, 1, Len(cu2) - 1))
+                If cu2 Like "*P" Then cotasig = Val(Mid(cu2, 1, Len(cu2) - 1)) / 100 * (val3 - marr) + mrr Else cotasig = Val(Mid(cu2, 1, Len(cu2) - 1))
 
                 penanterior = (mrr - cotaant) / (marr - east) * 100
                 pensale = (cotasig - mrr) / (val3 - marr) * 100
@@ -229,6 +229,8 @@ salirel:
                     ' Stepping back makes the record just moved into slot k1 get tested
                     ' against its new neighbours.
                     k1 = k1 - 1
+                Else
+                    cotaant = mrr
                 End If
 
             Next
