@@ -960,6 +960,7 @@ Partial Public Class formconvereje
                         puntadmovalz = 1
                         cuentaordenalz = 0
                         campoalfan = ""
+                        ReDim camposalz(30)
 3024:
                         letraalz = Mid(autono, puntadmovalz, 1)
                         codigoalz = Asc(letraalz)
