@@ -915,6 +915,9 @@ Partial Public Class formconvereje
                     If longitud = 0 Then Exit Do
                     If Mid(cadena, 1, 1) = "*" Or Mid(cadena, 1, 1) = "{" Then Continue Do
                     'lectura del fichero de entrada y determinacion del tipo de elemento, eje, geometria...
+                    For i = 1 To 9
+                        palabr(i) = ""
+                    Next i
                     i = 1
                     j = 0
                     palba = ""
@@ -939,6 +942,7 @@ Partial Public Class formconvereje
                         If i <= longitud Then GoTo 3030
                     End If
 3034:
+                    If j = 0 Then Continue Do
                     pkactu = 0
                     alzactu = 0
                     azactu = 0
