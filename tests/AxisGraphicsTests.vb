@@ -326,6 +326,8 @@ Public Class AxisGraphicsTests
                              "Arc CA 0.000 3.000 0.000 200.000 0.000 NO", "Línea HV 0.000 -3.000 0.000 0.000 0.000 NO",
                              "Línea F -5.000 0.000 0.000 0.000 0.000 NO"})
         Next
+        ' A blank line between stations is passed over.
+        lineas.Insert(6, "")
         File.WriteAllLines(Path.Combine(d, "tunel.mtu"), lineas)
         Graficos(Sub(r)
                      nomseccion2tot = Path.Combine(d, "tunel.mtu")
