@@ -329,7 +329,14 @@ Public Class AxisGraphicsTests
         ' A blank line between stations is passed over.
         lineas.Insert(6, "")
         File.WriteAllLines(Path.Combine(d, "tunel.mtu"), lineas)
+        File.WriteAllText(Path.Combine(d, "eje.mpl"), Planta)
         Graficos(Sub(r)
+                     ' A plan graphic left open keeps its picture while the tunnel is drawn.
+                     nomplanta2tot = Path.Combine(d, "eje.mpl")
+                     r.Checkpl.Checked = True
+                     r.nomplanta2.Text = "eje.mpl"
+                     r.graficplan2.PerformClick()
+                     Dim gp = Abierta(Of formgraficplan)()
                      nomseccion2tot = Path.Combine(d, "tunel.mtu")
                      r.Checkse.Checked = True
                      r.nomseccion2.Text = "tunel.mtu"
@@ -343,7 +350,10 @@ Public Class AxisGraphicsTests
                      g.ToolMasPerfil.PerformClick()
                      Assert.Equal("102.400", g.graficgridtunel.Item(1, 1).Value)
                      Assert.Equal("Punto I", g.graficgridtunel.Item(1, 3).Value)
+                     gp.Refresh()
+                     Application.DoEvents()
                      g.SalirToolStripMenuItem.PerformClick()
+                     gp.SalirToolStripMenuItem.PerformClick()
                  End Sub)
         t.Stop()
     End Sub
