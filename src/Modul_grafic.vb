@@ -269,7 +269,7 @@ Module Modul_grafic
         End If
         If pintatipolinea = 1 Or pintatipolinea = 100 Then
             milapiz2.DashStyle = Drawing.Drawing2D.DashStyle.Solid
-        Else
+        ElseIf dashvalues2(0) > 0 Then
             milapiz2.DashStyle = Drawing.Drawing2D.DashStyle.Custom
             milapiz2.DashPattern = dashvalues2
         End If
@@ -279,9 +279,11 @@ Module Modul_grafic
 
 
         If x1 > 982000000 Or y1 > 982000000 Then
+            milapiz.Dispose() : milapiz2.Dispose() : milapiz3.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
         If x1 < -982000000 Or y1 < -982000000 Then
+            milapiz.Dispose() : milapiz2.Dispose() : milapiz3.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
         If pintatipolinea < 100 Then
@@ -289,6 +291,7 @@ Module Modul_grafic
         Else
             g.FillEllipse(mibrocha, x, y, ancho, alto)
         End If
+        milapiz.Dispose() : milapiz2.Dispose() : milapiz3.Dispose() : mibrocha.Dispose()
 
     End Sub
 
@@ -383,7 +386,7 @@ Module Modul_grafic
         End If
         If pintatipolinea = 1 Then
             milapiz2.DashStyle = Drawing.Drawing2D.DashStyle.Solid
-        Else
+        ElseIf dashvalues2(0) > 0 Then
             milapiz2.DashStyle = Drawing.Drawing2D.DashStyle.Custom
             milapiz2.DashPattern = dashvalues2
         End If
@@ -455,13 +458,16 @@ Module Modul_grafic
         x2 = xextremo2
         y2 = yextremo2
         If x1 > 982000000 Or x2 > 982000000 Or y1 > 982000000 Or y2 > 982000000 Then
+            myFont.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
         If x1 < -982000000 Or x2 < -982000000 Or y1 < -982000000 Or y2 < -982000000 Then
+            myFont.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
 
         g.DrawString(cadenatext, myFont, mibrocha, x1, y1 - 8 - 4 - 2)
+        myFont.Dispose() : mibrocha.Dispose()
 
 
     End Sub
@@ -482,13 +488,16 @@ Module Modul_grafic
         x2 = xextremo2
         y2 = yextremo2
         If x1 > 982000000 Or x2 > 982000000 Or y1 > 982000000 Or y2 > 982000000 Then
+            myFont.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
         If x1 < -982000000 Or x2 < -982000000 Or y1 < -982000000 Or y2 < -982000000 Then
+            myFont.Dispose() : mibrocha.Dispose()
             Exit Sub
         End If
 
         g2.DrawString(cadenatext, myFont, mibrocha, x1, y1 - 8 - 4 - 2)
+        myFont.Dispose() : mibrocha.Dispose()
 
 
     End Sub
