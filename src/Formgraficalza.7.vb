@@ -271,14 +271,17 @@ Partial Public Class Formgraficalza
             If diferx3 < 0 Then diferx3 = -diferx3
             pendientec = 100 * difery3 / diferx3
             ' A vertical segment gives a huge value (a rise of 1 over 0.00001 is 10,000,000), so
-            ' positive slopes are capped for display. Negative ones are not.
+            ' slopes are capped for display.
             If pendientec > 999999 Then pendientec = 999999.999
+            If pendientec < -999999 Then pendientec = -999999.999
             ' Straight-line distance in drawing units, mixing chainage and elevation. It is longer
             ' than the horizontal difference shown in ToolInfo1 whenever the two elevations
             ' differ.
             distanciamedida = Math.Sqrt((cxx2mom - cxx3mom) ^ 2 + (cyy2mom - cyy3mom) ^ 2)
+            If pmom IsNot Nothing Then pmom.Dispose()
             pmom = plunariomom
             gmom.DrawLine(plunariomom, picx2, picy2, picx3, picy3)
+            plunariomompend.Dispose()
             ToolInfo1.Text = Format(diferx3, "0.000")
             ToolInfo2.Text = Format(difery3, "0.000")
             ToolInfo3.Text = Format(pendientec, "0.000")
@@ -316,6 +319,7 @@ Partial Public Class Formgraficalza
                 Else
                     dinamicDist.Visible = False
                 End If
+                plunariomom.Dispose()
             End If
         End If
     End Sub
