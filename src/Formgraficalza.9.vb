@@ -278,6 +278,7 @@ sigcaracter:
         ' FormCFG reads vcadena4, and the redraw afterwards applies any changed settings.
         vcadena4 = "alzado"
         forcfg.ShowDialog()
+        forcfg.Dispose()
         dibuja_alzado()
     End Sub
 
@@ -610,8 +611,9 @@ sigcaracter:
             If difx = 0 Then difx = 0.00001
             If difx < 0 Then difx = -difx
             porce = 100 * dify / difx
-            ' Only large positive slopes are capped.
+            ' Large slopes are capped.
             If porce > 999999 Then porce = 999999.999
+            If porce < -999999 Then porce = -999999.999
             distanciamedida = Math.Sqrt((cxx2mom - cxx3mom) ^ 2 + (cyy2mom - cyy3mom) ^ 2)
 
             ventaalza.Refresh()
