@@ -532,7 +532,7 @@ Partial Public Class Formgrafictunel
                 posicion = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
                 ' 9 is the length of "<Station>".
                 posicion = posicion + 9
-                While Mid(lineatxt, posicion, 1) <> "<"
+                While posicion <= Len(lineatxt) AndAlso Mid(lineatxt, posicion, 1) <> "<"
                     pkstr &= Mid(lineatxt, posicion, 1)
                     posicion = posicion + 1
                 End While
@@ -540,7 +540,7 @@ Partial Public Class Formgrafictunel
                 posicion = InStr(1, lineatxt, "<Elevation>", CompareMethod.Text)
                 ' 11 is the length of "<Elevation>".
                 posicion = posicion + 11
-                While Mid(lineatxt, posicion, 1) <> "<"
+                While posicion <= Len(lineatxt) AndAlso Mid(lineatxt, posicion, 1) <> "<"
                     cotastr &= Mid(lineatxt, posicion, 1)
                     posicion = posicion + 1
                 End While
