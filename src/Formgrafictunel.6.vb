@@ -48,7 +48,7 @@ read_again:
         End If
         I = InStr(1, lineatxt, "<Elevation>", CompareMethod.Text)
         I = I + 11
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           cotastr = cotastr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -61,7 +61,7 @@ read_again:
       I = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
       If I <> 0 Then
         I = I + 8
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           longitudstr = longitudstr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -74,7 +74,7 @@ read_again:
         End If
         I = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
         I = I + 9
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           pkinitramstr = pkinitramstr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -84,7 +84,7 @@ read_again:
         End If
         I = InStr(1, lineatxt, "<Elevation>", CompareMethod.Text)
         I = I + 11
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           cotainitramstr = cotainitramstr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -101,7 +101,7 @@ read_again:
         End If
         I = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
         I = I + 9
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           pkfintramstr = pkfintramstr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -111,7 +111,7 @@ read_again:
         End If
         I = InStr(1, lineatxt, "<Elevation>", CompareMethod.Text)
         I = I + 11
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           cotafintramstr = cotafintramstr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -124,7 +124,7 @@ read_again:
       I = InStr(1, lineatxt, "<GradeIn>", CompareMethod.Text)
       If I <> 0 Then
         I = I + 9
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           pendientrastr = pendientrastr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -133,7 +133,7 @@ read_again:
       I = InStr(1, lineatxt, "<GradeOut>", CompareMethod.Text)
       If I <> 0 Then
         I = I + 10
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           pendisalstr = pendisalstr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -141,7 +141,7 @@ read_again:
       I = InStr(1, lineatxt, "<KFactor>", CompareMethod.Text)
       If I <> 0 Then
         I = I + 9
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           kvstr = kvstr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -177,7 +177,7 @@ read_again:
       I = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
       If I <> 0 Then
         I = I + 9
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           pkstr = pkstr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -187,7 +187,7 @@ read_again:
       I = InStr(1, lineatxt, "<Name>", CompareMethod.Text)
       If I <> 0 Then
         I = I + 6
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           seccionstr = seccionstr + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -213,11 +213,13 @@ read_again:
     If Not EOF(numfichasc) Then
       lineatxt = LineInput(numfichasc)
       If Trim(lineatxt) = "" Then GoTo read_again
+    Else
+      Exit Sub
     End If
     I = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
     If I <> 0 Then
       I = I + 9
-      While Mid(lineatxt, I, 1) <> "<"
+      While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
         pkstr = pkstr + Mid(lineatxt, I, 1)
         I = I + 1
       End While
@@ -227,7 +229,7 @@ read_again:
     I = InStr(1, lineatxt, "<Name>", CompareMethod.Text)
     If I <> 0 Then
       I = I + 6
-      While Mid(lineatxt, I, 1) <> "<"
+      While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
         seccionstr = seccionstr + Mid(lineatxt, I, 1)
         I = I + 1
       End While
@@ -249,7 +251,7 @@ read_again2:
       nombre = ""
       If I <> 0 Then
         I = I + 6
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           nombre = nombre + Mid(lineatxt, I, 1)
           I = I + 1
         End While
@@ -262,7 +264,7 @@ read_again2:
       usado = ""
       If I <> 0 Then
         I = I + 6
-        While Mid(lineatxt, I, 1) <> "<"
+        While I <= Len(lineatxt) AndAlso Mid(lineatxt, I, 1) <> "<"
           usado = usado + Mid(lineatxt, I, 1)
           I = I + 1
         End While
