@@ -75,7 +75,7 @@ Leer:
                 pos = pos + 6
                 ' The value is collected character by character up to the next "<". This means a
                 ' value must sit on the same line as its closing tag.
-                Do Until Mid(lineatxt, pos, 1) = "<"
+                Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                     nombreplantilla = nombreplantilla & Mid(lineatxt, pos, 1)
                     pos = pos + 1
                 Loop
@@ -98,12 +98,13 @@ Leer:
                 ini = ""
                 fin = ""
                 Do
-                    If Not EOF(numfichasc) = True Then lineatxt = LineInput(numfichasc)
+                    If EOF(numfichasc) = True Then Exit Sub
+                    lineatxt = LineInput(numfichasc)
 
                     pos = InStr(1, lineatxt, "<HorizontalOffset>", CompareMethod.Text)
                     If pos <> 0 Then
                         pos = pos + 18
-                        Do Until Mid(lineatxt, pos, 1) = "<"
+                        Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                             ini = ini & Mid(lineatxt, pos, 1)
                             pos = pos + 1
                         Loop
@@ -112,7 +113,7 @@ Leer:
                         pos = InStr(1, lineatxt, "<VerticalOffset>", CompareMethod.Text)
                         If pos <> 0 Then
                             pos = pos + 16
-                            Do Until Mid(lineatxt, pos, 1) = "<"
+                            Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                                 fin = fin & Mid(lineatxt, pos, 1)
                                 pos = pos + 1
                             Loop
@@ -149,7 +150,7 @@ Leer:
                     pos = InStr(1, lineatxt, "<HorizontalDistance>", CompareMethod.Text)
                     If pos <> 0 Then
                         pos = pos + 20
-                        Do Until Mid(lineatxt, pos, 1) = "<"
+                        Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                             ini = ini & Mid(lineatxt, pos, 1)
                             pos = pos + 1
                         Loop
@@ -158,7 +159,7 @@ Leer:
                         pos = InStr(1, lineatxt, "<VerticalDistance>", CompareMethod.Text)
                         If pos <> 0 Then
                             pos = pos + 18
-                            Do Until Mid(lineatxt, pos, 1) = "<"
+                            Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                                 fin = fin & Mid(lineatxt, pos, 1)
                                 pos = pos + 1
                             Loop
@@ -191,12 +192,13 @@ Leer:
                 ini = ""
                 speed = ""
                 Do
-                    If Not EOF(numfichasc) = True Then lineatxt = LineInput(numfichasc)
+                    If EOF(numfichasc) = True Then Exit Sub
+                    lineatxt = LineInput(numfichasc)
 
                     pos = InStr(1, lineatxt, "<HorizontalDistance>", CompareMethod.Text)
                     If pos <> 0 Then
                         pos = pos + 20
-                        Do Until Mid(lineatxt, pos, 1) = "<"
+                        Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                             ini = ini & Mid(lineatxt, pos, 1)
                             pos = pos + 1
                         Loop
@@ -205,7 +207,7 @@ Leer:
                         pos = InStr(1, lineatxt, "<Grade>", CompareMethod.Text)
                         If pos <> 0 Then
                             pos = pos + 7
-                            Do Until Mid(lineatxt, pos, 1) = "<"
+                            Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                                 speed = speed & Mid(lineatxt, pos, 1)
                                 pos = pos + 1
                             Loop
@@ -235,12 +237,13 @@ Leer:
                 ini = ""
                 fin = ""
                 Do
-                    If Not EOF(numfichasc) = True Then lineatxt = LineInput(numfichasc)
+                    If EOF(numfichasc) = True Then Exit Sub
+                    lineatxt = LineInput(numfichasc)
 
                     pos = InStr(1, lineatxt, "<HorizontalEnd>", CompareMethod.Text)
                     If pos <> 0 Then
                         pos = pos + 15
-                        Do Until Mid(lineatxt, pos, 1) = "<"
+                        Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                             ini = ini & Mid(lineatxt, pos, 1)
                             pos = pos + 1
                         Loop
@@ -249,7 +252,7 @@ Leer:
                         pos = InStr(1, lineatxt, "<VerticalEnd>", CompareMethod.Text)
                         If pos <> 0 Then
                             pos = pos + 13
-                            Do Until Mid(lineatxt, pos, 1) = "<"
+                            Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                                 fin = fin & Mid(lineatxt, pos, 1)
                                 pos = pos + 1
                             Loop
@@ -280,12 +283,13 @@ Leer:
                 fin = ""
                 deltaangle = ""
                 Do
-                    If Not EOF(numfichasc) = True Then lineatxt = LineInput(numfichasc)
+                    If EOF(numfichasc) = True Then Exit Sub
+                    lineatxt = LineInput(numfichasc)
 
                     pos = InStr(1, lineatxt, "<HorizontalCenter>", CompareMethod.Text)
                     If pos <> 0 Then
                         pos = pos + 18
-                        Do Until Mid(lineatxt, pos, 1) = "<"
+                        Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                             ini = ini & Mid(lineatxt, pos, 1)
                             pos = pos + 1
                         Loop
@@ -294,7 +298,7 @@ Leer:
                         pos = InStr(1, lineatxt, "<VerticalCenter>", CompareMethod.Text)
                         If pos <> 0 Then
                             pos = pos + 16
-                            Do Until Mid(lineatxt, pos, 1) = "<"
+                            Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                                 fin = fin & Mid(lineatxt, pos, 1)
                                 pos = pos + 1
                             Loop
@@ -303,7 +307,7 @@ Leer:
                             pos = InStr(1, lineatxt, "<DeltaAngle>", CompareMethod.Text)
                             If pos <> 0 Then
                                 pos = pos + 12
-                                Do Until Mid(lineatxt, pos, 1) = "<"
+                                Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                                     deltaangle = deltaangle & Mid(lineatxt, pos, 1)
                                     pos = pos + 1
                                 Loop
@@ -342,12 +346,13 @@ Leer:
             If pos <> 0 Then
                 deltaangle = ""
                 Do
-                    If Not EOF(numfichasc) = True Then lineatxt = LineInput(numfichasc)
+                    If EOF(numfichasc) = True Then Exit Sub
+                    lineatxt = LineInput(numfichasc)
 
                     pos = InStr(1, lineatxt, "<DeltaAngle>", CompareMethod.Text)
                     If pos <> 0 Then
                         pos = pos + 12
-                        Do Until Mid(lineatxt, pos, 1) = "<"
+                        Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                             deltaangle = deltaangle & Mid(lineatxt, pos, 1)
                             pos = pos + 1
                         Loop
@@ -381,12 +386,13 @@ Leer:
                 radius = ""
                 mayorarc = ""
                 Do
-                    If Not EOF(numfichasc) = True Then lineatxt = LineInput(numfichasc)
+                    If EOF(numfichasc) = True Then Exit Sub
+                    lineatxt = LineInput(numfichasc)
 
                     pos = InStr(1, lineatxt, "<Radius>", CompareMethod.Text)
                     If pos <> 0 Then
                         pos = pos + 8
-                        Do Until Mid(lineatxt, pos, 1) = "<"
+                        Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                             radius = radius & Mid(lineatxt, pos, 1)
                             pos = pos + 1
                         Loop
@@ -394,7 +400,7 @@ Leer:
                         pos = InStr(1, lineatxt, "<HorizontalEnd>", CompareMethod.Text)
                         If pos <> 0 Then
                             pos = pos + 15
-                            Do Until Mid(lineatxt, pos, 1) = "<"
+                            Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                                 ini = ini & Mid(lineatxt, pos, 1)
                                 pos = pos + 1
                             Loop
@@ -403,7 +409,7 @@ Leer:
                             pos = InStr(1, lineatxt, "<VerticalEnd>", CompareMethod.Text)
                             If pos <> 0 Then
                                 pos = pos + 13
-                                Do Until Mid(lineatxt, pos, 1) = "<"
+                                Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                                     fin = fin & Mid(lineatxt, pos, 1)
                                     pos = pos + 1
                                 Loop
@@ -412,7 +418,7 @@ Leer:
                                 pos = InStr(1, lineatxt, "<LargeArc>", CompareMethod.Text)
                                 If pos <> 0 Then
                                     pos = pos + 10
-                                    Do Until Mid(lineatxt, pos, 1) = "<"
+                                    Do Until pos > Len(lineatxt) OrElse Mid(lineatxt, pos, 1) = "<"
                                         mayorarc = mayorarc & Mid(lineatxt, pos, 1)
                                         pos = pos + 1
                                     Loop
