@@ -410,6 +410,21 @@ Public Class EditorTunnelTests
         Assert.All(mtu, Sub(c) Assert.Equal({"5", "BOVEDA"}, c.Skip(2).ToArray()))
     End Sub
 
+    ' A decimal comma below one is kept, as a point, when the row is added.
+    <Fact>
+    Public Sub ComaDecimalMenorQueUnoSeConserva()
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formsecctunel)(m.tunelseccionesico,
+            Sub(s)
+                nombre = "COMA"
+                Pulsa(s.nuevoSec)
+                s.Combo2.Text = "Punto I" : s.TextH.Text = "0,5" : s.TextV.Text = "0" : s.TextP.Text = "0" : s.TextAng.Text = "0" : s.TextR.Text = "0"
+                Pulsa(s.Boton1)
+                Pulsa(s.guardar)
+                Pulsa(s.salir)
+            End Sub))
+        Assert.Equal("0.500", Lineas(Path.Combine(carpeta, "COMA.sec"))(0)(2))
+    End Sub
+
     ' A range that starts inside the previous one, or ends before it starts, is refused.
     <Fact>
     Public Sub TramoQueNoSigueAlAnteriorSeRechaza()
