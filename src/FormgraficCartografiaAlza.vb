@@ -1372,7 +1372,7 @@ PRUETRA:
                 End While
             End If
 
-            If gridya <> Nothing Then
+            If yxy <> Nothing Then
                 While 1 = 1
                     bbb = bbb + yxy
                     If bbb < yminfijo Then Continue While
