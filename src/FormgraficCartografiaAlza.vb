@@ -401,6 +401,7 @@ errorcarga:
             j = 0
             aaa = 0
             iiii = 0
+            Try
             Do
                 cadena = LineInput(numfiorig)
                 iiii = iiii + 1
@@ -456,7 +457,9 @@ PRUETRA:
                     aaaa(cuenta) = ""
                 Next cuenta
             Loop While Not EOF(numfiorig)
-            FileClose(numfiorig)
+            Finally
+                FileClose(numfiorig)
+            End Try
             ToolProceso1.Text = " "
             ' Segments are built only when there are two or more points.
             If cuentafi > 1 Then
