@@ -1633,6 +1633,7 @@ A2:
         Panel1.Focus()
         vcadena4 = "alzado"
         form20.ShowDialog()
+        form20.Dispose()
         dibuja_alzado()
     End Sub
 
