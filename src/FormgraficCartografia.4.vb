@@ -19,7 +19,7 @@ Partial Public Class FormgraficCartografia
         Dim reg1 As Modul_variables.regisconfig
         Dim aprad, angul As Double, ii As Integer
         Dim nc1, nc2, nc3, c11, c12, c1, c3, c13 As Color, capa As String = ""
-        Dim xmaxz, ymaxz, xminz, yminz, escalaz As Double
+        Dim xmaxz, ymaxz, xminz, yminz, escalaz, increxz, increyz As Double
         Dim xorigen, yorigen, pasox, pasoy As Double
         Dim x11, y11, x22, y22 As Single, xm11 As Double, ym11 As Double
         Dim xm1, ym1, zm1, xm2, ym2, zm2 As Double
@@ -90,11 +90,16 @@ Partial Public Class FormgraficCartografia
         ventaplan.BackColor = nc1 ' nc1
 
         ' A new bitmap the size of the picture box is made on every redraw; g draws into it and
-        ' the picture box shows it through Image.
+        ' the picture box shows it through Image. Only the bitmap this box shows is released; other
+        ' graphic windows may still show theirs.
+        Dim bmpant As Image = ventaplan.Image
+        If Modul_variables.g IsNot Nothing Then Modul_variables.g.Dispose()
+        If Modul_variables.gmom IsNot Nothing Then Modul_variables.gmom.Dispose()
         Modul_variables.bmp = New Bitmap(ventaplan.Width, ventaplan.Height)
         Modul_variables.g = Graphics.FromImage(Modul_variables.bmp)
         ventaplan.Image = Modul_variables.bmp
         Modul_variables.gmom = ventaplan.CreateGraphics
+        If bmpant IsNot Nothing Then bmpant.Dispose()
 
         ' zoom 0 shows the full extents and sets both the fixed window and escalatot from them.
         If Modul_variables.zoom = 0 Then
@@ -113,6 +118,13 @@ Partial Public Class FormgraficCartografia
         ' Zoom in trims a quarter of the fixed window from each side, halving its width; for
         ' example 0..400 becomes 100..300.
         If Modul_variables.zoom = 1 Then ' botón zoom+
+            xminz = xmin
+            yminz = ymin
+            xmaxz = xmax
+            ymaxz = ymax
+            escalaz = escala
+            increxz = increx
+            increyz = increy
             Dim difx As Double = (xmaxfijo - xminfijo) / 4
             Dim dify As Double = (ymaxfijo - yminfijo) / 4
             xmin = xminfijo + difx
@@ -120,15 +132,21 @@ Partial Public Class FormgraficCartografia
             ymin = yminfijo + dify
             ymax = ymaxfijo - dify
             calculo_tamaño_proporcional()
-            ' A result narrower than 0.05 map units on either axis is rejected and the fixed
-            ' window stays as it was.
+            ' A result narrower than 0.05 map units on either axis is rejected and the view
+            ' stays as it was.
             If xmaxventa - xminventa > 0.05 And ymaxventa - yminventa > 0.05 Then
                 xminfijo = xminventa
                 xmaxfijo = xmaxventa
                 yminfijo = yminventa
                 ymaxfijo = ymaxventa
             Else
-                Exit Sub
+                xmin = xminz
+                ymin = yminz
+                xmax = xmaxz
+                ymax = ymaxz
+                escala = escalaz
+                increx = increxz
+                increy = increyz
             End If
         End If
 
@@ -267,7 +285,9 @@ Partial Public Class FormgraficCartografia
 
             If Modul_variables.autogridp = True Then
                 ' Auto spacing is the smaller side divided by the grid count, rounded to a 1, 2 or
-                ' 5 step in each decade; for example 2400 / 10 = 240 gives 200.
+                ' 5 step in each decade; for example 2400 / 10 = 240 gives 200. A grid count of 0
+                ' draws no grid.
+                If nngr = 0 Then GoTo dibuja_elementos
                 draw = medidamaxima / nngr
                 If draw > 1000 Then
                     ' Spacings above 1000 are truncated to whole thousands, so 3700 becomes 3000.
@@ -405,8 +425,6 @@ Partial Public Class FormgraficCartografia
 
 dibuja_elementos:
         If Not alist.Count = 0 Then
-            If nc1 = c13 And nc1 = Color.White Then c13 = Color.Black
-            If nc1 = c13 And nc1 = Color.Black Then c13 = Color.White
             Dim ff As New System.Drawing.Font(Modul_variables.fuentep, Modul_variables.tamtextop)
             Dim pasada As Integer = 0
             Dim paso As Integer = 2
@@ -433,6 +451,10 @@ dibuja_elementos:
                     rut_equivalencia_colores(mocad, nc0, nc3)
                     c3 = nc3
                     c13 = nc3
+                    ' An element in the background colour, white or black, is drawn in the other.
+                    If nc1.ToArgb = c13.ToArgb And nc1.ToArgb = Color.White.ToArgb Then c13 = Color.Black
+                    If nc1.ToArgb = c13.ToArgb And nc1.ToArgb = Color.Black.ToArgb Then c13 = Color.White
+                    c3 = c13
                     ' tiptrasp is used as the alpha value; Color.FromArgb throws if it is outside
                     ' 0..255.
                     Dim bb1 As New System.Drawing.SolidBrush(Color.FromArgb(tiptrasp, c13))
@@ -531,6 +553,7 @@ dibuja_elementos:
 
                         End If
                     End If
+                    bb1.Dispose()
 
                     ' During action 1009, moving the mouse away from coorXant and coorYant stops
                     ' the drawing at once. The non-permanent items are still drawn, and vcadena1
@@ -549,16 +572,19 @@ dibuja_elementos:
                 pasada = pasada + 1
                 Panel1.Focus()
             Loop
+            ff.Dispose()
             ' Only set when both passes ran to the end.
             vcadena1 = "dibucompletado"
             Panel1.Focus()
         End If
 fin_dibujo:
         rut_dibuja_NoPermanentes()
+        dd.Dispose()
+        bb.Dispose()
     End Sub
 
     ''' <summary>
-    ''' Finds the map extents, starting from the first point of the first element. For "CIRCLE"
+    ''' Finds the map extents, starting from the first point of the first element. For "circulo"
     ''' entries fx2 is taken as the radius.
     ''' </summary>
     Private Sub rut_busquedaMinMaxXY()
@@ -589,7 +615,7 @@ fin_dibujo:
                 End If
 
 
-                If Tipo1 = "CIRCLE" Then
+                If Tipo1 = "circulo" Then
                     If xf1 - rad1 < xmin Then xmin = xf1 - rad1
                     If xf1 + rad1 > xmax Then xmax = xf1 + rad1
                     If yf1 - rad1 < ymin Then ymin = yf1 - rad1
