@@ -177,6 +177,8 @@ Partial Public Class FormgraficCartografia
             xmaxz = xmax
             ymaxz = ymax
             escalaz = escala
+            increxz = increx
+            increyz = increy
             xmin = Modul_variables.cxxmin
             xmax = Modul_variables.cxxmax
             ymin = Modul_variables.cyymin
@@ -193,6 +195,8 @@ Partial Public Class FormgraficCartografia
                 xmax = xmaxz
                 ymax = ymaxz
                 escala = escalaz
+                increx = increxz
+                increy = increyz
             End If
         End If
 
