@@ -1009,6 +1009,8 @@ PRUETRA:
 
             escalaantx = escalax
             escalaanty = escalay
+            Dim increantx As Double = increx
+            Dim increanty As Double = increy
 
             ' Keeps the middle half of the shown window. Example: 0..400 becomes 100..300.
             ltx = (xmaxfijo - xminfijo) / 4
@@ -1020,7 +1022,7 @@ PRUETRA:
 
             calculo_tamaño_proporcional_xy()
             ' A result narrower than 0.005 units on either axis is rejected, and the previous
-            ' window and scales are restored.
+            ' window, scales and offsets are restored.
             If xmaxventa - xminventa > 0.005 And ymaxventa - yminventa > 0.005 Then
                 xminfijo = xminventa
                 xmaxfijo = xmaxventa
@@ -1033,6 +1035,10 @@ PRUETRA:
                 ymax = yy1
                 escalax = escalaantx
                 escalay = escalaanty
+                increx = increantx
+                increy = increanty
+                increxx = increx
+                increyy = increy
             End If
         End If
 
