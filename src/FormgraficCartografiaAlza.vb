@@ -1224,6 +1224,8 @@ PRUETRA:
                 ' Aims for about c_rueda divisions across the width and snaps the spacing to a
                 ' 1-2-5 series. Example: a 2400 wide view with c_rueda 10 gives 240, which snaps
                 ' to 200. Values above 1000 are cut down to whole thousands, so 2750 becomes 2000.
+                ' A division count of 0 draws no grid.
+                If c_rueda = 0 Or c_rueda_ant = 0 Then GoTo A2
                 aux1 = Xmas / c_rueda
                 If aux1 > 1000 Then
                     aux1 = Fix(aux1 / 1000)
