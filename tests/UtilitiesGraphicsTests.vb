@@ -631,6 +631,25 @@ Public Class UtilitiesGraphicsTests
     End Sub
 
     <Fact>
+    Public Sub Grafico_de_cartografia_en_alzado_de_un_solo_tramo()
+        ' Two points make one segment that rises 2.5 m over 50 m, read from a .mlo and from a file
+        ' with a space after each comma.
+        Dim mlo = Fichero("tramo.mlo", "Longitudinal", "------------", "0 100", "50 102.5")
+        Dim txt = Fichero("tramo.txt", "0, 100", "50, 102.5")
+        Dim filas As New List(Of String)
+        Graficos(Sub(f)
+                     For Each perfil In {mlo, txt}
+                         Dim grafico As FormgraficCartografiaAlza = Nothing
+                         Contestando(filas, Sub() grafico = Cartografia(Of FormgraficCartografiaAlza)(f, 1, perfil),
+                                     otro:=Sub(d) If TypeOf d Is FormMultiple8 Then DirectCast(d, FormMultiple8).aceptar.PerformClick())
+                         filas.Add(CStr(grafico.graficgridalza(1, 6).Value) & " " & CStr(grafico.graficgridalza(1, 7).Value))
+                         grafico.SalirToolStripMenuItem.PerformClick()
+                     Next
+                 End Sub)
+        Assert.Equal({"50.000 2.500", "50.000 2.500"}, filas.ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Grafico_de_landxml_compactado_lo_descompacta()
         ' A LandXML file on one line is taken as compacted; the user agrees to unpack it and
         ' FormDescompactar writes one tag per line.
