@@ -164,6 +164,7 @@ Partial Public Class Formentrasecman
         Dim palcomp(6) As String
         nomfich = FreeFile()
         FileOpen(nomfich, nomfichcuntot, OpenMode.Input)
+        Try
         lon = Len(regmediocuneta)
         numfichmediocun = FreeFile()
         FileOpen(numfichmediocun, direccionbase & "\intermedio.cun", OpenMode.Random, OpenAccess.ReadWrite, , lon)
@@ -251,7 +252,9 @@ Partial Public Class Formentrasecman
             End If
 
         Loop While Not EOF(nomfich)
-        FileClose(nomfich)
+        Finally
+            FileClose(nomfich)
+        End Try
 
     End Sub
     Private Sub llenar_grid_cuneta()
