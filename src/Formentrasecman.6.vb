@@ -136,6 +136,7 @@ Partial Public Class Formentrasecman
         Dim lonregmed As Integer
         numfichtot = FreeFile()
         FileOpen(numfichtot, nomfichmeditot, OpenMode.Input)
+        Try
         lonregmed = Len(regmediomediana)
         numfichmediomedi = FreeFile()
         FileOpen(numfichmediomedi, direccionbase & "\intermedio.med", OpenMode.Random, OpenAccess.ReadWrite, , lonregmed)
@@ -148,7 +149,7 @@ Partial Public Class Formentrasecman
             k = k + 1
             ' The first two lines are the header and dash line that guardarmediana writes, so they
             ' hold no data.
-            If (k = 1) Or (k = 2) Then Continue Do
+            If (k = 1) Or (k = 2) Or Len(linea) = 0 Then Continue Do
             longua = Len(linea)
             Dim c As Integer
             Dim cadena As String
@@ -207,7 +208,9 @@ Partial Public Class Formentrasecman
                 datos(c) = ""
             Next
         Loop Until EOF(numfichtot) = True
-        FileClose(numfichtot)
+        Finally
+            FileClose(numfichtot)
+        End Try
     End Sub
     Private Sub llenar_grid_mediana()
         Dim n1, n6, n3, n4, n5, n2 As String
