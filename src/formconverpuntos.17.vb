@@ -368,6 +368,7 @@ Partial Public Class formconverpuntos
         Dim Mclaro As String
         Gradosnum = Math.Truncate(GGMMmmmm)
         GradosFinal = Trim(Str(Gradosnum))
+        If Len(GradosFinal) < 2 Then GradosFinal = "0" & GradosFinal
         Gclaro = Mid(GradosFinal, 1, Len(GradosFinal) - 2)
         Mclaro = Mid(GradosFinal, Len(GradosFinal) - 1, 2)
         auxmin = GGMMmmmm - Gradosnum
@@ -375,9 +376,10 @@ Partial Public Class formconverpuntos
         grados = Val(Gclaro)
         minutos = Val(Mclaro)
         ' For negative input, Str keeps the minus on the degrees and the fraction is already
-        ' negative, so only the minutes need negating. -4025.5 gives -40, -25, -30.
-        If grados < 0 Then
-            minutos = -minutos
+        ' negative, so only the minutes need negating. -4025.5 gives -40, -25, -30, and -30.5
+        ' (degrees 0) gives 0, -30, -30.
+        If GGMMmmmm < 0 Then
+            minutos = -Math.Abs(minutos)
         End If
     End Sub
     ''' <summary>
