@@ -131,6 +131,7 @@ Partial Public Class formconverpuntos
         ' and becomes "a.b.dxf".
         For vv = karacter To 1 Step -1
             letra = Mid(nomnou, vv, 1)
+            If letra = "\" Or letra = "/" Then Exit For
             If letra = "." Then
                 ult = vv
                 Exit For
