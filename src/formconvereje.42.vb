@@ -19,6 +19,7 @@ Partial Public Class formconvereje
         For num = tamaxoripal To 1 Step -1
 
             car = Mid(oripal, num, 1)
+            If car = "\" Or car = "/" Then Exit For
             If car = "." Then
                 extension = num
                 Exit For
