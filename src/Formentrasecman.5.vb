@@ -696,6 +696,7 @@ Partial Public Class Formentrasecman
         cambiocuneta = True
     End Sub
     Private Sub Datagrid4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Datagrid4.KeyDown
+        cambiocuneta = True
     End Sub
     Private Sub Datagrid4_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles Datagrid4.RowsRemoved
         Call Dibuja_cuneta()
@@ -704,17 +705,19 @@ Partial Public Class Formentrasecman
         Dim j As Integer
         Dim i As Integer
         Dim total As Integer
+        Dim filaborrar As Integer = -1
         total = Datagrid4.RowCount
         For j = 0 To total - 1
-            If Datagrid4.Item(1, j).Selected = True Then
-                filaactual = j
+            If Datagrid4.Item(0, j).Selected = True Or Datagrid4.Item(1, j).Selected = True Then
+                filaborrar = j
             End If
         Next
+        If filaborrar < 0 Then Exit Sub
         Datagrid4.Item(0, Datagrid4.RowCount - 1).Selected = True
-        ' Rows below filaactual move up one and the last row is dropped. A single remaining row is
+        ' Rows below filaborrar move up one and the last row is dropped. A single remaining row is
         ' reset to zeros instead, so the grid always keeps one row.
         If Datagrid4.RowCount > 1 Then
-            For j = filaactual To total - 2
+            For j = filaborrar To total - 2
                 Datagrid4.Item(0, j).Value = Datagrid4.Item(0, j + 1).Value
                 Datagrid4.Item(1, j).Value = Datagrid4.Item(1, j + 1).Value
             Next
