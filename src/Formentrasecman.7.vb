@@ -333,6 +333,10 @@ Partial Public Class Formentrasecman
         cambiomediana = True
     End Sub
 
+    Private Sub Datagrid7_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Datagrid7.KeyDown
+        cambiomediana = True
+    End Sub
+
     Private Sub Datagrid7_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Datagrid7.SizeChanged
         ' totfilasgrid7 is refreshed whenever the grid may have gained rows, so CellClick and
         ' other handlers see the current count.
@@ -346,12 +350,17 @@ Partial Public Class Formentrasecman
     Private Sub borrarmediana_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles borrarmediana.Click
         Dim j, k As Integer
         Dim numfilas As Integer = Datagrid7.RowCount
+        Dim filaborrar As Integer = -1
 
+        ' The row is taken from the selected cell in any column. If none is selected, nothing is
+        ' deleted.
         For j = 0 To numfilas - 1
-            If Datagrid7.Item(1, j).Selected = True Then
-                filaactualM = j
-            End If
+            For k = 0 To 5
+                If Datagrid7.Item(k, j).Selected = True Then filaborrar = j
+            Next k
         Next j
+        If filaborrar < 0 Then Exit Sub
+        filaactualM = filaborrar
         Datagrid7.Item(0, Datagrid7.RowCount - 1).Selected = True
 
         'ademas si rowcount>1, desplazamos todas las filas hacia arriba (las de abajo)
