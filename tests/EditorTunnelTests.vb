@@ -368,6 +368,28 @@ Public Class EditorTunnelTests
             End Sub))
     End Sub
 
+    ' The only point deleted and the deletion undone: the point is back, and the profile goes on
+    ' from it.
+    <Fact>
+    Public Sub AlzadoDeUnPuntoBorradoYRecuperado()
+        fichero = Path.Combine(carpeta, "alz3.maz")
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                f.TextPk.Text = "0" : f.Textcota.Text = "100" : f.Textkv.Text = "0" : Pulsa(f.insertar)
+                f.Datagrid1(0, 0).Selected = True
+                Pulsa(f.ToolBorrar)
+                Pulsa(f.ToolDeshacer)
+                f.TextPk.Text = "200" : f.Textcota.Text = "104" : Pulsa(f.insertar)
+                Assert.Equal(2, f.Datagrid1.RowCount)
+                Assert.Equal(2, Celda(f.Datagrid1, 5, 0), 4)
+                Pulsa(f.GuardarToolStripMenuItem)
+                Assert.Equal(2, Lineas(fichero).Length)
+                Pulsa(f.SalirToolStripMenuItem)
+                Assert.False(f.Visible)
+            End Sub))
+    End Sub
+
     ' A tunnel section drawn clockwise and saved; once the sections form is left, the tunnel
     ' menu's assignment icon opens the assignment form, where the section is given two chainage
     ' ranges; both files read back.
