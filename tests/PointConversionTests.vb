@@ -16,6 +16,7 @@ Public Class PointConversionTests
     Private Shared lista As New List(Of String)
     Private Shared cancelaLista As Boolean
     Private Shared eliminaRepetido As Boolean
+    Private Shared gps As New List(Of String())
 
     ''' <summary>
     ''' Answers the modal windows as a user would: the file dialog gets the path typed in and Open
@@ -33,6 +34,10 @@ Public Class PointConversionTests
                 DirectCast(f, FormMultiple8).aceptar.PerformClick()
             ElseIf TypeOf f Is FormMultiple10 Then
                 DirectCast(f, FormMultiple10).aceptar.PerformClick()
+            ElseIf TypeOf f Is Formpuntos_GPS Then
+                Dim filtro = DirectCast(f, Formpuntos_GPS)
+                gps.AddRange(filtro.Datagrid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray()))
+                filtro.cancelar.PerformClick()
             ElseIf TypeOf f Is Formerrores_pun_2 Then
                 Dim errores = DirectCast(f, Formerrores_pun_2)
                 lista.AddRange(errores.List1.Items.Cast(Of String))
@@ -90,6 +95,7 @@ Public Class PointConversionTests
     Private Shared Sub Cierra()
         Data_Convert.My.MyProject.Forms.formconverpuntos.Close()
         lista.Clear()
+        gps.Clear()
         cancelaLista = False
         eliminaRepetido = False
     End Sub
@@ -169,6 +175,22 @@ Public Class PointConversionTests
             Assert.Equal({"P2 P2"}, lista.Distinct())
             Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
             Assert.Equal(4, XDocument.Load(Path.Combine(dir, "obra.xml")).Descendants(ns + "CgPoint").Count())
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
+    ' GPS points near Greenwich (ddmm.mmmm): a west longitude below one degree stays west, and one
+    ' below ten minutes does not stop the reading of the file.
+    <Fact>
+    Public Sub LosPuntosGpsJuntoAGreenwichSeLeenConSuHemisferio()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "campo.gps")
+        Dim linea = Function(n As String, lon As String) String.Join(vbTab, {"1", "2", n, n, "RTK", "01/01/2020", "3928.5", lon, "50.0", "2.0", "1.5", "12", "x", "0.005", "0.005", "EJE", "x", "RTK Fijo"})
+        File.WriteAllLines(entrada, {linea("G1", "-22.5"), linea("G2", "5.25"), linea("G3", "-342.0")})
+        Try
+            Convierte(entrada, "LandXML")
+            Assert.Equal({"G1", "G2", "G3"}, gps.Select(Function(r) r(1)))
+            Assert.Equal({"O", "E", "O"}, gps.Select(Function(r) r(4).Substring(r(4).Length - 1)))
         Finally
             Cierra()
         End Try
