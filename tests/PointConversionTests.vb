@@ -214,4 +214,31 @@ Public Class PointConversionTests
             Cierra()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ElDxfDelGraficoConTablaDeCodigosLlegaAlFinal()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt"), tabla = Path.Combine(dir, "obra.cod"), salida = Path.Combine(dir, "grafico.dxf")
+        File.WriteAllLines(entrada, Puntos)
+        ' EJE has no block; BORDE's block ARBOL has no file, and the user goes on without it.
+        File.WriteAllLines(tabla, {"Tabla", "codigo,capa,tipo,color,bloque", "EJE,EJES,1,1", "BORDE,BORDES,1,2,ARBOL"})
+        Try
+            Convierte(entrada, "ASCII", despues:=Sub(f)
+                                                    Pulsa(f.graficpunt)
+                                                    Dim grafico = Application.OpenForms.OfType(Of formgraficpunto)().Single()
+                                                    Programa.DesdeMenu(Of Formdxf_pun)(Sub() Pulsa(grafico.ExportarDXFtoolMenu),
+                                                        Sub(d)
+                                                            ruta = salida : Pulsa(d.eligegen)
+                                                            d.Checkcodigos.Checked = True
+                                                            ruta = tabla : Pulsa(d.eligetablacod)
+                                                            Pulsa(d.generar)
+                                                        End Sub)
+                                                    grafico.Close()
+                                                End Sub)
+            Dim dxf = Pares(salida)
+            Assert.Equal("EOF", dxf.Last().Value)
+            Assert.DoesNotContain(dxf, Function(p) p.Key = "0" AndAlso p.Value = "INSERT")
+        Finally
+            Cierra()
+        End Try
+    End Sub
 End Class
