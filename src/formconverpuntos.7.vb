@@ -848,7 +848,7 @@ Partial Public Class formconverpuntos
                                 cuerpo3 = ""
                                 codigo = Trim(matnomcod(d, 1))
                                 extraecuerpocodigo(codigo, cuerpo3)
-                                If Trim(cuerpo3) = Trim(cuerpocod) Then
+                                If Trim(UCase(cuerpo3)) = Trim(UCase(cuerpocod)) Then
                                     numvertices = numvertices + 1
                                 End If
                             Next
@@ -916,7 +916,7 @@ Partial Public Class formconverpuntos
                                 capa = matcod(c, 1)
                                 bloque = matcod(c, 4)
                                 ' A block name whose first character is Chr(0) counts as no block.
-                                If Asc(Mid(bloque, 1, 1)) <> 0 Then
+                                If Trim(bloque) <> "" AndAlso Asc(Mid(bloque, 1, 1)) <> 0 AndAlso Array.IndexOf(matblocs, Trim(UCase(bloque))) > 0 Then
                                     xa1 = xpun
                                     ya1 = ypun
                                     zesca1 = zpun
@@ -1698,8 +1698,8 @@ Partial Public Class formconverpuntos
 
 5000:
         ' Only error 53 gets a message. fich, as last set, tells which file was being opened: 2
-        ' the template, 3 the code file, 4 a block file. Other errors reach End Sub with no
-        ' message.
+        ' the template, 3 the code file, 4 a block file. Other errors show their description and
+        ' close all files too.
         ci = Err.Number
         If ci = 53 And fich = 2 Then
             mensaje(frase23 & direccionbase, "A", frase0, respuesta)
@@ -1716,6 +1716,8 @@ Partial Public Class formconverpuntos
             FileClose()
             Exit Sub
         End If
+        mensaje(Err.Description, "A", frase0, respuesta)
+        FileClose()
     End Sub
 
 End Class
