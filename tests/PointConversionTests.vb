@@ -237,6 +237,16 @@ Public Class PointConversionTests
             Dim dxf = Pares(salida)
             Assert.Equal("EOF", dxf.Last().Value)
             Assert.DoesNotContain(dxf, Function(p) p.Key = "0" AndAlso p.Value = "INSERT")
+
+            ' The conversion's own DXF, made again with the same table.
+            Convierte(entrada, "DXF", despues:=Sub(f)
+                                                  f.Checkcodigos.Checked = True
+                                                  ruta = tabla : Pulsa(f.eligetablacod)
+                                                  Pulsa(f.conversion)
+                                              End Sub)
+            dxf = Pares(Path.Combine(dir, "obra.dxf"))
+            Assert.Equal("EOF", dxf.Last().Value)
+            Assert.DoesNotContain(dxf, Function(p) p.Key = "0" AndAlso p.Value = "INSERT")
         Finally
             Cierra()
         End Try
