@@ -73,7 +73,7 @@ Partial Public Class Formdxf_pun
         linea = 5 : PrintLine(numfichdxf, linea)
         linea = Str(incremento) : PrintLine(numfichdxf, linea)
         linea = 330 : PrintLine(numfichdxf, linea)
-        linea = "22" : PrintLine(numfichdxf, linea)
+        linea = "1F" : PrintLine(numfichdxf, linea)
         linea = 100 : PrintLine(numfichdxf, linea)
         linea = "AcDbEntity" : PrintLine(numfichdxf, linea)
         linea = 8 : PrintLine(numfichdxf, linea)
