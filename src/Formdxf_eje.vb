@@ -220,6 +220,7 @@ Public Class Formdxf_eje
         long1 = Len(mediop)
         cc = FreeFile()
         FileOpen(cc, direccionbase & "\intermedioDXF.mpl", OpenMode.Random, , , long1)
+        Try
 
         ' tpt is the number of the last record of the intermediate file.
         Dim tpt As Integer
@@ -1577,6 +1578,10 @@ ESC2:
         progresopun.Value = 0
 
         Call mensaje(frase3, "A", frase0, respuesta)
+        Catch ex As Exception
+            FileClose()
+            Throw
+        End Try
 
     End Sub
 
@@ -1910,7 +1915,7 @@ ESC2:
         PrintLine(numfichdxf, linea)
         linea = 330
         PrintLine(numfichdxf, linea)
-        linea = "22"
+        linea = "1F"
         PrintLine(numfichdxf, linea)
         linea = 100
         PrintLine(numfichdxf, linea)
