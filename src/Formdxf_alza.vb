@@ -2295,7 +2295,7 @@ salto03:
         PrintLine(numfichdxf, linea)
         linea = 330
         PrintLine(numfichdxf, linea)
-        linea = "22"
+        linea = "1F"
         PrintLine(numfichdxf, linea)
         linea = 100
         PrintLine(numfichdxf, linea)
