@@ -265,7 +265,7 @@ Partial Public Class Formdxf_eje_puntproyec
 
         linea = 330
         PrintLine(numfichdxf, linea)
-        linea = "22"
+        linea = "1F"
         PrintLine(numfichdxf, linea)
 
 
@@ -327,7 +327,7 @@ Partial Public Class Formdxf_eje_puntproyec
 
         linea = 330
         PrintLine(numfichdxf, linea)
-        linea = "22"
+        linea = "1F"
         PrintLine(numfichdxf, linea)
 
 
