@@ -48,7 +48,7 @@ Partial Class Formdxf_eje_puntproyec
         ' Group 330 is the owner handle, written as a fixed value.
         linea = "330"
         PrintLine(numfichdxf, linea)
-        linea = "22"
+        linea = "1F"
         PrintLine(numfichdxf, linea)
         linea = "100"
         PrintLine(numfichdxf, linea)
@@ -104,7 +104,7 @@ Partial Class Formdxf_eje_puntproyec
         PrintLine(numfichdxf, linea)
         linea = "330"
         PrintLine(numfichdxf, linea)
-        linea = "22"
+        linea = "1F"
         PrintLine(numfichdxf, linea)
         linea = "100"
         PrintLine(numfichdxf, linea)
