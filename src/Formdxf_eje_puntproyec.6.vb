@@ -80,7 +80,7 @@ Partial Public Class Formdxf_eje_puntproyec
         linea = 5 : PrintLine(numfichdxf, linea)
         linea = Str(incremento) : PrintLine(numfichdxf, linea)
         linea = 330 : PrintLine(numfichdxf, linea)
-        linea = "22" : PrintLine(numfichdxf, linea)
+        linea = "1F" : PrintLine(numfichdxf, linea)
         linea = 100 : PrintLine(numfichdxf, linea)
         linea = "AcDbEntity" : PrintLine(numfichdxf, linea)
         linea = 8 : PrintLine(numfichdxf, linea)
