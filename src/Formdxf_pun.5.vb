@@ -15,9 +15,7 @@ Partial Public Class Formdxf_pun
         depura_nombre(capa)
         '********************Valida cqd de la entidad/objeto/vertice
         incremento = incremento + 1
-        ' This handle keeps the leading blank that Str adds to positive numbers. The other entity
-        ' routines trim it.
-        vertistr = Str(incremento)
+        vertistr = Trim(Str(incremento))
         linea = 0
         PrintLine(numfichdxf, linea)
         linea = "VERTEX"
@@ -80,7 +78,7 @@ Partial Public Class Formdxf_pun
     ''' </summary>
     Private Sub FINAL_POLILINEA()
         incremento = incremento + 1
-        vertistr = Str(incremento)
+        vertistr = Trim(Str(incremento))
         linea = 0
         PrintLine(numfichdxf, linea)
         linea = "SEQEND"
