@@ -377,8 +377,8 @@ Public Class Formprueba2
                 m_rapi.Connect(True, 10)
                 Dim list As FileList = m_rapi.EnumFiles(searchPattern)
 
+                ListBox2.Items.Clear()
                 For i As Integer = 0 To list.Count - 1
-                    ' ListBox2 is not cleared, so each click appends the listing again.
                     ListBox2.Items.Add(list(i).FileName)
                 Next i
 
@@ -456,15 +456,15 @@ Public Class Formprueba2
                 ' "\Windows\Fonts\*".
                 Dim list2 As FileList = m_rapi.EnumFiles("\" + p_nodeParent.FullPath + "\*")
                 If Not (list2 Is Nothing) Then
-                    ' A parent whose name contains a dot is treated as a file and gets no
-                    ' children; each child name with a dot gets the file image 2.
-                    If InStr(p_nodeParent.Text, ".", vbTextCompare) = 0 Then
+                    ' A parent with the file image 2 gets no children; each child that is not
+                    ' a folder gets the file image 2.
+                    If p_nodeParent.ImageIndex <> 2 Then
 
 
                         For Each file As FileInformation In list2
                             Dim n As New TreeNode
                             n.Text = file.FileName
-                            If InStr(file.FileName, ".", vbTextCompare) = 0 Then
+                            If (file.FileAttributes And IO.FileAttributes.Directory) <> 0 Then
                                 n.ImageIndex = 0
                                 n.SelectedImageIndex = 0
                             Else
