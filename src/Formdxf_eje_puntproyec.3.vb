@@ -116,6 +116,7 @@ Partial Public Class Formdxf_eje_puntproyec
             lonreg = Len(matmedioplanta)
             numfich = FreeFile()
             FileOpen(numfich, Modul_variables.direccionbase & "\intermedioDXF.mpl", OpenMode.Random, OpenAccess.ReadWrite, OpenShare.Default, lonreg)
+            Try
             totregistros = Modul_variables.totmedioplandxf
             numfichdxf = FreeFile()
             ' OpenMode.Output creates the file or empties an existing one.
@@ -486,6 +487,7 @@ Partial Public Class Formdxf_eje_puntproyec
                             FileGet(numfich, matmedioplanta, i)
                             tipotramo = matmedioplanta.ptipo
                             longi = matmedioplanta.plongi
+                            If longi = 0 Then tipotramo = 0
                             If tipotramo = 1 Then cuenta = cuenta + 1
                             If tipotramo = 2 Then cuenta = cuenta + 1
                             If tipotramo = 3 Then
@@ -1410,6 +1412,12 @@ copiar:
                 progresopun.Value = 0
                 Modul_rutinas.mensaje(frase3, "A", frase0, Modul_variables.respuesta)
             End If
+            Catch ex As Exception
+                FileClose(numfichbase)
+                FileClose(numfichdxf)
+                FileClose(numfich)
+                Throw
+            End Try
         End If
     End Sub
 #End Region
