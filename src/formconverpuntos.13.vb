@@ -14,7 +14,7 @@ Partial Public Class formconverpuntos
         ' Header, vertices and SEQEND each take the next value of incremento as their handle
         ' (group 5). Resetting the counter mid-file would repeat handles.
         incremento = incremento + 1
-        vertistr = Str(incremento)
+        vertistr = Trim(Str(incremento))
 
 
         ' Output alternates lines: a DXF group code, then its value.
@@ -90,7 +90,7 @@ Partial Public Class formconverpuntos
 
 
         incremento = incremento + 1
-        vertistr = Str(incremento)
+        vertistr = Trim(Str(incremento))
 
         linea = 0
 
@@ -171,7 +171,7 @@ Partial Public Class formconverpuntos
     ''' </summary>
     Private Sub FINAL_POLILINEA()
         incremento = incremento + 1
-        vertistr = Str(incremento)
+        vertistr = Trim(Str(incremento))
 
         linea = 0
 
