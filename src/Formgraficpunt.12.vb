@@ -73,11 +73,11 @@ Partial Public Class Formgraficpunt
         texto1 = texto
 
         ' The trailing space ends the last token so the split loop picks it up.
-        If Mid(texto1, Len(texto1), 1) <> " " Then
+        If Len(texto1) > 0 AndAlso Mid(texto1, Len(texto1), 1) <> " " Then
             texto1 = texto1 + " "
         End If
         'Elimina los espacios del principio
-        Do
+        Do While Len(texto1) > 0
             LongitudTexto = Len(texto1)
             tamapartexto = Asc(Mid(texto1, 1, 1))
             If Mid(texto1, 1, 1) = " " Or tamapartexto = 9 Then  'tamapartexto = 9 Es TAB
