@@ -126,7 +126,7 @@ Partial Public Class Formgraficpunt
             K0 = (X7 * Math.Sin(p)) + (((X7 ^ 3) / 3) * Math.Sin(p) * ((Math.Cos(p)) ^ 2) * _
                                        ((1.0 + (3.0 * (TALF ^ 2.0))) _
                                         + (2.0 * (TALF ^ 4.0)))) + ((((X7 ^ 5) / 15.0) * Math.Sin(p) * ((Math.Cos(p)) ^ 4)) * _
-                                                                    ((2.0 - (Math.Tan(p))) ^ 2))
+                                                                    (2.0 - ((Math.Tan(p)) ^ 2)))
             ALO = (K0 * 180.0) / PI
             ' Math.Truncate rounds toward zero, so a negative angle comes out with degrees,
             ' minutes and seconds all negative. Example: -3.51 gives -3, -30, -36.
