@@ -359,13 +359,14 @@ L1050:          numfichasc = FreeFile()
                             nombrelx = ""
                             codigolx = ""
                             ' The value starts 6 characters after "name", skipping name=" up
-                            ' to the next double quote. The first "name" on the line is used.
+                            ' to the next quote of the same kind. The first "name" on the line is used.
                             posf1 = InStr(1, resultstring, "name", vbTextCompare)
                             If posf1 <> 0 Then
                                 nombrelx = ""
                                 posf1 = posf1 + 6
+                                aabuscar = Mid(resultstring, posf1 - 1, 1)
                                 Do
-                                    If Mid(resultstring, posf1, 1) = Chr(34) Then Exit Do
+                                    If posf1 > Len(resultstring) Or Mid(resultstring, posf1, 1) = aabuscar Then Exit Do
                                     nombrelx = nombrelx + Mid(resultstring, posf1, 1)
                                     posf1 = posf1 + 1
                                 Loop
@@ -375,8 +376,9 @@ L1050:          numfichasc = FreeFile()
                             If posf1 <> 0 Then
                                 codigolx = ""
                                 posf1 = posf1 + 6
+                                aabuscar = Mid(resultstring, posf1 - 1, 1)
                                 Do
-                                    If Mid(resultstring, posf1, 1) = Chr(34) Then Exit Do
+                                    If posf1 > Len(resultstring) Or Mid(resultstring, posf1, 1) = aabuscar Then Exit Do
                                     codigolx = codigolx + Mid(resultstring, posf1, 1)
                                     posf1 = posf1 + 1
                                 Loop
@@ -483,6 +485,7 @@ L1000:      If totmedio = 0 Then
 
 errores:
         errors = Err.Number
+        FileClose(numfichasc)
         If errors = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
