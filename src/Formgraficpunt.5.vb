@@ -649,7 +649,7 @@ Partial Public Class Formgraficpunt
                             pos = pos + 6
                             nom = ""
 
-                            Do Until Mid(linea, pos, 1) = Chr(34) Or Mid(linea, pos, 1) = "<"
+                            Do Until pos > Len(linea) Or Mid(linea, pos, 1) = Chr(34) Or Mid(linea, pos, 1) = "<"
                                 nom = nom & Mid(linea, pos, 1)
                                 pos = pos + 1
                             Loop
@@ -718,7 +718,7 @@ Partial Public Class Formgraficpunt
                             pos = pos + 6
                             dato = ""
 
-                            Do Until Mid(linea, pos, 1) = Chr(34) Or Mid(linea, pos, 1) = "<"
+                            Do Until pos > Len(linea) Or Mid(linea, pos, 1) = Chr(34) Or Mid(linea, pos, 1) = "<"
                                 dato = dato & Mid(linea, pos, 1)
                                 pos = pos + 1
                             Loop
@@ -795,7 +795,7 @@ Partial Public Class Formgraficpunt
                         codigo = ""
 
                         'Leemos el nombre del punto
-                        Do Until Mid(linea, pos, 1) = Chr(34) Or Mid(linea, pos, 1) = "<"
+                        Do Until pos > Len(linea) Or Mid(linea, pos, 1) = Chr(34) Or Mid(linea, pos, 1) = "<"
                             codigo = codigo & Mid(linea, pos, 1)
                             pos = pos + 1
                         Loop
@@ -838,7 +838,7 @@ Partial Public Class Formgraficpunt
                             pos = pos + 13
                             nomcar = ""
 
-                            Do Until Mid(linea, pos, 1) = Chr(34) Or Mid(linea, pos, 1) = "<"
+                            Do Until pos > Len(linea) Or Mid(linea, pos, 1) = Chr(34) Or Mid(linea, pos, 1) = "<"
                                 nomcar = nomcar & Mid(linea, pos, 1)
                                 pos = pos + 1
                             Loop
