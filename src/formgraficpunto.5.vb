@@ -81,7 +81,7 @@ finccarpeta:
 								' the next '<' or '"'.
 								auxespa = auxespa + 6
 								nombrecarp = ""
-								Do While Mid(linea, auxespa, 1) <> """"
+								Do While auxespa <= Len(linea) And Mid(linea, auxespa, 1) <> """"
 									If Mid(linea, auxespa, 1) = "<" Then Exit Do
 									nombrecarp = nombrecarp & Mid(linea, auxespa, 1)
 									auxespa = auxespa + 1
@@ -156,7 +156,7 @@ siguientecarpeta:
 						If auxespa <> 0 Then
 							auxespa = auxespa + 6
 							nombrecarp = ""
-							Do While Mid(linea, auxespa, 1) <> """"
+							Do While auxespa <= Len(linea) And Mid(linea, auxespa, 1) <> """"
 								If Mid(linea, auxespa, 1) = "<" Then Exit Do
 								nombrecarp = nombrecarp & Mid(linea, auxespa, 1)
 								auxespa = auxespa + 1
@@ -198,7 +198,7 @@ carpetaencontrada:
 						If auxespa <> 0 Then
 							auxespa = auxespa + 6
 							caux = ""
-							Do While Mid(linea, auxespa, 1) <> """"
+							Do While auxespa <= Len(linea) And Mid(linea, auxespa, 1) <> """"
 								If Mid(linea, auxespa, 1) = "<" Then Exit Do
 								caux = caux & Mid(linea, auxespa, 1)
 								auxespa = auxespa + 1
@@ -217,7 +217,7 @@ carpetaencontrada:
 						If auxespa <> 0 Then
 							auxespa = auxespa + 13
 							cespa = ""
-							Do While Mid(linea, auxespa, 1) <> """"
+							Do While auxespa <= Len(linea) And Mid(linea, auxespa, 1) <> """"
 								If Mid(linea, auxespa, 1) = "<" Then Exit Do
 								cespa = cespa & Mid(linea, auxespa, 1)
 								auxespa = auxespa + 1
@@ -226,7 +226,9 @@ carpetaencontrada:
 						
 						
 						Do While EOF(numfichasc) = False
-							If EOF(numfichasc) = False Then
+							If InStr(1, linea, "</Placemark>", 1) <> 0 Then GoTo finpoint
+							If InStr(1, linea, "<Point>", 1) <> 0 Then
+							ElseIf EOF(numfichasc) = False Then
 								linea = LineInput(numfichasc)
 							Else
 								encontradata = False
@@ -245,7 +247,7 @@ laycod:
 									If auxespa <> 0 Then
 										auxespa = auxespa + 13
 										dato = ""
-										Do While Mid(linea, auxespa, 1) <> """"
+										Do While auxespa <= Len(linea) And Mid(linea, auxespa, 1) <> """"
 											If Mid(linea, auxespa, 1) = "<" Then Exit Do
 											dato = dato & Mid(linea, auxespa, 1)
 											auxespa = auxespa + 1
@@ -338,6 +340,7 @@ salerr:
 		' Only error 9 (subscript out of range) is reported, e.g. more points than the arrays
 		' hold. Other errors leave the routine with no message.
 		longi = Err.Number
+		FileClose(numfichasc)
 		If longi = 9 Then
 			mensaje(frase12, "A", frase0, respuesta)
 			finalizar = True
@@ -550,6 +553,7 @@ ControlDC:
 		Exit Sub
 salerr:
 		longi = Err.Number
+		FileClose(numfichasc)
 		If longi = 9 Then
 			mensaje(frase12, "A", frase0, respuesta)
 			finalizar = True
