@@ -222,6 +222,7 @@ Partial Public Class formgraficpunto
         Exit Sub
 salir:
 35474:  k = Err.Number
+        FileClose(numfichas)
         ' Error 9 is subscript out of range. It is raised, for example, once more than 22000
         ' entries are stored, and it shows a message and sets finalizar. Any other error leaves
         ' the sub with no message.
@@ -304,7 +305,8 @@ ok534:
                                 ' name="P1" yields P1. This relies on having no spaces around the
                                 ' equals sign.
                                 p1 = p1 + 6
-                                Do While Mid(linea, p1, 1) <> """"
+                                cadena2 = Mid(linea, p1 - 1, 1)
+                                Do While p1 <= Len(linea) And Mid(linea, p1, 1) <> cadena2
                                     tex2 = tex2 + Mid(linea, p1, 1)
                                     p1 = p1 + 1
                                 Loop
@@ -316,7 +318,8 @@ ok534:
                             If p1 <> 0 Then
                                 codigo = ""
                                 p1 = p1 + 6
-                                Do While Mid(linea, p1, 1) <> """"
+                                cadena2 = Mid(linea, p1 - 1, 1)
+                                Do While p1 <= Len(linea) And Mid(linea, p1, 1) <> cadena2
                                     codigo = codigo + Mid(linea, p1, 1)
                                     p1 = p1 + 1
                                 Loop
@@ -441,6 +444,7 @@ ok534:
 
 salir:
 4402:   i = Err.Number
+        FileClose(numfichasc)
         ' Error 9 shows the LandXML message and sets finalizar. Other errors leave the sub with no
         ' message.
         If i = 9 Then
