@@ -416,6 +416,7 @@ claborarcad:
 ' index 30, and so does a 101st zero-coordinate line added to matcadena.
 erren2:
 35474:  contacol = Err.Number
+        FileClose(numfichasc)
         If contacol = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
