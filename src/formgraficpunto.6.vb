@@ -163,6 +163,7 @@ fin_lectura:
         Exit Sub
 error_lectura:
         error_Renamed = Err.Number
+        FileClose(numfichasc)
         ' Error 9 is subscript out of range, raised when the file holds more points than matnomcod
         ' or matvalxyz can index.
         If error_Renamed = 9 Then
