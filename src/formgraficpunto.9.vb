@@ -465,6 +465,7 @@ otro:
         ' before the settings dialog opens.
         vcadena4 = "puntos"
         form_cfg.ShowDialog()
+        form_cfg.Dispose()
         ' Redraws once the dialog closes so that changed settings show at once.
         dibuja_puntos()
     End Sub
