@@ -409,7 +409,8 @@ GoControl_1:
 						' Adding 6 skips over name=" and its quote. The value is read up to the
 						' next quote, so it assumes no spaces around the equals sign.
 						pass = pass + 6
-2040:					If Mid(frasedat, pass, 1) = """" Then
+						carac = Mid(frasedat, pass - 1, 1)
+2040:					If pass > Len(frasedat) Or Mid(frasedat, pass, 1) = carac Then
 						Else
 							normcodhead = normcodhead & Mid(frasedat, pass, 1)
 							pass = pass + 1
@@ -420,7 +421,8 @@ GoControl_1:
 					If pass <> 0 Then
 						codextras = ""
 						pass = pass + 6
-3000:					If Mid(frasedat, pass, 1) = """" Then
+						carac = Mid(frasedat, pass - 1, 1)
+3000:					If pass > Len(frasedat) Or Mid(frasedat, pass, 1) = carac Then
 						Else
 							codextras = codextras & Mid(frasedat, pass, 1)
 							pass = pass + 1
@@ -546,7 +548,7 @@ GoControl_1:
 				If pass <> 0 Then
 					pass = pass + 6
 					title = ""
-6044:					If Mid(frasedat, pass, 1) = """" Or Mid(frasedat, pass, 1) = "<" Then
+6044:					If pass > Len(frasedat) Or Mid(frasedat, pass, 1) = """" Or Mid(frasedat, pass, 1) = "<" Then
 					Else
 						title = title & Mid(frasedat, pass, 1)
 						pass = pass + 1
@@ -593,7 +595,7 @@ GoControl_1:
 				If pass <> 0 Then
 					pass = pass + 6
 					title = ""
-7444:					If Mid(frasedat, pass, 1) = """" Or Mid(frasedat, pass, 1) = "<" Then
+7444:					If pass > Len(frasedat) Or Mid(frasedat, pass, 1) = """" Or Mid(frasedat, pass, 1) = "<" Then
 					Else
 						title = title & Mid(frasedat, pass, 1)
 						pass = pass + 1
@@ -647,7 +649,7 @@ GoControl_1:
 						pass = InStr(1, frasedat, "<name>", CompareMethod.Text)
 						pass = pass + 6
 						dispomasnomcod = ""
-8022:					If Mid(frasedat, pass, 1) = """" Or Mid(frasedat, pass, 1) = "<" Then
+8022:					If pass > Len(frasedat) Or Mid(frasedat, pass, 1) = """" Or Mid(frasedat, pass, 1) = "<" Then
 						Else
 							dispomasnomcod = dispomasnomcod & Mid(frasedat, pass, 1)
 							pass = pass + 1
@@ -688,7 +690,7 @@ GoControl_1:
 							pass = pass + 13
 							extrx = ""
 8055:						
-							If Mid(frasedat, pass, 1) = """" Or Mid(frasedat, pass, 1) = "<" Then
+							If pass > Len(frasedat) Or Mid(frasedat, pass, 1) = """" Or Mid(frasedat, pass, 1) = "<" Then
 							Else
 								extrx = extrx & Mid(frasedat, pass, 1)
 								pass = pass + 1
@@ -747,6 +749,7 @@ GoControl_1:
 		Exit Sub
 Control_Err: 
 		soident = Err.Number
+		FileClose(numfichasc)
 		contenterror = Err.Description
 		If soident = 9 Then
 			mensaje(frase12, "A", frase0, respuesta)
