@@ -159,6 +159,8 @@ Partial Public Class formconverpuntos
             [long] = [long] + pi
         ElseIf Yentra < 0 And [long] > 0 Then
             [long] = [long] - pi
+        ElseIf Yentra = 0 And Xentra < 0 Then
+            [long] = pi
         End If
         ' Bowring's closed-form latitude, evaluated once with no iteration; auxP above is the
         ' parametric latitude it is built on.
