@@ -108,6 +108,7 @@ Partial Public Class formconvereje
         If ((Yentra > 0) And (lon > 0)) Or ((Yentra < 0) And (lon < 0)) Then lon = lon
         If (Yentra > 0) And (lon < 0) Then lon = lon + pi
         If (Yentra < 0) And (lon > 0) Then lon = lon - pi
+        If (Yentra = 0) And (Xentra < 0) Then lon = pi
 
         a1 = Atan((Zentra + (excentricidad2 * B * (Sin(lat) ^ 3))) / (auxi - (excentricidad * A * (Cos(lat) ^ 3))))
         b1 = lon * (180 / pi)
