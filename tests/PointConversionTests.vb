@@ -73,14 +73,14 @@ Public Class PointConversionTests
     ''' formats, input file (the output name follows it, with the format's extension), Convert;
     ''' then what follows is done on the form, and Exit.
     ''' </summary>
-    Private Shared Sub Convierte(entrada As String, salida As String, Optional duplicados As Boolean = False, Optional despues As Action(Of formconverpuntos) = Nothing)
+    Private Shared Sub Convierte(entrada As String, salida As String, Optional duplicados As Boolean = False, Optional despues As Action(Of formconverpuntos) = Nothing, Optional formato As String = "ASCII")
         Dim reloj As New Timer With {.Interval = 150}
         AddHandler reloj.Tick, AddressOf Responde
         reloj.Start()
         Programa.Arrancar()
         Programa.DesdeMenu(Of formconverpuntos)(Programa.Menu.converpuntosico,
             Sub(f)
-                f.formatoini.SelectedItem = "ASCII"
+                f.formatoini.SelectedItem = formato
                 f.formatogen.SelectedItem = salida
                 ruta = entrada
                 Pulsa(f.eligeasc)
@@ -160,6 +160,22 @@ Public Class PointConversionTests
             Assert.Equal({"P9 sin coordenadas"}, lista)
             ' Cancelled in the list: no file is written.
             Assert.False(File.Exists(Path.Combine(dir, "obra.xml")))
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UnLandxmlConComillasSimplesSaleEnAscii()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.xml")
+        File.WriteAllLines(entrada, {"<?xml version='1.0'?>", "<LandXML>", "<CgPoints>",
+                                     "<CgPoint name='P1' code='EJE'>4474820.500 441250.125 652.310</CgPoint>",
+                                     "<CgPoint name='P2' code='BORDE'>4474835.250 441262.750 652.880</CgPoint>",
+                                     "</CgPoints>", "</LandXML>"})
+        Try
+            Convierte(entrada, "ASCII", formato:="LandXML")
+            Dim filas = File.ReadAllLines(Path.Combine(dir, "obra.asc")).Skip(1).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).ToList()
+            Assert.Equal({"P2", "441262.750", "4474835.250", "652.880", "BORDE"}, filas(1))
         Finally
             Cierra()
         End Try
