@@ -678,9 +678,9 @@ Partial Public Class FormProyeccion_puntos
             azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
-        ' The closing tag must match exactly, including its eight leading spaces. If it never
-        ' appears, LineInput reads past the end of the file and raises an error.
-        Do Until lineatxt = "        </HorizontalLine>"
+        ' The closing tag ends the loop whatever whitespace surrounds it. If it never appears,
+        ' LineInput reads past the end of the file and raises an error.
+        Do Until lineatxt.Trim() = "</HorizontalLine>"
             lineatxt = LineInput(numfichasc)
             ' The Start and End tags are only recognised when they begin at column 11.
             If Mid(lineatxt, 11, 12) = "<Start style" Then
