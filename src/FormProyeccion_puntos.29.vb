@@ -64,9 +64,9 @@ Partial Public Class FormProyeccion_puntos
             radistr = Trim("-" + radistr)
             radioiniciostr = Trim("-" + radioiniciostr)
         End If
-        ' The exit test needs the closing tag with exactly 8 leading spaces. The child tests need
-        ' their tags at column 11, after 10 spaces, so the file must keep this indentation.
-        Do Until lineatxt = "        </HorizontalSpiral>"
+        ' The closing tag ends the loop whatever whitespace surrounds it. The child tests need
+        ' their tags at column 11, after 10 spaces.
+        Do Until lineatxt.Trim() = "</HorizontalSpiral>"
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 11, 12) = "<Start style" Then
                 procesa_hz_startstyle(numfichasc)
