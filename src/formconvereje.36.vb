@@ -64,9 +64,9 @@ Partial Public Class formconvereje
             radistr = Trim("-" + radistr)
             radioiniciostr = Trim("-" + radioiniciostr)
         End If
-        ' This is an exact match, leading spaces included, so the closing tag must be indented by
-        ' exactly eight spaces. LineInput raises an error if the end of the file comes first.
-        Do Until lineatxt = "        </HorizontalSpiral>"
+        ' The closing tag ends the loop whatever whitespace surrounds it. LineInput raises an error
+        ' if the end of the file comes first.
+        Do Until lineatxt.Trim() = "</HorizontalSpiral>"
             lineatxt = LineInput(numfichasc)
             ' Child tags are looked for at column 11, so only lines indented by exactly ten spaces
             ' are recognised.
