@@ -592,7 +592,7 @@ Partial Public Class Formlistreplan
                     End If
                     If valcero < 0 Then
                         For pki = 0 To Val(PKini.Text) - valor Step -valor
-                            If pki < Val(PKini.Text) Then
+                            If pki <= Val(PKini.Text) Then
                                 parallamp = pki
                                 Exit For
                             End If
