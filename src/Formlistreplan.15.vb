@@ -633,7 +633,7 @@ repasa2:
                     End If
                 Next
 
-                If regtempmedalza = 0 Then
+                If regtempmedalza = 3 Then
                     mensaje(frase25, "A", frase0, respuesta)
                     FileClose(numfichmedioalza)
                     Exit Sub
