@@ -284,9 +284,8 @@ Partial Public Class Formlistreplan
             cadeirnorte = Format(valornor, "0.000")
             Me.PKfin.Text = cadeirnorte
 
-            FileClose(frec)
-
         End If
+        FileClose(frec)
 
     End Sub
 
@@ -523,6 +522,8 @@ fin_de_linea:
             'Error de formato
             mensaje(frase27 & nomplanta.Text, "A", frase0, respuesta)
             finalizar = True
+            FileClose(frec)
+            FileClose(frect)
             Return
         End If
 
