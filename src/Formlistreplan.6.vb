@@ -701,6 +701,7 @@ Partial Public Class Formlistreplan
         ' Fewer than two records after the header (only the end point, or nothing) means the
         ' chosen alignment gave no elements.
         If pposi <= 4 Then
+            FileClose(vc1, vc2)
             mensaje(frase27 + nomplanta.Text, "A", frase0, respuesta)
             finalizar = True
             Exit Sub
