@@ -211,6 +211,7 @@ loop1:          For cont = 1 To 7
                     ' nothing is read.
                     If filas = 1 And Not Mid(cadena, 1, 4) = "*PLT" Then
                         mensaje(frase9, "A", frase0, respuesta)
+                        FileClose(unid, unirec)
                         Exit Sub
                     End If
 
@@ -395,6 +396,7 @@ salir1:
             If idreg <= 4 Then
                 mensaje(frase27 + nomplanta.Text, "A", frase0, respuesta)
                 finalizar = True
+                If idreg > 0 Then FileClose(unid, unirec)
             Else
                 'par la pantalla de los datos
                 Dim elem5 As String
