@@ -136,8 +136,11 @@ salirpun:
                 Dim a As Integer = 3
                 Dim salir As Boolean
                 Dim micota1, mipk1, micota2, mipk2 As Double
+                Dim enalineacion As Boolean = True
                 Do While EOF(lectura) = False
                     lineatxt = LineInput(lectura)
+                    ' With a plan alignment in use, only the profiles under it are read.
+                    If nomplantatot <> "" And InStr(1, lineatxt, "<Alignment ", 1) <> 0 Then enalineacion = InStr(1, lineatxt, "name=""" & nomplanutilizado & """", 1) <> 0
                     If InStr(1, lineatxt, "<ProfAlign", 1) <> 0 Then
                         Dim puntra As Integer = InStr(1, lineatxt, "name", 1)
                         puntra = puntra + 6
@@ -148,7 +151,7 @@ salirpun:
                         Loop
                         ' salir stays set only while inside the chosen profile. The inner loop
                         ' clears it at </ProfAlign>.
-                        If nomalzado = vcadena1 Then
+                        If nomalzado = vcadena1 And enalineacion Then
                             salir = True
                         Else
                             salir = False
@@ -445,6 +448,7 @@ repetir2:
                 If a <= 4 Then
                     mensaje(frase27 & nomalzado.Text, "A", frase0, respuesta)
                     finalizar = True
+                    FileClose(numfichmedioalza)
                     Exit Sub
                 End If
                 If a > 4 Then
