@@ -102,13 +102,14 @@ Partial Public Class Formlistreplan
                     direccion = trocos(1)
                     Dim lon, po As Integer
                     lon = Len(direccion)
+                    po = 0
                     ' The last "+" in the station is dropped and the two halves are joined before
                     ' Val. Example: "1+234.5" gives 1234.5.
                     For j = 1 To lon
                         If Mid(direccion, j, 1) = "+" Then po = j
                     Next
                     Dim direc1, dir2, dir3 As String
-                    direc1 = Mid(direccion, 1, po - 1)
+                    direc1 = Mid(direccion, 1, Math.Max(po - 1, 0))
                     dir2 = Mid(direccion, po + 1, Len(direccion) - po)
                     dir3 = direc1 & dir2
                     direccflo = Val(dir3)
