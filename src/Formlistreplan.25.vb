@@ -294,8 +294,13 @@ Partial Public Class Formlistreplan
         If j <> 0 Then
 
             Do While Mid(lineatxt, 1, 10) <> "        </"
-                lineatxt = LineInput(numfichasc)
-                j = 1
+                ' If the line closes with "</End>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</End>") Then
+                    j = InStr(j, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    j = 1
+                End If
                 Do While Mid(lineatxt, j, 1) = " "
                     j += 1
                 Loop
