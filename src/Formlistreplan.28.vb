@@ -91,7 +91,7 @@ Partial Public Class Formlistreplan
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 i = InStr(1, lineatxt, "<Station>", 1)
                 i = i + 9
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     pkstr = pkstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
