@@ -566,6 +566,51 @@ Public Class UtilitiesGraphicsTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Listado_multiple_con_inicio_negativo_en_la_malla()
+        ' A straight from -120 to -20 listed on the multiples of 20: the start, already a multiple,
+        ' is listed once.
+        Dim textos As New List(Of String)
+        Dim salida = Path.Combine(Carpeta, "replanteo_negativo.txt")
+        If File.Exists(salida) Then File.Delete(salida)
+        Utilidad(Of Formlistreplan)(Function(m) m.utillistreplan,
+            Sub(f)
+                f.multiplo.Checked = True
+                Listar(f, "20", salida, textos, "N X Y Z C", {"*PLT", "-120 1000 1000 100 0 0", "-20 1100 1000 100 0 0"}, Nothing)
+                Pulsa(f.salir)
+            End Sub)
+        Assert.Equal({"PK_-120.000", "PK_-100.000", "PK_-80.000", "PK_-60.000", "PK_-40.000", "PK_-20.000"},
+                     File.ReadAllLines(salida).Skip(5).Select(Function(l) l.Split(","c)(4)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Listado_solo_alzado_de_puntos_singulares()
+        ' Profile only, singular points with Intervalo unchecked and its box empty: every vertex
+        ' and curve end is listed, from the start at pk 0 (the vertex at 50 has a 10 m curve).
+        Dim perfil = Fichero("perfil_singular.mdt", "0 100 0", "50 101 500 5", "100 103")
+        Dim salida = Path.Combine(Carpeta, "replanteo_alzado.txt")
+        If File.Exists(salida) Then File.Delete(salida)
+        Utilidad(Of Formlistreplan)(Function(m) m.utillistreplan,
+            Sub(f)
+                f.formatoini.Text = "MDT"
+                f.Checkalzado.Checked = True
+                Poner(f, "nomorigentotalza", perfil)
+                f.GetType().GetMethod("rut_formato_entrada_alzado", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+                f.PKini.Text = "0.000"
+                f.PKfin.Text = "100.000"
+                f.formatofin.Text = "N X Y Z C"
+                f.Checksingulares.Checked = True
+                f.Checkintervalo.Checked = False
+                f.opcioncomasal.Checked = True
+                Poner(f, "nomgentot", salida)
+                f.nomgen.Text = salida
+                Contestando(New List(Of String), Sub() Pulsa(f.aceptar))
+                Pulsa(f.salir)
+            End Sub)
+        Assert.Equal({"PK_0.000", "PK_45.000", "PK_50.000", "PK_55.000", "PK_100.000"},
+                     File.ReadAllLines(salida).Skip(5).Select(Function(l) l.Split(","c)(4)).ToArray())
+    End Sub
+
     ' ---------------------------------------------------------------- graphics (formrepregraf)
 
     ''' <summary>Opens the graphics form from its icon, runs trabajo on it and leaves by its exit button.</summary>
