@@ -646,12 +646,10 @@ Partial Public Class FormProyeccion_puntos
                     If elemplantatra.ptipo = 3 Then
                         trazoant = "clotoide"
                     End If
+                Else
+                    radioanttraz = radiotraz
+                    paramanttraz = 0
                 End If
-
-                ' trazoant keeps the kind of the element before. The starting radius passed on is
-                ' the spiral's own radius, and the parameter passed on is 0.
-                radioanttraz = radiotraz
-                paramanttraz = 0
 
                 analiza_clotoide()
 
