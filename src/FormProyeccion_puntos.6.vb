@@ -375,8 +375,6 @@ ciclo:
                         radiotraz = pkcota
                         paramtraz = pkcotapri
                         ' After the loop above, kk equals lastplan, so this block always runs.
-                        ' Only trazoant survives it; the radius and parameter read here are
-                        ' overwritten just below.
                         If kk > 1 Then
                             FileGet(fileplanta, regismedio, lastplan - 2)
                             radioanttraz = regismedio.pradio
@@ -384,9 +382,10 @@ ciclo:
                             If regismedio.ptipo = 1 Then trazoant = "recta"
                             If regismedio.ptipo = 2 Then trazoant = "arco"
                             If regismedio.ptipo = 3 Then trazoant = "clotoide"
+                        Else
+                            radioanttraz = radiotraz
+                            paramanttraz = 0
                         End If
-                        radioanttraz = radiotraz
-                        paramanttraz = 0
                         analiza_clotoide()
                         FileGet(fileplanta, regismedio, lastplan)
                         regismedio.paz = azsal
