@@ -119,11 +119,12 @@ sigcar:
                 parametro = Val(matcar(9))
                 ' The station is written as "km+m", and ext1 ends at the last "+". For example,
                 ' "2+150.25" joins to "2150.25".
+                ext1 = 0
                 For J = 1 To Len(expo)
                     If Mid(expo, J, 1) = "+" Then ext1 = J
 
                 Next J
-                bc = Mid(expo, 1, ext1 - 1)
+                bc = Mid(expo, 1, Math.Max(ext1 - 1, 0))
                 bd = Mid(expo, ext1 + 1, Len(expo) - ext1)
                 cadenaar = bc + bd
                 op = Val(cadenaar)
