@@ -111,10 +111,11 @@ etiquetaletp2:
 
                 ' Station strings are of the form 2+350.25. Joining the text on each side of the
                 ' last "+" gives 2350.25.
+                pospunto = 0
                 For c = 1 To Len(cadena)
                     If Mid(cadena, c, 1) = "+" Then pospunto = c
                 Next c
-                as1 = Mid(cadena, 1, pospunto - 1)
+                as1 = Mid(cadena, 1, Math.Max(pospunto - 1, 0))
                 as2 = Mid(cadena, pospunto + 1, Len(cadena) - pospunto)
                 cadaux = as1 + as2
                 apk2 = Val(cadaux)
