@@ -389,7 +389,7 @@ TornaverticeRXL:
                 ' station.
                 posicio = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
                 posicio = posicio + Len("<Station>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pkstr = pkstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -432,6 +432,7 @@ TornaverticeRXL:
             If posicio <> 0 Then
                 Exit Do
             End If
+            If EOF(numfichasc) Then Exit Do
 
         Loop
 
@@ -470,7 +471,7 @@ TornaAcuerdoRXL:
                 End If
                 posicio = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
                 posicio = posicio + Len("<Station>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pkstr = pkstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -534,6 +535,7 @@ TornaAcuerdoRXL:
             If posicio <> 0 Then
                 Exit Do
             End If
+            If EOF(numfichasc) Then Exit Do
 
         Loop
 
