@@ -33,7 +33,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <Station>
                 posicio = posicio + 9
                 'Comienza a leer los caracteres del PK
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     ' InStr is 1-based. In "  <Station>1250.5</Station>" the tag is found at 3,
                     ' and 3+9=12 is where "1" starts. Characters are copied up to the next "<", so
                     ' the closing tag must be on the same line.
@@ -94,6 +94,7 @@ Partial Public Class formconvereje
             If posicio <> 0 Then
                 Exit While
             End If
+            If EOF(numfichasc) Then Exit While
         End While
     End Sub
     ''' <summary>
@@ -125,7 +126,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <Station>
                 posicio = posicio + 9
                 'Comienza a leer los caracteres del PK
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pkstr = pkstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -202,6 +203,7 @@ Partial Public Class formconvereje
             If posicio <> 0 Then
                 Exit While
             End If
+            If EOF(numfichasc) Then Exit While
         End While
     End Sub
 
