@@ -576,7 +576,7 @@ cuatro:
                 ' Skips the 9 characters of "<Station>". The value and its closing tag must share
                 ' one line.
                 posi = posi + 9
-                While Not (Mid(lineatxt, posi, 1) = "<")
+                While posi <= Len(lineatxt) AndAlso Not (Mid(lineatxt, posi, 1) = "<")
                     pkstr = pkstr & Mid(lineatxt, posi, 1)
                     posi = posi + 1
                 End While
@@ -622,6 +622,7 @@ cuatro:
             If posi Then
                 Exit Sub
             End If
+            If EOF(numfichasc) Then Exit Do
         Loop
     End Sub
 
