@@ -32,7 +32,7 @@ Partial Public Class formgraficsec
                 j = j + 9
                 ' The value is copied up to the next "<", so the value and its closing tag must be
                 ' on the same line.
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     pkstr = pkstr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
@@ -116,11 +116,12 @@ Partial Public Class formgraficsec
                     j = j + 1
                 End While
             End If
-            ' The only way out of the loop. Parsing ends at the closing VerticalParabola tag.
+            ' Parsing ends at the closing VerticalParabola tag or at the end of the file.
             j = InStr(1, lineatxt, "</VerticalParabola", CompareMethod.Text)
             If Not j = 0 Then
                 Exit Do
             End If
+            If EOF(numfichasc) Then Exit Do
         Loop
     End Sub
     ''' <summary>
