@@ -109,8 +109,13 @@ Partial Public Class formconvereje
             ' The block ends at a line that starts with exactly eight spaces and "</". Other
             ' indentation does not match.
             Do Until Mid(lineatxt, 1, 10) = "        </"
-                lineatxt = LineInput(numfichasc)
-                posicio = 1
+                ' If the line closes with "</Start>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</Start>") Then
+                    posicio = InStr(posicio, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    posicio = 1
+                End If
 
 
                 ' Values are separated by spaces. The first goes to y, the second to x and the
@@ -215,8 +220,13 @@ Partial Public Class formconvereje
         If posicio <> 0 Then
 
             Do Until Mid(lineatxt, 1, 10) = "        </"
-                lineatxt = LineInput(numfichasc)
-                posicio = 1
+                ' If the line closes with "</End>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</End>") Then
+                    posicio = InStr(posicio, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    posicio = 1
+                End If
 
 
                 Do While Mid(lineatxt, posicio, 1) = " "
