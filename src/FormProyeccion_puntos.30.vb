@@ -134,11 +134,13 @@ Partial Public Class FormProyeccion_puntos
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "constant", CompareMethod.Text)
-        posicio = posicio + 10
-        While Mid$(lineatxt, posicio, 1) <> """"
-            parametrestr = parametrestr & Mid$(lineatxt, posicio, 1)
-            posicio = posicio + 1
-        End While
+        If posicio <> 0 Then
+            posicio = posicio + 10
+            While Mid$(lineatxt, posicio, 1) <> """"
+                parametrestr = parametrestr & Mid$(lineatxt, posicio, 1)
+                posicio = posicio + 1
+            End While
+        End If
         Do Until InStr(1, lineatxt, "</Spiral>", CompareMethod.Text) <> 0
             lineatxt = LineInput(numfichasc)
             posicio = 0
@@ -193,11 +195,13 @@ Partial Public Class FormProyeccion_puntos
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "staStart", CompareMethod.Text)
-        posicio = posicio + 10
-        While Mid$(lineatxt, posicio, 1) <> """"
-            pkstr = pkstr & Mid$(lineatxt, posicio, 1)
-            posicio = posicio + 1
-        End While
+        If posicio <> 0 Then
+            posicio = posicio + 10
+            While Mid$(lineatxt, posicio, 1) <> """"
+                pkstr = pkstr & Mid$(lineatxt, posicio, 1)
+                posicio = posicio + 1
+            End While
+        End If
         If Trim(giro) = "ccw" Then
             radistr = Trim(("-" + radistr))
         End If
@@ -228,8 +232,13 @@ Partial Public Class FormProyeccion_puntos
             ' The loop ends only on a line that begins with exactly eight spaces followed by "</",
             ' so it depends on the file's indentation.
             Do Until Mid$(lineatxt, 1, 10) = "        </"
-                lineatxt = LineInput(numfichasc)
-                posicio = 1
+                ' If the line closes with "</Start>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</Start>") Then
+                    posicio = InStr(posicio, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    posicio = 1
+                End If
                 While Mid$(lineatxt, posicio, 1) = " "
                     posicio = posicio + 1
                 End While
@@ -325,8 +334,13 @@ Partial Public Class FormProyeccion_puntos
         posicio = InStr(1, lineatxt, "<End code", CompareMethod.Text)
         If posicio <> 0 Then
             Do Until Mid$(lineatxt, 1, 10) = "        </"
-                lineatxt = LineInput(numfichasc)
-                posicio = 1
+                ' If the line closes with "</End>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</End>") Then
+                    posicio = InStr(posicio, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    posicio = 1
+                End If
                 While Mid$(lineatxt, posicio, 1) = " "
                     posicio = posicio + 1
                 End While
