@@ -277,8 +277,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 14
-                ' The value must be followed by "<" on the same line. Mid past the end returns "",
-                ' which never equals "<".
+                ' The value ends at the "<" of the closing tag or at the end of the line.
                 Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     pkstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
@@ -287,7 +286,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 14
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     azimutstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -299,14 +298,14 @@ Partial Public Class Formgraficpunt
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio += 7
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     ystr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio += 6
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     xstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -317,7 +316,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 8
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     longitudstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -325,7 +324,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 12
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     pkendstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -333,7 +332,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 12
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     azimutsalidastr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -343,14 +342,14 @@ Partial Public Class Formgraficpunt
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio += 7
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     yendstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio += 6
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     xendstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -380,7 +379,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 14
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     pkstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -388,7 +387,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 14
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     azimutstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -398,14 +397,14 @@ Partial Public Class Formgraficpunt
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio += 7
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     ystr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio += 6
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     xstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -414,7 +413,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<Direction>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 11
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     direccionstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -422,7 +421,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 8
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     longitudstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -431,7 +430,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<EndRadius>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 11
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     radistr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -439,7 +438,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 12
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     pkendstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -447,7 +446,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 12
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     azimutsalidastr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
@@ -457,22 +456,23 @@ Partial Public Class Formgraficpunt
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio += 7
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     yendstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio += 6
-                Do While (Mid(lineatxt, posicio, 1) <> "<")
+                Do While (posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<")
                     xendstr += Mid(lineatxt, posicio, 1)
                     posicio += 1
                 Loop
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
             End If
-            ' The loop ends only on a line containing "</EntrySpiral".
+            ' The loop ends on a line containing "</EntrySpiral", or at end of file.
             posicio = InStr(1, lineatxt, "</EntrySpiral", CompareMethod.Text)
             If posicio <> 0 Then Exit Do
+            If EOF(numfichasc) Then Exit Do
         Loop
     End Sub
 End Class
