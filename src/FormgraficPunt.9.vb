@@ -27,14 +27,14 @@ Partial Public Class Formgraficpunt
                 Exit While
             End If
 
-            ' CompareMethod.Text makes the tag match case-insensitive. The value must be followed
-            ' by a "<" on the same line.
+            ' CompareMethod.Text makes the tag match case-insensitive. The value ends at the "<"
+            ' of the closing tag or at the end of the line.
             posicio = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 ' 14 is Len("<StartStation>"), so posicio lands on the first character of the
                 ' value.
                 posicio += 14
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkstr = pkstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -43,7 +43,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 14
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -58,14 +58,14 @@ Partial Public Class Formgraficpunt
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 ' 7 is Len("<North>"), and 6 below is Len("<East>").
                 posicio += 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     ystr = ystr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
                 If EOF(numfichasc) <> True Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio += 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xstr = xstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -75,7 +75,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<Direction>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 11
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     direccionstr = direccionstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -84,7 +84,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 8
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -93,7 +93,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<StartRadius>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 13
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     radistr = radistr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -101,7 +101,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 12
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkendstr = pkendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -110,7 +110,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 12
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -121,14 +121,14 @@ Partial Public Class Formgraficpunt
                 If EOF(numfichasc) <> True Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio = posicio + 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     yendstr = yendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
                 If EOF(numfichasc) <> True Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio = posicio + 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xendstr = xendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -165,7 +165,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<StartStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 14
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkstr = pkstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -174,7 +174,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<StartAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 14
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -185,14 +185,14 @@ Partial Public Class Formgraficpunt
                 If EOF(numfichasc) <> True Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<North>", CompareMethod.Text)
                 posicio += 7
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     ystr = ystr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
                 If EOF(numfichasc) <> True Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "<East>", CompareMethod.Text)
                 posicio += 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xstr = xstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -202,7 +202,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<Direction>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + 11
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     direccionstr = direccionstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -211,7 +211,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 8
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -220,7 +220,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<Radius>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 8
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     radistr = radistr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -228,7 +228,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<EndStation>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 12
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     pkendstr = pkendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -237,7 +237,7 @@ Partial Public Class Formgraficpunt
             posicio = InStr(1, lineatxt, "<EndAzimuth>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio += 12
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -250,14 +250,14 @@ Partial Public Class Formgraficpunt
                 ' and 5 below is Len("East") plus one.
                 posicio = InStr(1, lineatxt, "North", CompareMethod.Text)
                 posicio += 6
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     yendstr = yendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
                 If EOF(numfichasc) <> True Then lineatxt = LineInput(numfichasc)
                 posicio = InStr(1, lineatxt, "East", CompareMethod.Text)
                 posicio += 5
-                Do Until Mid(lineatxt, posicio, 1) = "<"
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = "<"
                     xendstr = xendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -395,10 +395,10 @@ Partial Public Class Formgraficpunt
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
-        ' When the direction decreases along the spiral, both radii are stored as negative. With
-        ' start 1.2, end 1.1 and radius "250", radistr becomes "-250". Val compares only the
-        ' leading numeric text of each string.
-        If Val(azimutsalidastr) < Val(azimutstr) Then
+        ' When the direction decreases along the spiral (in radians, taken the short way round
+        ' through zero), both radii are stored as negative. With start 1.2, end 1.1 and radius
+        ' "250", radistr becomes "-250". Val reads only the leading numeric text of each string.
+        If Math.Sin(Val(azimutsalidastr) - Val(azimutstr)) < 0 Then
             radistr = Trim("-" & radistr)
             radioiniciostr = Trim("-" & radioiniciostr)
         End If
