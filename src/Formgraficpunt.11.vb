@@ -21,11 +21,16 @@ Partial Public Class Formgraficpunt
             ' "</", so the closing tag must sit at exactly that indent. A closing line with any
             ' other indent is read as another coordinate line.
             While Mid(lineatxt, 1, 10) <> "        </"
-                lineatxt = LineInput(numfichasc)
+                ' If the line closes with "</Start>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</Start>") Then
+                    posicio = InStr(posicio, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    posicio = 1
+                End If
                 'CASO1:  PRECONSTRUICIÓ
                 'AL PRINCIPIO SACAMOS Y, Y, Z, D ÉSTE CASO TIENE <Start code="">
                 'Primer saltem els espais
-                posicio = 1
                 While Mid(lineatxt, posicio, 1) = " "
                     posicio += 1
                 End While
@@ -33,6 +38,7 @@ Partial Public Class Formgraficpunt
                 While Mid(lineatxt, posicio, 1) <> " "
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio += 1
+                    If posicio > Len(lineatxt) Then Exit Sub
                 End While
                 'Saltem els espais
                 While Mid(lineatxt, posicio, 1) = " "
@@ -138,11 +144,16 @@ Partial Public Class Formgraficpunt
         posicio = InStr(1, lineatxt, "<End code", CompareMethod.Text)
         If posicio <> 0 Then
             While Mid(lineatxt, 1, 10) <> "        </"
-                lineatxt = LineInput(numfichasc)
+                ' If the line closes with "</End>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</End>") Then
+                    posicio = InStr(posicio, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    posicio = 1
+                End If
                 'CASO1:  PRECONSTRUICIÓ
                 'AL PRINCIPIO SACAMOS Y, Y, Z, D ÉSTE CASO TIENE <Start code="">
                 'Primer saltem els espais
-                posicio = 1
                 While Mid(lineatxt, posicio, 1) = " "
                     posicio += 1
                 End While
