@@ -93,6 +93,7 @@ Partial Public Class Formgraficpunt
                 ' LongitudTexto is not updated as texto1 shrinks, but Mid stops at the end of the
                 ' string, so the rest is still taken.
                 texto1 = Mid(texto1, coma + 1, LongitudTexto - coma)
+                If lest = "" Then Continue Do
                 fi = ""
                 lsur = ""
                 lat = ""
