@@ -261,8 +261,12 @@ Partial Public Class Formgraficpunt
             pospunto = InStr(1, palabra, ".", CompareMethod.Text)
             If posgrado <> 0 And posminuto <> 0 And possegundo <> 0 Then
                 valgrado = Trim(Mid(palabra, 1, posgrado - 1))
-                valminuto = Trim(Mid(palabra, posgrado + 1, posminuto - 1 - posgrado))
-                valsegundo = Trim(Mid(palabra, posminuto + 1, possegundo - 1 - posminuto))
+                If posminuto = possegundo Then
+                    valsegundo = Trim(Mid(palabra, posgrado + 1, possegundo - 1 - posgrado))
+                Else
+                    valminuto = Trim(Mid(palabra, posgrado + 1, posminuto - 1 - posgrado))
+                    valsegundo = Trim(Mid(palabra, posminuto + 1, possegundo - 1 - posminuto))
+                End If
             End If
             If posgrado <> 0 And posminuto <> 0 And possegundo = 0 Then
                 valgrado = Mid(palabra, 1, posgrado - 1)
