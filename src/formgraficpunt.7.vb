@@ -711,7 +711,7 @@ Partial Public Class Formgraficpunt
                 ' the grid.
                 gridxy = menordif / divgridp
 
-                If gridxy > 1000 Then
+                If gridxy >= 1000 Then
                     gridxy = Fix(gridxy / 1000)
                     gridxy = gridxy * 1000
                 Else
