@@ -54,9 +54,8 @@ Partial Public Class Formgraficpunt
         If Trim(dir_rotacion) = "ccw" Then
             radistr = Trim("-" + radistr)
         End If
-        ' The exit test is an exact match, including 8 leading spaces, so the closing tag must
-        ' have exactly this indentation.
-        Do Until lineatxt = "        </HorizontalCircle>"
+        ' The closing tag ends the loop whatever whitespace surrounds it.
+        Do Until lineatxt.Trim() = "</HorizontalCircle>"
             lineatxt = LineInput(numfichasc)
             ' Position 11 assumes exactly 10 leading characters before the tag.
             If Mid(lineatxt, 11, 12) = "<Start style" Then
@@ -87,7 +86,7 @@ Partial Public Class Formgraficpunt
             xstr = xstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
-        ' This is an exact match with 10 leading spaces, like the HorizontalCircle exit.
+        ' This is an exact match with 10 leading spaces.
         Do Until lineatxt = "          </Start>"
             lineatxt = LineInput(numfichasc)
             ' The station tag is expected after exactly 12 leading characters.
