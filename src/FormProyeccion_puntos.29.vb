@@ -115,7 +115,7 @@ Partial Public Class FormProyeccion_puntos
         If Trim(sentido) = "ccw" Then
             radistr = Trim("-" + radistr)
         End If
-        Do Until lineatxt = "        </HorizontalCircle>"
+        Do Until lineatxt.Trim() = "</HorizontalCircle>"
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 11, 12) = "<Start style" Then
                 procesa_hz_startstyle(numfichasc)
