@@ -120,7 +120,7 @@ Partial Public Class formconvereje
         If Trim(estadoarco) = "ccw" Then
             radistr = Trim("-" + radistr)
         End If
-        Do Until lineatxt = "        </HorizontalCircle>"
+        Do Until lineatxt.Trim() = "</HorizontalCircle>"
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 11, 12) = "<Start style" Then
                 procesa_hz_startstyle()
