@@ -380,4 +380,16 @@ Public Class AxisConversionTests
         Assert.Contains(leeretiqueta("descompactar", "frase3"), textos)
         Assert.Equal(5, File.ReadAllLines(Path.Combine(vuelta, "secc.mse")).Count(Function(l) l.Trim().EndsWith(" 3")))
     End Sub
+
+    ''' <summary>An InRoads plan whose closing arc tags are indented otherwise reads as the same axis.</summary>
+    <Fact>
+    Public Sub UnArcoInroadsConOtraSangriaSeLeeIgual()
+        Dim ida As String = Carpeta(), vuelta As String = Carpeta()
+        File.WriteAllText(Path.Combine(ida, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(ida, "eje.maz"), Alzado)
+        Convierte("DATACONVERT", "INROADS", Path.Combine(ida, "eje.mpl"), Path.Combine(ida, "eje.maz"))
+        File.WriteAllText(Path.Combine(vuelta, "eje.xml"), File.ReadAllText(Path.Combine(ida, "eje.xml")).Replace("        </HorizontalCircle>", vbTab & "</HorizontalCircle>"))
+        Convierte("INROADS", "DATACONVERT", Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "eje.xml"))
+        Assert.Equal({200.0, -300}, Numeros(Path.Combine(vuelta, "eje.mpl")).Where(Function(c) c(5) <> 0 AndAlso c(6) = 0).Select(Function(c) c(5)))
+    End Sub
 End Class
