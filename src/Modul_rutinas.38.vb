@@ -115,6 +115,9 @@ Partial Module Modul_rutinas
         If Yentra < 0 And longmoderad > 0 Then
             longmoderad = longmoderad - Pi
         End If
+        If Yentra = 0 And Xentra < 0 Then
+            longmoderad = Pi
+        End If
         latelip = Math.Atan((Zentra + e_prima2 * b2 * Math.Sin(tetha) ^ 3) / (p - e2 * a2 * Math.Cos(tetha) ^ 3))
         longmodegrad = longmoderad * (180 / Pi)
         latmodegrad = latelip * (180 / Pi)
