@@ -311,7 +311,7 @@ Sguiente:
             If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
             ua = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
             ua = ua + 9
-            While Mid(lineatxt, ua, 1) <> "<"
+            While ua <= Len(lineatxt) AndAlso Mid(lineatxt, ua, 1) <> "<"
                 pkstr = pkstr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             End While
@@ -344,10 +344,10 @@ Sguiente:
             Loop
         End If
 
-        ' The routine returns only on the closing VerticalPoint tag; every other line loops back,
-        ' reading one line per pass.
+        ' The routine returns on the closing VerticalPoint tag or at end of file; every other line
+        ' loops back, reading one line per pass.
         ua = InStr(1, lineatxt, "</VerticalPoint", CompareMethod.Text)
-        If ua <> 0 Then
+        If ua <> 0 Or EOF(numfichasc) Then
             Exit Sub
         Else
             GoTo Sguiente
@@ -375,7 +375,7 @@ Sguiente:
             If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
             ua = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
             ua = ua + 9
-            Do While (Mid(lineatxt, ua, 1) <> "<")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> "<")
                 pkstr = pkstr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
@@ -422,7 +422,7 @@ Sguiente:
         End If
 
         ua = InStr(1, lineatxt, "</VerticalParabola", CompareMethod.Text)
-        If ua <> 0 Then
+        If ua <> 0 Or EOF(numfichasc) Then
             Exit Sub
         Else
             GoTo Sguiente
