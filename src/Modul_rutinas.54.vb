@@ -184,6 +184,7 @@ Partial Module Modul_rutinas
         totalfich = totalfich2
         nombremedioalza = ""
         halla_solo_nombre(fichAlza, nombremedioalza)
+        nombremedioalza = System.Security.SecurityElement.Escape(nombremedioalza)
         stblanca = "      <Profile>"
         PrintLine(totalfich, stblanca)
         stblanca = "        <ProfAlign name=" & Chr(34) & nombremedioalza & Chr(34) & ">"
