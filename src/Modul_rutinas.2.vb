@@ -216,6 +216,7 @@ buscapunto:
     Sub quita_terminacion()
         Dim i As Integer
         For i = Len(nomantmenu) To 1 Step -1
+            If Mid(nomantmenu, i, 1) = "\" Or Mid(nomantmenu, i, 1) = "/" Then Exit For
             If Mid(nomantmenu, i, 1) = "." Then
                 solonom = Mid(nomantmenu, 1, i - 1)
                 Exit Sub
