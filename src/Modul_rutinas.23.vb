@@ -95,8 +95,8 @@ Partial Module Modul_rutinas
     End Sub
 
     ''' <summary>
-    ''' Accepts two layouts. With "&lt;Start code" the coordinates are on the following lines. With
-    ''' "&lt;Start&gt;" they may follow the tag on the same line. The first number is stored as y,
+    ''' Accepts two layouts, "&lt;Start code" and "&lt;Start&gt;". In both the coordinates are on the
+    ''' following lines or follow the tag on the same line. The first number is stored as y,
     ''' then x, then z.
     ''' </summary>
     Private Sub procesa_hz_start_landxml(ByVal numfichasc As Integer, ByVal lineatxt As String, ByRef xstr As String, ByRef ystr As String, ByRef zstr As String)
@@ -107,8 +107,13 @@ Partial Module Modul_rutinas
             ' The block ends only on a line that starts with exactly eight spaces and "</", so it
             ' depends on that indentation.
             Do While Mid(lineatxt, 1, 10) <> "        </"
-                lineatxt = LineInput(numfichasc)
-                cont = 1
+                ' If the line closes with "</Start>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</Start>") Then
+                    cont = InStr(cont, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    cont = 1
+                End If
                 Do While Mid(lineatxt, cont, 1) = " "
                     cont += 1
                 Loop
@@ -187,8 +192,13 @@ Partial Module Modul_rutinas
         cont = InStr(1, lineatxt, "<End code", CompareMethod.Text)
         If cont <> 0 Then
             Do While Mid(lineatxt, 1, 10) <> "        </"
-                lineatxt = LineInput(numfichasc)
-                cont = 1
+                ' If the line closes with "</End>", the values follow the ">" of the opening tag.
+                If lineatxt.EndsWith("</End>") Then
+                    cont = InStr(cont, lineatxt, ">") + 1
+                Else
+                    lineatxt = LineInput(numfichasc)
+                    cont = 1
+                End If
                 Do While Mid(lineatxt, cont, 1) = " "
                     cont += 1
                 Loop
