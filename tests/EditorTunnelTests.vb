@@ -270,6 +270,26 @@ Public Class EditorTunnelTests
             End Sub))
     End Sub
 
+    ' A LandXML straight whose coded Start and End hold their points on the tag's own line.
+    <Fact>
+    Public Sub UnaRectaLandxmlConStartCodeEnSuLineaSeImporta()
+        Dim xml = Path.Combine(carpeta, "eje_code.xml")
+        File.WriteAllLines(xml, {"<?xml version=""1.0""?>", "<LandXML xmlns=""http://www.landxml.org/schema/LandXML-1.0"">", "<Units>",
+            "<Metric linearUnit=""meter"" angularUnit=""grads""/>", "</Units>", "<Alignments>", "<Alignment name=""Eje"" length=""100"" staStart=""0"">", "<CoordGeom>",
+            "        <Line length=""100"" dir=""50"" staStart=""0"">", "          <Start code=""a"">2000 1000 0</Start>", "          <End code=""b"">2070.710678 1070.710678 0</End>",
+            "        </Line>", "</CoordGeom>", "</Alignment>", "</Alignments>", "</LandXML>"})
+        filtro = 5
+        responderNo = True
+        ' As at the start: the LandXML search cancels at once on a finalizar that other jobs leave set.
+        finalizar = False
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                fichero = xml : Pulsa(f.ImportarToolStripMenuItem)
+                Assert.Equal({1000, 2000}, {Celda(f.Datagrid1, 2, 0), Celda(f.Datagrid1, 3, 0)})
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+    End Sub
+
     ' Profile: grades between vertices and the vertical curve of each vertex (length kv·Δi).
     <Fact>
     Public Sub AlzadoConRasantesYAcuerdosGuardado()
