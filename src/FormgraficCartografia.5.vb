@@ -445,10 +445,12 @@ Partial Public Class FormgraficCartografia
 
         contador = 0
         cadena2 = texto
-        ' Leading spaces and tabs are dropped. Empty or all-blank text makes Asc fail with an
-        ' exception.
+        ' A trailing space lets the last entry be found by the same space search as the others.
+        If Strings.Right(cadena2, 1) <> " " Then cadena2 = cadena2 & " "
+        ' Leading spaces and tabs are dropped. Empty or all-blank text leaves nothing to read.
         Do
             largocadena = Len(cadena2)
+            If largocadena = 0 Then Exit Do
             asc1 = Asc(Mid(cadena2, 1, 1))
             If Mid(cadena2, 1, 1) = " " Or asc1 = 9 Then
                 cadena2 = Mid(cadena2, 2, largocadena - 1)
@@ -458,8 +460,6 @@ Partial Public Class FormgraficCartografia
         Loop
         Do
             pos = InStr(1, cadena2, " ", vbTextCompare)
-            ' Only entries followed by a space are read. A final entry with no trailing space is
-            ' ignored.
             If pos = 0 Then
                 Exit Do
             End If
@@ -467,6 +467,8 @@ Partial Public Class FormgraficCartografia
             ' largocadena is the length after trimming. Mid returns whatever remains when the
             ' requested length runs past the end.
             cadena2 = Mid(cadena2, pos + 1, largocadena - pos)
+            ' Two spaces in a row leave an empty entry, which is no point.
+            If cadena1 = "" Then Continue Do
             Dim cadenalat As String = ""
             Dim cadenalon As String = ""
             Dim cadenainc As String = ""
