@@ -1971,13 +1971,14 @@ A2:
 
             ' The width is made positive, so the slope sign follows the elevation change whichever
             ' way the user measures. Example: 50 across and -1.5 up gives -3. A zero width becomes
-            ' 0.00001, and only the positive side is clamped.
+            ' 0.00001, and large slopes are clamped on both sides.
             alt1 = cyy3mom - cyy2mom
             anc1 = cxx3mom - cxx2mom
             If anc1 = 0 Then anc1 = 0.00001
             If anc1 < 0 Then anc1 = -anc1
             pendiente = 100 * alt1 / anc1
             If pendiente > 999999 Then pendiente = 999999.999
+            If pendiente < -999999 Then pendiente = -999999.999
 
             ' Straight-line length in world units, combining chainage and elevation.
             distanciamedida = Math.Sqrt((cxx2mom - cxx3mom) ^ 2 + (cyy2mom - cyy3mom) ^ 2)
@@ -2368,6 +2369,7 @@ A2:
             If anc < 0 Then anc = -anc
             pendiente = 100 * alt / anc
             If pendiente > 999999 Then pendiente = 999999.999
+            If pendiente < -999999 Then pendiente = -999999.999
             distanciamedida = Math.Sqrt((cxx2mom - cxx3mom) ^ 2 + (cyy2mom - cyy3mom) ^ 2)
             ventaalza.Refresh()
 
