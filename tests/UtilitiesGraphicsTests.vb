@@ -668,6 +668,18 @@ Public Class UtilitiesGraphicsTests
     End Sub
 
     <Fact>
+    Public Sub Grafico_de_cartografia_kml_sin_espacio_final_lista_su_capa()
+        ' One segment whose coordinate list ends at its last point, with no space after it.
+        Dim kml = Fichero("final.kml", "<kml>", "<Placemark>", "<name>CAMINO</name>", "<LineString>", "<coordinates>",
+                          "-3.70,40.40,0 -3.69,40.41,0", "</coordinates>", "</LineString>", "</Placemark>", "</kml>")
+        Graficos(Sub(f)
+                     Dim grafico = Cartografia(Of FormgraficCartografia)(f, 0, kml)
+                     Assert.Equal({"CAMINO"}, grafico.CheckList.Items.Cast(Of String)().ToArray())
+                     grafico.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Grafico_de_cartografia_en_alzado_con_desnivel_y_pendiente()
         ' A long section (.mlo: two header lines, then chainage and height) that rises 2.5 m over
         ' its first 50 m: a height difference of 2.500 m and a gradient of 5 %.
