@@ -133,12 +133,12 @@ Partial Public Class Formgrafictunel
 
             ' The horizontal distance is shown unsigned and never zero, so the slope in percent
             ' never divides by zero; the vertical distance keeps its sign. Example: from (0,0) to
-            ' (-4,1) shows 4.000, 1.000 and a slope of 25.000. Only large positive slopes are
-            ' capped.
+            ' (-4,1) shows 4.000, 1.000 and a slope of 25.000. Large slopes are capped.
             If breal = 0 Then breal = 0.00001
             If breal < 0 Then breal = -breal
             aux = 100 * betacalc / breal
             If aux > 999999 Then aux = 999999.999
+            If aux < -999999 Then aux = -999999.999
 
             distanciamedida = Sqrt(((cxx2mom - cxx3mom) ^ 2) + ((cyy2mom - cyy3mom) ^ 2))
             ventatu.Refresh()
