@@ -30,6 +30,8 @@ Partial Public Class Formgrafictunel
                 If Trim(lineatxt) = "" Then
                     Continue Do
                 End If
+            Else
+                Exit Sub
             End If
 
             posicion1 = InStr(1, lineatxt, "</TemplateRecord", vbTextCompare)
@@ -42,7 +44,7 @@ Partial Public Class Formgrafictunel
                 ' 6 is the length of "<Name>", so reading starts right after the tag. The value
                 ' must be closed by "<" on the same line.
                 posicion1 = posicion1 + 6
-                Do While Mid(lineatxt, posicion1, 1) <> "<"
+                Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                     ' alineacion is not cleared between Name lines, so several Name lines before
                     ' the first surface are joined into one template name.
                     alineacion = alineacion + Mid(lineatxt, posicion1, 1)
@@ -62,6 +64,8 @@ Principio:
 Otraseccion:
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)  ' Lee línea de datos.
+            Else
+                Exit Sub
             End If
             posicion1 = InStr(1, lineatxt, "</TemplateSurface>", vbTextCompare)
             If posicion1 <> 0 Then
@@ -90,7 +94,7 @@ Otraseccion:
             If posicion1 <> 0 Then
                 posicion1 = posicion1 + 6
                 alinea = ""
-                Do While Mid(lineatxt, posicion1, 1) <> "<"
+                Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                     alinea = alinea + Mid(lineatxt, posicion1, 1)
                     posicion1 = posicion1 + 1
                 Loop
@@ -113,6 +117,8 @@ Otraseccion:
                 Do While True
                     If Not EOF(numfichasc) Then
                         lineatxt = LineInput(numfichasc)  ' Lee línea de datos.
+                    Else
+                        Exit Sub
                     End If
 
                     posicion1 = InStr(1, lineatxt, "<HorizontalOffset>", vbTextCompare)
@@ -120,7 +126,7 @@ Otraseccion:
                         ' Tag lengths are added the same way here and below: 18 for
                         ' "<HorizontalOffset>" and 16 for "<VerticalOffset>".
                         posicion1 = posicion1 + 18
-                        Do While Mid(lineatxt, posicion1, 1) <> "<"
+                        Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                             distH = distH + Mid(lineatxt, posicion1, 1)
                             posicion1 = posicion1 + 1
                         Loop
@@ -128,7 +134,7 @@ Otraseccion:
                         posicion1 = InStr(1, lineatxt, "<VerticalOffset>", vbTextCompare)
                         If posicion1 <> 0 Then
                             posicion1 = posicion1 + 16
-                            Do While Mid(lineatxt, posicion1, 1) <> "<"
+                            Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                                 distV = distV + Mid(lineatxt, posicion1, 1)
                                 posicion1 = posicion1 + 1
                             Loop
@@ -160,12 +166,14 @@ Otraseccion:
                 Do While True
                     If Not EOF(numfichasc) Then
                         lineatxt = LineInput(numfichasc)  ' Lee línea de datos.
+                    Else
+                        Exit Sub
                     End If
 
                     posicion1 = InStr(1, lineatxt, "<HorizontalDistance>", vbTextCompare)
                     If posicion1 <> 0 Then
                         posicion1 = posicion1 + 20
-                        Do While Mid(lineatxt, posicion1, 1) <> "<"
+                        Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                             distH = distH + Mid(lineatxt, posicion1, 1)
                             posicion1 = posicion1 + 1
                         Loop
@@ -173,7 +181,7 @@ Otraseccion:
                         posicion1 = InStr(1, lineatxt, "<VerticalDistance>", vbTextCompare)
                         If posicion1 <> 0 Then
                             posicion1 = posicion1 + 18
-                            Do While Mid(lineatxt, posicion1, 1) <> "<"
+                            Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                                 distV = distV + Mid(lineatxt, posicion1, 1)
                                 posicion1 = posicion1 + 1
                             Loop
@@ -200,12 +208,14 @@ Otraseccion:
                 Do While True
                     If Not EOF(numfichasc) Then
                         lineatxt = LineInput(numfichasc)  ' Lee línea de datos.
+                    Else
+                        Exit Sub
                     End If
 
                     posicion1 = InStr(1, lineatxt, "<HorizontalDistance>", vbTextCompare)
                     If posicion1 <> 0 Then
                         posicion1 = posicion1 + 20
-                        Do While Mid(lineatxt, posicion1, 1) <> "<"
+                        Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                             distH = distH + Mid(lineatxt, posicion1, 1)
                             posicion1 = posicion1 + 1
                         Loop
@@ -213,7 +223,7 @@ Otraseccion:
                         posicion1 = InStr(1, lineatxt, "<Grade>", vbTextCompare)
                         If posicion1 <> 0 Then
                             posicion1 = posicion1 + 7
-                            Do While Mid(lineatxt, posicion1, 1) <> "<"
+                            Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                                 p = p + Mid(lineatxt, posicion1, 1)
                                 posicion1 = posicion1 + 1
                             Loop
@@ -240,12 +250,14 @@ Otraseccion:
                 Do While True
                     If Not EOF(numfichasc) Then
                         lineatxt = LineInput(numfichasc)  ' Lee línea de datos.
+                    Else
+                        Exit Sub
                     End If
 
                     posicion1 = InStr(1, lineatxt, "<HorizontalEnd>", vbTextCompare)
                     If posicion1 <> 0 Then
                         posicion1 = posicion1 + 15
-                        Do While Mid(lineatxt, posicion1, 1) <> "<"
+                        Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                             distH = distH + Mid(lineatxt, posicion1, 1)
                             posicion1 = posicion1 + 1
                         Loop
@@ -253,7 +265,7 @@ Otraseccion:
                         posicion1 = InStr(1, lineatxt, "<VerticalEnd>", vbTextCompare)
                         If posicion1 <> 0 Then
                             posicion1 = posicion1 + 13
-                            Do While Mid(lineatxt, posicion1, 1) <> "<"
+                            Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                                 distV = distV + Mid(lineatxt, posicion1, 1)
                                 posicion1 = posicion1 + 1
                             Loop
@@ -283,12 +295,14 @@ Otraseccion:
                 Do While True
                     If Not EOF(numfichasc) Then
                         lineatxt = LineInput(numfichasc)  ' Lee línea de datos.
+                    Else
+                        Exit Sub
                     End If
 
                     posicion1 = InStr(1, lineatxt, "<HorizontalCenter>", vbTextCompare)
                     If posicion1 <> 0 Then
                         posicion1 = posicion1 + 18
-                        Do While Mid(lineatxt, posicion1, 1) <> "<"
+                        Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                             horizoff = horizoff + Mid(lineatxt, posicion1, 1)
                             posicion1 = posicion1 + 1
                         Loop
@@ -296,7 +310,7 @@ Otraseccion:
                         posicion1 = InStr(1, lineatxt, "<VerticalCenter>", vbTextCompare)
                         If posicion1 <> 0 Then
                             posicion1 = posicion1 + 16
-                            Do While Mid(lineatxt, posicion1, 1) <> "<"
+                            Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                                 verticoff = verticoff + Mid(lineatxt, posicion1, 1)
                                 posicion1 = posicion1 + 1
                             Loop
@@ -304,7 +318,7 @@ Otraseccion:
                             posicion1 = InStr(1, lineatxt, "<DeltaAngle>", vbTextCompare)
                             If posicion1 <> 0 Then
                                 posicion1 = posicion1 + 12
-                                Do While Mid(lineatxt, posicion1, 1) <> "<"
+                                Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                                     C = C + Mid(lineatxt, posicion1, 1)
                                     posicion1 = posicion1 + 1
                                 Loop
@@ -340,12 +354,14 @@ Otraseccion:
                 Do While True
                     If Not EOF(numfichasc) Then
                         lineatxt = LineInput(numfichasc)  ' Lee línea de datos.
+                    Else
+                        Exit Sub
                     End If
 
                     posicion1 = InStr(1, lineatxt, "<DeltaAngle>", vbTextCompare)
                     If posicion1 <> 0 Then
                         posicion1 = posicion1 + 12
-                        Do While Mid(lineatxt, posicion1, 1) <> "<"
+                        Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                             C = C + Mid(lineatxt, posicion1, 1)
                             posicion1 = posicion1 + 1
                         Loop
@@ -375,12 +391,14 @@ Otraseccion:
                 Do While True
                     If Not EOF(numfichasc) Then
                         lineatxt = LineInput(numfichasc)  ' Lee línea de datos.
+                    Else
+                        Exit Sub
                     End If
 
                     posicion1 = InStr(1, lineatxt, "<Radius>", vbTextCompare)
                     If posicion1 <> 0 Then
                         posicion1 = posicion1 + 8
-                        Do While Mid(lineatxt, posicion1, 1) <> "<"
+                        Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                             r = r + Mid(lineatxt, posicion1, 1)
                             posicion1 = posicion1 + 1
                         Loop
@@ -388,7 +406,7 @@ Otraseccion:
                         posicion1 = InStr(1, lineatxt, "<HorizontalEnd>", vbTextCompare)
                         If posicion1 <> 0 Then
                             posicion1 = posicion1 + 15
-                            Do While Mid(lineatxt, posicion1, 1) <> "<"
+                            Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                                 distH = distH + Mid(lineatxt, posicion1, 1)
                                 posicion1 = posicion1 + 1
                             Loop
@@ -396,7 +414,7 @@ Otraseccion:
                             posicion1 = InStr(1, lineatxt, "<VerticalEnd>", vbTextCompare)
                             If posicion1 <> 0 Then
                                 posicion1 = posicion1 + 13
-                                Do While Mid(lineatxt, posicion1, 1) <> "<"
+                                Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                                     distV = distV + Mid(lineatxt, posicion1, 1)
                                     posicion1 = posicion1 + 1
                                 Loop
@@ -404,7 +422,7 @@ Otraseccion:
                                 posicion1 = InStr(1, lineatxt, "<LargeArc>", vbTextCompare)
                                 If posicion1 <> 0 Then
                                     posicion1 = posicion1 + 10
-                                    Do While Mid(lineatxt, posicion1, 1) <> "<"
+                                    Do While posicion1 <= Len(lineatxt) AndAlso Mid(lineatxt, posicion1, 1) <> "<"
                                         C = C + Mid(lineatxt, posicion1, 1)
                                         posicion1 = posicion1 + 1
                                     Loop
