@@ -21,10 +21,10 @@ Partial Public Class Formgraficalza
             If cont <> 0 Then
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 cont = InStr(1, lineatxt, "<Station", vbTextCompare)
-                ' Adds 9 to skip the 9-character "<Station>" tag. The value must end with "<" on
-                ' the same line, because the scan stops only there.
+                ' Adds 9 to skip the 9-character "<Station>" tag. The value ends at "<" or at
+                ' the end of the line.
                 cont = cont + 9
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     pkstr = pkstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -110,6 +110,7 @@ Partial Public Class Formgraficalza
             End If
             cont = InStr(1, lineatxt, "</VerticalParabola", vbTextCompare)
             If cont <> 0 Then Exit Do
+            If EOF(numfichasc) Then Exit Do
         Loop
     End Sub
 
