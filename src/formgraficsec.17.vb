@@ -444,9 +444,10 @@ Partial Public Class formgraficsec
             If alc_x2 < 0 Then alc_x2 = -alc_x2
 
             ' Example: first point (2, 100), second (7, 100.15) gives run 5, rise 0.15, pend 3.000
-            ' and distance about 5.002. Only the upward side is capped.
+            ' and distance about 5.002. Both sides are capped.
             pend = (100 * acd_x2 / alc_x2)
             If pend > 999999 Then pend = 999999.999
+            If pend < -999999 Then pend = -999999.999
 
             'midiendo la distancia directa por pitágoras
             distanciamedida = Math.Sqrt((cxx2mom - cxx3mom) ^ 2 + (cyy2mom - cyy3mom) ^ 2)
