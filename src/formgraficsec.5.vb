@@ -240,6 +240,9 @@ Partial Public Class formgraficsec
             If porcentaje > 999999 Then
                 porcentaje = 999999.999
             End If
+            If porcentaje < -999999 Then
+                porcentaje = -999999.999
+            End If
 
             ' This is the straight distance between the two points. For example, a run of 3 and a
             ' rise of 4 give 5.
