@@ -498,10 +498,11 @@ Partial Public Class formentraalzaman
             ' sign depends only on the height difference.
             If ltotx = 0 Then ltotx = 0.00001
             If ltotx < 0 Then ltotx = -ltotx
-            ' Example: dx -20 and dy 1 give ltotx 20 and a grade of 5 %. Only large positive
-            ' grades are capped for display.
+            ' Example: dx -20 and dy 1 give ltotx 20 and a grade of 5 %. Large grades are
+            ' capped for display.
             respen = 100 * ltoty / ltotx
             If respen > 999999 Then respen = 999999.999
+            If respen < -999999 Then respen = -999999.999
 
             ' A plain Euclidean distance in data units, without the relacionejes scaling used by
             ' the pick search.
