@@ -773,9 +773,12 @@ Partial Public Class formentraalzaman
                 distanciax = -distanciax
             End If
             pendiente = 100 * distanciay / distanciax
-            ' Caps the shown upward slope for near-vertical segments.
+            ' Caps the shown slope for near-vertical segments.
             If pendiente > 999999 Then
                 pendiente = 999999.999
+            End If
+            If pendiente < -999999 Then
+                pendiente = -999999.999
             End If
 
             'BUSCAR DISTANCIA ENTRE DOS PUNTOS
