@@ -567,7 +567,7 @@ noptopla:
                 ' Any step outside the listed bands, including anything under 0.01, skips the
                 ' grid.
                 gridp = distx / xxxxgposi
-                If gridp > 1000 Then
+                If gridp >= 1000 Then
                     gridp = Fix(gridp / 1000)
                     gridp = gridp * 1000
                 ElseIf gridp < 1000 And gridp >= 100 Then
