@@ -529,9 +529,9 @@ Partial Public Class formentraejeman
                 '-------determina modulo----
                 pasogrid = difp / numdivgrid
                 ' The step is rounded to a 1, 2, 5 series: 150 becomes 200 and 42 becomes 50.
-                ' Above 1000 it is cut to whole thousands, so 2700 becomes 2000. A step of exactly
-                ' 1000, or one under 0.01, matches no band and skips the grid.
-                If pasogrid > 1000 Then
+                ' Above 1000 it is cut to whole thousands, so 2700 becomes 2000. A step under
+                ' 0.01 matches no band and skips the grid.
+                If pasogrid >= 1000 Then
                     pasogrid = Fix(pasogrid / 1000)
                     pasogrid = pasogrid * 1000
                 ElseIf pasogrid < 1000 And pasogrid >= 100 Then
