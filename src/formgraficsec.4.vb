@@ -237,7 +237,7 @@ Partial Public Class formgraficsec
                 ' The step is snapped to a 1-2-5 series. Example: span 37 with 5 lines gives 7.4,
                 ' which becomes 5. Above 1000 the step is truncated to a multiple of 1000.
                 pgx2 = pc / pasogridy
-                If pgx2 > 1000 Then
+                If pgx2 >= 1000 Then
                     pgx2 = Fix(pgx2 / 1000)
                     pgx2 = pgx2 * 1000
                 Else
