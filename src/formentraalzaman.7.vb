@@ -394,10 +394,8 @@ Partial Public Class formentraalzaman
                 ' snaps to 200; 0.45 snaps to 0.5.
                 separareje = difi / idx
 
-                ' Above 1000 the spacing is cut to whole thousands, so 2700 becomes 2000. A
-                ' value of exactly 1000 matches none of the branches and reaches the Else,
-                ' which skips the grid lines, so only the frame is drawn.
-                If separareje > 1000 Then
+                ' Above 1000 the spacing is cut to whole thousands, so 2700 becomes 2000.
+                If separareje >= 1000 Then
                     separareje = Fix(separareje / 1000)
                     separareje = separareje * 1000
                 ElseIf separareje < 1000 And separareje >= 100 Then
@@ -482,7 +480,7 @@ Partial Public Class formentraalzaman
                 ' The X and Y spacings are independent of each other.
                 separareje = (difi2 / idy)
 
-                If separareje > 1000 Then
+                If separareje >= 1000 Then
                     separareje = Fix(separareje / 1000)
                     separareje = separareje * 1000
                 ElseIf separareje < 1000 And separareje >= 100 Then
