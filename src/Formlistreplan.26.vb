@@ -5,8 +5,8 @@ Partial Public Class Formlistreplan
     ''' <summary>
     ''' Collects the text values of one Straight element from the open file numfichasc. It stops at
     ''' the first line containing "&lt;/Straight". Tags are matched case-insensitively
-    ''' (vbTextCompare), and each value runs from just after its tag to the next "&lt;" on the same
-    ''' line.
+    ''' (vbTextCompare), and each value runs from just after its tag to the next "&lt;" or the end of
+    ''' its line.
     ''' </summary>
     Private Sub procesa_linea_rxl(ByVal numfichasc As Integer)
         Dim ct As Integer
@@ -28,7 +28,7 @@ Partial Public Class Formlistreplan
                 ' position 3 in "  <StartStation>1250.5</StartStation>", ct becomes 17 and
                 ' "1250.5" is read up to the "<".
                 ct = ct + 14
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     pkstr = pkstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -36,7 +36,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<StartAzimuth>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 14
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     azimutstr = azimutstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -53,7 +53,7 @@ Partial Public Class Formlistreplan
                 ct = InStr(1, lineatxt, "<North>", vbTextCompare)
                 ' 7 is the length of "<North>"; the 6 used for East is the length of "<East>".
                 ct = ct + 7
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     ystr = ystr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -62,7 +62,7 @@ Partial Public Class Formlistreplan
                 End If
                 ct = InStr(1, lineatxt, "<East>", vbTextCompare)
                 ct = ct + 6
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     xstr = xstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -75,7 +75,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<Length>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 8
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     longitudstr = longitudstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -84,7 +84,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<EndStation>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 12
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     pkendstr = pkendstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -92,7 +92,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<EndAzimuth>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 12
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     azimutsalidastr = azimutsalidastr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -104,7 +104,7 @@ Partial Public Class Formlistreplan
                 End If
                 ct = InStr(1, lineatxt, "<North>", vbTextCompare)
                 ct = ct + 7
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     yendstr = yendstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -113,7 +113,7 @@ Partial Public Class Formlistreplan
                 End If
                 ct = InStr(1, lineatxt, "<East>", vbTextCompare)
                 ct = ct + 6
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     xendstr = xendstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -156,7 +156,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<StartStation>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 14
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     pkstr = pkstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -164,7 +164,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<StartAzimuth>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 14
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     azimutstr = azimutstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -177,7 +177,7 @@ Partial Public Class Formlistreplan
                 End If
                 ct = InStr(1, lineatxt, "<North>", vbTextCompare)
                 ct = ct + 7
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     ystr = ystr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -186,7 +186,7 @@ Partial Public Class Formlistreplan
                 End If
                 ct = InStr(1, lineatxt, "<East>", vbTextCompare)
                 ct = ct + 6
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     xstr = xstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -200,7 +200,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<Direction>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 11
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     direccionstr = direccionstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -209,7 +209,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<Length>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 8
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     longitudstr = longitudstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -220,7 +220,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<EndRadius>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 11
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     radistr = radistr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -230,7 +230,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<EndStation>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 12
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     pkendstr = pkendstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -238,7 +238,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<EndAzimuth>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 12
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     azimutsalidastr = azimutsalidastr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -253,7 +253,7 @@ Partial Public Class Formlistreplan
                 End If
                 ct = InStr(1, lineatxt, "<North>", vbTextCompare)
                 ct = ct + 7
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     yendstr = yendstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -263,7 +263,7 @@ Partial Public Class Formlistreplan
 
                 ct = InStr(1, lineatxt, "<East>", vbTextCompare)
                 ct = ct + 6
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     xendstr = xendstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -309,7 +309,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<StartStation>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 14
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     pkstr = pkstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -317,7 +317,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<StartAzimuth>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 14
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     azimutstr = azimutstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -330,7 +330,7 @@ Partial Public Class Formlistreplan
                 End If
                 ct = InStr(1, lineatxt, "<North>", vbTextCompare)
                 ct = ct + 7
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     ystr = ystr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -339,7 +339,7 @@ Partial Public Class Formlistreplan
                 End If
                 ct = InStr(1, lineatxt, "<East>", vbTextCompare)
                 ct = ct + 6
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     xstr = xstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -351,7 +351,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<Direction>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 11
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     direccionstr = direccionstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -360,7 +360,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<Length>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 8
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     longitudstr = longitudstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -372,7 +372,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<StartRadius>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 13
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     radistr = radistr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -382,7 +382,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<EndStation>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 12
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     pkendstr = pkendstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -390,7 +390,7 @@ Partial Public Class Formlistreplan
             ct = InStr(1, lineatxt, "<EndAzimuth>", vbTextCompare)
             If (ct <> 0) Then
                 ct = ct + 12
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     azimutsalidastr = azimutsalidastr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -403,7 +403,7 @@ Partial Public Class Formlistreplan
                 End If
                 ct = InStr(1, lineatxt, "<North>", vbTextCompare)
                 ct = ct + 7
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     yendstr = yendstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
@@ -413,7 +413,7 @@ Partial Public Class Formlistreplan
 
                 ct = InStr(1, lineatxt, "<East>", vbTextCompare)
                 ct = ct + 6
-                While (Mid(lineatxt, ct, 1) <> "<")
+                While (ct <= Len(lineatxt) AndAlso Mid(lineatxt, ct, 1) <> "<")
                     xendstr = xendstr + Mid(lineatxt, ct, 1)
                     ct = ct + 1
                 End While
