@@ -27,7 +27,7 @@ Partial Public Class Formlistreplan
             If i Then
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 ' Station must be on the line after the tag and Elevation on the line after that.
-                ' Each value runs up to the next "<".
+                ' Each value runs up to the next "<" or the end of its line.
                 i = InStr(1, lineatxt, "<Station>", 1)
                 ' 9 is the length of "<Station>"; 11, 9 and 10 below are the lengths of the other
                 ' tags.
@@ -39,7 +39,7 @@ Partial Public Class Formlistreplan
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 i = InStr(1, lineatxt, "<Elevation>", 1)
                 i = i + 11
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     cotastr = cotastr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
@@ -48,7 +48,7 @@ Partial Public Class Formlistreplan
             i = InStr(1, lineatxt, "<GradeIn>", 1)
             If i Then
                 i = i + 9
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     pendentstr = pendentstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
@@ -57,7 +57,7 @@ Partial Public Class Formlistreplan
             i = InStr(1, lineatxt, "<GradeOut>", 1)
             If i Then
                 i = i + 10
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     pendentfinalstr = pendentfinalstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
@@ -98,7 +98,7 @@ Partial Public Class Formlistreplan
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 i = InStr(1, lineatxt, "<Elevation>", 1)
                 i = i + 11
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     cotastr = cotastr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
@@ -107,7 +107,7 @@ Partial Public Class Formlistreplan
             i = InStr(1, lineatxt, "<Length>", 1)
             If i Then
                 i = i + 8
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     longitudstr = longitudstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
@@ -115,7 +115,7 @@ Partial Public Class Formlistreplan
             i = InStr(1, lineatxt, "<GradeIn>", 1)
             If i Then
                 i = i + 9
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     pendentstr = pendentstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
@@ -124,7 +124,7 @@ Partial Public Class Formlistreplan
             i = InStr(1, lineatxt, "<GradeOut>", 1)
             If i Then
                 i = i + 10
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     pendentfinalstr = pendentfinalstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
@@ -133,7 +133,7 @@ Partial Public Class Formlistreplan
             i = InStr(1, lineatxt, "<KFactor>", 1)
             If i Then
                 i = i + 9
-                Do While Mid(lineatxt, i, 1) <> "<"
+                Do While i <= Len(lineatxt) AndAlso Mid(lineatxt, i, 1) <> "<"
                     Kvstr = Kvstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
