@@ -34,7 +34,7 @@ Partial Public Class Formlistreplan
         elementoalza = alistalza.Item(alistalza.Count - 1)
         alineapk_sig = elementoalza.mapk
         ' A station past the last vertex, compared at 3 decimals, yields elevation 0.
-        If Round(pkbus, 3) > Round(alineapk_sig, 3) Then
+        If Math.Round(pkbus, 3) > Math.Round(alineapk_sig, 3) Then
             cotabus = 0
             Exit Sub
         End If
