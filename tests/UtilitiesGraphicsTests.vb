@@ -609,6 +609,9 @@ Public Class UtilitiesGraphicsTests
             End Sub)
         Assert.Equal({"PK_0.000", "PK_45.000", "PK_50.000", "PK_55.000", "PK_100.000"},
                      File.ReadAllLines(salida).Skip(5).Select(Function(l) l.Split(","c)(4)).ToArray())
+        ' Each with the profile's elevation: grades of 2 % and 4 %, the curve 0.025 above the vertex.
+        Assert.Equal({"100.000", "100.900", "101.025", "101.200", "103.000"},
+                     File.ReadAllLines(salida).Skip(5).Select(Function(l) l.Split(","c)(3)).ToArray())
     End Sub
 
     ' ---------------------------------------------------------------- graphics (formrepregraf)
