@@ -142,6 +142,8 @@ Public Class formBusqueda_entradaUnica
             Checkalza.Enabled = False
             Checksecc.Enabled = False
             Dim nomplantatot As String = vcadena4
+            contaalza = 0
+            contasecc = 0
             buscar_plantasKML(nomplantatot)
         End If
 
