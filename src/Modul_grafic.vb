@@ -1273,10 +1273,6 @@ noloescribash2t:
                             lin = LineInput(filenumfondo)
                             lin2 = LineInput(filenumfondo)
 
-                            If Trim(lin) = "0" And lin2 = "ENDSEC" Then
-                                FileClose(filenumfondo)
-                                GoTo sali
-                            End If
 
 
                             If Trim(lin) = "62" Then
