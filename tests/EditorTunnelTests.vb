@@ -259,9 +259,9 @@ Public Class EditorTunnelTests
             "</LineString>", "</Placemark>", "</Folder>", "</Document>", "</kml>"})
         filtro = 6
         responderNo = True
-        ' As at the start: the path search of Google Earth files does not clear the profile and
-        ' section counts that other jobs' searches leave (formBusqueda_entradaUnica_Load).
-        contaalza = 0 : contasecc = 0
+        ' Profile and section counts as a search in another job leaves them: the path search of
+        ' Google Earth files clears them.
+        contaalza = 2 : contasecc = 1
         Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
             Sub(f)
                 fichero = kml : Pulsa(f.ImportarToolStripMenuItem)
