@@ -654,6 +654,8 @@ Public Class UtilitiesGraphicsTests
                      Dim grafico = Cartografia(Of FormgraficCartografia)(f, 0, dxf)
                      Assert.Equal({"CAMINOS", "CASAS"}, grafico.CheckList.Items.Cast(Of String)().ToArray())
                      Assert.True(grafico.CheckList.GetItemChecked(0) And grafico.CheckList.GetItemChecked(1))
+                     ' The last LINE, ended by ENDSEC, is loaded too.
+                     Assert.Equal(3, DirectCast(Leer(grafico, "alist"), ArrayList).Count)
                      grafico.SalirToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub
