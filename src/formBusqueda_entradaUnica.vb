@@ -85,6 +85,7 @@ Public Class formBusqueda_entradaUnica
             contaplan = 0
             contaalza = 0
             contasecc = 0
+            finalizar = False
             If vcadena00 = "todo" Or vcadena00 = "SoloPlanta" Then
                 buscar_plantasXML(nomplantatot)
                 ' finalizar is reset before cancelling so it does not carry over to the next time
