@@ -280,8 +280,8 @@ Public Class EditorTunnelTests
             "        </Line>", "</CoordGeom>", "</Alignment>", "</Alignments>", "</LandXML>"})
         filtro = 5
         responderNo = True
-        ' As at the start: the LandXML search cancels at once on a finalizar that other jobs leave set.
-        finalizar = False
+        ' finalizar as a failed import in another job leaves it: the LandXML search clears it.
+        finalizar = True
         Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
             Sub(f)
                 fichero = xml : Pulsa(f.ImportarToolStripMenuItem)
