@@ -290,15 +290,7 @@ Partial Public Class FormCalculaGeodesica
             minutos = resto * 60
             segundosaux = Math.Truncate(minutos)
             segundosresto = minutos - segundosaux
-            If Mid(Format(segundosresto, "0.0000000"), 1, 1) = "1" Then
-                segundosaux = segundosaux + 1
-                segundosresto = 0
-                If segundosaux = 60 Then
-                    segundosaux = 0
-                    deggrad = deggrad + 1
-                    stringdeggrad = Trim(Str(deggrad))
-                End If
-            End If
+            If Mid(Format(segundosresto, "0.0000000"), 1, 1) = "1" Then acarrea_minuto(segundosaux, segundosresto, deggrad, stringdeggrad)
             stringmingrad = Trim(Str(segundosaux))
             ' Minutes are padded to two digits so they hold the first two places after the point:
             ' 5 minutes must read .05, not .5.
@@ -328,15 +320,7 @@ Partial Public Class FormCalculaGeodesica
             minutos = resto * 60
             segundosaux = Math.Truncate(minutos)
             segundosresto = minutos - segundosaux
-            If Math.Round(segundosresto * 60, 9) = 60 Then
-                segundosaux = segundosaux + 1
-                segundosresto = 0
-                If segundosaux = 60 Then
-                    segundosaux = 0
-                    deggrad = deggrad + 1
-                    stringdeggrad = Trim(Str(deggrad))
-                End If
-            End If
+            If Math.Round(segundosresto * 60, 9) = 60 Then acarrea_minuto(segundosaux, segundosresto, deggrad, stringdeggrad)
             stringmingrad = Trim(Str(segundosaux))
             Do While Len(stringmingrad) < 2
                 stringmingrad = "0" & stringmingrad
@@ -370,15 +354,7 @@ Partial Public Class FormCalculaGeodesica
             minutos = resto * 60
             segundosaux = Math.Truncate(minutos)
             segundosresto = minutos - segundosaux
-            If Mid(Format(segundosresto, "0.00000000000"), 1, 1) = "1" Then
-                segundosaux = segundosaux + 1
-                segundosresto = 0
-                If segundosaux = 60 Then
-                    segundosaux = 0
-                    deggrad = deggrad + 1
-                    stringdeggrad = Trim(Str(deggrad))
-                End If
-            End If
+            If Mid(Format(segundosresto, "0.00000000000"), 1, 1) = "1" Then acarrea_minuto(segundosaux, segundosresto, deggrad, stringdeggrad)
             stringmingrad = Trim(Str(segundosaux))
             Do While Len(stringmingrad) < 2
                 stringmingrad = "0" & stringmingrad
@@ -388,6 +364,20 @@ Partial Public Class FormCalculaGeodesica
             ' Here the point goes after the minutes: 40.502057° gives 4030.12342.
             grados = Val(stringdeggrad & stringmingrad & "." & stringresto)
             If signo = "-" Then grados = -grados
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A minute fraction that rounds to a whole minute carries into the minutes, and 60 minutes
+    ''' into the degrees: 40.9999999999° gives 41° 00', not 40° 60'.
+    ''' </summary>
+    Private Sub acarrea_minuto(ByRef minutos As Integer, ByRef resto As Double, ByRef grados As Integer, ByRef textogrados As String)
+        minutos = minutos + 1
+        resto = 0
+        If minutos = 60 Then
+            minutos = 0
+            grados = grados + 1
+            textogrados = Trim(Str(grados))
         End If
     End Sub
 
