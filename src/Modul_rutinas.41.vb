@@ -755,17 +755,14 @@ Partial Module Modul_rutinas
                 rfintram = reg_med_alza.apkfintram
                 v = reg_med_alza.akv
                 ' A point without a curve that lies between two curved points is removed. Later
-                ' records shift down one place.
+                ' records shift down one place; vt keeps the curve of the point before, which stays.
                 If vt <> 0 And v = 0 And vt1 <> 0 Then
-                    vt = v
                     'encuentra tramo(Z) sin curva y borra X(Z+1) hasta X(contrec)
                     For u = (z + 1) To contrec
                         FileGet(f4, reg_med_alza, u)
                         FilePut(f4, reg_med_alza, u - 1)
                     Next
                     contrec = contrec - 1
-                    FileGet(f4, reg_med_alza, z - 1)
-                    vt = reg_med_alza.akv
                     z = z - 1
                 Else
                     If z = contrec - 1 And vt <> 0 And v = 0 And vt1 = 0 Then 'ultimo tramo sin curva
