@@ -409,7 +409,6 @@ err_codigo:
 
         numError = Err.Number
         sserror = Err.Description
-        If sserror = "" Then sserror = CStr(numError)
         totinterAlza = 0
         If numFichAlza <> 0 Then FileClose(numFichAlza)
         If numFichInter <> 0 Then FileClose(numFichInter)
