@@ -725,8 +725,8 @@ BA:
             End If
             Finally
             ' cierra archivos
-            FileClose(randomfila_intermedio)
-            FileClose(fichero_datos1)
+            If randomfila_intermedio <> 0 Then FileClose(randomfila_intermedio)
+            If fichero_datos1 <> 0 Then FileClose(fichero_datos1)
             End Try
         End If
     End Sub

@@ -679,8 +679,8 @@ salto1:
 
 
         Finally
-            FileClose(cd1)
-            FileClose(cd2)
+            If cd1 <> 0 Then FileClose(cd1)
+            If cd2 <> 0 Then FileClose(cd2)
         End Try
 
     End Sub
