@@ -330,7 +330,6 @@ Partial Public Class Formlistreplan
 			If fin <= 4 Then
 				mensaje(frase27 & nomalzado.Text, "A", frase0, respuesta)
 				finalizar = True
-				FileClose(numfichmedioalza)
 				Exit Sub
 			ElseIf fin > 4 Then
 				' Records 4 to fin become the elements of alistalza, in chainage order.

@@ -434,7 +434,6 @@ Partial Public Class Formlistreplan
                 If i <= 4 Then
                     mensaje(frase27 & nomalzado.Text, "A", frase0, respuesta)
                     finalizar = True
-                    FileClose(numfichmedioalza)
                     Exit Sub
                 End If
 
