@@ -106,7 +106,6 @@ L20:
                     alistalza.Add(elementoalza)
                 Next
             End If
-            FileClose(numfichmedioalza)
             Finally
                 FileClose(numfich1)
                 FileClose(numfichmedioalza)
