@@ -868,9 +868,10 @@ Partial Public Class Formlistreplan
                 Next c
             End If
         End If
+        ' Cleared once for every checkbox case, none checked included, so no record of an earlier
+        ' run is written.
         alist3.Clear()
         If checksingulares.Checked = True And checkintervalo.Checked = False Then
-            alist3.Clear()
             npaso = 0
             For c = 0 To totpun
                 elemento = alist.Item(c)
@@ -923,7 +924,6 @@ Partial Public Class Formlistreplan
         Else
             ' Interval only: alist2 is copied across with the segment fields cleared.
             If checksingulares.Checked = False And checkintervalo.Checked = True Then
-                alist3.Clear()
                 totpun2 = alist2.Count
                 For c = 0 To totpun2 - 1
                     elemento = alist2.Item(c)
@@ -962,7 +962,6 @@ Partial Public Class Formlistreplan
                 totpun3 = alist3.Count - 1
             Else
                 If checksingulares.Checked = True And checkintervalo.Checked = True Then
-                    alist3.Clear()
                     ' Counts are used here, not last indexes, so the last valid cursor position is
                     ' totpun - 1 or totpun2 - 1.
                     totpun = alist.Count
