@@ -245,7 +245,7 @@ etiqleesc2:
                 akv3 = alzado11.akv
 
                 ' The first record is the profile start. With no curve it only leaves on its own
-                ' grade, and etqlibre skips the end check below unless the next record is the last.
+                ' grade. The end check below closes the profile when the next record is the last.
                 If c = 4 Then
                     If akv2 = 0 Then
                         FileGet(aa, alzado11, c)
@@ -259,7 +259,6 @@ etiqleesc2:
                         alzado11.apkfintram = 0
                         FilePut(aa, alzado11, c)
                         kv4 = el1
-                        If c <> idato - 1 Then GoTo etqlibre
                     End If
                     If akv2 <> 0 Then
                         ' A curve needs the next record to carry the same kv or none. Differing
@@ -368,7 +367,6 @@ etiqleesc2:
                     FilePut(aa, alzado11, c + 1)
                     GoTo binterpola
                 End If
-etqlibre:
 
             Next c
 binterpola:

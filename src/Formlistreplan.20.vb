@@ -237,7 +237,6 @@ Partial Public Class Formlistreplan
 
                         FilePut(numfichmedioalza, reg3, c)
                         salidaantes = entra1
-                        If c <> uj - 1 Then Continue For
 
                     ElseIf radio1 <> 0 Then
                         ' Both records of a curve must carry the same value, or the second may
