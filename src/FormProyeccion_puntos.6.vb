@@ -374,7 +374,8 @@ ciclo:
                         longitraz = longi
                         radiotraz = pkcota
                         paramtraz = pkcotapri
-                        ' After the loop above, kk equals lastplan, so this block always runs.
+                        ' After the loop above, kk is the larger of lastplan and 5, so this block
+                        ' always runs.
                         If kk > 1 Then
                             FileGet(fileplanta, regismedio, lastplan - 2)
                             radioanttraz = regismedio.pradio
@@ -382,9 +383,6 @@ ciclo:
                             If regismedio.ptipo = 1 Then trazoant = "recta"
                             If regismedio.ptipo = 2 Then trazoant = "arco"
                             If regismedio.ptipo = 3 Then trazoant = "clotoide"
-                        Else
-                            radioanttraz = radiotraz
-                            paramanttraz = 0
                         End If
                         analiza_clotoide()
                         FileGet(fileplanta, regismedio, lastplan)
