@@ -19,7 +19,7 @@ Partial Public Class FormProyeccion_puntos
     ''' columns.
     ''' </summary>
     Private Sub rut_ObtencionConversion_Google(ByVal texto As String, ByRef matriz As Array, ByRef total As Integer)
-        Dim cont, c_ini, c_fin, largo As Integer
+        Dim cont, c_fin, largo As Integer
         Dim a_1, b_1, RA_31, A_t1, B_t1 As Double
         Dim textos, texto_leer As String
         Dim dMatrizX1, dMatrizY1, dMatrizZ1, dMatrizZZ1 As Double
@@ -36,12 +36,10 @@ Partial Public Class FormProyeccion_puntos
         textos = texto.Replace(vbCr, " ").Replace(vbLf, " ").Replace(vbTab, " ")
         Do
             largo = Len(textos)
-            ' Leading spaces and tabs (code 9) are stripped one character at a time. Empty text
-            ' ends the loop before Asc is reached.
-            If textos = "" Then Exit Do
-            c_ini = Asc(Mid(textos, 1, 1))
+            ' Leading spaces are stripped one character at a time; tabs and line breaks became
+            ' spaces above. Empty text ends the loop.
 
-            If Mid(textos, 1, 1) = " " Or c_ini = 9 Then
+            If Mid(textos, 1, 1) = " " Then
 
 
                 textos = Mid(textos, 2, largo - 1)
@@ -63,7 +61,6 @@ Partial Public Class FormProyeccion_puntos
             End If
             If c_fin = 0 And Len(textos) > 0 Then
                 c_fin = Len(textos) + 1
-                largo = c_fin
             End If
 
 
@@ -71,9 +68,7 @@ Partial Public Class FormProyeccion_puntos
 
                 texto_leer = Mid(textos, 1, c_fin - 1)
 
-                ' largo holds the length after trimming and is not updated here; Mid clamps an
-                ' over-long length, so this still takes the whole remainder.
-                textos = Mid(textos, c_fin + 1, largo - c_fin)
+                textos = Mid(textos, c_fin + 1)
 
                 gra_aux = ""
                 min_aux = ""
