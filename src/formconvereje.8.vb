@@ -438,9 +438,6 @@ Partial Public Class formconvereje
                         If moviment.ptipo = 1 Then trazoant = "recta"
                         If moviment.ptipo = 2 Then trazoant = "arco"
                         If moviment.ptipo = 3 Then trazoant = "clotoide"
-                    Else
-                        radioanttraz = radiotraz
-                        paramanttraz = 0
                     End If
                     Call analiza_clotoide()
                     FileGet(numfichmedio, moviment, total)
