@@ -2005,13 +2005,13 @@ PROCESOPERA:
 
             lineaperalte = "       PK          IZQ %       DER %"
             ' The superelevation file gets a fixed header line and is then copied line by line
-            ' without change.
+            ' without change. An empty file gives the header alone.
             PrintLine(numfichasc2, lineaperalte)
-            Do
+            Do Until EOF(numfichasc)
                 lineaperalte = LineInput(numfichasc)
                 PrintLine(numfichasc2, lineaperalte)
 
-            Loop Until EOF(numfichasc)
+            Loop
             verperalte2.Enabled = True
             'cerrar fichero intermedio
             FileClose(numfichasc)
@@ -2028,13 +2028,12 @@ PROCESOPERA:
 
 error1:
         numerror = Err.Number
-        ' Error 9, the runtime's subscript-out-of-range error, shows frase24. Reading past the end
-        ' of a file, as an empty superelevation file does, leaves without a message so that the
-        ' other parts still convert. Any other error, such as a missing or unreadable file, is
-        ' reported with its description and sets finalizar. Either way the open files are closed.
+        ' Error 9, the runtime's subscript-out-of-range error, shows frase24. Any other error, such
+        ' as a missing or unreadable file or reading past the end of one, is reported with its
+        ' description and sets finalizar. Either way the open files are closed.
         If numerror = 9 Then
             mensaje(frase24, "A", frase0, respuesta)
-        ElseIf Not TypeOf Err.GetException() Is System.IO.EndOfStreamException Then
+        Else
             mensaje(Err.Description, "A", frase0, respuesta)
             finalizar = True
         End If
