@@ -62,16 +62,14 @@ Partial Public Class formconvereje
         Dim separa1 As String, separa2 As String
         Dim errorico As Integer
 
+        ' Set before the horizontal block, so the later blocks run with it even when that block
+        ' is skipped.
         On Error GoTo falta_archivo
 
         If Checkplanta.Checked And Trim(nomplantatot) <> "" Then
 
             Dim sep() As String
             ReDim sep(9)
-
-            ' This handler is also set before the horizontal block, so when that block is skipped
-            ' the later blocks still run with it.
-            On Error GoTo falta_archivo
 
             numfichasc = FreeFile()
             FileOpen(numfichasc, nomplantatot, OpenMode.Input)
@@ -101,12 +99,8 @@ Partial Public Class formconvereje
             proceso.Text = frase8
             proceso.BackColor = colorfase1
 
-            ' sep is cleared here and again before each line, so a row with fewer than seven
-            ' tokens leaves its trailing values empty. A row with more than nine
-            ' tokens raises error 9.
-            For i = 1 To 9
-                sep(i) = ""
-            Next i
+            ' sep is cleared before each line is split, so a row with fewer than seven tokens
+            ' leaves its trailing values empty. A row with more than nine tokens raises error 9.
             Do
 55:             linea = LineInput(numfichasc)
 
