@@ -670,8 +670,10 @@ Partial Module Modul_rutinas
         End If
 
         'segunda pasada para calcular long tramos
-        If i2 <= 4 And fich2 <> 0 Then FileClose(fich1) : FileClose(fich2)
-        If i2 <= 4 Then tramoacp1 = "A" : mensaje(frase29, tramoacp1, frase0, respuesta) : finalizar = True : Exit Sub ' se fué todo a planta
+        If i2 <= 4 Then
+            If fich2 <> 0 Then FileClose(fich1) : FileClose(fich2)
+            tramoacp1 = "A" : mensaje(frase29, tramoacp1, frase0, respuesta) : finalizar = True : Exit Sub ' se fué todo a planta
+        End If
         If i2 > 4 Then
             For K = 4 To i2
                 FileGet(fich2, regisplanta, K)
