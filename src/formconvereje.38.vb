@@ -172,7 +172,6 @@ siguiente:
     ''' empty.
     ''' </summary>
     Private Sub procesa_clotoide_sal_rxl()
-        If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
         Do While True
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
@@ -306,7 +305,6 @@ siguiente:
     ''' and takes the radius from a single Radius tag.
     ''' </summary>
     Private Sub procesa_arco_rxl()
-        If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
         Do While True
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
