@@ -171,7 +171,7 @@ Public Class Formdxf_eje
 
         Dim regisconfig As regisconfig = New regisconfig
         Dim fz1, fz2 As String
-        Dim bbb, long1, cc, cccnulo As Integer
+        Dim bbb, long1, cc, cccnulo, numbase As Integer
         Dim long2 As Double
 
         ' Reset here so the station table below is rebuilt on every run.
@@ -230,7 +230,6 @@ Public Class Formdxf_eje
         FileOpen(numfichdxf, nomgentot, OpenMode.Output)
 
         Dim nombase As String
-        Dim numbase As Integer
         nombase = direccionbase & "\DXFBASE_2.dxf"
         numbase = FreeFile()
         FileOpen(numbase, nombase, OpenMode.Input)
@@ -1579,7 +1578,12 @@ ESC2:
 
         Call mensaje(frase3, "A", frase0, respuesta)
         Catch ex As Exception
-            FileClose()
+            ' Only this handler's own files are closed, and never number 0, which would close
+            ' every open file: numbase is 0 until assigned, and so is numfichdxf on a first run
+            ' if FreeFile fails. cc is open before the Try.
+            If numbase <> 0 Then FileClose(numbase)
+            If numfichdxf <> 0 Then FileClose(numfichdxf)
+            FileClose(cc)
             Throw
         End Try
 

@@ -1413,7 +1413,8 @@ copiar:
                 Modul_rutinas.mensaje(frase3, "A", frase0, Modul_variables.respuesta)
             End If
             Catch ex As Exception
-                FileClose(numfichbase)
+                ' numfichbase is 0 until assigned, and FileClose(0) would close every open file.
+                If numfichbase <> 0 Then FileClose(numfichbase)
                 FileClose(numfichdxf)
                 FileClose(numfich)
                 Throw
