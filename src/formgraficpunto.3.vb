@@ -239,6 +239,9 @@ Partial Public Class formgraficpunto
         ReDim matcadena(100) : Dim matxyz(10, 5) As Double
         Dim matcolumna_def(5) As String
 
+        ' numfichasc is a form field that keeps the number of an earlier load. It is cleared so
+        ' that erren2 closes the file only once this load has opened it.
+        numfichasc = 0
         On Error GoTo erren2
 
         ' vcadena1 is compared with "cancelar" after the error dialog. Starting it as the file
@@ -416,7 +419,8 @@ claborarcad:
 ' index 30, and so does a 101st zero-coordinate line added to matcadena.
 erren2:
 35474:  contacol = Err.Number
-        FileClose(numfichasc)
+        ' FileClose(0) would close every open file.
+        If numfichasc <> 0 Then FileClose(numfichasc)
         If contacol = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True

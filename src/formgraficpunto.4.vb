@@ -222,7 +222,9 @@ Partial Public Class formgraficpunto
         Exit Sub
 salir:
 35474:  k = Err.Number
-        FileClose(numfichas)
+        ' numfichas is still 0 when the error comes before FreeFile, from FormCapas_DXF for
+        ' example, and FileClose(0) would close every open file.
+        If numfichas <> 0 Then FileClose(numfichas)
         ' Error 9 is subscript out of range. It is raised, for example, once more than 22000
         ' entries are stored, and it shows a message and sets finalizar. Any other error leaves
         ' the sub with no message.
