@@ -191,8 +191,6 @@ sp111:
         comentario.Text = frase3
         ' Puts the bar back at its minimum for the next run.
         Me.Progres1.Value = Me.Progres1.Minimum
-        FileClose(numfichentra)
-        FileClose(numfichsale)
         Finally
             FileClose(numfichentra)
             FileClose(numfichsale)
