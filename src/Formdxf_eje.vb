@@ -204,9 +204,16 @@ Public Class Formdxf_eje
         distamaestras = Val(ComboMaestras.Text)
         distanormales = Val(ComboNormales.Text)
 
-        ' This is checked before any output file is opened.
+        ' These are checked before any output file is opened, so a refused run leaves an existing
+        ' output file as it was.
         If Trim(nomgentot) = "" Then
             Call mensaje(frase1, "A", frase0, respuesta)
+            Exit Sub
+        End If
+        ' ESCALAR divides by escala.
+        escala = Val(textescala.Text)
+        If escala = 0 Then
+            Call mensaje(frase2, "A", frase0, respuesta)
             Exit Sub
         End If
 
@@ -276,17 +283,7 @@ Public Class Formdxf_eje
 
         ' Text height in paper millimetres.
         pp = Val(Texttamaño.Text)
-        escala = Val(textescala.Text)
         stexto = pp
-
-        ' ESCALAR divides by escala.
-        If escala = 0 Then
-            FileClose(numbase)
-            FileClose(numfichdxf)
-            FileClose(cc)
-            Call mensaje(frase2, "A", frase0, respuesta)
-            Exit Sub
-        End If
 
         ' Grid spacing in ground metres.
         desx = Val(comboejex.Text)

@@ -103,10 +103,13 @@ Partial Public Class Formdxf_eje_puntproyec
         Modul_variables.distamaestras = CInt(Val(ComboMaestras.Text))
         Modul_variables.distanormales = CInt(Val(ComboNormales.Text))
 
-        ' A blank output name stops here with a message. The options saved and the points
-        ' loaded above are kept.
+        ' A blank output name or a scale that reads as zero stops here with a message, before
+        ' any output file is opened. The options saved and the points loaded above are kept.
+        ' Val gives 0 for non-numeric text.
         If Trim(nomgentot) = "" Then
             Modul_rutinas.mensaje(frase1, "A", frase0, Modul_variables.respuesta)
+        ElseIf CSng(Val(textescala.Text)) = 0 Then
+            Modul_rutinas.mensaje(frase2, "A", frase0, Modul_variables.respuesta)
         Else
             ' The plan file holds one record per alignment point, from record 4 to
             ' totregistros. Record i describes the element that starts there and ends at
@@ -149,18 +152,12 @@ Partial Public Class Formdxf_eje_puntproyec
             campos(8, 2) = "160"
             campos(9, 2) = "10"
 
-            ' Val gives 0 for non-numeric text, and a zero scale is rejected just below. s is
-            ' the text height handed to the text routines.
+            ' Val gives 0 for non-numeric text, and a zero scale was rejected above. s is the
+            ' text height handed to the text routines.
             tamanio = CSng(Val(Texttamaño.Text))
             escala = CSng(Val(textescala.Text))
             tamtexto = tamanio
             s = tamtexto
-            If escala = 0 Then
-                FileClose(numfichbase)
-                FileClose(numfichdxf)
-                FileClose(numfich)
-                Modul_rutinas.mensaje(frase2, "A", frase0, Modul_variables.respuesta)
-            Else
                 ' Grid spacings in drawing coordinates, used both as divisors and as loop
                 ' steps in the grid block.
                 intervx = CInt(Val(comboejex.Text))
@@ -1411,7 +1408,6 @@ copiar:
                 progresopun.Maximum = totregistros
                 progresopun.Value = 0
                 Modul_rutinas.mensaje(frase3, "A", frase0, Modul_variables.respuesta)
-            End If
             Catch ex As Exception
                 ' numfichbase is 0 until assigned, and FileClose(0) would close every open file.
                 If numfichbase <> 0 Then FileClose(numfichbase)
