@@ -663,9 +663,7 @@ Partial Public Class Formdxf_eje_puntproyec
                                 radio1 = matmedioplanta.pradio
                                 longi = matmedioplanta.plongi
                                 parametro = matmedioplanta.pparam
-                                If totregistros >= 5 Then
-                                    FileGet(numfich, matmedioplanta, i + 1)
-                                End If
+                                FileGet(numfich, matmedioplanta, i + 1)
                                 pk2 = matmedioplanta.ppk
                                 x2 = matmedioplanta.pxx
                                 y2 = matmedioplanta.pyy

@@ -743,9 +743,7 @@ sigue0:
                     longi1 = registraz.plongi
                     param1 = registraz.pparam
 
-                    If cuen3 >= 5 Then
-                        FileGet(cuen4, registraz, cero + 1)
-                    End If
+                    FileGet(cuen4, registraz, cero + 1)
                     pkf1 = registraz.ppk
                     xx21 = registraz.pxx
                     yy21 = registraz.pyy
