@@ -470,7 +470,7 @@ excp:
 
                 If dibupkp2 = True And dibupkp3 = False Then
                     pkdibu = pkdibu + distamaestras
-                    If pkdibu < pp4 Then
+                    If pkdibu < pp4 And distamaestras > 0 Then
                         GoTo buspk_esp
                     End If
                 End If
@@ -1366,7 +1366,7 @@ conti:
 
                     If dibupkp2 = True And dibupkp3 = False Then
                         pkdibu = pkdibu + distamaestras
-                        If pkdibu < pp4 Then
+                        If pkdibu < pp4 And distamaestras > 0 Then
                             GoTo busppk2
                         End If
                     End If

@@ -356,7 +356,7 @@ Partial Public Class Formdxf_eje_puntproyec
                             End If
                             If Modul_variables.dibupkp2 And Not Modul_variables.dibupkp3 Then
                                 pkactual = pkactual + Modul_variables.distamaestras
-                                If pkactual < pkfinal Then Continue Do
+                                If pkactual < pkfinal And Modul_variables.distamaestras > 0 Then Continue Do
                             End If
                             Exit Do
                         Loop
@@ -1090,7 +1090,7 @@ Partial Public Class Formdxf_eje_puntproyec
                                 End If
                                 If Modul_variables.dibupkp2 And Not Modul_variables.dibupkp3 Then
                                     pkactual = pkactual + Modul_variables.distamaestras
-                                    If pkactual < pkfinal Then Continue Do
+                                    If pkactual < pkfinal And Modul_variables.distamaestras > 0 Then Continue Do
                                 End If
                                 Exit Do
                             Loop

@@ -372,7 +372,8 @@ Partial Public Class Formdxf_plan
 otro0:
                     Next p
                     ' With both kinds of station enabled the step is the minor spacing; otherwise
-                    ' it is the major spacing. The loop ends once the station reaches the last pk.
+                    ' it is the major spacing. The loop ends once the station reaches the last pk, or
+                    ' after one station when the spacing is not positive.
                     ' Minor stations are only produced when major stations are enabled, because
                     ' the whole block depends on dibupkp2.
                     If dibupkp2 And dibupkp3 Then
@@ -383,7 +384,7 @@ otro0:
                     End If
                     If dibupkp2 And Not dibupkp3 Then
                         pki2 = pki2 + distamaestras
-                        If pki2 >= pkfin Then
+                        If pki2 >= pkfin Or distamaestras <= 0 Then
                             Exit Do
                         End If
                     Else
@@ -1231,7 +1232,7 @@ otro02:
                     End If
                     If dibupkp2 And Not dibupkp3 Then
                         pki2 = pki2 + distamaestras
-                        If pki2 >= pkfin Then
+                        If pki2 >= pkfin Or distamaestras <= 0 Then
                             Exit Do
                         End If
                     Else
