@@ -190,14 +190,11 @@ Partial Public Class FormgraficCartografia
     Private Sub cargar_fondoDXF()
         cargar_fondoDXF_matcapas(nomfondotot, alist, totcapas, matcapas)
         totmediofondo = alist.Count - 1
-        If totmediofondo >= -1 Then
-            ' matcapas is read from index 1, while CheckList items are numbered from 0.
-            For i = 1 To totcapas
-                CheckList.Items.Add(matcapas(i))
-            Next i
-        End If
-        ' Every layer starts checked. This assumes totcapas items were added above; otherwise
-        ' SetItemChecked is given an index outside the list.
+        ' matcapas is read from index 1, while CheckList items are numbered from 0.
+        For i = 1 To totcapas
+            CheckList.Items.Add(matcapas(i))
+        Next i
+        ' Every layer starts checked. The totcapas items were all added just above.
         For i = 0 To totcapas - 1
             CheckList.SetItemChecked(i, True)
         Next i
