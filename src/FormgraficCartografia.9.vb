@@ -6,7 +6,6 @@ Partial Public Class FormgraficCartografia
         If alist.Count = 0 Then Exit Sub
 
         Dim fondo As regisfondo
-        Dim nfich As Integer
         Dim rcap As regisconfig
         Dim textof, texbase As String
         Dim tiempo As Single = 1.4F
@@ -369,7 +368,6 @@ Partial Public Class FormgraficCartografia
 
         FileClose(numfi)
         FileClose(numfichdxf)
-        If nfich <> 0 Then FileClose(nfich)
         ToolProgres1.Value = 0
 
         mensaje(frase4, "A", frase0, respuesta)
