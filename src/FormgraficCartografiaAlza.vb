@@ -878,8 +878,8 @@ PRUETRA:
 
         If ventaalza.Width = 0 Or ventaalza.Height = 0 Then Exit Sub
 
-        ' This first pair of bitmaps clears both picture boxes even when the extent checks below
-        ' exit before anything is drawn.
+        ' These bitmaps clear both picture boxes even when the extent checks below exit before
+        ' anything is drawn, and the drawing further down goes onto them.
         rut_nuevos_lienzos()
 
         Dim longitud As Integer
@@ -967,7 +967,6 @@ PRUETRA:
 
         ventaalza.BackColor = colorfondov
 
-        rut_nuevos_lienzos()
         ' gmom draws straight onto the screen, so anything drawn with it is wiped by the next
         ' Refresh. rut_dibuja_NoPermanentes at the end repaints the rubber band and the measure
         ' line.
