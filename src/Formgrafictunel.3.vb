@@ -361,8 +361,6 @@ Partial Public Class Formgrafictunel
         posicortes = iniposicortes
         zoom = 0
 
-        posicortes = iniposicortes
-
 
         actualiza_lista_datos()
 
