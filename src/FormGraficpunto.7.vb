@@ -110,14 +110,18 @@ Partial Public Class formgraficpunto
             ' Zoom in trims a quarter of the width and height from each side, halving the view:
             ' 0..100 becomes 25..75.
             xminant = xmin : yminant = ymin : xmaxant = xmax : ymaxant = ymax : escalaant = escala
+            Dim increantx As Double = increx
+            Dim increanty As Double = increy
             dx = (xmaxfijo - xminfijo) / 4 : dy = (ymaxfijo - yminfijo) / 4
             xmin = xminfijo + dx : xmax = xmaxfijo - dx : ymin = yminfijo + dy : ymax = ymaxfijo - dy
             calculo_tamaño_proporcional()
             ' A result narrower than 0.05 units in either direction is refused and the previous
-            ' window and scale are restored.
+            ' window, scale and offsets are restored.
             If xmaxventa - xminventa > 0.05 And ymaxventa - yminventa > 0.05 Then
                 xminfijo = xminventa : xmaxfijo = xmaxventa : yminfijo = yminventa : ymaxfijo = ymaxventa
-            Else : xmin = xminant : ymin = yminant : xmax = xmaxant : ymax = ymaxant : escala = escalaant
+            Else
+                xmin = xminant : ymin = yminant : xmax = xmaxant : ymax = ymaxant : escala = escalaant
+                increx = increantx : increy = increanty : increxx = increx : increyy = increy
             End If
         End If
 
