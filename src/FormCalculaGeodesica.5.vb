@@ -453,13 +453,8 @@ nuevopai:
                 ' country with no match keeps its old columns 1 and 2.
                 If inicial = 0 And mattabla(fd, 1) = pais Then
                     inicial = fd
-                    If fd = totmattabla Then
-                        final = totmattabla
-                        tablaPais_Proyeccion(fs, 1) = Str(inicial)
-                        tablaPais_Proyeccion(fs, 2) = Str(final)
-                    End If
-
-                ElseIf inicial <> 0 And mattabla(fd, 1) <> pais Then
+                End If
+                If inicial <> 0 And mattabla(fd, 1) <> pais Then
                     final = fd - 1
                     ' Str puts a space before a positive number; Val below reads it back without
                     ' trouble.

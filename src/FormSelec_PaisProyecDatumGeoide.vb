@@ -284,12 +284,8 @@ HFP:    Next
                 ' country gets the base block.
                 If iprimer = 0 And mattabla(d, 1) = paisselec Then
                     iprimer = d
-                    If d = totmattabla Then
-                        iultimo = totmattabla
-                        tablaPais_Proyeccion(c, 1) = Str(iprimer)
-                        tablaPais_Proyeccion(c, 2) = Str(iultimo)
-                    End If
-                ElseIf iprimer <> 0 And mattabla(d, 1) <> paisselec Then
+                End If
+                If iprimer <> 0 And mattabla(d, 1) <> paisselec Then
                     iultimo = d - 1
                     tablaPais_Proyeccion(c, 1) = Str(iprimer)
                     tablaPais_Proyeccion(c, 2) = Str(iultimo)
