@@ -647,7 +647,6 @@ tugobernicolas1:
 tugobernicolas2:
             End If
         Loop
-        FileClose(archiDesti)
         Finally
             FileClose(archiOri, archiDesti)
         End Try
