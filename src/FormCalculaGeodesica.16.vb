@@ -6,10 +6,9 @@ Partial Public Class FormCalculaGeodesica
         ' Every exit must restore the default cursor, including the early exit when finalizar
         ' is set.
         Me.Cursor = Cursors.WaitCursor
-        Dim longP As Double, longP1 As Double, latP As Double, latP1 As Double
-        Dim longPrad As Double, longP1rad As Double, latPrad As Double, latP1rad As Double
+        Dim longP As Double, latP As Double, latP1 As Double
+        Dim longPrad As Double, latPrad As Double, latP1rad As Double
         Dim latPgrados As Double, latPminutos As Double, latPsegundos As Double
-        Dim longP1grados As Double, longP1minutos As Double, longP1segundos As Double
         Dim latP1grados As Double, latP1minutos As Double, latP1segundos As Double
         Dim longPgrados As Double = 0
         Dim longPminutos As Double = 0
@@ -19,7 +18,7 @@ Partial Public Class FormCalculaGeodesica
         Dim rellong As Double, rellat As Double
         Dim longpantpunt As Double
         Dim latpantpunt As Double
-        Dim resultlon As Double, resultlat As Double
+        Dim resultlat As Double
         Dim Num_latp1 As Double, Num_latp2 As Double, Num_longp1 As Double, Num_longp2 As Double
         Dim Num_elem_lat As Double, Num_elem_long As Double, numelementos As Double
         Dim ondlatant As Double, ondlatdes As Double
@@ -39,14 +38,9 @@ Partial Public Class FormCalculaGeodesica
         ' column indices count from the north-west corner.
         latP = (latPsegundos / 60 + latPminutos) / 60 + latPgrados
         latPrad = latP * (pi / 180)
-        longP1grados = 360
-        longP1minutos = 0
-        longP1segundos = 0
         latP1grados = -90
         latP1minutos = 0
         latP1segundos = 0
-        longP1 = (longP1segundos / 60 + longP1minutos) / 60 + longP1grados
-        longP1rad = longP1 * (pi / 180)
         latP1 = (latP1segundos / 60 + latP1minutos) / 60 + latP1grados
         latP1rad = latP1 * (pi / 180)
 
@@ -91,37 +85,36 @@ Partial Public Class FormCalculaGeodesica
         End If
 
         'Calculo del numero del punto mas cercano
-        resultlon = reslong
         ' resultlat is negative (EGM96: -180 / 720 = -0.25), so the row index grows
         ' southwards.
         resultlat = (latP1 - latP) / (Num_elem_lat - 1)
         ' These are the 1-based columns on either side of the point. EGM96 example: longitude
         ' 2.3 gives 2.3 / 0.25 = 9.2, truncated to 9, so columns 10 and 11.
-        Num_longp1 = Math.Truncate((rellong - longP) / resultlon) + 1
-        Num_longp2 = Math.Truncate((rellong - longP) / resultlon) + 2
+        Num_longp1 = Math.Truncate((rellong - longP) / reslong) + 1
+        Num_longp2 = Math.Truncate((rellong - longP) / reslong) + 2
         ' Past the last column the grid starts again at column 1, longitude 0.
         If Num_longp2 > Num_elem_long Then Num_longp2 = 1
         ' Rows work the same way: latitude 41.3 gives (41.3 - 90) / -0.25 = 194.8, so rows 195
         ' and 196.
         Num_latp1 = Math.Truncate((rellat - latP) / resultlat) + 1
         Num_latp2 = Math.Truncate((rellat - latP) / resultlat) + 2
-        If Math.Truncate((rellong - longP) / resultlon) + 1 > 0 Then
+        If Math.Truncate((rellong - longP) / reslong) + 1 > 0 Then
             ' This is the longitude of the lower column, 9 * 0.25 = 2.25 in the example.
             longPrima2 = longP + (Num_longp1 - 1) * reslong
-        Else : longPrima2 = longP + (Num_longp1 - Num_elem_long) * resultlon
+        Else : longPrima2 = longP + (Num_longp1 - Num_elem_long) * reslong
         End If
 
-        If Math.Truncate((rellong - longP) / resultlon) + 2 > 0 Then
+        If Math.Truncate((rellong - longP) / reslong) + 2 > 0 Then
             longPrima3 = longP + (Num_longp2 - 1) * reslong
         Else : longPrima3 = longP + (Num_longp2 - Num_elem_long) * reslong
         End If
 
-        If Math.Truncate((rellong - longP) / resultlon) + 1 > 0 Then
+        If Math.Truncate((rellong - longP) / reslong) + 1 > 0 Then
             longPrima1 = longP + (Num_longp1 - 1) * reslong
-        Else : longPrima1 = longP + (Num_longp1 - Num_elem_long) * resultlon
+        Else : longPrima1 = longP + (Num_longp1 - Num_elem_long) * reslong
         End If
 
-        If Math.Truncate((rellong - longP) / resultlon) + 2 > 0 Then
+        If Math.Truncate((rellong - longP) / reslong) + 2 > 0 Then
             longPrima4 = longP + (Num_longp2 - 1) * reslong
         Else : longPrima4 = longP + (Num_longp2 - Num_elem_long) * reslong
         End If
