@@ -551,9 +551,9 @@ Public Class FormCalGeo_7param
             n = k - 1
             Datagrid1.Item(0, n).Value = nombre
             ' "global-local" puts the WGS triple in columns 2 to 4 and the local one in 6 to 8.
-            ' Any other value swaps them. The tick in column 1 is written in both branches.
+            ' Any other value swaps them.
+            Datagrid1.Item(1, n).Value = col
             If direccion = "global-local" Then
-                Datagrid1.Item(1, n).Value = col
                 Datagrid1.Item(2, n).Value = z
                 Datagrid1.Item(3, n).Value = rx
                 Datagrid1.Item(4, n).Value = ry
@@ -562,7 +562,6 @@ Public Class FormCalGeo_7param
                 Datagrid1.Item(7, n).Value = y
                 Datagrid1.Item(8, n).Value = rz
             Else
-                Datagrid1.Item(1, n).Value = col
                 Datagrid1.Item(2, n).Value = x
                 Datagrid1.Item(3, n).Value = y
                 Datagrid1.Item(4, n).Value = rz
