@@ -320,12 +320,15 @@ Partial Public Class FormCalculaGeodesica
             minutos = resto * 60
             segundosaux = Math.Truncate(minutos)
             segundosresto = minutos - segundosaux
-            If Math.Round(segundosresto * 60, 9) = 60 Then acarrea_minuto(segundosaux, segundosresto, deggrad, stringdeggrad)
+            segundos = Math.Round(segundosresto * 60, 9)
+            If segundos = 60 Then
+                acarrea_minuto(segundosaux, segundosresto, deggrad, stringdeggrad)
+                segundos = 0
+            End If
             stringmingrad = Trim(Str(segundosaux))
             Do While Len(stringmingrad) < 2
                 stringmingrad = "0" & stringmingrad
             Loop
-            segundos = Math.Round(segundosresto * 60, 9)
             segundosaux = Math.Truncate(segundos)
             stringresto = Trim(Str(segundosaux))
             Do While Len(stringresto) < 2
