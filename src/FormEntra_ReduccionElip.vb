@@ -593,7 +593,6 @@ finbucle01:
             For i = 1 To totmattabla
                 If inip = 0 And mattabla(i, 1) = pais Then
                     inip = i
-                    If i < totmattabla Then GoTo sigue01
                 End If
                 If inip <> 0 And mattabla(i, 1) <> pais Then
                     finp = i - 1
@@ -607,8 +606,6 @@ finbucle01:
                     tablaPais_Proyeccion(par, 2) = Str(finp)
                     GoTo salir01
                 End If
-
-sigue01:
             Next
 salir01:
         Next
