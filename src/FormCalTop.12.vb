@@ -301,7 +301,6 @@ Partial Public Class FormCalTop
 lectura_correcta:
         Next
         If nested = True Then
-            nested = False
             ib = ListaPtos_ACU.Count - 1
             cod = cod + 1
             cod_arreglado = "_" & Chr(cod)
