@@ -80,7 +80,6 @@ Public Class Form5iconos
             ' When disabled, a message is shown instead of opening the editor.
             mensaje(frase1, "A", frase0, respuesta)
         End If
-        If ena_utilediplantaico Then utilediplantaico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomeditplanta)
         dibujao.Dispose()
     End Sub
     Private Sub utiledialzadoico_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles utiledialzadoico.Click
@@ -95,7 +94,6 @@ Public Class Form5iconos
         Else
             mensaje(frase1, "A", frase0, respuesta)
         End If
-        If ena_utiledialzadoico Then utiledialzadoico.BackgroundImage = My.Resources.ResourceManager.GetObject(nomeditalza)
         dibujao.Dispose()
     End Sub
     Private Sub utilediplantaico_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles utilediplantaico.MouseLeave
