@@ -325,9 +325,6 @@ bucsaldad:
                matcod(cuenta).PCapa = lista(coldad)
                matcod(cuenta).PNombre = lista(centdad)
                matcod(cuenta).PIndi = " "
-               For i = 1 To 12
-                  lista(i) = ""
-               Next
             End If
 salto:
             For i = 1 To 12
