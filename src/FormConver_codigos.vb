@@ -6,7 +6,6 @@ Public Class FormConver_codigos
    Dim nomfichorigen, nomfichsalida, terminacion As String
    Dim pcodic As PtoCodigo = New PtoCodigo
    Dim elemento As PtoCodigo = New PtoCodigo
-   Dim colec As Collection = New Collection
    Dim numfichorigen, numfichsalida, cuenta As Integer
    ''' <summary>
    ''' Only entries 1 to cuenta are used; index 0 stays empty. More than 500 distinct rows raise an
@@ -111,7 +110,6 @@ Public Class FormConver_codigos
       Dim cadBas As String = ""
       ' These are reset on every run so a second Generate starts from nothing. matcod is not
       ' cleared, but only entries 1 to cuenta are read.
-      colec.Clear()
       cuenta = 0
       numfichorigen = 0
       numfichsalida = 0
@@ -193,7 +191,6 @@ Public Class FormConver_codigos
                ' This is a placeholder. genera_fich_salida sets "O" or "R" from the layer order.
                pcodic.PIndi = " "
 
-               colec.Add(pcodic)
                cuenta = cuenta + 1
                matcod(cuenta) = pcodic
 
