@@ -324,7 +324,8 @@ continua:
         Dim palabra As String
         Dim I, N As Integer
         Dim regconfig As regisconfig
-        ' Errors in the grid selection below are ignored; file errors are reported.
+        ' Errors in the grid selection below and after the file is closed are ignored; file
+        ' errors are reported.
         On Error Resume Next
         ' A row is added only to be selected and then removed, so the row count is the same
         ' afterwards.
@@ -361,6 +362,7 @@ continua:
             PrintLine(numfich, palabra)
         Next
         FileClose(numfich)
+        On Error Resume Next
         MsgBox("Fichero de Talud guardado.", MsgBoxStyle.Information, "Atención.")
 
         cambiotalud = False
@@ -377,7 +379,8 @@ errorguardar:
         Dim palabra As String
         Dim I, N As Integer
         Dim regconfig As regisconfig
-        ' Errors before the file is written are ignored; file errors are reported.
+        ' Errors before the file is written and after it is closed are ignored; file errors are
+        ' reported.
         On Error Resume Next
         DataGrid3.RowCount = DataGrid3.RowCount + 1
         DataGrid3.Item(0, DataGrid3.RowCount - 1).Selected = True
@@ -427,6 +430,7 @@ errorguardar:
             PrintLine(numfich, palabra)
         Next
         FileClose(numfich)
+        On Error Resume Next
         MsgBox("Fichero de Talud guardado.", MsgBoxStyle.Information, "Atención.")
 
         cambiotalud = False
