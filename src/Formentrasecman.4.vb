@@ -370,7 +370,7 @@ continua:
         generalista_taludes()
         Exit Sub
 errorguardar:
-        FileClose(numfich)
+        If numfich <> 0 Then FileClose(numfich)
         MsgBox("No se pudo guardar el fichero de Talud.", MsgBoxStyle.Exclamation, "Atención.")
     End Sub
 
@@ -438,7 +438,7 @@ errorguardar:
         generalista_taludes()
         Exit Sub
 errorguardar:
-        FileClose(numfich)
+        If numfich <> 0 Then FileClose(numfich)
         MsgBox("No se pudo guardar el fichero de Talud.", MsgBoxStyle.Exclamation, "Atención.")
     End Sub
 

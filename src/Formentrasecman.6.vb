@@ -392,7 +392,7 @@ Partial Public Class Formentrasecman
         cambiomediana = False
         Exit Sub
 errorguardar:
-        FileClose(numerfich)
+        If numerfich <> 0 Then FileClose(numerfich)
         MsgBox("No se pudo guardar el fichero de Medianas.", MsgBoxStyle.Critical, "Atención.")
     End Sub
 
