@@ -496,12 +496,10 @@ controlerr:
         numerr = Err.Number
         FileClose(numfichasc)
 
+        finalizar = True
         If numerr = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
-            finalizar = True
             Exit Sub
-        Else
-            finalizar = True
         End If
 
     End Sub

@@ -347,12 +347,11 @@ Public Class Formpuntos_GPS
 1:      k = Err.Number
         ' Error 9 comes from more than 10000 accepted points or more than 30 fields on a line.
         ' That error shows frase2; any other error shows its description. Both set finalizar.
+        finalizar = True
         If k = 9 Then
             mensaje(frase2, "A", frase0, respuesta)
-            finalizar = True
         Else
             mensaje(Err.Description, "A", frase0, respuesta)
-            finalizar = True
         End If
         FileClose(numfichmedio)
     End Sub
