@@ -303,12 +303,6 @@ Partial Public Class Formsecctunel
         ' update branch must stay second, because it sets the caption back to frase11; in the
         ' other order an update would also add a row.
         If Boton1.Text = frase11 Then
-            ' Si no hay entradas en algún campo, colocar cero
-            If Val(Replace(TextH.Text, ",", ".")) = 0 Then TextH.Text = "0"
-            If Val(Replace(TextV.Text, ",", ".")) = 0 Then TextV.Text = "0"
-            If Val(Replace(TextP.Text, ",", ".")) = 0 Then TextP.Text = "0"
-            If Val(Replace(TextAng.Text, ",", ".")) = 0 Then TextAng.Text = "0"
-            If Val(Replace(TextR.Text, ",", ".")) = 0 Then TextR.Text = "0"
             ' rutina_punto works on the shared palabra variable, so each field is copied in,
             ' converted and copied back.
             palabra = TextH.Text
@@ -330,6 +324,14 @@ Partial Public Class Formsecctunel
             palabra = TextR.Text
             rutina_punto()
             TextR.Text = palabra
+
+            ' Si no hay entradas en algún campo, colocar cero. The commas are already points here,
+            ' so a value such as 0,5 is not taken for zero.
+            If Val(TextH.Text) = 0 Then TextH.Text = "0"
+            If Val(TextV.Text) = 0 Then TextV.Text = "0"
+            If Val(TextP.Text) = 0 Then TextP.Text = "0"
+            If Val(TextAng.Text) = 0 Then TextAng.Text = "0"
+            If Val(TextR.Text) = 0 Then TextR.Text = "0"
 
             ' se va añadiendo en la matriz
             totmedio = totmedio + 1
