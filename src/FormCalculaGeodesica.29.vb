@@ -648,7 +648,9 @@ tugobernicolas2:
             End If
         Loop
         Finally
-            FileClose(archiOri, archiDesti)
+            ' archiDesti is still 0 if FreeFile failed, and FileClose(0) would close every file.
+            FileClose(archiOri)
+            If archiDesti <> 0 Then FileClose(archiDesti)
         End Try
 
         ' Only points flagged in matUtiles are copied into matORI and matDESTI. Origin and
