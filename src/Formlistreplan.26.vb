@@ -294,17 +294,12 @@ Partial Public Class Formlistreplan
         Dim radistr2 As String
         radistr2 = ""
         radistr1 = ""
-        If (Not EOF(numfichasc)) Then
-            lineatxt = LineInput(numfichasc)
-        End If
         Do
             If (Not EOF(numfichasc)) Then
                 lineatxt = LineInput(numfichasc)
                 If (Trim(lineatxt) = "") Then
                     Continue Do
                 End If
-            Else
-                Exit Do
             End If
             ct = InStr(1, lineatxt, "<StartStation>", vbTextCompare)
             If (ct <> 0) Then
