@@ -143,8 +143,8 @@ Partial Module Modul_rutinas
 448:
             ' Each element gets a segment. A curve runs from pk − L/2 to pk + L/2, so pk 1000 with
             ' length 200 gives 900 to 1100. A point starts where the previous curve ends, or at
-            ' the previous point's pk. It ends where the next curve starts, or at the next point's
-            ' pk.
+            ' its own pk, where the previous point's segment ends. It ends where the next curve
+            ' starts, or at the next point's pk.
             For i = 4 To i2real - 1
                 If i > 4 Then
                     FileGet(ee, elem0, i - 1)
@@ -239,12 +239,16 @@ Partial Module Modul_rutinas
         sserror = ""
         Exit Sub
 14464:
-        ' Only error 9 shows a message. Other errors return without setting totinterAlza or
-        ' sserror.
+        ' Only error 9 shows a message. Other errors return their description in sserror.
         errornumero = Err.Number
         If errornumero = 9 Then
             mensaje(frase24, "A", frase0, respuesta)
+        Else
+            totinterAlza = 0
+            sserror = Err.Description
         End If
+        If uu <> 0 Then FileClose(uu)
+        If ee <> 0 Then FileClose(ee)
     End Sub
 
 End Module
