@@ -68,7 +68,7 @@ Partial Module Modul_rutinas
 
 			' Splits on spaces, commas and control characters into nombrecapa(1..20). A line with
 			' more than 20 fields raises error 9.
-			i = 1 : nomelinea = 0 : palabra = ""
+			i = 1 : nomelinea = 0 : palabra = "" : ReDim nombrecapa(20)
 			Do
 				car = Mid(caden, i, 1) : ascicarac = Asc(car)
 				If car = " " Or car = "," Or ascicarac < 33 Then
@@ -299,6 +299,9 @@ nextt:
 
 closefichalza:
 		n = Err.Number
+		If n <> 9 Then sserror = Err.Description : totinterAlza = 0
+		If j22 <> 0 Then FileClose(j22)
+		If j1 <> 0 Then FileClose(j1)
 
 		If n = 9 Then
 			tipo = "A"
