@@ -245,6 +245,7 @@ iintroCARTOMAP:
         'CASOS EN QUE HAY PKs COINCIDENTES
         If ktipoconver = "antigua_2" Then
             For iind = 5 To lc
+                If iind >= lc Then Exit For
                 FileGet(miporcinter, medio, iind - 1)
                 kpk = medio.apk
                 kcota = medio.acota
@@ -666,6 +667,8 @@ fincartomap:
 errcartomap:
         ierr = Err.Number
         sserror = Err.Description
+        If mifichaalzaent <> 0 Then FileClose(mifichaalzaent)
+        If miporcinter <> 0 Then FileClose(miporcinter)
         ' Error 9 is subscript out of range, which here comes from a row with more than ten fields
         ' on campo.
         If ierr = 9 Then
