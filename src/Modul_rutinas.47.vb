@@ -88,6 +88,9 @@ L3055:
                 itp = 1
                 itotsaa = 0
                 punto = ""
+                For t = 0 To UBound(punt)
+                    punt(t) = ""
+                Next t
 L3024:
                 ' Spaces, commas and control characters separate fields, and each new field raises
                 ' itotsaa. For example, "1, 250.5  612.3" gives punt(1)="1", punt(2)="250.5",
@@ -384,8 +387,16 @@ fin3:
 
 fin1:
         error_Renamed = Err.Number
-        ' Only error 9 shows a message. Any other error leaves without one, and totinterAlza and
-        ' sserror are not set.
+        sserror = Err.Description
+        totinterAlza = 0
+        If ficherosal <> 0 Then
+            FileClose(ficherosal)
+        End If
+        If dat <> 0 Then
+            FileClose(dat)
+        End If
+        ' Only error 9 shows a message. Any other error leaves without one, with totinterAlza
+        ' at 0 and the error text in sserror.
         If error_Renamed = 9 Then
             mensaje(frase24, "A", frase_Renamed, respuesta)
         End If
