@@ -422,8 +422,12 @@ Partial Module Modul_rutinas
         If numerror = 9 Then
             mensaje(msj1, "A", msjfinalizar, respuesta)
         Else
+            sserror = Err.Description
+            totinterAlza = 0
         End If
 
+        If indiceTEC <> 0 Then FileClose(indiceTEC)
+        If indiceINTERPOLADO <> 0 Then FileClose(indiceINTERPOLADO)
         Exit Sub
 
     End Sub
