@@ -70,6 +70,9 @@ Partial Module Modul_rutinas
                     If estoy Then
                         posi = 1
                         numcol = 0
+                        For conta = 1 To 9
+                            columnasL(conta) = ""
+                        Next
                         texto = ""
                         ' Splits the line on spaces, commas and control characters. Each field
                         ' goes into columnasL(1..9) in order. Runs of separators count as one.
@@ -465,14 +468,18 @@ cierre:
         sserror = ""
         Exit Sub
 
-' After the error message the sub ends without passing through cierre. totinterAlza and sserror
-' keep the values the caller passed in.
+' After the error message the sub ends without passing through cierre. For a subscript error
+' totinterAlza and sserror keep the values the caller passed in.
 error1:
         numerror = Err.Number
         If numerror = 9 Then
             mensaje(frase24, "A", frase0, respuesta)
         Else
+            sserror = Err.Description
+            totinterAlza = 0
         End If
+        If ifich <> 0 Then FileClose(ifich)
+        If ifichinter <> 0 Then FileClose(ifichinter)
     End Sub
 
 End Module
