@@ -421,7 +421,7 @@ Partial Module Modul_rutinas
         longiARC = Abs(2 * Math.PI * m * diferencia / 400)
 
 
-        If Tau1cen = Double.NaN Or Tau2cen = Double.NaN Or TT1 = Double.NaN Or TT2 = Double.NaN Or longiARC < 0 Or Double.IsNaN(Tau1cen) Or Double.IsNaN(Tau2cen) Then
+        If Double.IsNaN(TT1) Or Double.IsNaN(TT2) Or longiARC < 0 Or Double.IsNaN(Tau1cen) Or Double.IsNaN(Tau2cen) Then
             Stop
         End If
 
