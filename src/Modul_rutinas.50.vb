@@ -79,6 +79,7 @@ Partial Module Modul_rutinas
         Do
             lindato = LineInput(fichalz)
             lindato = Trim(lindato)
+            If Len(lindato) = 0 Then Continue Do
             ' Each line is code=value. The code before the equals sign picks the field: 80 goes to
             ' apk, 39 to acota, 84 to the curve value.
             jj = InStr(1, lindato, "=", CompareMethod.Text)
@@ -137,8 +138,9 @@ Partial Module Modul_rutinas
             End If
 
             ' The pattern 80,39,80 is a plain change point, and 80,39,84,80,39 is a curve between
-            ' the two chainages. Any other layout ends the scan and drops the remaining entries.
-            If i + 3 < bbbb And alzfich(i + 2, 0) = 80 Then
+            ' the two chainages. A curve must have an entry after it, since the last record must
+            ' be a point. Any other layout ends the scan and drops the remaining entries.
+            If i + 3 <= bbbb And alzfich(i + 2, 0) = 80 Then
                 jjj = jjj + 1
                 regalza.apk = apk
                 regalza.acota = acota
@@ -265,7 +267,7 @@ Partial Module Modul_rutinas
                     If ssradiopost = 0 Then
                         apenpos = (cotapost - acota) / (adelc - apk) * 100
                     Else
-                        apenpos = (akinipost - akfintra) / (apkinipost - apkfintra) * 100
+                        apenpos = (akinipost - acota) / (apkinipost - apk) * 100
                     End If
 
                     'guarda columnas 10 a 13
@@ -359,14 +361,17 @@ Partial Module Modul_rutinas
         Exit Sub
 Err_Handler:
 
-        ' Error 9 (subscript out of range) is the only one reported. Any other error leaves the
-        ' sub with sserror and totinterAlza as the caller passed them.
+        ' Error 9 (subscript out of range) is the only one shown to the user. Every error is
+        ' returned in sserror, and totinterAlza is left as the caller passed it.
+        sserror = Err().Description
         Select Case Err().Number
             Case 9
                 mensaje(sslinea, "A", a, respuesta)
 
             Case Else
         End Select
+        If fichalz > 0 Then FileClose(fichalz)
+        If fichintalz > 0 Then FileClose(fichintalz)
         Exit Sub
     End Sub
 
@@ -717,14 +722,17 @@ AA:     'colocando las pendientes en las longitudes intermedias
         Exit Sub
 Err_Handler:
 
-        ' Error 9 (subscript out of range) is the only one reported. Any other error leaves the
-        ' sub with sserror and totinterAlza as the caller passed them.
+        ' Error 9 (subscript out of range) is the only one shown to the user. Every error is
+        ' returned in sserror, and totinterAlza is left as the caller passed it.
+        sserror = Err().Description
         Select Case Err().Number
             Case 9
                 mensaje(coment, "A", a, respuesta)
 
             Case Else
         End Select
+        If fichalz > 0 Then FileClose(fichalz)
+        If fichintalz > 0 Then FileClose(fichintalz)
         Exit Sub
     End Sub
 
