@@ -107,7 +107,7 @@ Partial Module Modul_rutinas
 
     End Sub
 
-    Private Sub procesa_verticalstartstyle_Inroads(ByVal numfichasc As Integer, ByVal lineatxt$, ByRef cotastr$, ByVal tipoinistr$, ByRef pkstr$)
+    Private Sub procesa_verticalstartstyle_Inroads(ByVal numfichasc As Integer, ByVal lineatxt$, ByRef cotastr$, ByRef tipoinistr$, ByRef pkstr$)
         '---------
         Dim ua As Integer
         ua = InStr(1, lineatxt, "elevation", CompareMethod.Text)
