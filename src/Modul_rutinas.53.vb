@@ -364,9 +364,9 @@ Partial Module Modul_rutinas
                     PrintLine(stout, linea)
                 End If
 
-                ' The last record is closed only by the connecting line above. Leaving the loop
-                ' here also skips the curve block below.
-                If e = fin Then Exit For
+                ' After a curve, the last record is closed only by the connecting line above.
+                ' Leaving the loop here also skips the curve block below.
+                If e = fin And kvant <> 0 Then Exit For
                 linea = "          <VerticalLine style=" & name & " length=" & length & " grade=" & gradegra & ">"
                 PrintLine(stout, linea)
                 If e = 4 Then
@@ -522,6 +522,12 @@ Partial Module Modul_rutinas
                             Exit For
                         End If
                     Next
+                ElseIf e = fin - 1 Then
+                    pkmin = pksig
+                    cotamin = cotasig
+                Else
+                    pkmin = pkfintram
+                    cotamin = cota + (pkfintram - pk) * (peraltsale / 100)
                 End If
                 difVertAhead = cotamin - cota
                 verticalAhead = Format(difVertAhead, "0.000000")
@@ -654,10 +660,11 @@ Partial Module Modul_rutinas
 
                 devia = peraltsale - peraltentra
                 ' Convex means the grade falls through the curve: positive to negative, or two
-                ' negative grades getting steeper. Concave means the grade rises: negative to
-                ' positive, or two positive grades getting steeper.
-                If peraltentra > 0 And peraltsale < 0 Or peraltentra < 0 And peraltsale < 0 And peraltentra > peraltsale Then configura = "convexa"
-                If peraltentra < 0 And peraltsale > 0 Or peraltentra > 0 And peraltsale > 0 And peraltentra < peraltsale Then configura = "concava"
+                ' grades of the same sign with the exit lower than the entry. Concave means the
+                ' grade rises: negative to positive, or two grades of the same sign with the exit
+                ' higher than the entry.
+                If peraltentra > 0 And peraltsale < 0 Or peraltentra < 0 And peraltsale < 0 And peraltentra > peraltsale Or peraltentra > 0 And peraltsale > 0 And peraltentra > peraltsale Then configura = "convexa"
+                If peraltentra < 0 And peraltsale > 0 Or peraltentra > 0 And peraltsale > 0 And peraltentra < peraltsale Or peraltentra < 0 And peraltsale < 0 And peraltentra < peraltsale Then configura = "concava"
 
                 ' Concave headlight distance from the closed form. Example: length 200, grade
                 ' change 4 gives (800 + 121.92) / (8 − 3.5) ≈ 204.87. That is longer than the
