@@ -249,10 +249,10 @@ Partial Module Modul_rutinas
 
             If ((indice <> 4) And (indice <> contafich)) Then
 
-                ' An intermediate vertex without a curve is written only when both its station and
-                ' elevation text differ from the tangent end written for the previous curve, so a
-                ' vertex that coincides with that end is not repeated.
-                If ((longitud = 0) And (azimutantstart <> postotal) And (azimutantend <> Linea)) Then
+                ' An intermediate vertex without a curve is written unless its station text equals
+                ' the tangent end written for the previous curve, so a vertex that coincides with
+                ' that end is not repeated and no two points share a station.
+                If ((longitud = 0) And (azimutantstart <> postotal)) Then
 
                     fichsierrasoft = "80=" + postotal
                     PrintLine(numfich2, fichsierrasoft)
@@ -297,8 +297,8 @@ Partial Module Modul_rutinas
                     fichsierrasoft = "80=" + sentido
                     PrintLine(numfich2, fichsierrasoft)
 
-                    ' azimutantstart and azimutantend keep the station and elevation text of this
-                    ' tangent end for the check on the next vertex without a curve.
+                    ' azimutantstart keeps the station text of this tangent end for the check on
+                    ' the next vertex without a curve.
                     azimutantstart = sentido
 
                     valor = altura0 + ((longitud / 2) * (canalant / 100))
@@ -359,6 +359,7 @@ Partial Module Modul_rutinas
 
         k11 = FreeFile()
         FileOpen(k11, fichPlan, OpenMode.Input)
+        Try
 
 
         '''""' lee y separa el documento de planta
@@ -534,7 +535,9 @@ no_dimensiona:
             registro.paz = azdes
             FilePut(numfichmedioplan, registro, totmedioplan)
         End If
-        FileClose(k11)
+        Finally
+            FileClose(k11)
+        End Try
 
 primermedio:
 
