@@ -82,12 +82,13 @@ Partial Module Modul_rutinas
         Dim nmim As Integer
         Dim nss As Integer
 
-        ndd = Date.Now.Day
-        nmm = Date.Now.Month
-        naa = Date.Now.Year
-        nhh = Date.Now.Hour
-        nmim = Date.Now.Minute
-        nss = Date.Now.Second
+        Dim ahora As Date = Date.Now
+        ndd = ahora.Day
+        nmm = ahora.Month
+        naa = ahora.Year
+        nhh = ahora.Hour
+        nmim = ahora.Minute
+        nss = ahora.Second
         ' Packs the time into minutes using 31-day months and 12-month years. Later times always
         ' give larger numbers, but a difference is not an exact minute count, and seconds are left
         ' out. Each year adds 535,680, so the Integer overflows once the year passes about 4008.
