@@ -68,6 +68,7 @@ Partial Module Modul_rutinas
             ii = 1
             i0Plan = 0
             listaux = ""
+            Array.Clear(datos, 0, datos.Length)
             Do
                 letraaux = Mid(letraaux_aux, ii, 1)
                 c0 = Asc(letraaux)
@@ -305,12 +306,16 @@ noguardar:
         Exit Sub
 errores:
         nrerror = Err.Number
+        If auxr > 0 Then FileClose(auxr)
+        If NinterPlan > 0 Then FileClose(NinterPlan)
         ' Error 9 is VB's subscript-out-of-range, raised here when a line has more than nine
-        ' tokens for datos. Any other error ends the routine silently, and on either path
-        ' totinterPlan and sserror are left unset.
+        ' tokens for datos. Any other error is returned in sserror with totinterPlan set to 0;
+        ' after error 9 totinterPlan and sserror are left unset.
         If nrerror = 9 Then
             mensaje(ss, "A", sss, respuesta)
         Else
+            totinterPlan = 0
+            sserror = Err.Description
         End If
 
     End Sub
