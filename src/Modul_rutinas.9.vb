@@ -571,6 +571,8 @@ fuerafor:
         ' stays 0), the routine shows a message, sets finalizar and stops without assigning
         ' totinterPlan or sserror.
         If tpunto <= 4 Then
+            If ffi <> 0 Then FileClose(ffi)
+            If t1 <> 0 Then FileClose(t1)
             Call mensaje(nomfichnoexiste, "A", peninterif, respuesta)
             finalizar = True
             Exit Sub
@@ -636,6 +638,8 @@ fuerafor:
 ' setting totinterPlan or sserror.
 errores:
         Dim numError As Integer = Err.Number
+        If ffi <> 0 Then FileClose(ffi)
+        If t1 <> 0 Then FileClose(t1)
         If numError = 9 Then
             Call mensaje(noimportplan, "A", peninterif, respuesta)
         Else
