@@ -22,6 +22,7 @@ Public Class analizador_caracteres
     Private Sub abrir_Click(sender As System.Object, e As System.EventArgs) Handles abrir.Click
 
         If Trim(nomfichtot) = "" Then Exit Sub
+        If numfichasc <> 0 Then FileClose(numfichasc)
         numfichasc = FreeFile()
         FileOpen(numfichasc, nomfichtot, OpenMode.Input)
 
@@ -42,7 +43,7 @@ Public Class analizador_caracteres
         Label1.Text = Len(lineatxt)
         posicion = 1
         Label2.Text = Mid(lineatxt, posicion, 1)
-        Label3.Text = Val(Asc(Label2.Text))
+        If Label2.Text <> "" Then Label3.Text = Val(Asc(Label2.Text)) Else Label3.Text = ""
 
     End Sub
 
