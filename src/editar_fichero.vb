@@ -16,17 +16,24 @@ Public Class editar_fichero
         vcadena1 = vcadena2
         If dialogosalvaorigen.ShowDialog() = Windows.Forms.DialogResult.OK Then
             pathorigen = dialogosalvaorigen.FileName
+        Else
+            Exit Sub
         End If
 
-        On Error Resume Next
         Dim filenumber As Int32 = FreeFile()
-        FileOpen(filenumber, pathorigen, OpenMode.Output)
-        For cont1 = 0 To Me.TextBoxorigen.Lines.Length - 1
-            cadena = Me.TextBoxorigen.Lines(cont1)
-            PrintLine(filenumber, cadena)
-        Next
-        FileClose(filenumber)
-        ' If the dialog was cancelled, this passes an empty path.
+        Try
+            FileOpen(filenumber, pathorigen, OpenMode.Output)
+            For cont1 = 0 To Me.TextBoxorigen.Lines.Length - 1
+                cadena = Me.TextBoxorigen.Lines(cont1)
+                PrintLine(filenumber, cadena)
+            Next
+            FileClose(filenumber)
+        Catch ex As Exception
+            FileClose(filenumber)
+            MsgBox(ex.Message)
+            Exit Sub
+        End Try
+        ' Passes the path of the file that was saved.
         formconvereje.nompla.Text = pathorigen
     End Sub
 
