@@ -114,6 +114,11 @@ Public Class formBusqueda_entradaUnica
                 ' picked.
                 If vcadena00 = "SoloAlzado" Or vcadena00 = "SoloAlzadoSeccion" Then
                     buscar_plantasXML(nomplantatot)
+                    If finalizar = True Then
+                        finalizar = False
+                        cancelar_Click(cancelar, System.EventArgs.Empty)
+                        Exit Sub
+                    End If
                     Checkplan.Enabled = False
                 End If
                 If vcadena00 = "SoloAlzado" Then
@@ -297,10 +302,9 @@ sal1:               ' vamos tomando para tomar el nombre del alzado
                         Loop
                         contaalza = contaalza + 1
                         matnomalza(contaalza) = nomalza
-                        ' Jumping to salir closes the file and leaves the routine, so only the
-                        ' first ProfAlign name found after an Alignment line is listed, and
-                        ' contaalza ends at 0 or 1.
-                        GoTo salir
+                        ' Jumping to RE resumes the outer loop to look for the next Alignment,
+                        ' so the first ProfAlign name found after each Alignment line is listed.
+                        GoTo RE
                     End If
 sal2:
                     If Not EOF(fil) Then GoTo sal1
@@ -427,6 +431,7 @@ Errhandler:
         ' no hace nada
         numerror = Err.Number
         mensaje = Err.Description
+        If fil <> 0 Then FileClose(fil)
 
         Exit Sub
     End Sub
