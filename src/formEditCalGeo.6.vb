@@ -517,11 +517,11 @@ siguiente:
     End Sub
 
     Private Sub textParalelo12sp_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textParalelo12sp.LostFocus
-        Call rut_darformato_geodesica(textParalelo12sp.Text, "longitud")
+        Call rut_darformato_geodesica(textParalelo12sp.Text, "latitud")
     End Sub
 
     Private Sub textParalelo22sp_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textParalelo22sp.LostFocus
-        Call rut_darformato_geodesica(textParalelo22sp.Text, "longitud")
+        Call rut_darformato_geodesica(textParalelo22sp.Text, "latitud")
     End Sub
 
     ''' <summary>
@@ -586,6 +586,7 @@ siguiente:
             Next c
 
             ara1 = ar1 + 1
+            If ara1 > largo Then GoTo fin
             For c = ara1 To largo
                 If Mid(texto, c, 1) <> " " Then
                     ara1 = c
