@@ -1,16 +1,16 @@
 Public Class formcalc_tram
     ''' <summary>
-    ''' nom1tot and nom2tot are shared by both groups. elige1 and Button1 both set nom1tot, and
-    ''' elige2 and Button2 both set nom2tot, so choosing a file in one group changes the file the
-    ''' other group uses.
+    ''' nom1tot is shared by both groups. elige1 and Button1 both set nom1tot, so choosing a first
+    ''' file in one group changes the file the other group uses. elige2 sets nom2comp and Button2
+    ''' sets nom2tot.
     ''' </summary>
-    Dim nom1tot, nom2tot As String
+    Dim nom1tot, nom2tot, nom2comp As String
     Dim numfichasc1, numfichasc2 As Integer
     Dim linea11, linea22 As String
 
     Private Sub formcalc_tram_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Fills the three element lists and resets every box by running the Limpiar handler.
-        limpiar.PerformClick()
+        limpiar_Click(limpiar, System.EventArgs.Empty)
     End Sub
 
     Private Sub salir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles salir.Click
@@ -608,11 +608,11 @@ Public Class formcalc_tram
         dialogo2.InitialDirectory = camino
         dialogo2.Filter = "todos los archivos(*.*)|*.*"
         If dialogo2.ShowDialog = Windows.Forms.DialogResult.OK Then
-            nom2tot = dialogo2.FileName
-            nomantmenu = nom2tot
+            nom2comp = dialogo2.FileName
+            nomantmenu = nom2comp
             Call halla_solo_nom2()
             nom2.Text = solonom
-            nomantmenu = nom2tot
+            nomantmenu = nom2comp
             Call halla_solo_path()
             camino = solopath
         End If
@@ -639,7 +639,12 @@ Public Class formcalc_tram
         fi1 = FreeFile()
         FileOpen(fi1, nom1tot, OpenMode.Input)
         fi2 = FreeFile()
-        FileOpen(fi2, nom2tot, OpenMode.Input)
+        Try
+            FileOpen(fi2, nom2comp, OpenMode.Input)
+        Catch
+            FileClose(fi1)
+            Throw
+        End Try
 
 
         ' buscar si hay diferencias, mostrarlas y preguntar si seguir o parar, hasta terminar cualquiera
@@ -688,7 +693,7 @@ diferencias:
             respuesta = MsgBox("Diferencias detectadas, ¿desea continuar?,", MsgBoxStyle.YesNo, "Atención - diferencias")
             ' 6 is MsgBoxResult.Yes and 7 is MsgBoxResult.No. respuesta is a String, so the result
             ' is held as its number.
-            If respuesta = 6 Then
+            If respuesta = 6 And Not (dif1 = True And dif2 = True) Then
                 GoTo comprueba1
             End If
             If respuesta = 7 Then
@@ -777,7 +782,12 @@ terminar:
 
         numfichasc2 = FreeFile()
         ' OpenMode.Output creates the file, or empties an existing one, before writing.
-        FileOpen(numfichasc2, nom2tot, OpenMode.Output)
+        Try
+            FileOpen(numfichasc2, nom2tot, OpenMode.Output)
+        Catch
+            FileClose(numfichasc1)
+            Throw
+        End Try
 
         Dim contador As Integer = 0
         Dim contacopi As Integer = 0
@@ -785,6 +795,8 @@ terminar:
         Dim linddios As String = ""
         linea22 = ""
 
+        visualizar10.Enabled = False
+        duplicar.Enabled = False
         Do
             If Not EOF(numfichasc1) Then
                 contador = contador + 1
@@ -797,8 +809,8 @@ terminar:
                     If contacopi <= Val(copiaNlineas.Text) Then
                         PrintLine(numfichasc2, linddios)
                         nlineasgen.Text = Str(contacopi)
-                        ' Lets the counter label repaint during a long copy. The other buttons
-                        ' also respond while the copy runs.
+                        ' Lets the counter label repaint during a long copy. The other buttons,
+                        ' except view and copy, also respond while the copy runs.
                         Application.DoEvents()
                     Else
                         respuesta = MsgBox(" Final del fichero", MsgBoxStyle.Information, "Atencion")
@@ -814,6 +826,8 @@ terminar:
                 Exit Do
             End If
         Loop
+        visualizar10.Enabled = True
+        duplicar.Enabled = True
 
     End Sub
 
