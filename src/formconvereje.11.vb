@@ -19,7 +19,7 @@ Partial Public Class formconvereje
         Dim tipocordini, nlineas As Integer
         Dim i, j, k, m, cambio, n As Integer
         Dim caracnumreg, caracnumalza, caracnumsecc, contafich2, nreg As Integer
-        Dim saux, codigosep, descerr, cadena, cadenaaux, cadena1, cadena5 As String
+        Dim saux, codigosep, descerr, cadena, cadenaaux, cadena1, cadena5, cadenaini As String
         Dim nomperfil, separador, separadoralz, separadorsec, nomaux, nomauxaux, modeloaxis, matriario As String
         Dim cadx, cady, cadaz, cadradio, cadparam, cadlons, cadcot, cadkv As String
         Dim cadpend1p2, cadpend2p4, cadinramp, cadfinramp, cadnreg, cadrise As String
@@ -147,6 +147,7 @@ Partial Public Class formconvereje
                         If nomaux = vcadena11 Then
                             colbusc = True
                             nomauxaux = nomaux
+                            cadenaini = cadena5
                         Else
                             colbusc = False
                         End If
@@ -434,6 +435,15 @@ Partial Public Class formconvereje
                             Else
                                 If modeloaxis = "" Then azini = Val(azimutsalidastr) * 200 / pi
                                 If modeloaxis = "centesimal" Then azini = Val(azimutsalidastr)
+                                If modeloaxis = "NOcentesimal" Then
+                                    azini = Val(azimutsalidastr)
+                                    az = azini * 1.1111111111111112
+                                    az = az - 400
+                                    If az < 0 Then az = -az
+                                    az = az + 100
+                                    If az > 400 Then az = az - 400
+                                    azini = az
+                                End If
                                 ' After a straight, the closing azimuth is the straight's own
                                 ' azimuth whatever the exit attribute says. After any other
                                 ' element, azini as it stands here is used.
@@ -571,7 +581,7 @@ Partial Public Class formconvereje
                         parame = regbusmedio.pparam
 
                         If i = 4 Then
-                            pk1 = Val(cadena5)
+                            pk1 = Val(cadenaini)
                             FileGet(numfichmedio, regbusmedio, i)
                             regbusmedio.ppk = pk1
                             FilePut(numfichmedio, regbusmedio, i)
@@ -590,6 +600,7 @@ Partial Public Class formconvereje
             ' At most one record was written, and the import stops with frase29. This is also
             ' reached when the file name does not end in XML, because nlineas then stays 0.
             If nlineas <= 4 Then
+                If nlineas > 0 Then FileClose(numfichasc, numfichasc2, numfichmedio)
                 mensaje(frase29 & nomplanta.Text, "A", frase0, respuesta)
                 finalizar = True
                 Exit Sub
@@ -1059,6 +1070,9 @@ Partial Public Class formconvereje
 4499:               If nlineas <= 4 Then
                     ' A profile needs at least two vertices (records 4 and 5); otherwise the
                     ' import stops with frase29.
+                    FileClose(numfichasc)
+                    FileClose(numfichasc2)
+                    FileClose(numfichmedio)
                     mensaje(frase29 & nomalzado.Text, "A", frase0, respuesta)
                     finalizar = True
                     Exit Sub
@@ -1230,6 +1244,7 @@ Partial Public Class formconvereje
                         ' opened above is closed, frase48 is shown, and salir's Click handler
                         ' is run.
                         FileClose(numfichasc)
+                        FileClose(numfichasc2)
                         FileClose(numfichmedioalza)
                         FileClose(numfichmediosecc)
                         convereje.proceso.Text = " "
@@ -1308,6 +1323,7 @@ Partial Public Class formconvereje
 116:                    FileClose(numfichasc)
                     ' No <CrossSects> block was found, so the import ends with frase50.
                     If condalzado = False Then
+                        FileClose(numfichasc2)
                         FileClose(numfichmedioalza)
                         FileClose(numfichmediosecc)
                         convereje.proceso.Text = " "
@@ -1500,7 +1516,7 @@ Partial Public Class formconvereje
                                                 ' The added zero-distance point gets an elevation.
                                                 ' At either end it copies its neighbour. In between
                                                 ' it becomes the left neighbour's elevation plus
-                                                ' |x·dy|/dx, where x is the left neighbour's
+                                                ' |x|·dy/dx, where x is the left neighbour's
                                                 ' distance. Left at −4 with elevation 1 and right at
                                                 ' 6 with elevation 2 give 1 + 4·1/10 = 1.4.
                                                 final1 = False
@@ -1515,7 +1531,7 @@ Partial Public Class formconvereje
                                                 If j <> 1 And j <> cuenta Then
                                                     dx = matsec(j + 1, 1) - matsec(j - 1, 1)
                                                     dy = matsec(j + 1, 2) - matsec(j - 1, 2)
-                                                    dy2 = Math.Abs(matsec(j - 1, 1) * dy) / dx
+                                                    dy2 = Math.Abs(matsec(j - 1, 1)) * dy / dx
                                                     matsec(j, 2) = matsec(j - 1, 2) + dy2
                                                 End If
                                             End If
@@ -1590,6 +1606,9 @@ Partial Public Class formconvereje
                     ' Fewer than two section records were written, so the import stops with
                     ' frase29.
                     If nlineas <= 4 Then
+                        FileClose(numfichasc)
+                        FileClose(numfichasc2)
+                        FileClose(numfichmediosecc)
                         mensaje(frase29 & nomseccion.Text, "A", frase0, respuesta)
                         finalizar = True
                         Exit Sub
