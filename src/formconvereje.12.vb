@@ -330,6 +330,7 @@ salhori:
                 ' When at most record 4 was written, the file held no usable alignment. The user
                 ' is warned and the routine stops before any later pass.
                 If irenglon <= 4 Then
+                    If irenglon >= 3 Then FileClose(numfichasc, numfichasc2, numfichmedio)
                     Call mensaje(frase29 & nomplanta.Text, "A", frase0, respuesta)
                     finalizar = True
                     Exit Sub
@@ -664,6 +665,7 @@ salalza:
                     Next
 
                     If irenglon <= 4 Then
+                        FileClose(numfichasc, numfichasc2, numfichmedio)
                         Call mensaje(frase29 & nomalzado.Text, "A", frase0, respuesta)
                         finalizar = True
                         Exit Sub
@@ -778,6 +780,7 @@ salalza:
 
 2114:               If flag = False Then
                         FileClose(numfichasc)
+                        FileClose(numfichasc2)
                         FileClose(numfichmedioalza)
                         FileClose(numfichmediosecc)
                         convereje.proceso.Text = " "
@@ -805,7 +808,7 @@ salalza:
                             If Not EOF(numfichasc) Then
                                 lineatxt = LineInput(numfichasc)
                             Else
-                                flagalza = False
+                                flag16 = False
                                 GoTo salvupgis
                             End If
 
@@ -841,6 +844,7 @@ salvupgis:
                     ' past both this check and the status update below.
                     If flag = False Then
                         FileClose(numfichasc)
+                        FileClose(numfichasc2)
                         FileClose(numfichmedioalza)
                         FileClose(numfichmediosecc)
                         convereje.proceso.Text = " "
@@ -902,6 +906,7 @@ salfin:
                     irenglon = cuenta
 
                     If irenglon <= 4 Then
+                        FileClose(numfichasc, numfichasc2, numfichmediosecc)
                         Call mensaje(frase29 & nomseccion.Text, "A", frase0, respuesta)
                         finalizar = True
                         Exit Sub
@@ -991,13 +996,22 @@ siguest0:
 
 
         Catch ex As Exception
+            Call cierra_rxl(numfichasc, numfichasc2, numfichmedio, numfichmedioalza, numfichmediosecc)
 14464:      If Err.Number = 9 Then
                 Call mensaje(frase24, "A", frase0, respuesta)
                 Exit Try
             End If
+            Call mensaje(ex.Message, "A", frase0, respuesta)
+            finalizar = True
         End Try
 
 
+    End Sub
+
+    Private Sub cierra_rxl(ByVal ParamArray nums() As Integer)
+        For Each n As Integer In nums
+            If n > 0 Then FileClose(n)
+        Next
     End Sub
 
 End Class
