@@ -100,7 +100,7 @@ Partial Public Class formconvereje
                                     Continue Do
                                 Else
                                     car_linea2 = car_linea2 + car_linea
-                                    campo(num) = car_linea2
+                                    If num <= 8 Then campo(num) = car_linea2
                                 End If
                                 i2 = i2 + 1
                                 If i2 > long_linea Then Exit Do
@@ -224,7 +224,7 @@ salta0:
                 End If
                 ' Holds the number of the last profile record. The section step uses it as the
                 ' upper bound of its profile search, and 0 there means no profile is available.
-                totmedioalza = registro
+                If registro > 3 Then totmedioalza = registro Else totmedioalza = 0
                 progreso1.Minimum = 0
                 progreso1.Maximum = 100
                 progreso1.Value = 0
@@ -281,6 +281,7 @@ salta0:
                     Do
                         linea = LineInput(numfichasc)
                         long_linea = Len(linea)
+                        If long_linea = 0 Then Continue Do
                         Dim i2 As Integer = 1
                         Dim num As Integer = 0
                         Dim car_linea2 As String = ""
