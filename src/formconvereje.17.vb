@@ -539,6 +539,8 @@ Partial Public Class formconvereje
 
                 frase151 = frase29 & nomplanta.Text
                 mensaje(frase151, "A", frase0, respuesta)
+                FileClose(numfichmedio)
+                FileClose(numfichasc2)
                 finalizar = True
                 Exit Sub
             End If
@@ -2053,12 +2055,13 @@ Partial Public Class formconvereje
                 frase154 = frase29 & nomperalte.Text
 
                 mensaje(frase154, "A", frase0, respuesta)
+                FileClose(numfichasc2)
                 finalizar = True
                 Exit Sub
             End If
             If kp > 0 Then
                 verperalte2.Enabled = True
-                If kp > 2 Then
+                If kp > 1 Then
                     progreso1.Minimum = 1
                     progreso1.Maximum = kp
                     progreso1.Value = 1
@@ -2101,6 +2104,7 @@ Partial Public Class formconvereje
                         cot1 = " " & cot1
                     Loop
 
+                    ' #7 holds the left side and #6 the right, as sale_cu writes them.
                     frase156 = "   " & peralte2 & " " & cot2 & "   " & cot1
                     PrintLine(numfichasc2, frase156)
 
