@@ -51,8 +51,9 @@ Partial Public Class formconvereje
                 linea = LineInput(numerocap)
                 linea = Trim(linea)
                 posicio = InStr(1, linea, "=", CompareMethod.Text)
-                ' Every line must contain "="; without it posicio is 0 and Mid gets a negative
-                ' length, which raises an error.
+                ' A line without "=" leaves posicio at 0 and is skipped, as Mid would get a
+                ' negative length.
+                If posicio = 0 Then Continue Do
                 codlin = Mid(linea, 1, posicio - 1)
                 valorlin = Mid(linea, posicio + 1, Len(linea) - posicio)
                 rutpunto(valorlin)
@@ -106,7 +107,7 @@ Partial Public Class formconvereje
             ' Each point is codes 80, 37, 38, stored as station, pyy and pxx; the code after it
             ' sets the element type: 80 straight, 64 arc with radius, 81 clothoid with parameter.
             Do While j + 2 <= n
-                If coord(j, 0) <> 80 And coord(j + 1, 0) <> 37 And coord(j + 2, 0) <> 38 Then
+                If coord(j, 0) <> 80 Or coord(j + 1, 0) <> 37 Or coord(j + 2, 0) <> 38 Then
                     If (j + 3) <= n Then
                         j = j + 1
                         Continue Do
@@ -443,7 +444,7 @@ Partial Public Class formconvereje
                         If paramtraz < 0 Then
                             paramtraz = -paramtraz
                         End If
-                        If j > 5 Then
+                        If j > 4 Then
                             FileGet(numfichmedio, regmedio, j - 1)
                             radioanttraz = regmedio.pradio
                             paramanttraz = regmedio.pparam
@@ -506,6 +507,8 @@ Partial Public Class formconvereje
             If numpuntos <= 4 Then
                 mensaje(frase29 & nomplanta.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichmedio)
+                FileClose(numfichasc2)
                 Exit Sub
             End If
 
