@@ -14,7 +14,7 @@ Partial Public Class formconvereje
         Dim R(,) As Double
         Dim comparanom, nompadre, copia, nombres, lineans As String
         Dim registro2 As Integer
-        Dim salir As Boolean
+        Dim salir, primero As Boolean
         ' R has rows 0 to 10000 and columns 0 to 5.
         ReDim R(10000, 5)
         On Error GoTo 14464
@@ -73,7 +73,7 @@ Partial Public Class formconvereje
                             If posicio Then
                                 posicio = posicio + 6
                                 nompadre = ""
-                                Do While Mid(lineatxt, posicio, 1) <> """" And Mid(lineatxt, posicio, 1) <> "<"
+                                Do While posicio <= Len(lineatxt) And Mid(lineatxt, posicio, 1) <> """" And Mid(lineatxt, posicio, 1) <> "<"
                                     nompadre = nompadre & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
@@ -88,7 +88,7 @@ Partial Public Class formconvereje
                         Loop
                     End If
                 Loop
-                Stop
+                GoTo 111
 455:
                 cont2 = 0
                 sumat1 = 0
@@ -117,7 +117,7 @@ Partial Public Class formconvereje
                             If posicio Then
                                 posicio = posicio + 6
                                 nompadre = ""
-                                Do While Mid(lineatxt, posicio, 1) <> """" And Mid(lineatxt, posicio, 1) <> "<"
+                                Do While posicio <= Len(lineatxt) And Mid(lineatxt, posicio, 1) <> """" And Mid(lineatxt, posicio, 1) <> "<"
                                     nombres = nombres & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
@@ -141,7 +141,7 @@ Partial Public Class formconvereje
                 FormSelec_4.ShowDialog()
                 cara5 = vcadena5
                 ' An empty selection leaves without writing the listing.
-                If Trim(cara5) = "" Then Exit Sub
+                If Trim(cara5) = "" Then FileClose(numfichasc, numfichasc2, numfichmedio) : Exit Sub
 
                 ' Sequential input cannot rewind, so the file is reopened to search for the chosen
                 ' placemark from the start.
@@ -157,7 +157,7 @@ Partial Public Class formconvereje
                             If posicio Then
                                 posicio = posicio + 6
                                 nompadre = ""
-                                Do While Mid(lineatxt, posicio, 1) <> """" And Mid(lineatxt, posicio, 1) <> "<"
+                                Do While posicio <= Len(lineatxt) And Mid(lineatxt, posicio, 1) <> """" And Mid(lineatxt, posicio, 1) <> "<"
                                     nompadre = nompadre & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
@@ -195,7 +195,7 @@ Partial Public Class formconvereje
                             If posicio Then
                                 posicio = posicio + 6
                                 nombres = ""
-                                Do While Mid(lineatxt, posicio, 1) <> """" And Mid(lineatxt, posicio, 1) <> "<"
+                                Do While posicio <= Len(lineatxt) And Mid(lineatxt, posicio, 1) <> """" And Mid(lineatxt, posicio, 1) <> "<"
                                     nombres = nombres & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
@@ -208,6 +208,7 @@ Partial Public Class formconvereje
                                     Exit Do
                                 End If
                             End If
+                            If posicio = 0 Then Continue Do
 123:
                             If Not EOF(numfichasc) Then
                                 lineatxt = LineInput(numfichasc)
@@ -298,6 +299,7 @@ Partial Public Class formconvereje
                 ' A listing needs at least two points, which means records 4 and 5. registro2 of 4
                 ' or less means one point or none was written.
                 If registro2 <= 4 Then
+                    FileClose(numfichasc, numfichasc2, numfichmedio)
                     'ESCRIBO DATOS EN PANTALLA.
                     mensaje(frase29 & nomplanta.Text, "A", frase0, respuesta)
                     finalizar = True
@@ -319,6 +321,7 @@ Partial Public Class formconvereje
                     proceso.BackColor = colorfase1
                     ' The progress bar runs over the same record range, 4 to registro2, that is
                     ' read back here.
+                    primero = True
                     For i = 4 To registro2
                         progreso1.Value = i
                         FileGet(numfichmedio, ba1, i)
@@ -392,9 +395,10 @@ Partial Public Class formconvereje
                         Loop
                         ' Before the first record, an extra "p.i" line repeats its station,
                         ' coordinates and bearing, with length, radius and parameter set to zero.
-                        If i = 4 Then
+                        If primero Then
                             texto = "p.i " & d1 & " " & m1 & " " & s1 & " " & xd & "     0.000000     0.00000     0.000000"
                             PrintLine(numfichasc2, texto)
+                            primero = False
                         End If
                         ' In the printed line the length column comes before radius and parameter.
                         ' The record fields are in a different order.
