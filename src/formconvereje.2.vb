@@ -684,7 +684,7 @@ Partial Public Class formconvereje
             eligeperalte2.Enabled = False
             verperalte2.Enabled = False
             eligeperalte2.BackgroundImage = My.Resources.carpeta_3
-            verperalte2.BackgroundImage = My.Resources.llapis_3
+            verperalte2.BackgroundImage = My.Resources.llistat_3
         End If
 
     End Sub
