@@ -340,7 +340,7 @@ Partial Public Class formconvereje
 
             If nomEjeUnictot <> "" Then
                 editEjeUnic.Enabled = True
-                My.Resources.ResourceManager.GetObject(AAedit)
+                editEjeUnic.BackgroundImage = My.Resources.ResourceManager.GetObject(AAedit)
             End If
 
             ' Only these three input formats go through formBusqueda_entradaUnica. Its inputs are
