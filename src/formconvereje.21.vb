@@ -177,6 +177,8 @@ salta:
             ' fin del archivo intermedio.mpl. Se continúa a revisar.
 
             ' revisión de errores de segmentación
+            ' Record cont is the end point (p.f), not an element, so the last run, ending at
+            ' cont - 1, holds the last three elements; an axis may end in a clothoid.
             For i = 4 To cont - 3
                 pradio1 = 0
                 pradio2 = 0
@@ -1001,12 +1003,14 @@ aqui7:
             contarch = 3
             contasc = 0
             ' An empty work file shows a message, closes every open file, deletes the file
-            ' named by nomperalte2tot, sets finalizar and leaves the sub.
+            ' named by nomperalte2tot if it exists, sets finalizar and leaves the sub.
             If EOF(numfichasc) = True Then
 
                 Call mensaje(frase140, "A", frase0, respuesta)
                 FileClose()
-                Kill(nomperalte2tot)
+                If System.IO.File.Exists(nomperalte2tot) Then
+                    Kill(nomperalte2tot)
+                End If
                 finalizar = True
                 Exit Sub
             End If
