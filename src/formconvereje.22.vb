@@ -492,8 +492,8 @@ Partial Public Class formconvereje
                                 trazoant = "clotoide"
                             End If
                             trazopos = "arco"
-                            radioanttraz = radioAnt
-                            radiopostraz = radioPos
+                            radioanttraz = radioAnt2
+                            radiopostraz = radioAct
                             analiza_clotoide()
                             numFilas = numFilas + 1
                             tabla(numFilas, 0) = 1
@@ -2427,9 +2427,9 @@ sigue_alzado:
             If UCase(Mid(nomTotalSec, Len(nomTotalSec) - 2, 3)) = "RXL" Then
                 formatoSec = "RXL"
             End If
-            ' From here on, any runtime error jumps to the handler at the end. Only error 9,
-            ' subscript out of range, gets a message, and every other error ends the method
-            ' without one.
+            ' From here on, any runtime error jumps to the handler at the end. Error 9,
+            ' subscript out of range, gets its own message, and every other error shows its
+            ' description. The handler closes the open files.
             On Error GoTo 35474
             numfichasc = FreeFile()
             FileOpen(numfichasc, direccionbase & "\intermedio2.mse", OpenMode.Input)
@@ -2623,6 +2623,7 @@ sigue_alzado:
                                 puntos(indDesp + 2, 2) = puntos(indDesp, 2)
                                 codigos(indDesp + 2) = codigos(indDesp)
                             Next
+                            If cotaRef = 9999 Then cotaRef = cotaCero
                             puntos(indCero + 1, 1) = 0
                             puntos(indCero + 1, 2) = cotaRef
                             codigos(indCero + 1) = " "
@@ -3131,8 +3132,8 @@ sigue_alzado:
                             End If
                         Next
                         ' Same axis insertion as in the DC branch, except that the copied
-                        ' point keeps its code. Only an existing zero-offset point sets the
-                        ' split here, and no axis point is interpolated.
+                        ' point keeps its code. Without a zero-offset point, an axis point is
+                        ' interpolated as in the DC branch.
                         If numCeros > 0 Then
                             For indDesp = numPuntos To indCero + 1 Step -1
                                 puntos(indDesp + 2, 1) = puntos(indDesp, 1)
@@ -3149,6 +3150,32 @@ sigue_alzado:
                             indIniIzq = indCero + 1
                             indIniDer = indCero + 1
                             cotaCero = puntos(indCero + 1, 2)
+                        End If
+                        If numCeros = 0 Then
+                            For indPun = 1 To numPuntos - 1
+                                distaAntSec = puntos(indPun, 1)
+                                cotaAntSec = puntos(indPun, 2)
+                                distaSigSec = puntos(indPun + 1, 1)
+                                cotaSigSec = puntos(indPun + 1, 2)
+                                If distaAntSec < 0 And distaSigSec > 0 Then
+                                    distaNeg = -1 * distaAntSec
+                                    relacion = (cotaSigSec - cotaAntSec) / (distaNeg + distaSigSec)
+                                    cotaEje = cotaAntSec + relacion * distaNeg
+                                    For indDesp = numPuntos To indPun + 1 Step -1
+                                        puntos(indDesp + 1, 1) = puntos(indDesp, 1)
+                                        puntos(indDesp + 1, 2) = puntos(indDesp, 2)
+                                        codigos(indDesp + 1) = codigos(indDesp)
+                                    Next
+                                    puntos(indPun + 1, 1) = 0
+                                    puntos(indPun + 1, 2) = cotaEje
+                                    codigos(indPun + 1) = " "
+                                    cotaCero = cotaEje
+                                    indIniIzq = indPun + 1
+                                    indIniDer = indPun + 1
+                                    numPuntos = numPuntos + 1
+                                    Exit For
+                                End If
+                            Next
                         End If
                         taludIzq = False
                         taludDer = False
@@ -3385,11 +3412,15 @@ sigue_alzado:
         Exit Sub
 
 35474:
-        ' Only error 9 is reported; any other error ends the method here without a message.
+        ' Error 9 gets its own message; any other error shows its description. Open files
+        ' are then closed.
         numError = Err.Number
         If numError = 9 Then
             mensaje(frase87, "A", frase0, respuesta)
+        Else
+            mensaje(Err.Description, "A", frase0, respuesta)
         End If
+        FileClose()
 
     End Sub
 End Class
