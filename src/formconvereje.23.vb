@@ -265,7 +265,7 @@ Partial Public Class formconvereje
                         longitraz = longi
                         radiotraz = radioact
                         paramtraz = paramact
-                        If ii > 1 Then
+                        If ii > 4 Then
 
                             FileGet(numfichmedio, registromedio, ii - 1)
                             radioanttraz = registromedio.pradio
@@ -279,6 +279,10 @@ Partial Public Class formconvereje
                             If registromedio.ptipo = 3 Then
                                 trazoant = "clotoide"
                             End If
+                        Else
+                            trazoant = "recta"
+                            radioanttraz = 0
+                            paramanttraz = 0
                         End If
 
                         FileGet(numfichmedio, registromedio, ii + 1)
@@ -1318,7 +1322,7 @@ Partial Public Class formconvereje
                 FileClose(numfichmedio)
 
                 'final ultimo caso
-                If Checkalzado.Checked = False And alzadocheck = False Then
+                If Checkalzado.Checked = False And alzadocheck = False And Checkseccion.Checked = False And seccioncheck = False Then
                     lineayy = "</TrimbleTunnel>"
 
                     PrintLine(numfichasc2, lineayy)
@@ -1361,7 +1365,9 @@ Partial Public Class formconvereje
                     End If
                 End If
             Else
-
+                FileClose(numfichasc)
+                FileClose(numfichmedio)
+                FileClose(numfichasc2)
             End If
         End If
 
@@ -1536,6 +1542,8 @@ Partial Public Class formconvereje
                 ' The declaration and root element are written here only when the horizontal part
                 ' did not already write them.
                 If Checkplanta.Checked = False And plantacheck = False Then
+                    numfichasc2 = FreeFile()
+                    FileOpen(numfichasc2, nomjobtot, OpenMode.Output)
                     lineaz1 = "<?xml version=" + Chr(34) + "1.0" + Chr(34) + " encoding=" + Chr(34) + "UTF-8" + Chr(34) + "?>"
                     PrintLine(numfichasc2, lineaz1)
                     lineaz1 = "<TrimbleTunnel version=" + Chr(34) + "4.0" + Chr(34) + " product=" + Chr(34) + "Trimble Survey Controller" + Chr(34) + " productVersion=" + Chr(34) + "12.22" + Chr(34) + " xmlns:xsi=" + Chr(34) + "http://www.w3.org/2001/XMLSchema-instance" + Chr(34) + " xsi:schemaLocation=" + Chr(34) + "http://www.trimble.com/schema/TunnelXML/5_0 http://www.trimble.com/schema/TunnelXML/5_0/TunnelXMLSchema-5.0.xsd" + Chr(34) + ">"
@@ -2759,6 +2767,7 @@ Partial Public Class formconvereje
 
 
                             caja = Len(lineaz)
+                            If caja = 0 Then Continue Do
 
 
                             acced = 1
