@@ -448,8 +448,6 @@ sigue0:
             ' The output file stays open for the remaining headers and is closed after them.
             FileClose(numfichmedio)
 
-        End If
-
         '-------------------------------------------------
         ' VR
         textolinea = "VR++++++++++++++++++++++++++++++++++++++++++++++++++"
@@ -479,6 +477,8 @@ sigue0:
         PrintLine(numfichasc2, textolinea)
 
         FileClose(numfichasc2)
+
+        End If
 
         If Checkperalte.Checked Then
             Call mensaje(frase141, "A", frase0, respuesta)
