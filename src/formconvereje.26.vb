@@ -331,7 +331,8 @@ Partial Public Class formconvereje
 3857:       If Not EOF(numfichasc) Then GoTo 3855
 
             ' Scans each run of three records ii..ii+2 for combinations of nonzero pparam with
-            ' zero-radius, zero-parameter elements. The last run checked ends at record dat-1. Any
+            ' zero-radius, zero-parameter elements. The last run checked ends at record dat-1, as
+            ' record dat is the end point (p.f), not an element. Any
             ' hit closes the files and leaves the alignment output empty, and the profile, section
             ' and superelevation outputs are then not written.
             For ii = 4 To dat - 3
@@ -825,14 +826,14 @@ subrut54:   Call rutpunto(camposs(lass))
                     FilePut(numfichmedio, reg6, dats)
                     sec1 = sec1 - 1
                 End If
-
-                ' Clears fields 1-4 after each point line so a shorter point line does not inherit
-                ' the previous codes.
-                camposs(1) = ""
-                camposs(2) = ""
-                camposs(3) = ""
-                camposs(4) = ""
             End If
+
+            ' Clears fields 1-4 after each line so a shorter point line does not inherit
+            ' the previous codes.
+            camposs(1) = ""
+            camposs(2) = ""
+            camposs(3) = ""
+            camposs(4) = ""
 
             If Not EOF(numfichasc) Then GoTo fase1000
 
