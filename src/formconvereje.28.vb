@@ -1462,8 +1462,8 @@ finplanta:
                     rutpunto(altobjetostr)
                     altobjetostr = Chr(34) & altobjetostr & Chr(34)
                     difpend = pensal - penent
-                    If penent > 0 And pensal < 0 Or penent < 0 And pensal < 0 And penent > pensal Then tipocurva = "convexa"
-                    If penent < 0 And pensal > 0 Or penent > 0 And pensal > 0 And penent < pensal Then tipocurva = "concava"
+                    If penent > pensal Then tipocurva = "convexa"
+                    If penent < pensal Then tipocurva = "concava"
                     If difpend > 0 And tipocurva = "concava" Then
                         distvisib = (longv * difpend + 121.92) / (2 * difpend - 3.5)
                         If distvisib > longv Then
@@ -1581,7 +1581,7 @@ visibilidad:
             PrintLine(numfichasc2, linea2)
             linea2 = "      </VerticalAlignment>"
             PrintLine(numfichasc2, linea2)
-            If Checkseccion.Checked = False Then
+            If Checkseccion.Checked = False And seccioncheck = False Then
                 linea2 = "    </HorizontalAlignment>"
                 PrintLine(numfichasc2, linea2)
                 linea2 = "  </GeometryProject>"
@@ -1615,7 +1615,7 @@ visibilidad:
             End If
         End If
 
-        If Checkseccion.Checked = True Then
+        If Checkseccion.Checked = True Or seccioncheck = True Then
             Dim registros_seccion As New Data_Convert.regismediosecc
             Dim camps(20) As String
             numfichasc = FreeFile()
@@ -1780,7 +1780,7 @@ visibilidad:
                         PrintLine(numfichasc2, linea3)
                     Next
                     isec = kpun - 1
-                    If isec = 13 Then Exit For
+                    If isec >= numsec Then Exit For
                 End If
             Next
             linea3 = "      </StationOffsetPoints>"
