@@ -298,12 +298,12 @@ salto3:
                 ' Same inflection test toward the next element. longysale = 0.001 makes the end
                 ' tangent follow aujz2, and radio2 = 0 makes radiusEnd "INF".
                 If ctipo2 = 3 And tramacor2 = 2 And ((radio > 0 And radio2 < 0) Or (radio < 0 And radio2 > 0)) Then
-                    tramao = Chr(34) & "ST" & Chr(34)
+                    tramat = Chr(34) & "ST" & Chr(34)
                     tramacor2 = 1
                     longysale = 0.001
                     radio2 = 0
                 ElseIf ctipo2 = 2 And tramacor2 = 3 And ((radio > 0 And radio2 < 0) Or (radio < 0 And radio2 > 0)) Then
-                    tramao = Chr(34) & "CT" & Chr(34)
+                    tramat = Chr(34) & "CT" & Chr(34)
                     tramacor2 = 1
                     longysale = 0.001
                     radio2 = 0
@@ -1289,7 +1289,7 @@ salto11:
                     PrintLine(numfichasc2, tramaz)
                     tramaz = "        </CrossSect>"
                     PrintLine(numfichasc2, tramaz)
-                    k = j
+                    k = j - 1
                 End If
             Next
             tramaz = "      </CrossSects>"
