@@ -29,6 +29,7 @@ Partial Public Class formconvereje
             If formatoini.Text = "LANDXML" Then
                 vcadena4 = nomplantatot
                 Call formBusqueda_entradaUnica.ShowDialog()
+                Dim nomlandxml As String = nomplanta.Text
                 If vcadena1 = "" Then
                     Checkplanta.Checked = False
                     nomplanta.Text = ""
@@ -42,7 +43,7 @@ Partial Public Class formconvereje
                     ' The profile and cross sections then point at the same full path as the
                     ' alignment, and their labels copy its short name.
                     nomalzadotot = nomplantatot
-                    nomalzado.Text = nomplanta.Text
+                    nomalzado.Text = nomlandxml
                     Checkalzado.Checked = True
                 End If
                 If vcadena3 = "" Then
@@ -50,7 +51,7 @@ Partial Public Class formconvereje
                     Checkseccion.Checked = False
                 Else
                     nomsecciontot = nomplantatot
-                    nomseccion.Text = nomplanta.Text
+                    nomseccion.Text = nomlandxml
                     Checkseccion.Checked = True
                 End If
 
