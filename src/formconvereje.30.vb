@@ -103,8 +103,9 @@ a11:                            letra = Mid(aux2, q, 1) : ty2 = Asc(letra)
                 'comprobar que no existe la misma tabla varias veces
                 Dim radi2, param2, radi3, param3, radi1, param1 As Double
                 ' Slides a window of three consecutive records over the alignment. The last window
-                ' starts at regiplanta - 3, so it ends one record before the last. With fewer than
-                ' four data records (regiplanta below 7) no check runs.
+                ' starts at regiplanta - 3, so it ends one record before the last, the end point
+                ' (p.f), which is not an element. With fewer than three elements (regiplanta below
+                ' 7) no check runs.
                 For i = 4 To regiplanta - 3
                     radi1 = 0 : radi2 = 0 : radi3 = 0 : param1 = 0 : param2 = 0 : param3 = 0
                     FileGet(numfichmedio, regismedioplanta1, i)
@@ -224,6 +225,7 @@ a11:                            letra = Mid(aux2, q, 1) : ty2 = Asc(letra)
                 ' record positions as the first alignment.
                 If doblesalida = True And s = 0 Then
                     s = s + 1
+                    If Checkseccion.Checked Or seccioncheck Then FileClose(numfichmedio)
                     numfichasc = FreeFile()
                     FileOpen(numfichasc, direccionbase + "\intermedio22.mpl", OpenMode.Input)
                     numfichasc2 = FreeFile()
