@@ -330,6 +330,7 @@ INICIO2:
             FileOpen(numfichmedioalza, direccionbase & "\intermedio.maz", OpenMode.Random, OpenAccess.ReadWrite, , lon)
             numfichasc2 = FreeFile()
             FileOpen(numfichasc2, nomalzado2tot, OpenMode.Output)
+            Try
             regalzadototales.apk = 9
             FilePut(numfichmedioalza, regalzadototales, 1)
             ' Profile records also start at 4, since jj is raised before each write.
@@ -414,7 +415,7 @@ INICIO4:
             progreso1.Value = 4
             nomfich2 = nomalzado2.Text
             nomfich2 = Mid(nomfich2, 1, Len(nomfich2) - 4)
-            FileGet(numfichmedio, regalzadototales, 4)
+            FileGet(numfichmedioalza, regalzadototales, 4)
             pk = regalzadototales.apk
             pkp = Format(pk, "0.000")
             rutpunto(pkp)
@@ -494,6 +495,11 @@ INICIO4:
             progreso1.Value = 0
             FileClose(numfichasc2)
             FileClose(numfichmedioalza)
+            Finally
+                FileClose(numfichasc)
+                FileClose(numfichasc2)
+                FileClose(numfichmedioalza)
+            End Try
         End If
     End Sub
 End Class
