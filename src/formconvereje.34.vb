@@ -132,8 +132,8 @@ Partial Public Class formconvereje
                 End If
             Next j
 
-            ' The jump skips Stop. Execution reaches Stop only when no ellipsoid row matches
-            ' elipsoid1.
+            ' The jump skips the message. Execution reaches the message only when no ellipsoid
+            ' row matches elipsoid1.
             For j = 1 To totmattablaelipsoides
                 If mattablaelipsoides(j, 1) = elipsoid1 Then
                     facElipALocal = Val(mattablaelipsoides(j, 2))
@@ -141,7 +141,8 @@ Partial Public Class formconvereje
                     GoTo elipsoidelocal
                 End If
             Next j
-            Stop
+            MsgBox("Elipsoide no encontrado: " & elipsoid1)
+            Exit Sub
 
         elipsoidelocal:
             numfichasc = FreeFile()
@@ -173,6 +174,10 @@ Partial Public Class formconvereje
 
             ' The first two lines of the input file are headers and are skipped.
             If numline = 1 Or numline = 2 Then
+                GoTo Ignore170
+            End If
+
+            If Len(linea1) = 0 Then
                 GoTo Ignore170
             End If
 
@@ -275,9 +280,9 @@ Partial Public Class formconvereje
                 GoTo ucte169
             End If
 
-            ' This checks each run of three consecutive elements. The window stops at reg-3, so
-            ' the last stored record is never the third member of a run.
-            For k = 4 To reg - 3
+            ' This checks each run of three consecutive elements. The window stops at reg-2, so
+            ' the last stored record is the third member of the final run.
+            For k = 4 To reg - 2
                 radio1 = 0
                 radio2 = 0
                 radio3 = 0
