@@ -120,8 +120,8 @@ esp:
 
             ' Each pass checks three consecutive elements. A non-zero parameter marks a spiral,
             ' and zero radius with zero parameter marks a straight. Windows start at 4 through
-            ' i-3, so with i = 10 the checks run from 4-6 up to 7-9.
-            For punto = 4 To i - 3
+            ' i-2, so with i = 10 the checks run from 4-6 up to 8-10.
+            For punto = 4 To i - 2
                 Rad1 = 0
                 Rad2 = 0
                 Rad3 = 0
@@ -172,7 +172,7 @@ esp:
 
             ' When the first element is not a straight, a straight 0.001 long is put in front of
             ' it with the same start point and azimuth. The output then always opens with STRAIGHT
-            ' after START. The shift does not raise i.
+            ' after START. The shift raises i by one.
             FileGet(numfichmedio, registro, 4)
             CoorX = registro.ppk
             CoorY = registro.pxx
@@ -189,6 +189,7 @@ esp:
                     FileGet(numfichmedio, registro, punto)
                     FilePut(numfichmedio, registro, punto + 1)
                 Next
+                i = i + 1
                 FileGet(numfichmedio, registro, 4)
                 registro.plongi = 0.001
                 registro.pradio = 0
@@ -199,8 +200,8 @@ esp:
             progreso1.Minimum = 4
             progreso1.Maximum = Math.Max(i, 4)
             progreso1.Value = 4
-            ' Records 4 to i-1 are written; record i is not.
-            For punto = 4 To i - 1
+            ' Records 4 to i are written.
+            For punto = 4 To i
                 progreso1.Value = punto
                 FileGet(numfichmedio, registro, punto)
                 CoorX = registro.ppk
