@@ -84,6 +84,12 @@ Partial Public Class formconvereje
         graficsec4.Enabled = False
         graficsec4.BackgroundImage = My.Resources.seccion_tipo_3
 
+        verplanta3.Enabled = False
+        verplanta3.BackgroundImage = My.Resources.llistat_3
+
+        verplanta4.Enabled = False
+        verplanta4.BackgroundImage = My.Resources.llistat_3
+
         ' The job-name check comes before the same-format check, so a Trimble target with a blank
         ' job name always gets that message first.
         If (modelofin = "TRIMBLE ROADS (RXL/DC)" Or modelofin = "TRIMBLE TUNEL (TXL)") And Trim(nomjob.Text) = "" Then
