@@ -16,8 +16,10 @@ Partial Public Class formconvereje
         While True
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
-                ' Blank lines are skipped. At end of file, lineatxt keeps the last line read.
+                ' Blank lines are skipped. At end of file, the block ends.
                 If Trim(lineatxt) = "" Then Continue While
+            Else
+                Exit While
             End If
             'Vigila la entrada: buscon <IntersectionPoint>
             posicio = InStr(1, lineatxt, "<IntersectionPoint>", CompareMethod.Text)
@@ -113,6 +115,8 @@ Partial Public Class formconvereje
             If Not EOF(numfichasc) Then
                 lineatxt = LineInput(numfichasc)
                 If Trim(lineatxt) = "" Then Continue While
+            Else
+                Exit While
             End If
             'Vigila la entrada: buscon <IntersectionPoint>
             posicio = InStr(1, lineatxt, "<IntersectionPoint>", CompareMethod.Text)
