@@ -27,7 +27,8 @@ Partial Public Class formconvereje
 
         Next num
 
-        If extension = 0 Then palabra = oripal & termi & "." & terminacion
+        If extension = 0 And Trim(terminacion) <> "" Then palabra = oripal & termi & "." & terminacion
+        If extension = 0 And Trim(terminacion) = "" Then palabra = oripal & termi & terminacion
         ' "report.txt" with termi "_v2" and terminacion "csv" gives "report_v2.csv".
         If extension <> 0 And Trim(terminacion) <> "" Then palabra = Mid(oripal, 1, extension - 1) & termi & "." & terminacion
         If extension <> 0 And terminacion = "" Then palabra = Mid(oripal, 1, extension - 1) & termi & terminacion
@@ -36,7 +37,8 @@ Partial Public Class formconvereje
         ' Case and outer spaces are ignored. An unchanged name gets "-N" inserted, and mismonombre
         ' is set true.
         If Trim(UCase(oripal)) = Trim(UCase(palabra)) Then
-            If extension = 0 Then palabra = oripal & termi & "-N." & terminacion
+            If extension = 0 And Trim(terminacion) <> "" Then palabra = oripal & termi & "-N." & terminacion
+            If extension = 0 And Trim(terminacion) = "" Then palabra = oripal & termi & "-N" & terminacion
             If extension <> 0 Then palabra = Mid(oripal, 1, extension - 1) & "-N." & termi & terminacion
             mismonombre = True
         End If
@@ -70,7 +72,7 @@ Partial Public Class formconvereje
         Next num
 
         ' The extension is cut before the folders are removed.
-        If extension <> 0 Then oripal = Mid(oripal, 1, extension - 1)
+        If extension <> 0 And InStr(extension, oripal, "\") = 0 Then oripal = Mid(oripal, 1, extension - 1)
         tamaxoripal = Len(oripal)
 
         ' With no backslash, extension stays 0 and Mid keeps the whole stem.
