@@ -66,6 +66,8 @@ Partial Public Class formconvereje
             If EOF(numfichasc) = True Then
                 mensaje(frase111, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc)
+                FileClose(numfichmedio)
                 Exit Sub
             End If
 siguiente:
@@ -525,6 +527,8 @@ resi:
             If progre <= 4 Then
                 mensaje(frase29 & nomalzado.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc)
+                FileClose(numfichmedio)
                 Exit Sub
             End If
             If progre > 4 Then
