@@ -160,7 +160,7 @@ Partial Public Class formconvereje
                 Modul_variables.longitraz = longitraz
                 Modul_variables.radiotraz = radiotraz
                 Modul_variables.paramtraz = paramtraz
-                If i > 1 Then
+                If i > 4 Then
                     ' trazoant and trazopos are set only for kinds 1 to 3. Any other kind leaves
                     ' the value from an earlier element.
                     FileGet(numfichmedio, registro, i - 1)
@@ -342,9 +342,9 @@ Partial Public Class formconvereje
         Me.Panel1.Focus()
 
         nomjob3 = Trim(Me.nomjob.Text)
-        ' The last two characters of the job name are compared case-sensitively. The name needs at
-        ' least two characters, because Mid raises an ArgumentException for a start below 1.
-        If Mid(nomjob3, Len(nomjob3) - 1, 2) = "DC" Then
+        ' The last two characters of the job name are compared case-sensitively. A name shorter
+        ' than two characters never matches.
+        If Strings.Right(nomjob3, 2) = "DC" Then
             Call mensaje(frase123, "A", frase0, respuesta)
         Else
             llamaconvereje = True
@@ -384,7 +384,7 @@ Partial Public Class formconvereje
         Me.Panel1.Focus()
 
         nomjob3 = Trim(Me.nomjob.Text)
-        If Mid(nomjob3, Len(nomjob3) - 1, 2) = "DC" Then
+        If Strings.Right(nomjob3, 2) = "DC" Then
             Call mensaje(frase123, "A", frase0, respuesta)
         Else
             llamaconvereje = True
@@ -415,8 +415,8 @@ Partial Public Class formconvereje
         llamaconvereje = True
 
         ' Both forms are built, but only one is shown: names ending in MTU or TXL open the tunnel
-        ' graph. The name needs at least three characters.
-        If UCase(Mid(Me.nomseccion2.Text, Len(Me.nomseccion2.Text) - 2, 3)) = "MTU" Or UCase(Mid(Me.nomseccion2.Text, Len(Me.nomseccion2.Text) - 2, 3)) = "TXL" Then
+        ' graph. Shorter names open the section graph.
+        If UCase(Strings.Right(Me.nomseccion2.Text, 3)) = "MTU" Or UCase(Strings.Right(Me.nomseccion2.Text, 3)) = "TXL" Then
             form2.Show()
         Else
             form1.Show()
@@ -430,15 +430,15 @@ Partial Public Class formconvereje
 
         Me.Panel1.Focus()
         nomjob3 = Trim(Me.nomjob.Text)
-        If Mid(nomjob3, Len(nomjob3) - 1, 2) = "DC" Then
+        If Strings.Right(nomjob3, 2) = "DC" Then
             Call mensaje(frase123, "A", frase0, respuesta)
         Else
             llamaconvereje = True
             ' A job ending in neither RXL nor TXL opens no form, though llamaconvereje is already
             ' set.
-            If UCase(Mid(nomjob3, Len(nomjob3) - 2, 3)) = "RXL" Then form1.Show()
+            If UCase(Strings.Right(nomjob3, 3)) = "RXL" Then form1.Show()
 
-            If UCase(Mid(nomjob3, Len(nomjob3) - 2, 3)) = "TXL" Then
+            If UCase(Strings.Right(nomjob3, 3)) = "TXL" Then
                 form2.Show()
             End If
 
@@ -569,6 +569,7 @@ Partial Public Class formconvereje
                     Do
                         If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                         separador1 = InStr(1, lineatxt, "<Feature", CompareMethod.Text)
+                        If separador1 = 0 And (EOF(numfichasc) Or InStr(1, lineatxt, "</CrossSectSurf>", CompareMethod.Text) <> 0 Or InStr(1, lineatxt, "</CrossSect>", CompareMethod.Text) <> 0) Then Exit Sub
                         If separador1 <> 0 Then
                             ' Skips the Feature tag's attributes up to ">".
                             Do While Mid(lineatxt, separador1, 1) <> ">"
@@ -587,8 +588,8 @@ Partial Public Class formconvereje
                                 Loop
                                 j = j + 1
                                 matsecstr(j) = codicstr
-                                ' The last code ends the whole routine, which is the only exit
-                                ' once a surface has matched.
+                                ' The last code ends the whole routine, as does the end of the
+                                ' surface or of the file when no Feature is found.
                                 If fin_desc Then Exit Sub
                                 separador1 = separador1 + 1
                             Loop
