@@ -369,6 +369,8 @@ Partial Public Class formconvereje
                                                 ordenIant = ordenI
                                             End If
                                         End If
+                                        distastr = ""
+                                        codestr8 = ""
                                     End If
                                     dummy = InStr(1, lineatxt, "</DistanceAndGrade>", vbTextCompare)
                                     If dummy <> 0 Then
