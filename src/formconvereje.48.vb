@@ -20,6 +20,8 @@ Partial Public Class formconvereje
                 If Trim(lineatxt) = "" Then
                     Continue Do
                 End If
+            Else
+                Exit Do
             End If
 
             Dim i As Integer
@@ -224,7 +226,7 @@ Partial Public Class formconvereje
                     End If
                     If g = 0 Then
                         If pkbus >= s And pkbus < q Then
-                            If pkbus < n Then
+                            If pkbus <= n Then
                                 ' Before the vertex, the incoming grade is projected back. With
                                 ' e=100, n=1000, pkbus=950 and l=2, the result is
                                 ' 100+50*(-0.02)=99.0.
