@@ -57,6 +57,7 @@ Partial Public Class formconvereje
             tamregmedioalza = Len(regmedioalza)
             numfichmedioalza = FreeFile()
             FileOpen(numfichmedioalza, direccionbase & "\intermedio.maz", OpenMode.Random, OpenAccess.ReadWrite, , tamregmedioalza)
+            Try
             ' Record 1 is written and indsec starts at 3, so data records begin at number 4. Both
             ' later passes loop from 4 to indsec.
             regmediosecc.sepk = 9.0
@@ -139,7 +140,7 @@ salta:
                     FilePut(numfichmedio, regismediosecctunel, indsec)
                     numalza = numalza - 1
                 End If
-                ' Slots 8 to 10 are not cleared, and a header skips this clearing entirely.
+                ' Slots 9 and 10 are not cleared, and a header skips this clearing entirely.
                 buscapk(1) = ""
                 buscapk(2) = ""
                 buscapk(3) = ""
@@ -147,6 +148,7 @@ salta:
                 buscapk(5) = ""
                 buscapk(6) = ""
                 buscapk(7) = ""
+                buscapk(8) = ""
 salta4:
             Loop Until EOF(numfichasc)
             lee = True
@@ -299,7 +301,7 @@ salta2:
                     formatopk = Format(pktram, "0.000")
                     formatonpun = Format(npun, "0")
                     formatodista = Format(dista, "0.000")
-                    formatoseccion2 = Format(distaini, "0.000")
+                    If distaini <> 9999.0 Then formatoseccion2 = Format(distaini, "0.000")
                     formatopend = Format(pendiente, "0.000")
                     formatoangulo = Format(grados, "0.000")
                     formatoradio = Format(radio, "0.000")
@@ -350,10 +352,12 @@ salta2:
 salta3:
                 Next
             End If
+            Finally
             FileClose(numfichasc)
             FileClose(numfichasc2)
             FileClose(numfichmedio)
             FileClose(numfichmedioalza)
+            End Try
         End If
         proceso.Text = ""
         proceso.BackColor = colorfase0
