@@ -14,7 +14,7 @@ Partial Public Class formconvereje
     ''' the profile records written by the profile step, so the profile step must come first.
     ''' </summary>
     Private Sub entra_clip()
-        Dim errores As Integer
+        Dim errores, numfich3 As Integer
         If Checkplanta.Checked = True And Trim(nomplantatot) <> "" Then
             'sustituye los espacios en blanco por comas en la planta
             Dim contador As Integer
@@ -296,6 +296,9 @@ lineaincorrecta1:
             If contpk <= 4 Then
                 mensaje(frase29 + nomplanta.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc)
+                FileClose(numfichasc2)
+                FileClose(numfichmedio)
                 Exit Sub
             End If
 
@@ -870,7 +873,7 @@ lineavacia:
             Dim desnivel1, desnivel2, desnivel3, tangente2 As Double
             Dim contpk As Integer
             Dim contador, contalzado, entro1, largo, contenido, contar, codigo As Integer
-            Dim TamReg, TamRegAlza, numfich3 As Integer
+            Dim TamReg, TamRegAlza As Integer
             Dim registrosecc As regismediosecc
             Dim registroalza As regismedioalza
             Dim cadena, cadena1, cadena2, cadena3, cadena4, cadenacod As String
@@ -1655,6 +1658,8 @@ lineacen1:
                 'este mensaje solo aparece porque se puede estar releyendo el ultimo archivo de planta por error
                 mensaje(frase29 + nomperalte.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc2)
+                FileClose(numfichmedio)
                 Exit Sub
             End If
             If contpk > 4 Then 'escribe los estacas 5 en 5
@@ -1714,11 +1719,18 @@ lineacen1:
 errorescribir:
 14464:
         errores = Err.Number
-        ' Any error other than 9 ends the procedure without a message.
+        ' Error 9 gets frase24; any other error is reported with its description and sets
+        ' finalizar. Either way the open converter files are closed.
         If errores = 9 Then
             mensaje(frase24, "A", frase0, respuesta)
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
+        If numfichasc <> 0 Then FileClose(numfichasc)
+        If numfichasc2 <> 0 Then FileClose(numfichasc2)
+        If numfichmedio <> 0 Then FileClose(numfichmedio)
+        If numfich3 <> 0 Then FileClose(numfich3)
     End Sub
 
 
