@@ -391,9 +391,10 @@ reintento:
                     End If
                 Next i
                 ' When the first straight is row 6, starting the copy at traminver - 2 would
-                ' rebuild the very same rows and loop back to reencaje without end, so that case
-                ' falls through to the chord rebuild below instead.
-                If traminver <> 6 Then
+                ' rebuild the very same rows and loop back to reencaje without end, and when it
+                ' is row 5 the copy would start at row 3, so those cases fall through to the
+                ' chord rebuild below instead.
+                If traminver > 6 Then
                     ii = 3
                     For i = traminver - 2 To totmedioori
                         ii += 1
