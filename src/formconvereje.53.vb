@@ -96,10 +96,10 @@ Partial Public Class formconvereje
                 yp = matanal(idx, 3)
                 pendPerp = -1 / pendiente
                 ordPerp = yp - pendPerp * xp
-                ' The foot of the perpendicular is where the normal through the point, with slope
-                ' -1/m, meets the axis line.
-                xCorte = (ordenada - ordPerp) / (pendPerp - pendiente)
-                yCorte = ordenada + pendiente * xCorte
+                ' The foot of the perpendicular is the projection of the point onto the axis
+                ' line.
+                xCorte = xInicio + ((xp - xInicio) * (xFinal - xInicio) + (yp - yInicio) * (yFinal - yInicio)) / longRecta ^ 2 * (xFinal - xInicio)
+                yCorte = yInicio + ((xp - xInicio) * (xFinal - xInicio) + (yp - yInicio) * (yFinal - yInicio)) / longRecta ^ 2 * (yFinal - yInicio)
                 dista = Math.Sqrt((xp - xCorte) ^ 2 + ((yp - yCorte) ^ 2))
                 matanal(idx, 4) = xCorte
                 matanal(idx, 5) = yCorte
@@ -702,10 +702,10 @@ Partial Public Class formconvereje
                             matanal(idx, 7) = pkInicio + longitud
                         End If
 
-                        ' When the previous element is type 2, the length is counted from the
+                        ' When the previous element is an arc, the length is counted from the
                         ' virtual origin. Subtracting longPrevia makes it measure from the spiral
                         ' start instead.
-                        If tipoAnterior = 2 And (tipoSiguiente = 2 Or tipoSiguiente = 22 Or tipoSiguiente = 222 Or tipoSiguiente = 2222) Then
+                        If (tipoAnterior = 2 Or tipoAnterior = 22 Or tipoAnterior = 222 Or tipoAnterior = 2222) And (tipoSiguiente = 2 Or tipoSiguiente = 22 Or tipoSiguiente = 222 Or tipoSiguiente = 2222) Then
                             matanal(idx, 7) = pkInicio + longitud - longPrevia
                         End If
                     End If
