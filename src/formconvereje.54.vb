@@ -100,9 +100,9 @@ Partial Public Class formconvereje
                     halla_angulo_centesimal(xa, ya, xb, yb, ang)
                     alfa = ang
                     dj2 = Sqrt((xb - xa) ^ 2 + (yb - ya) ^ 2)
-                    ' Slope and intercept of the line through the stretch ends. With the
-                    ' perpendicular slope -1 / slope they give the foot of the perpendicular from
-                    ' each point.
+                    ' Slope and intercept of the line through the stretch ends. The foot of the
+                    ' perpendicular from each point is found by projecting it onto the stretch
+                    ' direction.
                     mini_y = (ya - yb) / (xa - xb)
                     mini_alfa = (xa * yb - xb * ya) / (xa - xb)
                     For k = prevangl + 1 To totpun
@@ -121,10 +121,11 @@ Partial Public Class formconvereje
                             proyeccion = difangul
                         End If
                         'mide la perpendicular a la tangente
-                        m2 = -1 / mini_y
-                        n2 = yp - m2 * xp
-                        xa1 = (mini_alfa - n2) / (m2 - mini_y)
-                        ya1 = mini_alfa + mini_y * xa1
+                        xdif = xb - xa
+                        ydif = yb - ya
+                        tet1 = ((xp - xa) * xdif + (yp - ya) * ydif) / (xdif ^ 2 + ydif ^ 2)
+                        xa1 = xa + tet1 * xdif
+                        ya1 = ya + tet1 * ydif
                         lperp = Sqrt((xa1 - xp) ^ 2 + (ya1 - yp) ^ 2)
                         dtang = Sqrt((xa1 - xa) ^ 2 + (ya1 - ya) ^ 2)
                         ' Lengths are compared at 4 decimals so a point whose foot falls on the
@@ -438,6 +439,7 @@ Partial Public Class formconvereje
                     xp = matmintramo(k3, 1)
                     yp = matmintramo(k3, 2)
                     distanc5 = 9999
+                    posicio = k3 - 1
 
                     ' Every consecutive pair is tried. Where a pair would include the point
                     ' itself, its two neighbours are paired instead, and the pair starting at the
