@@ -156,7 +156,7 @@ tercera:
 
             If concluye = True Then
                 concluye = False
-                RAC(num_punto, 2) = param22 / 2
+                RAC(1, 2) = param22 / 2
                 GoTo tercera
             End If
 
