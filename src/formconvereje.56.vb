@@ -302,6 +302,19 @@ segpasada:
                 progreso1.Value = everti
                 ' Lets the label and the progress bar repaint during the long loop.
                 Application.DoEvents()
+                ' Combined figure over the arc and its two transitions before this arc is changed.
+                If pasadageneral = 2 Then
+                    calcula_varianza(indice + 1, varm, vari, rec)
+                    varb1 = vari
+                    rec1 = rec
+                    calcula_varianza(indice + 2, varm, vari, rec)
+                    varb2 = vari
+                    rec2 = rec
+                    calcula_varianza(indice + 3, varm, vari, rec)
+                    varb3 = vari
+                    rec3 = rec
+                    max = Math.Sqrt((varb1 + varb2 + varb3) / (rec1 + rec2 + rec3))
+                End If
                 calcula_varianza(inicial, varm, vari, rec)
                 regis(everti, 1) = varm
                 maxi = regis(everti, 1)
