@@ -223,7 +223,7 @@ Partial Public Class formconvereje
                     ' they stand.
                     If (medaz >= 350 And medaz <= 400) Then medaz1 = 400 - medaz
                     If (medaz >= 150 And medaz <= 250) Then medaz1 = Math.Abs(200 - medaz)
-                    If (medaz >= 100 And medaz <= 150) Then medaz1 = 100 - medaz
+                    If (medaz >= 100 And medaz <= 150) Then medaz1 = Math.Abs(100 - medaz)
                     If (medaz >= 250 And medaz <= 350) Then medaz1 = Math.Abs(300 - medaz)
                     If (sentido = "+") Then        'Az1
                         ' Worked: medaz 380, medfy1 379.6 and medfx1 380.0 give medaz1 20, difer
