@@ -13,6 +13,7 @@ Partial Public Class formconvereje
         Dim m1, b1, m2, b2, nx, ny As Double
         ' The For limit is fixed on entry, so later changes to totmedio do not shorten it.
         For i = 4 To totmedio - 1
+            If i >= totmedio Then Exit For
             tip1 = matplanta(i).pmtipo
             xc = matplanta(i).pmxx
             yc = matplanta(i).pmyy
@@ -124,8 +125,16 @@ Partial Public Class formconvereje
                         ' Intersection of the two lines. For example, (0,0)-(10,0) gives m1=0,
                         ' b1=0 and (11,1)-(13,3) gives m2=1, b2=-10, so nx=10, ny=0, al=10 and
                         ' al1=sqrt(18)≈4.24.
-                        nx = (b1 - b2) / (m2 - m1)
-                        ny = b1 + m1 * nx
+                        If xc = xt Then
+                            nx = xc
+                            ny = b2 + m2 * nx
+                        ElseIf xc1 = xt1 Then
+                            nx = xc1
+                            ny = b1 + m1 * nx
+                        Else
+                            nx = (b1 - b2) / (m2 - m1)
+                            ny = b1 + m1 * nx
+                        End If
                         al = Math.Sqrt((xc - nx) ^ 2 + (yc - ny) ^ 2)
                         al1 = Math.Sqrt((xt1 - nx) ^ 2 + (yt1 - ny) ^ 2)
                         ' Straight i now ends, and i+1 starts, at the intersection. No record is
