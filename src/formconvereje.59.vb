@@ -278,10 +278,6 @@ Partial Public Class formconvereje
                     aztan2 = azim
                     Call calcula_dif_ang(kaz1rr, aztan2, rad, difaz)
                     difsal = difaz
-                    ' The tolerance is 1% of the original bearing, so kaz1rr = 150 allows 1.5 and
-                    ' kaz1rr = 5 allows 0.05. Setting difsal to 200 puts it inside the 10 to 390
-                    ' band, which forces the run to fail.
-                    If Abs(kaz1rr - aztan2) > kaz1rr / 100 Then difsal = 200
                     ' A run fails if either straight is left shorter than 1 unit. It also fails if
                     ' a straight's bearing turned by more than 10 in either direction, i.e.
                     ' outside 0 to 10 and 390 and up.
