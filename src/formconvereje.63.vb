@@ -91,7 +91,7 @@ Partial Public Class formconvereje
             pmaz5 = pmaz5 - 400
         End If
 
-        pteam = 0
+        pteam = -1
         ptea = 0
 
         If inici = -2 Then
@@ -134,7 +134,7 @@ Partial Public Class formconvereje
                         If (c2 < 80 And c1 > 320) Or (c2 > 320 And c1 < 80) Then
                             ' pteam keeps the first accepted index and ptea the last. Every index
                             ' between them is later emitted, even one that failed the test.
-                            If pteam = 0 Then
+                            If pteam = -1 Then
                                 pteam = i
                             End If
                             ptea = i
@@ -149,9 +149,12 @@ Partial Public Class formconvereje
 
         ' With no good points, the three records k+1 to k+3 collapse into one. Record k+1 becomes
         ' the intersection of line k to k+1 with line k+4 to k+5.
-        If pteam = 0 Then
+        If pteam = -1 Then
 
             For j = k + 4 To totmedio 'desplazar arriba 
+                matplanta(j - 3).pmanali = matplanta(j).pmanali
+                matplanta(j - 3).pmradio3vari = matplanta(j).pmradio3vari
+                matplanta(j - 3).pmiterable = matplanta(j).pmiterable
                 matplanta(j - 3).pmpk = matplanta(j).pmpk
                 matplanta(j - 3).pmxx = matplanta(j).pmxx
                 matplanta(j - 3).pmyy = matplanta(j).pmyy
@@ -257,6 +260,9 @@ Partial Public Class formconvereje
                 ' The upward shift runs in ascending order so that each source record is read
                 ' before it is overwritten.
                 For j = k + 4 To totmedio 'desplazar arriba  ' debemos desplazar los ultimos puntos menos Los anteriores a la cantidad de buenos por que ellos se quedaron 
+                    matplanta(j - meds).pmanali = matplanta(j).pmanali
+                    matplanta(j - meds).pmradio3vari = matplanta(j).pmradio3vari
+                    matplanta(j - meds).pmiterable = matplanta(j).pmiterable
                     matplanta(j - meds).pmpk = matplanta(j).pmpk
                     matplanta(j - meds).pmxx = matplanta(j).pmxx
                     matplanta(j - meds).pmyy = matplanta(j).pmyy
