@@ -310,6 +310,7 @@ Partial Public Class formconvereje
                 frase = frase29 + nomplanta.Text
                 ventcar = "A"
                 mensaje(frase, ventcar, frase0, respuesta)
+                FileClose(numfichasc, numfichasc2, numfichmedio)
                 finalizar = True
                 Exit Sub
             Else
@@ -1017,6 +1018,7 @@ Partial Public Class formconvereje
                 If medicionesproy <= 4 Then
                     ventcar = "A"
                     mensaje(frase29 + nomalzado.Text, ventcar, frase0, respuesta)
+                    FileClose(numfichasc, numfichasc2, numfichmedio)
                     finalizar = True
                     Exit Sub
                 Else
@@ -1127,6 +1129,7 @@ Partial Public Class formconvereje
             Dim lineas, entra As String
             Dim recortar, sobreancho As Boolean
 
+            On Error GoTo errores
             'abrimos el análisis *.ASC
             numfichasc = FreeFile()
             FileOpen(numfichasc, nomsecciontot, OpenMode.Input)
