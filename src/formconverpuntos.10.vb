@@ -257,8 +257,8 @@ Partial Public Class formconverpuntos
             n2 = " "
             nombre2 = " "
             ' Column 0 of matnomcod is the point name and column 1 is the code.
-            n2 = Trim(matnomcod(i, 0))
-            nombre2 = Trim(matnomcod(i, 1))
+            n2 = System.Security.SecurityElement.Escape(Trim(matnomcod(i, 0)))
+            nombre2 = System.Security.SecurityElement.Escape(Trim(matnomcod(i, 1)))
             ' Column 0 of matvalxyz is written as East, column 1 as North and column 2 as
             ' Elevation.
             d1 = matvalxyz(i, 0)
@@ -326,8 +326,8 @@ Partial Public Class formconverpuntos
             End While
             n2 = " "
             nombre2 = " "
-            n2 = Trim(matnomcod(i, 0))
-            nombre2 = Trim(matnomcod(i, 1))
+            n2 = System.Security.SecurityElement.Escape(Trim(matnomcod(i, 0)))
+            nombre2 = System.Security.SecurityElement.Escape(Trim(matnomcod(i, 1)))
             d1 = matvalxyz(i, 0)
             d2 = matvalxyz(i, 1)
             d3 = matvalxyz(i, 2)
@@ -537,16 +537,16 @@ Partial Public Class formconverpuntos
         linea = "</JOBFile>"
         PrintLine(ficheronu, linea)
 
+        ' Output written with PrintLine is only guaranteed to be on disk once the file number is
+        ' closed here. Closing also frees the number for later FreeFile calls.
+        FileClose(ficheronu)
+
         mensaje(frase41, "A", frase31, respuesta)
 
 
         ' Resetting to 0 clears the bar for the next export. 0 stays within range because Maximum
         ' is not negative after a normal run.
         progresopun.Value = 0
-
-        ' Output written with PrintLine is only guaranteed to be on disk once the file number is
-        ' closed here. Closing also frees the number for later FreeFile calls.
-        FileClose(ficheronu)
 
     End Sub
 
