@@ -320,9 +320,8 @@ Partial Public Class formconverpuntos
         PrintLine(numfichdxf, linea)
         linea = "330"
         PrintLine(numfichdxf, linea)
-        ' The owner handle written here differs from the one the other handle-writing routines
-        ' use.
-        linea = "1E"
+        ' The owner handle written here is the same one the other handle-writing routines use.
+        linea = "1F"
         PrintLine(numfichdxf, linea)
         linea = "100"
         PrintLine(numfichdxf, linea)
