@@ -25,7 +25,7 @@ Partial Public Class formconverpuntos
         linea = 100 : PrintLine(numfichdxf, linea)
         linea = "AcDbSymbolTable" : PrintLine(numfichdxf, linea)
         linea = 70 : PrintLine(numfichdxf, linea)
-        linea = "3" : PrintLine(numfichdxf, linea)
+        linea = "15" : PrintLine(numfichdxf, linea)
         ' Each record starts with a group 0 LTYPE pair. The next group 0 ends the previous record,
         ' so no explicit terminator is needed between records.
         linea = 0 : PrintLine(numfichdxf, linea)
