@@ -19,12 +19,12 @@ Partial Public Class formconverpuntos
     End Sub
 
     ''' <summary>
-    ''' Closing from the title bar or any other path is routed through the exit button's Click
-    ''' handler, so the main-menu icon is restored by one piece of code whichever way the window is
-    ''' closed.
+    ''' Closing from the title bar or any other path restores the main-menu icon here, so it is
+    ''' restored whichever way the window is closed.
     ''' </summary>
     Private Sub formconverpuntos_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Me.salir.PerformClick()
+        Form1iconos.converpuntosico.Enabled = True
+        Form1iconos.converpuntosico.BackgroundImage = My.Resources.puntos_1
     End Sub
 
 End Class
