@@ -417,6 +417,7 @@ GoControl_1:
 							GoTo 2040
 						End If
 					End If
+					codextras = ""
 					pass = InStr(1, frasedat, "code", CompareMethod.Text)
 					If pass <> 0 Then
 						codextras = ""
@@ -636,6 +637,7 @@ GoControl_1:
 					GoTo 7666
 				End If
 				If InStr(1, frasedat, "<Placemark>", CompareMethod.Text) <> 0 Then
+					descriptpunt = ""
 7900:				
 					If EOF(numfichasc) = False Then
 						frasedat = LineInput(numfichasc)
