@@ -50,6 +50,7 @@ Partial Public Class formconverpuntos
             termi = ""
             terminacion = "asc"
             rutina_sustitucion_terminacion(termi, terminacion, False, nomasctot, nomgentot)
+            If Trim(UCase(nomasctot)) = Trim(UCase(nomgentot)) Then nomgentot = Mid(nomgentot, 1, InStrRev(nomgentot, ".") - 1) & "-N." & termi & terminacion
         End If
 
         If formatogen.Text = "DXF" Then
