@@ -34,6 +34,7 @@ Partial Public Class formconverpuntos
             numero = FreeFile()
             ' OpenMode.Output replaces any existing file of this name.
             FileOpen(numero, nomgentot, OpenMode.Output)
+            Try
             valuno = "" : valdos = ""
             rut_espacios(frase38, 8, valdos)
             rut_espacios(frase1, 8, valuno)
@@ -94,6 +95,8 @@ Partial Public Class formconverpuntos
                 rutpunto(vy)
                 vz = Format(valorz, "###0.000")
                 rutpunto(vz)
+                ' j is 6 after the header loops and the layout dialogs fill only tipodatosal(1..5),
+                ' so every number is padded on the left (right-aligned), as the other writers do.
                 Do While Len(vx) < 10
                     If tipodatosal(j) = "X" Then
                         vx = vx + " "
@@ -140,7 +143,9 @@ Partial Public Class formconverpuntos
             Next
             mensaje(frase22, "A", frase0, respuesta)
             progresopun.Value = 0
-            FileClose(numero)
+            Finally
+                FileClose(numero)
+            End Try
             progresopun.Value = 0
         End If
 
