@@ -10,6 +10,7 @@ Partial Public Class formconverpuntos
 
         numfichdc = FreeFile()
         FileOpen(numfichdc, nomgentot, OpenMode.Output)
+        Try
 
         Me.procesopun.Text = frase27
         'Escritura fichero DC
@@ -88,7 +89,9 @@ Partial Public Class formconverpuntos
 
         Call mensaje(frase28, "A", frase31, respuesta)
         Me.progresopun.Value = 0
+        Finally
         FileClose(numfichdc)
+        End Try
     End Sub
 
 
@@ -217,7 +220,7 @@ Partial Public Class formconverpuntos
             Dim textocoordzpto As String = Trim(Str(zpto))
             ' Y is written before X because LandXML point text is northing, easting, elevation,
             ' while X goes into textonumpto.
-            linea = "    <CgPoint name=""" & nombpunto & """ code=""" & codigopto & """>" & textocoordxyz & " " & textonumpto & " " & textocoordzpto & "</CgPoint>"
+            linea = "    <CgPoint name=""" & System.Security.SecurityElement.Escape(nombpunto) & """ code=""" & System.Security.SecurityElement.Escape(codigopto) & """>" & textocoordxyz & " " & textonumpto & " " & textocoordzpto & "</CgPoint>"
             PrintLine(numfichxml, linea)
         Next
 
