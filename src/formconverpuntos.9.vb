@@ -134,7 +134,8 @@ Partial Public Class formconverpuntos
         ' A For loop leaves i at total plus one only when no Exit For ran, so this is true exactly
         ' when the local ellipsoid name was not in the ellipsoid table.
         If i > totmattablaelipsoides Then
-            Stop
+            MsgBox("Elipsoide no encontrado: " & elipLocal)
+            Exit Sub
         End If
 
 
@@ -241,9 +242,9 @@ Partial Public Class formconverpuntos
 
             linea = vbTab & vbTab & "<Placemark>"
             PrintLine(numfich, linea)
-            linea = vbTab & vbTab & vbTab & "<name>" & nomp & "</name>"
+            linea = vbTab & vbTab & vbTab & "<name>" & System.Security.SecurityElement.Escape(nomp) & "</name>"
             PrintLine(numfich, linea)
-            linea = vbTab & vbTab & vbTab & "<description>" & frase & "</description>"
+            linea = vbTab & vbTab & vbTab & "<description>" & System.Security.SecurityElement.Escape(frase) & "</description>"
             PrintLine(numfich, linea)
             linea = vbTab & vbTab & vbTab & "<styleUrl>#icon-503-A61B4A</styleUrl>"
             PrintLine(numfich, linea)
