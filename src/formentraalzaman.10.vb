@@ -19,6 +19,12 @@ Partial Public Class formentraalzaman
         cadena1 = nomalzado2tot
         Dim numero As Integer
         numero = canal
+        Dim fc, fr As Integer
+        For fr = 0 To totregistro
+            For fc = 0 To 7
+                xb = CDbl(Datagrid1.Item(fc, fr).Value)
+            Next fc
+        Next fr
         ' OpenMode.Output empties an existing file before the header line is written.
         FileOpen(numero, cadena1, OpenMode.Output)
         orden = frase12
@@ -28,8 +34,8 @@ Partial Public Class formentraalzaman
         ' Rows run from 0 through totregistro inclusive, so totregistro is the last row index, not
         ' the count.
         For i = 0 To totregistro
-            ' Text that CDbl cannot convert raises an exception here, after the file has been
-            ' opened.
+            ' Every cell was already converted once before the file was opened, so text that
+            ' CDbl cannot convert raises its exception there.
             xb = CDbl(Datagrid1.Item(0, i).Value)
             yb = CDbl(Datagrid1.Item(1, i).Value)
             cotab = CDbl(Datagrid1.Item(2, i).Value)
@@ -151,6 +157,12 @@ Partial Public Class formentraalzaman
         cadena1 = nom
         Dim numero As Integer
         numero = canal
+        Dim fc, fr As Integer
+        For fr = 0 To totregistro
+            For fc = 0 To 7
+                xb = CDbl(Datagrid1.Item(fc, fr).Value)
+            Next fc
+        Next fr
         FileOpen(numero, cadena1, OpenMode.Output)
         orden = frase12
         PrintLine(numero, orden)
@@ -283,6 +295,10 @@ Partial Public Class formentraalzaman
                 ' without saving.
                 If respuesta = 6 Then
                     rut_guardar()
+                    If recienguardado = False Then
+                        cerrarformulario = False
+                        Exit Sub
+                    End If
                 End If
                 If respuesta = 8 Then
                     cerrarformulario = False
@@ -295,6 +311,10 @@ Partial Public Class formentraalzaman
                     mensaje(frase22, "SNC", frase0, respuesta)
                     If respuesta = 6 Then
                         rut_guardar()
+                        If recienguardado = False Then
+                            cerrarformulario = False
+                            Exit Sub
+                        End If
                     End If
                     If respuesta = 8 Then
                         cerrarformulario = False
@@ -373,7 +393,7 @@ Z0A:        letra = Mid(lineaenarchivo, poslinea, 1)
             auxiliar = auxiliar & letra
             ' The word is stored again after each character, so it is complete when a separator or
             ' the line end is reached.
-            palabras(numero) = auxiliar
+            If numero <= 10 Then palabras(numero) = auxiliar
 
             poslinea = poslinea + 1
             If poslinea <= tamanolinea Then
@@ -539,7 +559,7 @@ Z0A:
                 GoTo Z1
             Else
                 auxiliar = auxiliar & letra
-                palabras1(contador) = auxiliar
+                If contador <= 9 Then palabras1(contador) = auxiliar
 
                 poslinea = poslinea + 1
 
