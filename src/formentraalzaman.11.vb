@@ -278,14 +278,8 @@ Partial Public Class formentraalzaman
             Else
                 Me.ToolDeshacer.Enabled = True
             End If
-            If Me.posicionAR > -1 Then
-                Me.ToolRehacer.Enabled = True
-            Else
-                Me.ToolRehacer.Enabled = False
-            End If
-            ' When posicionAR is below zero, both buttons are disabled here and the whole history
-            ' is emptied.
-            If Me.ToolDeshacer.Enabled = False And Me.ToolRehacer.Enabled = False Then Me.ARlist.Clear()
+            ' Redo stays enabled after undoing a deletion, as after the other undos.
+            Me.ToolRehacer.Enabled = True
         End If
         If alARaccion = "modificar" Then
             Me.elementoAR = Me.ARlist.Item(Me.posicionAR)
