@@ -110,7 +110,8 @@ Partial Public Class formentraalzaman
 
                 ' Grade in percent between the previous vertex and the new point. A rise from 100
                 ' to 102 over 200 gives 1. If the new PK equals the previous PK, Double division
-                ' gives Infinity or NaN and that value is stored.
+                ' leaves the grade undefined, so the point is not added.
+                If Val(Me.TextPk.Text) - pkant = 0 Then Exit Sub
                 pensal1 = 100 * (Val(Me.Textcota.Text) - cotaant) / (Val(Me.TextPk.Text) - pkant)
 
                 'en f(lch) se ha invertido la dif. para (alg) en el alzado real
@@ -800,9 +801,13 @@ Partial Public Class formentraalzaman
             elementoAR.alARpensalepos = pensaneg1
             elementoAR.alARpkinitrampos = pk1ini
             elementoAR.alARpkfintrampos = pk1fin
+            While ARlist.Count > posicionAR + 1
+                Call ARlist.RemoveAt(ARlist.Count - 1)
+            End While
             ARlist.Add(elementoAR)
             posicionAR = ARlist.Count - 1
             ToolDeshacer.Enabled = True
+            ToolRehacer.Enabled = False
         End If
 
     End Sub
