@@ -81,6 +81,7 @@ Partial Public Class formentraalzaman
         lident = 0
         ToolProceso1.Text = frase8
 
+        Try
         Do
             cadena = LineInput(numfich3)
             lident = lident + 1
@@ -89,6 +90,9 @@ Partial Public Class formentraalzaman
                 Continue Do
             End If
             longi = Len(cadena)
+            If longi = 0 Then
+                Continue Do
+            End If
 
             M = 1
             ncampo = 0
@@ -150,8 +154,9 @@ Partial Public Class formentraalzaman
                 v(n) = ""
             Next n
         Loop Until EOF(numfich3)
-
-        FileClose(numfich3)
+        Finally
+            FileClose(numfich3)
+        End Try
         ToolProceso1.Text = " "
 
     End Sub
@@ -287,7 +292,7 @@ Partial Public Class formentraalzaman
         If pkininueva <> pknuevo Or pkininueva > pkfinnueva Then
             contamat = contamat + 1
             matsolapa(contamat, 1) = pknuevo
-            matsolapa(contamat, 2) = 2
+            matsolapa(contamat, 2) = 1
         End If
 
         'miramos si coinciden el pk de la intersección final con el final del tramo
@@ -300,7 +305,7 @@ Partial Public Class formentraalzaman
             If pkfinnueva <> pknuevo Or pkininueva > pkfinnueva Then
                 contamat = contamat + 1
                 matsolapa(contamat, 1) = pknuevo
-                matsolapa(contamat, 2) = 1
+                matsolapa(contamat, 2) = 2
             End If
         End If
 
