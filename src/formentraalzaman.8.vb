@@ -159,7 +159,9 @@ Partial Public Class formentraalzaman
             If modoeditar Then
                 cancelar.PerformClick()
             End If
-            Datagrid1(0, Me.totregistro).Selected = True
+            If Me.totregistro > -1 Then
+                Datagrid1(0, Me.totregistro).Selected = True
+            End If
         End If
     End Sub
 
@@ -319,7 +321,9 @@ Partial Public Class formentraalzaman
             If modoeditar Then
                 cancelar.PerformClick()
             End If
-            Datagrid1(0, Me.totregistro).Selected = True
+            If Me.totregistro > -1 Then
+                Datagrid1(0, Me.totregistro).Selected = True
+            End If
         End If
     End Sub
 
@@ -704,6 +708,8 @@ Partial Public Class formentraalzaman
 
                 End If
             End If
+            pm3.Dispose()
+            pmrojo.Dispose()
         End If
 
         If accionmom = 2012 Then
@@ -800,6 +806,7 @@ Partial Public Class formentraalzaman
                 dinamicDist.Left = CInt(x2 + 291)
 
             End If
+            pmrojo.Dispose()
 
         End If
 
@@ -847,6 +854,7 @@ Partial Public Class formentraalzaman
                 Else
                     dinamicDist.Visible = False
                 End If
+                pmrojo.Dispose()
 
 
             End If
