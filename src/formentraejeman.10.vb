@@ -70,6 +70,7 @@ Partial Public Class formentraejeman
             If totmedio > 3 Then
                 ' Plan elements start at record 4, so row 1 of rep holds record 4. Column 2 keeps
                 ' the element length for the distance test below.
+                ReDim rep(totmedio - 3, 4)
                 For i = 4 To totmedio
                     FileGet(numfichmedio, regmedioplan, i)
                     rep(i - 3, 0) = regmedioplan.pxx
@@ -349,9 +350,10 @@ Partial Public Class formentraejeman
                             End If
 
                             ' Keeps a bottom segment whose bounding box, widened by 2 units,
-                            ' overlaps the box of any coarse chord. The test runs in both
-                            ' directions, so either box lying inside the other still counts.
-                            If ((kts - 2 <= iseg And iseg <= ktrams + 2) Or (kts - 2 <= s And s <= ktrams + 2)) And ((nfon - 2 <= nseg And nseg <= mfon + 2) Or (nfon - 2 <= mseg And mseg <= mfon + 2)) Or ((iseg - 2 <= kts And kts <= s + 2) Or (iseg - 2 <= ktrams And ktrams <= s + 2)) And ((nseg - 2 <= nfon And nfon <= mseg + 2) Or (nseg - 2 <= mfon And mfon <= mseg + 2)) Then
+                            ' overlaps the box of any coarse chord. The boxes overlap when both
+                            ' their x ranges and their y ranges overlap, so nested or crossing
+                            ' boxes count.
+                            If kts - 2 <= s And iseg <= ktrams + 2 And nfon - 2 <= mseg And nseg <= mfon + 2 Then
                                 regfondoaux = regfondo
                                 albc_segmentos.Add(regfondoaux)
                                 ' A segment is added once, at its first overlapping chord.
@@ -572,12 +574,21 @@ Partial Public Class formentraejeman
                         ' n1. For example, a chord from (0,0) to (2,2) gives m = 1 and n = 0. A
                         ' bottom segment from (0,2) to (2,0) gives m1 = -1 and n1 = 2. The
                         ' crossing is xcruce = (0 - 2) / (-1 - 1) = 1, and dk = 1.
-                        xcruce = (n - n1) / (m1 - m)
-                        dk = n + m * xcruce
+                        ' A north-south line has no slope, so its x is used directly.
+                        If xtr = xpos Then
+                            xcruce = xtr
+                            dk = n1 + m1 * xcruce
+                        ElseIf xanta = ksal Then
+                            xcruce = xanta
+                            dk = n + m * xcruce
+                        Else
+                            xcruce = (n - n1) / (m1 - m)
+                            dk = n + m * xcruce
+                        End If
                         ' The crossing counts only if it lies on the bottom segment itself. The
                         ' ranges are half-open, so a crossing exactly at the segment's second
-                        ' endpoint is not taken.
-                        If (xanta <= xcruce And xcruce < ksal Or ksal <= xcruce And xcruce < xanta) And (yanta <= dk And dk < isal Or isal <= dk And dk < yanta) Then
+                        ' endpoint is not taken. A north-south segment is checked on y alone.
+                        If (xanta <= xcruce And xcruce < ksal Or ksal <= xcruce And xcruce < xanta Or xanta = ksal) And (yanta <= dk And dk < isal Or isal <= dk And dk < yanta) Then
                             ' The crossing must also lie on the chord, with a slack of margen
                             ' (0.004) so crossings at a shared chord endpoint are not lost to
                             ' rounding.
@@ -589,6 +600,7 @@ Partial Public Class formentraejeman
                                 coinci = pkactual + dista
                                 ' nc starts at 0, so the stored points occupy indices 1 to nc.
                                 nc = nc + 1
+                                If nc > ce.GetUpperBound(0) Then ce = rut_AmpliarCe(ce)
                                 ce(nc, 0) = coinci
                                 ' The elevation written is fz1, the z of the bottom segment's
                                 ' first point. It is not interpolated along the segment.
@@ -655,4 +667,13 @@ aal:
             End If 'coincidencia de tramos de fondo con los medios
         End If
     End Sub
+
+    Private Function rut_AmpliarCe(ByVal origen(,) As Double) As Double(,)
+        Dim nuevo(origen.GetUpperBound(0) * 2 + 1, 1) As Double
+        For k As Integer = 0 To origen.GetUpperBound(0)
+            nuevo(k, 0) = origen(k, 0)
+            nuevo(k, 1) = origen(k, 1)
+        Next
+        Return nuevo
+    End Function
 End Class
