@@ -58,6 +58,7 @@ Partial Public Class formentraejeman
             elementoAR.plARradio = peraltoantes
             elementoAR.plARparam = cambiarasantes
             elementoAR.plARtipo = tipoantes
+            If posicionAR < ARlist.Count - 1 Then ARlist.RemoveRange(posicionAR + 1, ARlist.Count - 1 - posicionAR)
             ARlist.Add(elementoAR)
             ' The new entry becomes the undo position. Redo is turned off because a fresh edit
             ' ends any redo chain.
