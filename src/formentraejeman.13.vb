@@ -115,7 +115,7 @@ Partial Public Class formentraejeman
                 zoom = 8
                 dibuja_planta()
                 posicionAR = posicionAR + 1
-                If posicionAR < -1 Then
+                If posicionAR >= 0 Then
                     ToolDeshacer.Enabled = True
                 End If
                 ' Redo stays on while another entry follows.
@@ -583,9 +583,8 @@ Partial Public Class formentraejeman
         Dim acimini, rr, dx As Double
         Dim idfondoant As String
         Dim y, z, secel As Integer
-        ' Candidates go in slots 1 to 50, and slot 0 is unused; a 51st candidate falls outside the
-        ' array and raises an error.
-        Dim tablasegmento(50) As Integer
+        ' Candidates go in slots 1 to alist.Count, and slot 0 is unused.
+        Dim tablasegmento(alist.Count) As Integer
         Dim distcentromaxdif As Double = 99999.0#
         Dim distcorte, distcorteraster, distysubc, recta1M, recta1N, acimuproyec1, banornum2, redX, redY As Double
         Dim utmxenv, utmyenv, cotaenv, cotafin As Double
@@ -629,10 +628,9 @@ Partial Public Class formentraejeman
                 If idfondoant = "recta" Then
                     recta1M = (utmyini - utmyfin) / (utmxini - utmxfin)
                     recta1N = (utmxini * utmyfin - utmxfin * utmyini) / (utmxini - utmxfin)
-                    acimuproyec1 = -1 / recta1M
-                    banornum2 = coorYpun - acimuproyec1 * coorXpun
-                    redX = (recta1N - banornum2) / (acimuproyec1 - recta1M)
-                    redY = recta1N + recta1M * redX
+                    Dim fraccion As Double = ((coorXpun - utmxini) * (utmxfin - utmxini) + (coorYpun - utmyini) * (utmyfin - utmyini)) / ((utmxfin - utmxini) ^ 2.0# + (utmyfin - utmyini) ^ 2.0#)
+                    redX = utmxini + fraccion * (utmxfin - utmxini)
+                    redY = utmyini + fraccion * (utmyfin - utmyini)
                     If utmxini <= redX And redX <= utmxfin Or utmxini >= redX And redX >= utmxfin Then
                         If utmyini <= redY And redY <= utmyfin Or utmyini >= redY And redY >= utmyfin Then
                             distcorte = Sqrt((coorXpun - redX) ^ 2.0# + (coorYpun - redY) ^ 2.0#)
