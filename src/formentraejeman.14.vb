@@ -112,6 +112,8 @@ Partial Public Class formentraejeman
                 gmom.DrawLine(pmomCarto, intx1, inty1, intx2, inty2)
             Next
         End If
+        penrojo.Dispose()
+        penblanco.Dispose()
     End Sub
     Private Sub rutpasa_fich_array_parametros()
         ' Records from 4 on hold the axis points. With totmedio of 4 or less, toteje and alisteje
