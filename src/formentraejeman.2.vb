@@ -228,11 +228,12 @@ Partial Public Class formentraejeman
         ' file is read.
         convereje.proceso.Text = frase10
         repregraf.proceso.Text = frase10
-        Do
+        Try
+        Do While Not EOF(numfich)
 
             linea = LineInput(numfich) : i = i + 1
             ' The first two lines of the file are skipped, and data starts on the third.
-            If i < 3 Then
+            If i < 3 Or Len(linea) = 0 Then
             Else
 
                 longcarto = Len(linea) : j = 1 : col = 0 : car = ""
@@ -240,8 +241,8 @@ Partial Public Class formentraejeman
                 ' count as one break. Example: "rec 0,100  200" gives cp(1)="rec", cp(2)="0",
                 ' cp(3)="100", cp(4)="200".
                 Do
-                    ' Data lines must not be empty. Mid returns an empty string there, and Asc
-                    ' raises on it.
+                    ' Empty lines are skipped above, since Mid would return an empty string there
+                    ' and Asc raises on it.
                     f = Mid(linea, j, 1) : corteradio = Asc(f)
                     If f = " " Or f = "," Or corteradio < 33 Then
                         j = j + 1 : If j <= longcarto Then Continue Do Else Exit Do
@@ -288,7 +289,11 @@ Partial Public Class formentraejeman
                     cp(n) = ""
                 Next
             End If
-        Loop While Not EOF(numfich)
+        Loop
+        Catch
+            FileClose(numfich, numfichmedio)
+            Throw
+        End Try
 
         '***************
         FileGet(numfichmedio, regmedioplan, totmedio)
