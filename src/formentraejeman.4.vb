@@ -64,6 +64,8 @@ Partial Public Class formentraejeman
         ' A Bitmap with zero width or height throws ArgumentException, which would happen while
         ' the picture box is collapsed.
         If ventaplan.Width = 0 Or ventaplan.Height = 0 Then Exit Sub
+        If g IsNot Nothing Then g.Dispose()
+        If ventaplan.Image IsNot Nothing Then ventaplan.Image.Dispose()
         bmp = New Bitmap(ventaplan.Width, ventaplan.Height)
         g = Graphics.FromImage(bmp)
         ventaplan.Image = bmp
@@ -161,9 +163,12 @@ Partial Public Class formentraejeman
         ' With no alignment records the settings are still read, but nothing further is drawn.
         If totmedio = 0 Then Exit Sub
         ventaplan.BackColor = colorrejillap
+        If g IsNot Nothing Then g.Dispose()
+        If ventaplan.Image IsNot Nothing Then ventaplan.Image.Dispose()
         bmp = New Bitmap(ventaplan.Width, ventaplan.Height)
         g = Graphics.FromImage(bmp)
         ventaplan.Image = bmp
+        If gmom IsNot Nothing Then gmom.Dispose()
         gmom = ventaplan.CreateGraphics()
         ' Station positions are worked out once and kept while calculadografpla stays True. Zoom
         ' and pan redraw from the stored table without recomputing it.
@@ -1008,7 +1013,7 @@ finrejilla:
                 If i = totmedio - 1 Then
                     FileGet(numfichmedio, regmedioplan, i)
                     radio2 = regmedioplan.pradio
-                    If radio2 = 0 And i >= 6 Then
+                    If radio2 = 0 And i > 4 Then
                         FileGet(numfichmedio, regmedioplan, i - 1)
                         radio2 = regmedioplan.pradio
                     End If
@@ -1329,9 +1334,6 @@ cambiaelmedio:
         If enseñafondo = True Then
             If alist.Count <> 0 Then
 
-                If colorrejillap = colorcapa And colorrejillap = Color.White Then colorcapa = Color.Black
-                If colorrejillap = colorcapa And colorrejillap = Color.Black Then colorcapa = Color.White
-
                 fuente3 = New Font(fuentep, tamtextop)
                 numdibupl = 0
 
@@ -1360,6 +1362,8 @@ Repetirdibujo:
                     Call rut_equivalencia_colores(cadena2, colorf2, colorequiv)
                     ColorFondo = colorequiv
                     colorcapa = colorequiv
+                    If colorrejillap = colorcapa And colorrejillap = Color.White Then colorcapa = Color.Black
+                    If colorrejillap = colorcapa And colorrejillap = Color.Black Then colorcapa = Color.White
                     ' difypkp comes from ci2 of record 8 and is used as the alpha of the
                     ' background text brush. It must lie in 0 to 255, or Color.FromArgb throws.
                     pentext = New SolidBrush(Color.FromArgb(difypkp, colorcapa))
@@ -1472,8 +1476,10 @@ Repetirdibujo:
                         '====se hace porque el y viene al reves de la pantalla
                         yextremo1 = ventaplan.Height - yextremo1 - 3
                         cadena1 = "_ " & cadena1
-                        DrawRotatedText(g, fuente3, pentext, cadena1, xextremo1, yextremo1, angtexto)
+                        ' texto_cota has no rotation of its own, so it is drawn level.
+                        DrawRotatedText(g, fuente3, pentext, cadena1, xextremo1, yextremo1, 0)
                     End If
+                    pentext.Dispose()
 
                     ' In mode 1009, any mouse position other than coorXant, coorYant abandons the
                     ' drawing and leaves vcadena1 empty. Only a run through every pass sets it to
