@@ -162,8 +162,8 @@ Partial Public Class formentraejeman
     End Sub
 
     ''' <summary>
-    ''' Frames only the last `elementos` point records, with a 1/30 margin on each side. Record 4 is
-    ''' read first, so it must exist.
+    ''' Frames only the last `elementos` elements and the end point, with a 1/30 margin on each
+    ''' side. Record 4 is read first, so it must exist.
     ''' </summary>
     Private Sub recalcula_MaxMin_limitado(elementos As Integer)
         Dim mistipo As Integer
@@ -202,9 +202,9 @@ Partial Public Class formentraejeman
             ymin = ymin - (dify / xuplimit)
             ymax = ymax + (dify / xuplimit)
         Else
-            ' The seed is record totmedio-elementos+1, but the loop starts one record earlier, so
-            ' elementos+1 records are framed. Example: totmedio 20 and elementos 5 scan records 15
-            ' to 20.
+            ' The loop starts at the start record of the elementos-th last element, so the last
+            ' elementos elements and the end point are framed, as the branch above frames them all
+            ' at totmedio = 4 + elementos. Example: totmedio 20 and elementos 5 scan records 15 to 20.
             FileGet(numfichmedio, regmedioplan, (totmedio - elementos + 1))
             xmin = regmedioplan.pxx
             ymin = regmedioplan.pyy
@@ -470,6 +470,7 @@ Partial Public Class formentraejeman
                 End If
             End If
         End If
+        lineSolid.Dispose()
     End Sub
     ''' <summary>
     ''' A middle-button double click reframes the view to the whole plan.
@@ -478,9 +479,8 @@ Partial Public Class formentraejeman
         Dim sinpuntos As Boolean
         If e.Button = Windows.Forms.MouseButtons.Middle Then
             Panel1.Focus()
-            ' With more than 4 records the extents come from the points. With exactly 4, neither
-            ' branch runs and xmin..ymax keep their current values.
-            sinpuntos = (totmedio > 4)
+            ' With 4 or more records the extents come from the points.
+            sinpuntos = (totmedio > 3)
             If sinpuntos Then Call recalcula_MaxMin()
             sinpuntos = (totmedio < 4 And alist.Count <> 0)
             If sinpuntos Then
