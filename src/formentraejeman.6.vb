@@ -506,7 +506,7 @@ Partial Public Class formentraejeman
                         int3 = regmedioplan.ptipo
                         radiosiguiente = regmedioplan.pradio
                         ' si los elementos son recta circulo o circulo recta hay que actualizar el parametro de la clotoide
-                        If (int2 = 1 And int3 = 2) Or (int2 = 2 And int3 = 1) Then
+                        If (int2 = 1 And int3 = 2) Or (int2 = 2 And int3 = 1) Or int3 = 5 Then
                             'parametro al cuadrado sobre radio
                             pparam = (Math.Pow(Val(Textclot.Text), 2)) / Val(Textrad.Text)
                         End If
@@ -668,9 +668,14 @@ Partial Public Class formentraejeman
             elementoAR.plARparampos = PARAM_POSTERIOR
             elementoAR.plARtipopos = TIPO_TRAZO_POSTERIOR
 
+            'quitamos los elementos posteriores al posicionAR
+            Do While ARlist.Count > posicionAR + 1
+                ARlist.RemoveAt(ARlist.Count - 1)
+            Loop
             ARlist.Add(elementoAR)
             posicionAR = ARlist.Count - 1
             ToolDeshacer.Enabled = True
+            ToolRehacer.Enabled = False
 
         End If
         recienguardado = False
@@ -690,7 +695,7 @@ Partial Public Class formentraejeman
 ' Any run-time error above, such as a bad grid cell or a file error, jumps here. Records written
 ' before the failing line stay in the file as written.
 errores:
-8000:   Stop
+8000:   MsgBox(Err.Description)
 
     End Sub
 
