@@ -116,6 +116,7 @@ Partial Public Class formentraejeman
             anchomedia = x2 - x1
             ventaplan.Refresh()
             gmom.DrawRectangle(pp1, x1, y1, anchomedia, altomedia)
+            pp1.Dispose()
         End If
 
 
@@ -209,7 +210,7 @@ Partial Public Class formentraejeman
             If distanciamedida <> 0 Then
                 dinamicDist.Visible = True
                 dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
-                dinamicDist.Top = CInt(yy3mom + 20)
+                dinamicDist.Top = CInt(yy3mom + 20 + ventaplan.Top)
                 dinamicDist.Left = CInt(xx3mom + 20 + ventaplan.Left)
             End If
         End If
@@ -319,8 +320,7 @@ Partial Public Class formentraejeman
                     cambios = False
                     rut_guardar()
                 End If
-            End If
-            If Not cambios Then
+            Else
                 mensaje(frase30, "SN", frase0, respuesta)
                 If respuesta = 6 Then
                     rut_guardar()
