@@ -77,8 +77,8 @@ guardat:
                     x1 = .fx1 : y1 = .fy1 : x2 = x1 : y2 = y1
                 End If
                 If x1 < xminfondo Then xminfondo = x1
-                ' A second coordinate of 0 is ignored. A line from (5,5) to (0,9) leaves xminfondo
-                ' at 5 but raises ymaxfondo to 9.
+                ' A second coordinate of 0 is taken as unset (a dimension text, texto_cota, stores
+                ' 0, 0 there) and is ignored, as in the other forms' rut_calculamaxmin_fondo.
                 If x2 <> 0 And x2 < xminfondo Then xminfondo = x2
                 If y1 < yminfondo Then yminfondo = y1
                 If y2 <> 0 And y2 < yminfondo Then yminfondo = y2
@@ -181,6 +181,7 @@ salir:
         FileClose(fichero)
 
         dibu.ShowDialog()
+        dibu.Dispose()
 
     End Sub
 End Class
