@@ -181,6 +181,7 @@ Partial Public Class formgraficplan
                     ' Endpoints are compared with exact equality, so pieces that only nearly touch
                     ' end the chain.
                     If (precx = x1 And precy = y1) Or (precx = x2 And precy = y2) Or (x3 = x1 And y3 = y1) Or (x3 = x2 And y3 = y2) Then
+                        If conjunto = UBound(original) Then ReDim Preserve original(conjunto * 2)
                         conjunto = conjunto + 1 : original(conjunto) = i
                         precx = x1 : precy = y1
                         x3 = x2 : y3 = y2
@@ -203,6 +204,7 @@ Partial Public Class formgraficplan
                 rcapa = elemento.fcapa
                 If capa = rcapa Then
                     If (precx = x1 And precy = y1) Or (precx = x2 And precy = y2) Or (x3 = x1 And y3 = y1) Or (x3 = x2 And y3 = y2) Then
+                        If conjunto = UBound(original) Then ReDim Preserve original(conjunto * 2)
                         conjunto = conjunto + 1 : original(conjunto) = i
                         precx = x1 : precy = y1
                         x3 = x2 : y3 = y2
@@ -453,6 +455,7 @@ Partial Public Class formgraficplan
                 ' segment that sum must stay below 20.
                 If no + mo < 2 * [long] Then
                     ind = ind + 1
+                    If ind > UBound(vectellimi) Then ReDim Preserve vectellimi(ind * 2)
                     vectellimi(ind) = ii
                 End If
 
@@ -479,6 +482,11 @@ Partial Public Class formgraficplan
                     no = coorYpun - mo * coorXpun
                     auxx = (nn - no) / (mo - mm)
                     auxy = nn + mm * auxx
+                    If auxx0 = auxx1 Then
+                        auxx = auxx0 : auxy = coorYpun
+                    ElseIf auxy0 = auxy1 Then
+                        auxx = coorXpun : auxy = auxy0
+                    End If
                     ' The foot must fall inside the segment's x and y ranges, so points beyond
                     ' either end do not match that segment.
                     If ((auxx0 <= auxx And auxx <= auxx1) Or (auxx0 >= auxx And auxx >= auxx1)) And ((auxy0 <= auxy And auxy <= auxy1) Or (auxy0 >= auxy And auxy >= auxy1)) Then
