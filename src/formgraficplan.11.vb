@@ -587,6 +587,7 @@ Partial Public Class formgraficplan
         ' written.
         FileClose(numfich)
         formdxf.ShowDialog()
+        formdxf.Dispose()
     End Sub
 
 End Class
