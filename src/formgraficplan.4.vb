@@ -274,6 +274,7 @@ Partial Public Class formgraficplan
         End If
 
 
+        p.Dispose()
     End Sub
 
 
