@@ -55,7 +55,7 @@ Partial Public Class formgraficplan
             i = i + 1
 
             ' The first two lines of the file carry no segment.
-            If i < 3 Then
+            If i < 3 Or Len(linea) = 0 Then
                 ' no toco el primer renglón y tampoco el segundo
             Else
                 'COMPONENTES DEL ARRAY CADENA
@@ -300,15 +300,19 @@ repite2:
                 radiotraz = radio
                 paramtraz = param
 
-                ' j starts at 4, so this always holds and record j - 1 is read every time; the
-                ' trazoant left by the previous segment is replaced here.
-                If j > 1 Then 'punto anterior
+                ' Record 4 is the first segment, so only later segments read record j - 1; the
+                ' first one has no previous element.
+                If j > 4 Then 'punto anterior
                     FileGet(numfichmedio, regmedioplan, j - 1)
                     radioanttraz = regmedioplan.pradio
                     paramanttraz = regmedioplan.pparam
                     If regmedioplan.ptipo = 1 Then trazoant = "recta"
                     If regmedioplan.ptipo = 2 Then trazoant = "arco"
                     If regmedioplan.ptipo = 3 Then trazoant = "clotoide"
+                Else
+                    trazoant = ""
+                    radioanttraz = 0
+                    paramanttraz = 0
                 End If
 
                 FileGet(numfichmedio, regmedioplan, j + 1)
@@ -470,7 +474,7 @@ repite2:
         TrackBar1.Maximum = ToolComboPK.Items.Count - 1
 
         zoom = 0
-        ToolComboPK.SelectedIndex = 0
+        If ToolComboPK.Items.Count > 0 Then ToolComboPK.SelectedIndex = 0
         Exit Sub
 
     End Sub
