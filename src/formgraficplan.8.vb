@@ -189,9 +189,14 @@ Partial Public Class formgraficplan
 
 
         ventaplan.BackColor = colorgridp
+        If g IsNot Nothing Then g.Dispose()
+        If gmom IsNot Nothing Then gmom.Dispose()
+        ' Only the bitmap this box shows is released; other graphic windows may still show theirs.
+        Dim bmpant As Image = ventaplan.Image
         bmp = New Bitmap(ventaplan.Width, ventaplan.Height)
         g = Graphics.FromImage(bmp)
         ventaplan.Image = bmp
+        If bmpant IsNot Nothing Then bmpant.Dispose()
         gmom = ventaplan.CreateGraphics
 
         Dim contado As Integer
@@ -406,8 +411,13 @@ noptopla:
 
         ' Zooms in around the centre by taking a quarter of the width and height off each side, so
         ' a view 0..1000 becomes 250..750. If the result would be 0.05 units or less across,
-        ' nothing is redrawn.
+        ' the previous extents and scale are restored.
         If zoom = 1 Then 'zoom
+            minx2 = xmin
+            miny2 = ymin
+            maxx2 = xmax
+            maxy2 = ymax
+            escalaact = escala
             difx = (xmaxfijo - xminfijo) / 4
             dify = (ymaxfijo - yminfijo) / 4
             xmin = xminfijo + difx
@@ -421,7 +431,11 @@ noptopla:
                 yminfijo = yminventa
                 ymaxfijo = ymaxventa
             Else
-                Exit Sub
+                xmin = minx2
+                ymin = miny2
+                xmax = maxx2
+                ymax = maxy2
+                escala = escalaact
             End If
         End If
 
@@ -621,6 +635,8 @@ noptopla:
                     cogy = (compensax - 1) * disty
                     compensay = Fix(cogy / disty)
                     cogy = compensay * disty
+                Else
+                    GoTo fin_grid
                 End If
             End If
 
@@ -698,6 +714,8 @@ noptopla:
 
         End If
 fin_grid:
+        f.Dispose()
+        fondo.Dispose()
         'hay un punto?
         palabra = ToolComboPK.Text
         ' pk_punto is the number read from the chainage box, and Val gives 0 for text not starting
@@ -1234,6 +1252,8 @@ noplanote:
 
                 Call DrawRotatedText(g, fuent, fondopk, cadenapk, xextremo1, yextremo1, angtexto)
             Next
+            fuent.Dispose()
+            fondopk.Dispose()
         End If
 
         ' The first tick here is snapped with exactly the same rules as in the cached pass above.
@@ -1404,6 +1424,8 @@ noda:
                     GoTo cont2prol
                 End If
             End If
+            fuentpk.Dispose()
+            fondopk2.Dispose()
         End If
 
 
@@ -1576,13 +1598,14 @@ noda:
                                 Call DrawRotatedText(g, fuente, fondo2, cadena1, xextremo1, yextremo1, cara)
                             End If
                         End If
+                        fondo2.Dispose()
                         ' While accion is 1009, drawing stops once the mouse, in screen
                         ' coordinates, has left coorXant, coorYant. vcadena1 then never becomes
                         ' "dibucompletado" and rut_dibuja_NoPermanentes is not called.
                         If accion = 1009 Then
                             xpunto1 = Control.MousePosition.X
                             ypunto1 = Control.MousePosition.Y
-                            If xpunto1 <> coorXant Or ypunto1 <> coorYant Then Exit Sub
+                            If xpunto1 <> coorXant Or ypunto1 <> coorYant Then fuente.Dispose() : Exit Sub
                         End If
                     Next
                     ventaplan.Refresh()
@@ -1590,6 +1613,7 @@ noda:
                     If Not pasada + 1 < saltos Then Exit Do
                     pasada = pasada + 1
                 Loop
+                fuente.Dispose()
 
                 ' Set only after both passes finish.
                 vcadena1 = "dibucompletado"
