@@ -285,6 +285,8 @@ Partial Public Class formgraficplan
                 End If
 
             End If
+            pincel1.Dispose()
+            pincel2.Dispose()
 
         End If
 
@@ -342,8 +344,8 @@ Partial Public Class formgraficplan
 
                 dinamicDist.Visible = True
                 dinamicDist.Text = "dist: " + Format(distanciamedida, "0.000")
-                dinamicDist.Top = yext + 20
-                dinamicDist.Left = xext + 20
+                dinamicDist.Top = yext + ventaplan.Top + 20
+                dinamicDist.Left = xext + ventaplan.Left + 20
 
             End If
 
@@ -375,6 +377,7 @@ Partial Public Class formgraficplan
                     dinamicDist.Visible = False
 
                 End If
+                pincel3.Dispose()
 
             End If
 
