@@ -502,6 +502,12 @@ Partial Public Class Formgraficpunt
 
             ' Trims a quarter from each side, halving the extents. A fixed window of 0 to 400
             ' becomes 100 to 300.
+            xminantre = xmin
+            yminantre = ymin
+            xmaxantre = xmax
+            ymaxantre = ymax
+            escalaantre = escala
+
             razim = (xmaxfijo - xminfijo) / 4
             razimy = (ymaxfijo - yminfijo) / 4
             xmin = xminfijo + razim
@@ -511,8 +517,8 @@ Partial Public Class Formgraficpunt
 
             calculo_tamaño_proporcional()
 
-            ' A window narrower than 0.01 units is rejected; drawing stops and the fixed
-            ' window stays as it was.
+            ' A window narrower than 0.01 units is rejected; the previous view is restored and
+            ' the fixed window stays as it was.
             If xmaxventa - xminventa > 0.01 And ymaxventa - yminventa > 0.01 Then
 
                 xminfijo = xminventa
@@ -521,7 +527,11 @@ Partial Public Class Formgraficpunt
                 ymaxfijo = ymaxventa
 
             Else
-                Exit Sub
+                xmin = xminantre
+                ymin = yminantre
+                xmax = xmaxantre
+                ymax = ymaxantre
+                escala = escalaantre
             End If
 
         End If
@@ -1470,7 +1480,7 @@ saltopunt:
 
                 radiopk = regmedioplan.pradio
 
-                If radiopk = 0 And i >= 6 Then
+                If radiopk = 0 And i > 4 Then
 
                     FileGet(numfichmedio, regmedioplan, i - 1)
 
@@ -1702,6 +1712,9 @@ saltopunt:
 
 
             Next i
+
+            fuentetext.Dispose()
+            brushText.Dispose()
 
         End If
 
@@ -1946,6 +1959,9 @@ Salto4:
                 If nummuestreantPK < longsegpk2 Then GoTo Salto3
 
             End If
+
+            fuentetext2.Dispose()
+            brushText2.Dispose()
 
         End If
 
