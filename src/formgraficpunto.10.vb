@@ -76,9 +76,9 @@ Partial Public Class formgraficpunto
         FileOpen(fichconf, direccionbase & "\dataconvert.cfg", OpenMode.Random, , , lon0)
         ' The record is read before cs3 is overwritten, so its other fields are written back
         ' unchanged.
-        FileGet(fichconf, vaciotipo, 16)
+        FileGet(fichconf, vaciotipo, 8)
         vaciotipo.cs3 = namefichDXFconf
-        FilePut(fichconf, vaciotipo, 16)
+        FilePut(fichconf, vaciotipo, 8)
         FileClose(fichconf)
     End Sub
 
