@@ -160,7 +160,7 @@ Partial Public Class formgraficpunto
             If modelopun = "JXL (Trimble)" Then modelo_JXL()
         End If
         ' A loader sets finalizar when the file is empty, when the user cancels or when a
-        ' subscript error occurs. It is cleared before closing so it does not carry into a later
+        ' load error occurs. It is cleared before closing so it does not carry into a later
         ' load.
         If finalizar = True Then
             finalizar = False : SalirToolStripMenuItem.PerformClick()
@@ -426,6 +426,8 @@ erren2:
             finalizar = True
             Exit Sub
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
     End Sub
 End Class
