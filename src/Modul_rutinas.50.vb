@@ -460,10 +460,10 @@ Err_Handler:
 
             columna = 1
             ssnumpk = 0
-            k = ""
+            k = "" : ReDim cadenvar(40)
             ' Splits the line at spaces, commas and control characters into cadenvar(1),
-            ' cadenvar(2) and so on, and more than 40 fields raises error 9. Fields missing on a
-            ' line keep the previous line's values, since cadenvar is never cleared.
+            ' cadenvar(2) and so on, and more than 40 fields raises error 9. cadenvar is cleared
+            ' for each line, so fields missing on a line read as 0.
             Do
                 j = Mid(cadena, columna, 1)
                 prim_carac = Asc(j)
