@@ -547,4 +547,24 @@ Public Class EditorTunnelTests
             End Sub))
         Assert.Empty(File.ReadAllLines(Path.Combine(carpeta, "ROT2.rot")))
     End Sub
+
+    ' A Geodimeter 3D profile of two points, a curve and two points is imported whole, and the
+    ' point before the curve grades to the curve's start: (104 - 102) / (200 - 100) = 2 %.
+    <Fact>
+    Public Sub AlzadoGeodimeter3DImportadoEnteroConSuRasanteAntesDelAcuerdo()
+        ' The file dialog adds the filter's ending #2 to the typed name.
+        fichero = Path.Combine(carpeta, "perfil")
+        File.WriteAllLines(fichero & "#2", {"15=perfil", "80=0", "39=100", "80=100", "39=102", "80=200", "39=104", "84=0.0001", "80=300", "39=104", "80=400", "39=104", "80=500", "39=106"})
+        filtro = 12
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                f.dialogoalza.FilterIndex = 12
+                Pulsa(f.ImportarToolStripMenuItem)
+                Dim g = f.Datagrid1
+                Assert.Equal({0, 100, 250, 400, 500}, Enumerable.Range(0, g.RowCount).Select(Function(i) Celda(g, 0, i)).ToArray())
+                Assert.Equal(2, Celda(g, 5, 1), 4)
+                fichero = Path.Combine(carpeta, "perfil.maz")
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+    End Sub
 End Class
