@@ -567,4 +567,25 @@ Public Class EditorTunnelTests
                 Pulsa(f.SalirToolStripMenuItem)
             End Sub))
     End Sub
+
+    ' A vertex whose elevation equals the end of the curve before it, at another station (a level
+    ' grade after the curve), is exported to Geodimeter 3D too.
+    <Fact>
+    Public Sub AlzadoExportadoAGeodimeter3DConservaElVerticeTrasUnaRasanteLlana()
+        fichero = Path.Combine(carpeta, "llano.maz")
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                For Each v In {"0|100|0", "200|104|5000", "500|104|0", "700|108|0"}
+                    Dim d = v.Split("|"c)
+                    f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
+                    Pulsa(f.insertar)
+                Next
+                fichero = Path.Combine(carpeta, "llano") : filtro = 11
+                Pulsa(f.ExportarToolStripMenuItem)
+                filtro = 0
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+        Assert.Contains("80=500.0000", File.ReadAllLines(Path.Combine(carpeta, "llano#2")))
+    End Sub
 End Class
