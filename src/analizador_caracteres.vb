@@ -52,7 +52,7 @@ Public Class analizador_caracteres
         ' This keeps posicion between 1 and the line length.
         If posicion < Len(lineatxt) Then posicion = posicion + 1
         Label2.Text = Mid(lineatxt, posicion, 1)
-        Label3.Text = Val(Asc(Label2.Text))
+        If Label2.Text <> "" Then Label3.Text = Val(Asc(Label2.Text)) Else Label3.Text = ""
 
     End Sub
 
@@ -60,7 +60,7 @@ Public Class analizador_caracteres
 
         If posicion > 1 Then posicion = posicion - 1
         Label2.Text = Mid(lineatxt, posicion, 1)
-        Label3.Text = Val(Asc(Label2.Text))
+        If Label2.Text <> "" Then Label3.Text = Val(Asc(Label2.Text)) Else Label3.Text = ""
 
     End Sub
 
