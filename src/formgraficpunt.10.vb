@@ -86,8 +86,8 @@ Partial Public Class Formgraficpunt
             xstr = xstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
-        ' This is an exact match with 10 leading spaces.
-        Do Until lineatxt = "          </Start>"
+        ' The closing tag ends the loop whatever whitespace surrounds it.
+        Do Until lineatxt.Trim() = "</Start>"
             lineatxt = LineInput(numfichasc)
             ' The station tag is expected after exactly 12 leading characters.
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
@@ -114,7 +114,7 @@ Partial Public Class Formgraficpunt
             xendstr = xendstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
-        Do Until lineatxt = "          </End>"
+        Do Until lineatxt.Trim() = "</End>"
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 posicio = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
@@ -261,11 +261,13 @@ Partial Public Class Formgraficpunt
         Loop
 
         posicio = InStr(1, lineatxt, "constant", CompareMethod.Text)
-        posicio = posicio + 10
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
-            parametrestr = parametrestr + Mid(lineatxt, posicio, 1)
-            posicio = posicio + 1
-        Loop
+        If posicio <> 0 Then
+            posicio = posicio + 10
+            Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+                parametrestr = parametrestr + Mid(lineatxt, posicio, 1)
+                posicio = posicio + 1
+            Loop
+        End If
 
         Do Until InStr(1, lineatxt, "</Spiral>", CompareMethod.Text) <> 0
             lineatxt = LineInput(numfichasc)
