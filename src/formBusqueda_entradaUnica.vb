@@ -89,11 +89,11 @@ Public Class formBusqueda_entradaUnica
             If vcadena00 = "todo" Or vcadena00 = "SoloPlanta" Then
                 buscar_plantasXML(nomplantatot)
                 ' finalizar is reset before cancelling so it does not carry over to the next time
-                ' this dialog loads. cancelar.PerformClick clears vcadena1, vcadena2 and vcadena3
+                ' this dialog loads. cancelar_Click clears vcadena1, vcadena2 and vcadena3
                 ' and closes the form.
                 If finalizar = True Then
                     finalizar = False
-                    cancelar.PerformClick()
+                    cancelar_Click(cancelar, System.EventArgs.Empty)
                     Exit Sub
                 End If
                 ' In SoloPlanta mode the profiles and sections are still searched so their lists
