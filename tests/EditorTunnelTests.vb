@@ -588,4 +588,43 @@ Public Class EditorTunnelTests
             End Sub))
         Assert.Contains("80=500.0000", File.ReadAllLines(Path.Combine(carpeta, "llano#2")))
     End Sub
+
+    ' A LandXML file with two alignments, each with its own profile: the second profile is listed
+    ' too, and the one picked is imported.
+    <Fact>
+    Public Sub AlzadoDelSegundoEjeLandxmlImportado()
+        fichero = Path.Combine(carpeta, "dos_ejes.xml")
+        Dim lineas As New List(Of String) From {"<?xml version=""1.0""?>", "<LandXML xmlns=""http://www.landxml.org/schema/LandXML-1.0"">", "<Alignments>"}
+        For Each eje In {New String() {"EJE1", "RAS1", "100"}, New String() {"EJE2", "RAS2", "200"}}
+            lineas.AddRange({"<Alignment name=""" & eje(0) & """ length=""100"" staStart=""0"">", "<Profile name=""" & eje(0) & """>", "<ProfAlign name=""" & eje(1) & """>",
+                "<PVI>0 " & eje(2) & "</PVI>", "<PVI>50 " & (CInt(eje(2)) + 5) & "</PVI>", "<PVI>100 " & (CInt(eje(2)) + 2) & "</PVI>", "</ProfAlign>", "</Profile>", "</Alignment>"})
+        Next
+        lineas.AddRange({"</Alignments>", "</LandXML>"})
+        File.WriteAllLines(fichero, lineas)
+        filtro = 5
+        ' The search dialog is answered here (the second profile); every other window as usual.
+        reloj.Stop()
+        Dim busca As New Timer With {.Interval = 100}
+        AddHandler busca.Tick, Sub()
+                                   Dim b = Application.OpenForms.OfType(Of formBusqueda_entradaUnica)().FirstOrDefault(Function(x) x.Visible)
+                                   If b Is Nothing Then reloj_Tick(Nothing, EventArgs.Empty) : Return
+                                   b.Checkalza.Checked = True
+                                   b.listalza.SelectedIndex = 1
+                                   b.aceptar.PerformClick()
+                               End Sub
+        busca.Start()
+        Try
+            Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+                Sub(f)
+                    Pulsa(f.ImportarToolStripMenuItem)
+                    Dim g = f.Datagrid1
+                    Assert.Equal({200.0, 205.0, 202.0}, Enumerable.Range(0, g.RowCount).Select(Function(i) Celda(g, 1, i)).ToArray())
+                    fichero = Path.Combine(carpeta, "dos_ejes.maz")
+                    Pulsa(f.SalirToolStripMenuItem)
+                End Sub))
+        Finally
+            busca.Stop()
+            reloj.Start()
+        End Try
+    End Sub
 End Class
