@@ -357,4 +357,24 @@ Public Class AxisGraphicsTests
                  End Sub)
         t.Stop()
     End Sub
+
+    ''' <summary>A plan file that ends in a blank line is drawn like the same plan without it.</summary>
+    <Fact>
+    Public Sub PlantaConLineaEnBlancoAlFinalSeDibuja()
+        Dim t = Arranca()
+        Graficos(Sub(r)
+                     Dim d = Carpeta()
+                     File.WriteAllText(Path.Combine(d, "blanco.mpl"), Planta & vbCrLf)
+                     nomplanta2tot = Path.Combine(d, "blanco.mpl")
+                     r.Checkpl.Checked = True
+                     r.nomplanta2.Text = ""
+                     r.nomplanta2.Text = "blanco.mpl"
+                     r.graficplan2.PerformClick()
+                     Dim g = Abierta(Of formgraficplan)()
+
+                     Assert.Equal(7, g.ToolComboPK.Items.Count)
+                     g.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+        t.Stop()
+    End Sub
 End Class
