@@ -392,4 +392,59 @@ Public Class AxisConversionTests
         Convierte("INROADS", "DATACONVERT", Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "eje.xml"))
         Assert.Equal({200.0, -300}, Numeros(Path.Combine(vuelta, "eje.mpl")).Where(Function(c) c(5) <> 0 AndAlso c(6) = 0).Select(Function(c) c(5)))
     End Sub
+
+    ''' <summary>
+    ''' In the section calculator, a file chosen for comparison is not the copy's destination: a
+    ''' copy started with no destination chosen leaves that file as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub CopiaSinDestinoNoEscribeEnElFicheroComparado()
+        Dim raiz As String = Carpeta(), elegido As String = ""
+        File.WriteAllLines(Path.Combine(raiz, "a.txt"), {"1", "2", "3", "4", "5"})
+        File.WriteAllText(Path.Combine(raiz, "b.txt"), "comparado" & vbCrLf)
+        camino = raiz
+        ' The file dialogs get the name in elegido; any other window in front is closed.
+        Dim reloj As New Timer With {.Interval = 100}
+        AddHandler reloj.Tick, Sub()
+                                   For Each w As Form In Application.OpenForms
+                                       If Not w.Visible OrElse Not w.Modal OrElse TypeOf w Is formconvereje OrElse TypeOf w Is formclave Then Continue For
+                                       If w.GetType().FullName.Contains("CommonDialog") Then
+                                           For Each c As Control In w.Controls
+                                               If c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = elegido
+                                           Next
+                                           For Each c As Control In w.Controls
+                                               If TypeOf c Is Button AndAlso c.Text = "Open" Then DirectCast(c, Button).PerformClick()
+                                           Next
+                                       Else
+                                           w.Close()
+                                       End If
+                                       Exit For
+                                   Next
+                               End Sub
+        reloj.Start()
+        Try
+            Programa.Arrancar()
+            Programa.DesdeMenu(Of formconvereje)(Programa.Menu.converejesico,
+                Sub(f)
+                    Pulsa(f.Button1)
+                    Dim c = Application.OpenForms.OfType(Of formcalc_tram)().Single()
+                    Try
+                        elegido = Path.Combine(raiz, "a.txt") : Pulsa(c.Button1)
+                        elegido = Path.Combine(raiz, "b.txt") : Pulsa(c.elige2)
+                        c.nlineas.Text = "0" : c.copiaNlineas.Text = "3"
+                        ' With no destination chosen the copy stops with an error.
+                        Try
+                            Pulsa(c.duplicar)
+                        Catch ex As Exception
+                        End Try
+                    Finally
+                        c.Close()
+                    End Try
+                    Pulsa(f.salir)
+                End Sub)
+        Finally
+            reloj.Stop()
+        End Try
+        Assert.Equal("comparado" & vbCrLf, File.ReadAllText(Path.Combine(raiz, "b.txt")))
+    End Sub
 End Class
