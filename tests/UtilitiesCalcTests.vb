@@ -778,4 +778,34 @@ Public Class UtilitiesCalcTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' A latitude typed in the country editor as degrees and the degree sign alone, 45º, is
+    ''' completed as 45º 00' 00.00000" when the box is left; a standard parallel, also a latitude,
+    ''' keeps at most 90º.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_una_latitud_solo_en_grados_se_completa_con_ceros()
+        Programa.Arrancar()
+        Dim leidos As New List(Of String)
+        Dim respuestas = Dialogos(
+            PaisPrueba(),
+            Paso(Of FormEditCalGeo)(Sub(d)
+                                        For Each caja In {Tuple.Create(d.textLadCentral, "45º"), Tuple.Create(d.textParalelo12sp, "95")}
+                                            caja.Item1.Text = caja.Item2
+                                            d.GetType().GetMethod(caja.Item1.Name & "_LostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d, {caja.Item1, EventArgs.Empty})
+                                            leidos.Add(caja.Item1.Text)
+                                        Next
+                                        d.cancelar.PerformClick()
+                                    End Sub))
+        Try
+            Geodesica(Sub(f)
+                          f.CheckDatum.Checked = True
+                          f.EditPais.PerformClick()
+                      End Sub)
+        Finally
+            respuestas.Stop()
+        End Try
+        Assert.Equal({"45º 00' 00.00000""", "90º 00' 00.00000"""}, leidos)
+    End Sub
+
 End Class
