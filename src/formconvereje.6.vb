@@ -773,6 +773,7 @@ Partial Public Class formconvereje
             ' A counter of 4 or less means at most one record, which counts as no data. frase29 is
             ' shown and the whole procedure ends, so later steps do not run.
             If alineamientoanterior <= 4 Then
+                If alineamientoanterior > 0 Then FileClose(numfichasc, numfichasc2, numfichmedio)
                 mensaje(frase29 & nomplanta.Text, "A", frase0, respuesta)
                 finalizar = True
                 Exit Sub
@@ -1566,6 +1567,7 @@ Partial Public Class formconvereje
             ' As in the plan step, one vertex or fewer, or an unknown extension that leaves the
             ' counter at 0, ends the procedure.
             If contalilut <= 4 Then
+                If contalilut > 0 Then FileClose(numfichasc, numfichasc2, numfichmedio)
                 mensaje(frase29 & nomalzado.Text, "A", frase0, respuesta)
                 finalizar = True
                 Exit Sub
@@ -1695,7 +1697,7 @@ Partial Public Class formconvereje
             FileOpen(numfichasc, nomsecciontot, OpenMode.Input)
             Do Until EOF(numfichasc)
                 lineatxt = LineInput(numfichasc)
-                If Mid(lineatxt, 1, 1) = "#" Then
+                If Mid(lineatxt, 1, 1) = "#" Or lineatxt = "" Then
                     GoTo 1052
                 End If
                 If Asc(Mid(lineatxt, 1, 1)) < 65 Or Asc(Mid(lineatxt, 1, 1)) > 122 Or Asc(Mid(lineatxt, 1, 1)) > 90 And Asc(Mid(lineatxt, 1, 1)) < 97 Then
@@ -1819,7 +1821,7 @@ Partial Public Class formconvereje
 
                 ' With names, a line whose first character code is above 57 is a name line. It
                 ' switches reading on for the chosen section and off for any other.
-                If vacio1 = False And Asc(Mid(lineasecc, 1, 1)) > 57 Then
+                If vacio1 = False AndAlso numcarsecc > 0 AndAlso Asc(Mid(lineasecc, 1, 1)) > 57 Then
                     If Trim(lineasecc) = codigosecc Then
                         leileroto = True
                     Else
@@ -2105,6 +2107,10 @@ Partial Public Class formconvereje
                 xp3 = intermedsec.senumpun
                 xp7 = intermedsec.secodig
                 xp4 = intermedsec.sedista
+                codig = ""
+                rescodcomun = ""
+                finalice = ""
+                codseccao = ""
 
                 If Trim(xp7) = "0.00" Then
                     codig = "P.Sin definir"
@@ -2436,7 +2442,7 @@ Partial Public Class formconvereje
                     xp7 = intermedsec.secodig
 
                     If xp3 <> 0 Then
-                        posi = 0
+                        posi = contasec
                         ' posi stops at the first point at distance 0, or at the last negative one
                         ' when no point is at 0. Numbering then runs from posi towards the first
                         ' point and from posi + 1 towards the last.
@@ -2858,6 +2864,7 @@ Partial Public Class formconvereje
 
             ' One row or fewer counts as no data and ends the procedure with frase29.
             If numlinepeltot <= 4 Then
+                FileClose(numfichasc2, numfichmedio)
                 mensaje(frase29 & nomperalte.Text, "A", frase0, respuesta)
                 finalizar = True
                 Exit Sub
