@@ -447,4 +447,24 @@ Public Class AxisConversionTests
         End Try
         Assert.Equal("comparado" & vbCrLf, File.ReadAllText(Path.Combine(raiz, "b.txt")))
     End Sub
+
+    ''' ISPOL sections whose file ends with a blank line are read whole; with CLIP as target, a
+    ''' section with points on the right only numbers its own codes and not those of the sections
+    ''' before it.
+    ''' </summary>
+    <Fact>
+    Public Sub LasSeccionesIspolConLineaEnBlancoSeConviertenYNumeranSoloSusPuntos()
+        Dim raiz As String = Carpeta()
+        File.WriteAllText(Path.Combine(raiz, "eje.ras"), "0.000 100.000 0.000 100.000 0.000 100.000 0.000 0.000" & vbCrLf & "550.000 111.000 550.000 111.000 550.000 111.000 2.000 0.000")
+        File.WriteAllText(Path.Combine(raiz, "eje.sc1"), "100.000 -4.000 100.000 1.00 0.000 100.100 1.00 4.000 100.000 1.00" & vbCrLf & "200.000 2.000 100.000 1.00 4.000 100.000 1.00" & vbCrLf & vbCrLf)
+        For Each fin As String In {"MDT", "CLIP"}
+            mensajes.Clear()
+            Convierte("ISPOL", fin, "", Path.Combine(raiz, "eje.ras"), Path.Combine(raiz, "eje.sc1"), Sub(f) vcadena4 = "igual")
+            Assert.Equal(leeretiqueta("conver_ejes", "frase100"), mensajes.Last())
+        Next
+        Assert.Equal(7, File.ReadAllLines(Path.Combine(raiz, "eje.tra")).Count(Function(l) l.Trim() <> ""))
+        ' CLIP codes, points from right to left: numbered per section and side.
+        Dim codigos = File.ReadAllLines(Path.Combine(raiz, "eje.trv")).Select(Function(l) l.Split(","c)).Where(Function(c) c.Length = 3 AndAlso c(2).Trim() <> "")
+        Assert.Equal({"1.0001", "1.0000", "1.0000", "1.0000", "1.0001"}, codigos.Select(Function(c) c(2).Trim()))
+    End Sub
 End Class
