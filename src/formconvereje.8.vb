@@ -1589,6 +1589,7 @@ Partial Public Class formconvereje
             If total <= 4 Then
                 cadwhile = frase29 & nomalzado.Text
                 Call mensaje(cadwhile, "A", frase0, respuesta)
+                If total > 0 Then FileClose(numfichasc, numfichasc2, numfichmedio)
 
                 Checkalzado.Checked = False
                 nomalzado.Text = ""
@@ -1815,6 +1816,7 @@ Partial Public Class formconvereje
                 FileClose(numfichasc2)
                 FileClose(numfichmedio)
                 FileClose(medioalzado)
+                FileClose(numfichmomento)
 
                 progreso1.Minimum = 0
                 progreso1.Maximum = 10000
@@ -2546,6 +2548,8 @@ Partial Public Class formconvereje
                                 Exit For
                             End If
                         Next i
+                        ' No further "<" on the line: the rest is text after the last tag.
+                        If codinisec < codpos Then Continue Do
 20:
                         For i = codinisec + 1 To longil
                             If Val(Asc(Mid(lineatxt, i, 1))) = 62 Then
@@ -2692,14 +2696,14 @@ Partial Public Class formconvereje
                     tcod(i) = codisol
                     tnum(i) = numseccion
                 Next i
-                ' Copies all records of each station into moment.mse from record 4, stations
+                ' Copies the data records of each station into moment.mse from record 4, stations
                 ' in list order and records in file order within a station, then copies them
                 ' back into intermediate.mse. This makes the points of one station
                 ' consecutive.
                 totord = 3
                 For i = 1 To numpk
                     pkbuscaseccion = listapk(i)
-                    For j = 1 To total
+                    For j = 4 To total
                         pkactu = tdist(j)
                         cotaact = td(j)
                         distacu = tcody(j)
