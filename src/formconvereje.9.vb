@@ -516,6 +516,9 @@ FININT2:
             Do
                 ' leer linea de fichero
 
+                For indalz = 1 To 5
+                    camposalz(indalz) = ""
+                Next indalz
                 lineaalz = LineInput(numfichasc)
 
                 contlineasalz = contlineasalz + 1
