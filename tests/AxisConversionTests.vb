@@ -467,4 +467,21 @@ Public Class AxisConversionTests
         Dim codigos = File.ReadAllLines(Path.Combine(raiz, "eje.trv")).Select(Function(l) l.Split(","c)).Where(Function(c) c.Length = 3 AndAlso c(2).Trim() <> "")
         Assert.Equal({"1.0001", "1.0000", "1.0000", "1.0000", "1.0001"}, codigos.Select(Function(c) c(2).Trim()))
     End Sub
+
+    ''' <summary>
+    ''' An MDT profile whose last vertex is written without kv and length reads as the same
+    ''' profile: that vertex does not take them from the line before it.
+    ''' </summary>
+    <Fact>
+    Public Sub UnVerticeMdtSinKvNiLongitudNoLosTomaDelAnterior()
+        Dim entera As String = Carpeta(), corta As String = Carpeta()
+        Dim alzado As String = "0.000 100.000 0.000 0.000 0.000" & vbCrLf & "150.000 103.000 -2000.000 60.000 0.000" & vbCrLf & "550.000 111.000"
+        File.WriteAllText(Path.Combine(entera, "eje.ras"), alzado & " 0.000 0.000 0.000")
+        File.WriteAllText(Path.Combine(corta, "eje.ras"), alzado)
+        For Each sub1 As String In {entera, corta}
+            Convierte("MDT", "DATACONVERT", "", Path.Combine(sub1, "eje.ras"))
+        Next
+        Assert.Equal(3, Numeros(Path.Combine(corta, "eje.maz")).Count)
+        Assert.Equal(File.ReadAllLines(Path.Combine(entera, "eje.maz")), File.ReadAllLines(Path.Combine(corta, "eje.maz")))
+    End Sub
 End Class
