@@ -263,6 +263,7 @@ Partial Public Class formconvereje
             ' Fewer than two alignment records stops the whole conversion.
             If longcur <= 4 Then
                 Call mensaje(frase29 + nomplanta.Text, "A", frase0, respuesta)
+                FileClose(numfichasc, numfichasc2, numfichmedio)
                 finalizar = True
                 Exit Sub
             End If
@@ -782,6 +783,7 @@ Partial Public Class formconvereje
 
             If con_alz_temp <= 4 Then
                 Call mensaje(frase29 + nomalzado.Text, "A", frase0, respuesta)
+                FileClose(numfichasc, numfichasc2, numfichmedio)
                 finalizar = True
                 Exit Sub
             End If
@@ -1340,7 +1342,7 @@ Partial Public Class formconvereje
             Do While EOF(numfichasc) = False
                 basi = LineInput(numfichasc)
                 lon = Len(basi)
-                If lon = 0 Then
+                If lon = 0 Or Trim(basi) = "" Then
                     GoTo 13044
                 End If
                 basi10 = Mid(Trim(basi), 1, 1)
@@ -1404,6 +1406,7 @@ Partial Public Class formconvereje
             FileClose(numfichasc)
             If conta_perx <= 4 Then
                 Call mensaje(frase29 + nomperalte.Text, "A", frase0, respuesta)
+                FileClose(numfichasc2, numfichmedio)
                 finalizar = True
                 Exit Sub
             End If
