@@ -73,7 +73,7 @@ Partial Public Class formconvereje
             ' Six code lines make two points; with fewer the leading duplicate check is skipped.
             If n >= 6 Then
                 j = 1
-                Do While coord(j, 0) <> 80 And coord(j + 1, 0) <> 37 And coord(j + 2, 0) <> 38
+                Do While coord(j, 0) <> 80 Or coord(j + 1, 0) <> 37 Or coord(j + 2, 0) <> 38
                     If (j + 3) <= n Then
                         j = j + 1
                         Continue Do
