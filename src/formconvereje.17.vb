@@ -63,9 +63,10 @@ Partial Public Class formconvereje
                 paso = LineInput(numfich)
 
                 paso = Trim(paso)
-                ' A line without "=" gives posicio 0 and a negative length to Mid, which raises an
-                ' ArgumentException.
+                ' A line without "=", such as a blank one, gives posicio 0 and is skipped, as Mid
+                ' would get a negative length.
                 posicio = InStr(1, paso, "=", CompareMethod.Text)
+                If posicio = 0 Then Continue Do
                 inst = Mid(paso, 1, posicio - 1)
                 paso = Mid(paso, posicio + 1, Len(paso) - posicio)
                 ' Val reads only "." as the decimal point, whatever the regional settings.
@@ -739,6 +740,7 @@ Partial Public Class formconvereje
                 paso = LineInput(numfich)
                 paso = Trim(paso)
                 posicio = InStr(1, paso, "=", CompareMethod.Text)
+                If posicio = 0 Then Continue Do
                 Dim inst As String
                 inst = Mid(paso, 1, posicio - 1)
                 paso = Mid(paso, posicio + 1, Len(paso) - posicio)
@@ -1923,6 +1925,7 @@ Partial Public Class formconvereje
                     paso = LineInput(numfichasc)
                     paso = Trim(paso)
                     posicio = InStr(1, paso, "=", CompareMethod.Text)
+                    If posicio = 0 Then Continue Do
                     inst = Mid(paso, 1, posicio - 1)
                     valor = Mid(paso, posicio + 1, Len(paso) - posicio)
                     rutpunto(valor)
@@ -1968,6 +1971,7 @@ Partial Public Class formconvereje
                     paso = LineInput(numfichasc)
                     paso = Trim(paso)
                     posicio = InStr(1, paso, "=", CompareMethod.Text)
+                    If posicio = 0 Then Continue Do
                     inst = Mid(paso, 1, posicio - 1)
                     valor = Mid(paso, posicio + 1, Len(paso) - posicio)
                     rutpunto(valor)
