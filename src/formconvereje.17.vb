@@ -759,7 +759,7 @@ Partial Public Class formconvereje
             ' Input pairs are code 80 (apk) and code 39 (acota). A pair followed by another 80 is
             ' a plain point; a pair followed by 84, 80, 39 is a curve record spanning two pairs.
             Do While k + 1 <= conttotal
-                If asc(k, 0) <> 80 And asc(k + 1, 0) <> 39 Then
+                If asc(k, 0) <> 80 Or asc(k + 1, 0) <> 39 Then
                     If k + 2 <= conttotal Then
                         k = k + 1
                         Continue Do
