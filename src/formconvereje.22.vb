@@ -3140,6 +3140,7 @@ sigue_alzado:
                                 puntos(indDesp + 2, 2) = puntos(indDesp, 2)
                                 codigos(indDesp + 2) = codigos(indDesp)
                             Next
+                            If cotaRef = 9999 Then cotaRef = cotaCero
                             puntos(indCero + 1, 1) = 0
                             puntos(indCero + 1, 2) = cotaRef
                             codigos(indCero + 1) = " "
