@@ -334,11 +334,13 @@ salta0:
                             registro = registro + 1
                             FilePut(numfichmedio, regi_mediosecc, registro)
                             contdcha = contdcha - 1
-                            campor(1) = ""
-                            campor(2) = ""
-                            campor(3) = ""
-                            campor(4) = ""
                         End If
+                        ' Cleared after every line, the header too, so a point line without a
+                        ' code does not take the header's point count as its code.
+                        campor(1) = ""
+                        campor(2) = ""
+                        campor(3) = ""
+                        campor(4) = ""
                     Loop While EOF(numfichasc) = False
                     falta_peralte = True
                     falta_peralte_alzado = False
