@@ -808,13 +808,13 @@ sig3:
                         FilePut(numfichmedio, regmediosecc, contsec)
                         cont2s = cont2s - 1
                     End If
-                    ' Fields 1 to 4 are blanked after each point line so that they cannot
-                    ' carry over into the next line.
-                    camposec(1) = ""
-                    camposec(2) = ""
-                    camposec(3) = ""
-                    camposec(4) = ""
                 End If
+                ' Fields 1 to 4 are blanked after each line, the header too, so that they
+                ' cannot carry over into the next line.
+                camposec(1) = ""
+                camposec(2) = ""
+                camposec(3) = ""
+                camposec(4) = ""
             Loop Until EOF(numfichasc) = True
 
             FileClose(numfichasc)
