@@ -2514,14 +2514,14 @@ sigue_alzado:
                             FilePut(numfichmedio, regisSec, numRegisSec)
                             puntosRestantes = puntosRestantes - 1
                         End If
-                        ' Slots 1 to 4 are cleared after each point line. A field missing from
-                        ' the next line then reads as empty instead of keeping the previous
-                        ' point's value.
-                        camposSec(1) = ""
-                        camposSec(2) = ""
-                        camposSec(3) = ""
-                        camposSec(4) = ""
                     End If
+                    ' Slots 1 to 4 are cleared after each line, the header too. A field
+                    ' missing from the next line then reads as empty instead of keeping the
+                    ' previous line's value.
+                    camposSec(1) = ""
+                    camposSec(2) = ""
+                    camposSec(3) = ""
+                    camposSec(4) = ""
                 Loop Until EOF(numfichasc)
 
                 ' The first pass over the sections writes one B9KI line per station, naming
@@ -2968,11 +2968,11 @@ sigue_alzado:
                             FilePut(numfichmedio, regisSec, numRegisSec)
                             puntosRestantes = puntosRestantes - 1
                         End If
-                        camposSec(1) = ""
-                        camposSec(2) = ""
-                        camposSec(3) = ""
-                        camposSec(4) = ""
                     End If
+                    camposSec(1) = ""
+                    camposSec(2) = ""
+                    camposSec(3) = ""
+                    camposSec(4) = ""
                 Loop Until EOF(numfichasc)
 
                 numPerfil = 0
