@@ -1683,11 +1683,11 @@ visibilidad:
                         FilePut(numfichsecc, registros_seccion, numsec)
                         puntosrestantes = puntosrestantes - 1
                     End If
-                    camps(1) = ""
-                    camps(2) = ""
-                    camps(3) = ""
-                    camps(4) = ""
                 End If
+                camps(1) = ""
+                camps(2) = ""
+                camps(3) = ""
+                camps(4) = ""
             Loop While (EOF(numfichasc) = False)
             FileClose(numfichasc)
             linea3 = "      <StationOffsetPoints>"
