@@ -1225,13 +1225,13 @@ salto11:
                         FilePut(numfichmedio, registroseccion, pini)
                         fila = fila - 1
                     End If
-                    ' Clearing fields 1 to 4 keeps a short point line from inheriting values from
-                    ' the line before it.
-                    campos4(1) = ""
-                    campos4(2) = ""
-                    campos4(3) = ""
-                    campos4(4) = ""
                 End If
+                ' Clearing fields 1 to 4 after every line, the header too, keeps a short point
+                ' line from inheriting values from the line before it.
+                campos4(1) = ""
+                campos4(2) = ""
+                campos4(3) = ""
+                campos4(4) = ""
 
             Loop Until EOF(numfichasc) = True
             FileClose(numfichasc)
