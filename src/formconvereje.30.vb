@@ -481,10 +481,10 @@ a13:                    aux1 = Mid(aux2, j, 1) : typ = Asc(aux1)
                         FilePut(numfichmediosecc, regismediosecc1, regi)
                         ini2 = ini2 - 1
                     End If
-                    ' Clearing the first four fields stops a shorter next line from inheriting
-                    ' them.
-                    [redim](1) = "" : [redim](2) = "" : [redim](3) = "" : [redim](4) = ""
                 End If
+                ' Clearing the first four fields after every line, the header too, stops a
+                ' shorter next line from inheriting them.
+                [redim](1) = "" : [redim](2) = "" : [redim](3) = "" : [redim](4) = ""
             Loop Until EOF(numfichasc)   'chequea el final del archivo abierto
             FileClose(numfichasc)
             'ESCRIBIR EL TEXTO DEL MAPA:
