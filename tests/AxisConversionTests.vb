@@ -484,4 +484,30 @@ Public Class AxisConversionTests
         Assert.Equal(3, Numeros(Path.Combine(corta, "eje.maz")).Count)
         Assert.Equal(File.ReadAllLines(Path.Combine(entera, "eje.maz")), File.ReadAllLines(Path.Combine(corta, "eje.maz")))
     End Sub
+
+    ''' Sections with an empty line between two of them leave as LandXML all five, one CrossSect
+    ''' each.
+    ''' </summary>
+    <Fact>
+    Public Sub LasSeccionesConUnaLineaVaciaSalenTodasEnLandxml()
+        Dim raiz As String = Carpeta()
+        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
+        File.WriteAllText(Path.Combine(raiz, "eje.mse"), Secciones.Replace(vbCrLf & "300.000", vbCrLf & vbCrLf & "300.000"))
+        Convierte("DATACONVERT", "LANDXML", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"), Path.Combine(raiz, "eje.mse"))
+        Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
+        Assert.Equal({100.0, 200, 300, 400, 500}, XDocument.Load(Path.Combine(raiz, "eje.xml")).Descendants(ns + "CrossSect").Select(Function(c) Val(c.@sta)))
+    End Sub
+
+    ''' <summary>A section's first point without a code leaves as CLIP without one.</summary>
+    <Fact>
+    Public Sub UnPrimerPuntoSinCodigoSaleSinCodigoEnClip()
+        Dim raiz As String = Carpeta()
+        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
+        File.WriteAllText(Path.Combine(raiz, "eje.mse"), Secciones.Replace("   -4.000 100.000 C1", "   -4.000 100.000"))
+        Convierte("DATACONVERT", "CLIP", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"), Path.Combine(raiz, "eje.mse"))
+        Dim codigos = File.ReadAllLines(Path.Combine(raiz, "eje.trv")).Select(Function(l) l.Split(","c)).Where(Function(c) c.Length = 3).Select(Function(c) c(2).Trim())
+        Assert.Equal(Enumerable.Range(0, 5).SelectMany(Function(k) {"", "C0", "C1"}), codigos)
+    End Sub
 End Class
