@@ -388,8 +388,8 @@ Partial Public Class formconvereje
                     yRadial2 = matplanta(tramo + 1).pmyy
                     pendRadial = (yRadial1 - yRadial2) / (xRadial1 - xRadial2)
                     ordRadial = (xRadial1 * yRadial2 - xRadial2 * yRadial1) / (xRadial1 - xRadial2)
-                    xCorte = (ordPerp - ordRadial) / (pendRadial - pendPerp)
-                    yCorte = ordPerp + pendPerp * xCorte
+                    xCorte = xRadial1 - ((xRadial1 - xRecta2) * (xRecta2 - xRecta1) + (yRadial1 - yRecta2) * (yRecta2 - yRecta1)) / ((xRadial2 - xRadial1) * (xRecta2 - xRecta1) + (yRadial2 - yRadial1) * (yRecta2 - yRecta1)) * (xRadial2 - xRadial1)
+                    yCorte = yRadial1 - ((xRadial1 - xRecta2) * (xRecta2 - xRecta1) + (yRadial1 - yRecta2) * (yRecta2 - yRecta1)) / ((xRadial2 - xRadial1) * (xRecta2 - xRecta1) + (yRadial2 - yRadial1) * (yRecta2 - yRecta1)) * (yRadial2 - yRadial1)
                 End If
 
                 ' Here the straight runs from matplanta(tramo + 1) to matplanta(tramo + 2). Its
@@ -410,8 +410,8 @@ Partial Public Class formconvereje
                     yRadial2 = matplanta(tramo).pmyy
                     pendRadial = (yRadial1 - yRadial2) / (xRadial1 - xRadial2)
                     ordRadial = (xRadial1 * yRadial2 - xRadial2 * yRadial1) / (xRadial1 - xRadial2)
-                    xCorte = (ordPerp - ordRadial) / (pendRadial - pendPerp)
-                    yCorte = ordPerp + pendPerp * xCorte
+                    xCorte = xRadial1 - ((xRadial1 - xRecta1) * (xRecta2 - xRecta1) + (yRadial1 - yRecta1) * (yRecta2 - yRecta1)) / ((xRadial2 - xRadial1) * (xRecta2 - xRecta1) + (yRadial2 - yRadial1) * (yRecta2 - yRecta1)) * (xRadial2 - xRadial1)
+                    yCorte = yRadial1 - ((xRadial1 - xRecta1) * (xRecta2 - xRecta1) + (yRadial1 - yRecta1) * (yRecta2 - yRecta1)) / ((xRadial2 - xRadial1) * (xRecta2 - xRecta1) + (yRadial2 - yRadial1) * (yRecta2 - yRecta1)) * (yRadial2 - yRadial1)
                 End If
 
                 halla_angulo_centesimal(xCorte, yCorte, xInicio, yInicio, angulo)
