@@ -300,8 +300,8 @@ Partial Public Class formconvereje
                             yb2 = matplanta(j2 + 1).pmyy
                             m2b = (ya2 - yb2) / (xa2 - xb2)
                             n2b = (xa2 * yb2 - xb2 * ya2) / (xa2 - xb2)
-                            xcencal = (n2 - n2b) / (m2b - m2)
-                            ycencal = n2 + m2 * xcencal
+                            xcencal = xa2 - ((xa2 - xb) * (xb - xa) + (ya2 - yb) * (yb - ya)) / ((xb2 - xa2) * (xb - xa) + (yb2 - ya2) * (yb - ya)) * (xb2 - xa2)
+                            ycencal = ya2 - ((xa2 - xb) * (xb - xa) + (ya2 - yb) * (yb - ya)) / ((xb2 - xa2) * (xb - xa) + (yb2 - ya2) * (yb - ya)) * (yb2 - ya2)
                         End If
                         ' Curve then straight: the perpendicular at the start of the following
                         ' straight, which is the spiral's end, meets the line from the curve
@@ -322,8 +322,8 @@ Partial Public Class formconvereje
                             yb2 = matplanta(j2).pmyy
                             m2b = (ya2 - yb2) / (xa2 - xb2)
                             n2b = (xa2 * yb2 - xb2 * ya2) / (xa2 - xb2)
-                            xcencal = (n2 - n2b) / (m2b - m2)
-                            ycencal = n2 + m2 * xcencal
+                            xcencal = xa2 - ((xa2 - xa) * (xb - xa) + (ya2 - ya) * (yb - ya)) / ((xb2 - xa2) * (xb - xa) + (yb2 - ya2) * (yb - ya)) * (xb2 - xa2)
+                            ycencal = ya2 - ((xa2 - xa) * (xb - xa) + (ya2 - ya) * (yb - ya)) / ((xb2 - xa2) * (xb - xa) + (yb2 - ya2) * (yb - ya)) * (yb2 - ya2)
                         End If
 
                         ' When the azimuth changes by less than 0.01 across the spiral, the two
