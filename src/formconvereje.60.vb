@@ -45,8 +45,8 @@ Repi3:
             latitud = ""
             longitud = ""
 
-            ' Each point is written as "lon,lat,h". The first field goes to column 1, the second
-            ' to column 2 and the rest to column 3. Val turns a missing field into 0.
+            ' Each point is written as "lon,lat,h" or "lon,lat". The first field goes to column 1,
+            ' the second to column 2 and the rest to column 3. Val turns a missing field into 0.
             numlinea = 1
             zoneador = InStr(1, puntolatitud, ",", vbTextCompare)
             If zoneador <> 0 Then
@@ -58,6 +58,9 @@ Repi3:
             If zoneador <> 0 Then
                 latitud = Mid(puntolatitud, numlinea, zoneador - numlinea)
                 numlinea = zoneador + 1
+            Else
+                latitud = Mid(puntolatitud, numlinea, Len(puntolatitud) - (numlinea - 1))
+                numlinea = Len(puntolatitud) + 1
             End If
 
             longitud = Mid(puntolatitud, numlinea, Len(puntolatitud) - (numlinea - 1))
