@@ -510,4 +510,21 @@ Public Class AxisConversionTests
         Dim codigos = File.ReadAllLines(Path.Combine(raiz, "eje.trv")).Select(Function(l) l.Split(","c)).Where(Function(c) c.Length = 3).Select(Function(c) c(2).Trim())
         Assert.Equal(Enumerable.Range(0, 5).SelectMany(Function(k) {"", "C0", "C1"}), codigos)
     End Sub
+
+    ''' A plan that opens with an arc, and whose file ends with a blank line, leaves as SPECTRA
+    ''' PRECISION FOCUS2 whole: the short straight put in front of it does not push the last
+    ''' element out.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaPlantaQueEmpiezaEnArcoSaleEnFocus2ConTodosSusElementos()
+        Dim raiz As String = Carpeta()
+        Dim lineas = Planta.Split({vbCrLf}, StringSplitOptions.None).ToList()
+        lineas(1) = "p.i   150.000000    1107.482310    2104.539319  57.9577471546       0.000000        0.00000       0.000000"
+        lineas.RemoveRange(2, 2)
+        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), String.Join(vbCrLf, lineas) & vbCrLf & vbCrLf)
+        File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
+        Convierte("DATACONVERT", "SPECTRA PRECISION FOCUS2", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"))
+        Assert.Equal({"START", "STRAIGHT", "ARC", "SPIRAL", "STRAIGHT", "ARC", "STRAIGHT"},
+                     File.ReadAllLines(Path.Combine(raiz, "eje.hf2")).Select(Function(l) l.Split(" "c)(0)))
+    End Sub
 End Class
