@@ -43,7 +43,7 @@ Partial Public Class formconvereje
                 ii = ii + 1
                 ' The first two lines of the plan text file are skipped. The profile file below
                 ' skips only one.
-                If ii = 1 Or ii = 2 Then
+                If ii = 1 Or ii = 2 Or Trim(linea) = "" Then
                 Else
 
                     [long] = Len(linea)
@@ -339,7 +339,7 @@ INICIO2:
             Do
                 linea = LineInput(numfichasc)
                 ll = ll + 1
-                If ll = 1 Then
+                If ll = 1 Or Trim(linea) = "" Then
                 Else
 
                     [long] = Len(linea)
