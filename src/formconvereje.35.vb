@@ -47,7 +47,7 @@ esplante2:
                 CadenaWNN = LineInput(numfichasc)
                 Numelinea = Numelinea + 1
                 ' The first two input lines hold no element. The profile file skips only one.
-                If Numelinea = 1 Or Numelinea = 2 Then
+                If Numelinea = 1 Or Numelinea = 2 Or Trim(CadenaWNN) = "" Then
                 Else
                     LongFrase = Len(CadenaWNN)
                     PosReverse = 1
@@ -298,7 +298,7 @@ esp:
                 CadenaWNN = LineInput(numfichasc)
                 Numelinea = Numelinea + 1
                 ' The profile file has a single header line.
-                If Numelinea = 1 Then
+                If Numelinea = 1 Or Trim(CadenaWNN) = "" Then
                 Else
                     LongFrase = Len(CadenaWNN)
                     PosReverse = 1
