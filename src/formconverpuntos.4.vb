@@ -494,8 +494,9 @@ GoControl_1:
 						valory = Val(Trim(ey))
 						valorz = Val(Trim(ez))
 						totmedio = totmedio + 1
-						matnomcod(totmedio, 0) = normcodhead
-						matnomcod(totmedio, 1) = codextras
+						' Entities such as &amp; in the attributes are decoded, as the LandXML writer escapes them.
+						matnomcod(totmedio, 0) = System.Net.WebUtility.HtmlDecode(normcodhead)
+						matnomcod(totmedio, 1) = System.Net.WebUtility.HtmlDecode(codextras)
 						
 						matvalxyz(totmedio, 0) = valorx
 						matvalxyz(totmedio, 1) = valory
@@ -708,7 +709,7 @@ GoControl_1:
 							valorx = matcoditeorig(1, 4)
 							valory = matcoditeorig(1, 5)
 							valorz = matcoditeorig(1, 3)
-							codextras = descriptpunt
+							codextras = System.Net.WebUtility.HtmlDecode(descriptpunt)
 							totmedio = totmedio + 1
 							matnomcod(totmedio, 0) = normcodhead
 							matnomcod(totmedio, 1) = codextras
