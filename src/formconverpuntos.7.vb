@@ -97,6 +97,8 @@ Partial Public Class formconverpuntos
                         carac = 1
                         contadored = 0
                         variable3 = ""
+                        ' A blank line holds no code and is skipped.
+                        If lonli3 = 0 Then GoTo 44
 1024:
                         ' Commas and control characters separate fields, and a run of them
                         ' collapses, so an empty field takes no slot: "A,,C" puts A in slot 1 and
@@ -714,9 +716,9 @@ Partial Public Class formconverpuntos
                     progresopun.Minimum = 0
                     progresopun.Maximum = totmedio
                     progresopun.Value = 0
-                    ' incremento restarts at 600 for the entities section instead of going on from
-                    ' the table and block count.
-                    incremento = 600
+                    ' incremento moves up to 600 for the entities section unless the table and
+                    ' block count has already gone past it.
+                    If incremento < 600 Then incremento = 600
                     ' tama is the text size as Str text, so a size of 0.5 gives " 0.5".
                     tama = Str(s)
 90:
@@ -786,6 +788,7 @@ Partial Public Class formconverpuntos
                         progresopun.Maximum = totmedio
                         progresopun.Value = 0
                         numpolis = 0
+                        ReDim matpolis(totmedio, 2)
                         For ci1 = 1 To totmedio
                             progresopun.Value = ci1
                             numpunto = ""
@@ -809,7 +812,7 @@ Partial Public Class formconverpuntos
                             ' tail at point 5 and A1 with the closing tail at point 9 give the
                             ' span 5..9.
                             If Trim(UCase(colacod)) = Trim(UCase(cam2)) Then
-                                ' matpolis has room for 100 polylines, rows 1 to 100.
+                                ' matpolis has one row per point, enough for every polyline.
                                 For d = 1 To numpolis
                                     If matpolis(d, 2) = cuerpocod And Val(matpolis(d, 1)) = 0 Then
                                         matpolis(d, 1) = Str(ci1)
