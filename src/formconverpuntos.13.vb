@@ -1,6 +1,9 @@
 Partial Public Class formconverpuntos
     Inherits System.Windows.Forms.Form
 
+    ' Handle of the POLYLINE header being written, the owner (group 330) of its vertices and SEQEND.
+    Private cabeceraPolilinea As String
+
     ''' <summary>
     ''' Writes the POLYLINE header. Group 66 set to 1 says vertices follow, so call RUT_VERTICE for
     ''' each point and then FINAL_POLILINEA.
@@ -15,6 +18,7 @@ Partial Public Class formconverpuntos
         ' (group 5). Resetting the counter mid-file would repeat handles.
         incremento = incremento + 1
         vertistr = Trim(Str(incremento))
+        cabeceraPolilinea = vertistr
 
 
         ' Output alternates lines: a DXF group code, then its value.
@@ -107,7 +111,7 @@ Partial Public Class formconverpuntos
         linea = 330
 
         PrintLine(numfichdxf, linea)
-        linea = "8F"
+        linea = cabeceraPolilinea
 
         PrintLine(numfichdxf, linea)
         linea = 100
@@ -189,7 +193,7 @@ Partial Public Class formconverpuntos
         linea = 330
 
         PrintLine(numfichdxf, linea)
-        linea = "8F"
+        linea = cabeceraPolilinea
 
         PrintLine(numfichdxf, linea)
         linea = 100
