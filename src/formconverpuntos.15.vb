@@ -302,6 +302,10 @@ Partial Public Class formconverpuntos
                 If posesp <> 0 Then
                     yy = Mid(contenidolinea, inicioult, posesp - inicioult)
                     inicioult = posesp + 1
+                ElseIf inicioult > 1 Then
+                    ' With one comma the rest is the latitude and the height is left empty.
+                    yy = Mid(contenidolinea, inicioult)
+                    inicioult = Len(contenidolinea) + 1
                 End If
                 ' With two commas this is the height. Any part left empty becomes 0 through Val.
                 zz = Mid(contenidolinea, inicioult, Len(contenidolinea) - (inicioult - 1))
