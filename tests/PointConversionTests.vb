@@ -267,4 +267,68 @@ Public Class PointConversionTests
             Cierra()
         End Try
     End Sub
+    ' An ASCII file that already ends in .asc, converted to ASCII, goes to name-N.asc: the input stays as it was.
+    <Fact>
+    Public Sub UnAsciiPuntoAscNoSobrescribeLaEntrada()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.asc")
+        File.WriteAllLines(entrada, Puntos)
+        Try
+            Convierte(entrada, "ASCII")
+            Assert.Equal(Puntos, File.ReadAllLines(entrada))
+            Assert.Equal(5, File.ReadAllLines(Path.Combine(dir, "obra-N.asc")).Length)
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
+    ' A LandXML point without code takes no code from the point before it.
+    <Fact>
+    Public Sub UnPuntoLandxmlSinCodigoQuedaSinCodigo()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.xml")
+        File.WriteAllLines(entrada, {"<?xml version=""1.0""?>", "<LandXML>", "<CgPoints>",
+                                     "<CgPoint name=""P1"" code=""EJE"">4474820.500 441250.125 652.310</CgPoint>",
+                                     "<CgPoint name=""P2"">4474835.250 441262.750 652.880</CgPoint>",
+                                     "</CgPoints>", "</LandXML>"})
+        Try
+            Convierte(entrada, "ASCII", formato:="LandXML")
+            Dim filas = File.ReadAllLines(Path.Combine(dir, "obra.asc")).Skip(1).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).ToList()
+            Assert.Equal({"P2", "441262.750", "4474835.250", "652.880"}, filas(1))
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
+    ' A code with an ampersand makes a LandXML file that an XML reader opens, and it comes back the same.
+    <Fact>
+    Public Sub UnCodigoConAmpersandSaleEnUnLandxmlValido()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt")
+        File.WriteAllLines(entrada, {"P1 441250.125 4474820.500 652.310 A&B"})
+        Try
+            Convierte(entrada, "LandXML")
+            Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
+            Assert.Equal("A&B", XDocument.Load(Path.Combine(dir, "obra.xml")).Descendants(ns + "CgPoint").Single().@code)
+            Convierte(Path.Combine(dir, "obra.xml"), "ASCII", formato:="LandXML")
+            Assert.EndsWith(" A&B", File.ReadAllLines(Path.Combine(dir, "obra.asc"))(1))
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
+    ' A blank line in the code table does not stop the DXF before its end.
+    <Fact>
+    Public Sub UnaLineaEnBlancoEnLaTablaDeCodigosNoCortaElDxf()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt"), tabla = Path.Combine(dir, "obra.cod")
+        File.WriteAllLines(entrada, Puntos)
+        File.WriteAllLines(tabla, {"Tabla", "codigo,capa,tipo,color,bloque", "EJE,EJES,1,1", "", "BORDE,BORDES,1,2"})
+        Try
+            Convierte(entrada, "DXF", despues:=Sub(f)
+                                                  f.Checkcodigos.Checked = True
+                                                  ruta = tabla : Pulsa(f.eligetablacod)
+                                                  Pulsa(f.conversion)
+                                              End Sub)
+            Assert.Equal("EOF", Pares(Path.Combine(dir, "obra.dxf")).Last().Value)
+        Finally
+            Cierra()
+        End Try
+    End Sub
 End Class
