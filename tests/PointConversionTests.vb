@@ -331,4 +331,27 @@ Public Class PointConversionTests
             Cierra()
         End Try
     End Sub
+    ' A Google Earth point given as longitude,latitude, with no height, keeps its latitude.
+    <Fact>
+    Public Sub UnPuntoKmlSinAlturaConservaSuLatitud()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.kml")
+        Dim marca = Function(c As String) {"<Placemark>", "<description>EJE</description>", "<Point>", "<coordinates>" & c & "</coordinates>", "</Point>", "</Placemark>"}
+        File.WriteAllLines(entrada, {"<kml>", "<Document>", "<Folder>", "<name>Obra</name>"}.Concat(marca("-3.7,40.4,0")).Concat(marca("-3.7,40.4")).Concat({"</Folder>", "</Document>", "</kml>"}))
+        ' The folder to read is the first one offered.
+        Dim carpetaKml As New Timer With {.Interval = 150}
+        AddHandler carpetaKml.Tick, Sub()
+                                        Dim s = Application.OpenForms.OfType(Of FormSelec_4)().FirstOrDefault(Function(x) x.Visible)
+                                        If s IsNot Nothing Then s.aceptar.PerformClick()
+                                    End Sub
+        carpetaKml.Start()
+        Try
+            Convierte(entrada, "ASCII", formato:="Google Earth")
+            Dim filas = File.ReadAllLines(Path.Combine(dir, "obra.asc")).Skip(1).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).ToList()
+            Assert.Equal(2, filas.Count)
+            Assert.Equal(filas(0).Skip(1).Take(2), filas(1).Skip(1).Take(2))
+        Finally
+            carpetaKml.Stop()
+            Cierra()
+        End Try
+    End Sub
 End Class
