@@ -83,9 +83,13 @@ Partial Public Class formentraalzaman
 
         ' Blank images are attached before the early exits below, so an exit still replaces
         ' any earlier image.
+        If g IsNot Nothing Then g.Dispose()
+        If ventaalza.Image IsNot Nothing Then ventaalza.Image.Dispose()
         bmp = New Bitmap(ventaalza.Width, ventaalza.Height)
         g = Graphics.FromImage(bmp)
         ventaalza.Image = bmp
+        If g2 IsNot Nothing Then g2.Dispose()
+        If VentaFondo.Image IsNot Nothing Then VentaFondo.Image.Dispose()
         bmp2 = New Bitmap(VentaFondo.Width, VentaFondo.Height)
         g2 = Graphics.FromImage(bmp2)
         VentaFondo.Image = bmp2
@@ -176,16 +180,22 @@ Partial Public Class formentraalzaman
 
         'crea el mapa de pixels
 
+        If g IsNot Nothing Then g.Dispose()
+        If ventaalza.Image IsNot Nothing Then ventaalza.Image.Dispose()
         bmp = New Bitmap(ventaalza.Width, ventaalza.Height)
         ' New bitmaps are created on every redraw. gmom and gmom2 draw directly on the
         ' controls, not into these bitmaps.
         g = Graphics.FromImage(bmp)
         ventaalza.Image = bmp
+        If gmom IsNot Nothing Then gmom.Dispose()
         gmom = ventaalza.CreateGraphics
 
+        If g2 IsNot Nothing Then g2.Dispose()
+        If VentaFondo.Image IsNot Nothing Then VentaFondo.Image.Dispose()
         bmp2 = New Bitmap(VentaFondo.Width, VentaFondo.Height)
         g2 = Graphics.FromImage(bmp2)
         VentaFondo.Image = bmp2
+        If gmom2 IsNot Nothing Then gmom2.Dispose()
         gmom2 = VentaFondo.CreateGraphics
 
         ' zoom 0 resets to the full alignment extents. It stores the resulting scale in
