@@ -120,7 +120,7 @@ Partial Public Class formentraalzaman
                             Continue While
                         End If
                         trozo = trozo & letra
-                        v(ncampo) = trozo
+                        If ncampo <= 10 Then v(ncampo) = trozo
                         M = M + 1
                     Loop While M <= longi
                 End If
