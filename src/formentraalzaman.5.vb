@@ -317,6 +317,9 @@ Partial Public Class formentraalzaman
             rutpunto(Me.Textlongitud.Text)
             rutpunto(Me.Textpsale.Text)
 
+            ' A PK equal to the previous vertex's leaves the grade undefined, so the edit is not made.
+            If regi1 > 4 And ((Me.oppkentra.Checked And Val(Me.TextPk.Text) = pkant) Or (Not Me.oppkentra.Checked And Val(Me.TextLongi.Text) = 0)) Then Exit Sub
+
             ' comprobacion de los cambios
             If Me.opkv.Checked = True Then
                 If Me.oppkentra.Checked = True Then
