@@ -627,4 +627,75 @@ Public Class EditorTunnelTests
             reloj.Start()
         End Try
     End Sub
+
+    ' A PK equal to the previous vertex's gives no grade: such a point is not added, nor is such an
+    ' edit made.
+    <Fact>
+    Public Sub PkIgualAlAnteriorNoSeAnadeNiSeEdita()
+        fichero = Path.Combine(carpeta, "alz5.maz")
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                For Each v In {"0|100|0", "200|104|0", "200|106|0"}
+                    Dim d = v.Split("|"c)
+                    f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
+                    Pulsa(f.insertar)
+                Next
+                Assert.Equal(2, f.Datagrid1.RowCount)
+                f.Datagrid1(0, 1).Selected = True
+                Pulsa(f.ToolEditar)
+                f.TextPk.Text = "0" : Pulsa(f.insertar)
+                Pulsa(f.cancelar)
+                Assert.Equal(2, Celda(f.Datagrid1, 5, 0), 4)
+                Pulsa(f.GuardarToolStripMenuItem)
+                Pulsa(f.SalirToolStripMenuItem)
+                Assert.False(f.Visible)
+            End Sub))
+    End Sub
+
+    ' A vertex edited after an undo: what was undone can no longer be redone.
+    <Fact>
+    Public Sub EdicionTrasDeshacerNoDejaRehacer()
+        fichero = Path.Combine(carpeta, "alz6.maz")
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                For Each v In {"0|100|0", "200|104|0", "500|98|0"}
+                    Dim d = v.Split("|"c)
+                    f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
+                    Pulsa(f.insertar)
+                Next
+                Pulsa(f.ToolDeshacer)
+                f.Datagrid1(0, 1).Selected = True
+                Pulsa(f.ToolEditar)
+                f.Textcota.Text = "106" : Pulsa(f.insertar)
+                ' Mono runs the click of a disabled tool button: pressed only as a user can.
+                If f.ToolRehacer.Enabled Then Pulsa(f.ToolRehacer)
+                Assert.Equal(2, f.Datagrid1.RowCount)
+                Assert.Equal(106, Celda(f.Datagrid1, 1, 1), 4)
+                Pulsa(f.GuardarToolStripMenuItem)
+                Pulsa(f.SalirToolStripMenuItem)
+                Assert.False(f.Visible)
+            End Sub))
+    End Sub
+
+    ' A profile file with a blank line opens whole; a first vertex whose stretch does not start at
+    ' its own chainage is marked in the start column.
+    <Fact>
+    Public Sub AlzadoConLineaEnBlancoSeAbreYMarcaSuInicio()
+        fichero = Path.Combine(carpeta, "alz7.maz")
+        File.WriteAllLines(fichero, {"cabecera",
+            "      0.000000    100.0000      0.0000      0.0000      0.000000     2.000000     10.0000    200.0000",
+            "",
+            "    200.000000    104.0000      0.0000      0.0000      2.000000     0.000000    200.0000    200.0000"})
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                Pulsa(f.AbrirToolStripMenuItem)
+                Dim g = f.Datagrid1
+                Assert.Equal(2, g.RowCount)
+                Assert.Equal(Drawing.Color.Magenta, g(6, 0).Style.ForeColor)
+                Assert.Equal("", g(8, 0).Value)
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+    End Sub
 End Class
