@@ -249,9 +249,7 @@ Partial Public Class formentraejeman
                     rut_guardar()
 
                 End If
-            End If
-
-            If cambios = False Then
+            Else
                 mensaje(frase30, "SN", frase0, respuesta)
                 If respuesta = 6 Then
                     rut_guardar()
