@@ -698,4 +698,41 @@ Public Class EditorTunnelTests
                 Pulsa(f.SalirToolStripMenuItem)
             End Sub))
     End Sub
+
+    ' A plan file that ends with an empty line opens.
+    <Fact>
+    Public Sub EjeConLineaVaciaAlFinalSeAbre()
+        fichero = Path.Combine(carpeta, "eje_vacia.mpl")
+        File.WriteAllLines(fichero, {"eje", "p.i 0.000000 1000.000000 2000.000000 50.0000000000 0.000000 0.00000 0.000000",
+            "rec 0.000000 1000.000000 2000.000000 50.0000000000 100.000000 0.00000 0.000000",
+            "p.f 100.000000 1070.710678 2070.710678 50.0000000000 0.000000 0.00000 0.000000", ""})
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                Pulsa(f.AbrirToolStripMenuItem)
+                Assert.Equal(2, f.Datagrid1.RowCount)
+                Assert.Equal(100, Celda(f.Datagrid1, 5, 0), 3)
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+    End Sub
+
+    ' The parameter of a clothoid that ends the plan edited: its length becomes A²/R.
+    <Fact>
+    Public Sub ClotoideFinalEditadaTomaSuNuevaLongitud()
+        fichero = Path.Combine(carpeta, "eje_clo.mpl")
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                f.oppkini.Checked = True
+                f.Textpk.Text = "0" : f.Textx.Text = "1000" : f.Texty.Text = "2000" : f.Textacimut.Text = "50"
+                Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                f.Textrad.Text = "300" : f.Textclot.Text = "150" : Pulsa(f.insertar)
+                Dim g = f.Datagrid1
+                g.CurrentCell = g(0, 1)
+                Pulsa(f.ToolEditar)
+                f.Textclot.Text = "180" : Pulsa(f.insertar)
+                Assert.Equal(108, Celda(g, 5, 1), 3)
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+    End Sub
 End Class
