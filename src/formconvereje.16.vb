@@ -23,9 +23,10 @@ Partial Public Class formconvereje
             numfichasc2 = FreeFile()
             FileOpen(numfichasc2, direccionbase & "\intermedio2.mpl", OpenMode.Output)
             ' The loop reads a line before it tests EOF, so each input file must hold at least one
-            ' line.
+            ' line. Blank lines are not copied.
             Do
                 linea = LineInput(numfichasc)
+                If Trim(linea) = "" Then Continue Do
                 PrintLine(numfichasc2, linea)
             Loop While EOF(numfichasc) = False
             verplanta2.Enabled = True
