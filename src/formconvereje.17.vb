@@ -790,9 +790,9 @@ Partial Public Class formconvereje
                     FilePut(numfichmedio, regismedioalza, contareg)
                     Exit Do
                 End If
-                ' A point needs at least three more lines after its pair, and a curve four;
-                ' otherwise the loop stops.
-                If k + 3 < conttotal Then
+                ' A point needs the next pair after its pair, and a curve four more lines, since
+                ' the last record must be a point; otherwise the loop stops.
+                If k + 3 <= conttotal Then
                     If asc(k + 2, 0) = 80 Then
                         contareg = contareg + 1
                         regismedioalza.apk = cotale
@@ -930,7 +930,7 @@ Partial Public Class formconvereje
                         If pendienteal0 = 0 Then
                             pensale = ((cotalp0 - cota2) / (cotal0 - cota1)) * 100
                         Else
-                            pensale = ((longipon - var1) / (cotaexini1 - cotafintram)) * 100
+                            pensale = ((longipon - cota2) / (cotaexini1 - cota1)) * 100
                         End If
                         FileGet(numfichmedio, regismedioalza, J)
                         regismedioalza.apenentra = penentra
@@ -1224,7 +1224,7 @@ Partial Public Class formconvereje
                         FilePut(numfichmedio, regismedioalza, contareg)
                         Exit Do
                     End If
-                    If i + 3 < np Then
+                    If i + 3 <= np Then
                         If asc(i + 2, 0) = 80 Then
                             contareg = contareg + 1
                             regismedioalza.apk = Cota1
@@ -1351,7 +1351,7 @@ Partial Public Class formconvereje
                             If pendienteal0 = 0 Then
                                 pensale = ((cotalp0 - cota2) / (cotal0 - cota1)) * 100
                             Else
-                                pensale = ((longipon - var1) / (cotaexini1 - cotafintram)) * 100
+                                pensale = ((longipon - cota2) / (cotaexini1 - cota1)) * 100
                             End If
                             FileGet(numfichmedio, regismedioalza, i)
                             regismedioalza.apenentra = penentra
