@@ -88,8 +88,9 @@ linea:
             Do
                 linsc = LineInput(numfichasc)
                 i = i + 1
-                ' The first two lines of the file are headers and produce no record.
-                paron = i = 1 Or i = 2
+                ' The first two lines of the file are headers and produce no record, nor does a
+                ' blank line.
+                paron = i = 1 Or i = 2 Or Trim(linsc) = ""
                 If paron = False Then
                     longsc = Len(linsc)
                     posi = 1
@@ -447,8 +448,8 @@ siguiente:
             Do
                 linsc = LineInput(numfichasc)
                 j = j + 1
-                ' Only the first line of this file is a header.
-                paron = j = 1
+                ' Only the first line of this file is a header. A blank line is skipped too.
+                paron = j = 1 Or Trim(linsc) = ""
                 If paron = True Then GoTo linea1
                 longsc = Len(linsc)
                 paso = 1
@@ -717,12 +718,13 @@ sigosec:
                         FilePut(numfichmedio, medio_seccion, numpun)
                         numpunsec1 = numpunsec1 - 1
                     End If
-                    ' Clearing the first four tokens keeps a shorter next line from reusing them.
-                    frases(1) = ""
-                    frases(2) = ""
-                    frases(3) = ""
-                    frases(4) = ""
                 End If
+                ' Clearing the first four tokens after every line, the header too, keeps a shorter
+                ' next line from reusing them, such as a point without a code the point count.
+                frases(1) = ""
+                frases(2) = ""
+                frases(3) = ""
+                frases(4) = ""
             Loop While EOF(numfichasc) = False
             For i = 4 To numpun
                 FileGet(numfichmedio, medio_seccion, i)
