@@ -52,7 +52,7 @@ lapla:
             Do
                 linf0fich = LineInput(numfichasc)
                 numlinea = numlinea + 1
-                If numlinea = 1 Or numlinea = 2 Then
+                If numlinea = 1 Or numlinea = 2 Or Trim(linf0fich) = "" Then
                     GoTo NOgrab0
                 End If
                 '+++++++++++++++++++
@@ -66,7 +66,7 @@ saltomm0:
                 ' Spaces, commas and any character below code 33 (tabs, control characters)
                 ' separate fields, and a run of them counts as one separator. Fields fill
                 ' cadena78 from index 1, so a line can hold at most 12 fields. An empty line
-                ' fails here because Asc needs a character.
+                ' is skipped above, since Asc needs a character.
                 If carac = " " Or carac = "," Or mmm < 33 Then
                     posi1 = posi1 + 1
                     If posi1 <= lentotal Then
@@ -677,7 +677,7 @@ NOgrab0:
                 linf0fich = LineInput(numfichasc)
                 numlinea = numlinea + 1
                 ' This block skips only one header line, where the alignment block skips two.
-                If numlinea = 1 Then
+                If numlinea = 1 Or Trim(linf0fich) = "" Then
                     GoTo NOgrab1
                 End If
                 '+++++++++++++++++++
@@ -983,13 +983,13 @@ salir2:
                         FilePut(numfichmedio, reg2, numrecor5)
                         dp -= 1
                     End If
-                    ' Clearing fields 1 to 4 keeps a short point line from inheriting offset,
-                    ' elevation or codes from the line before.
-                    cadena78(1) = ""
-                    cadena78(2) = ""
-                    cadena78(3) = ""
-                    cadena78(4) = ""
                 End If
+                ' Clearing fields 1 to 4 after every line, the section line too, keeps a short
+                ' point line from inheriting offset, elevation or codes from the line before.
+                cadena78(1) = ""
+                cadena78(2) = ""
+                cadena78(3) = ""
+                cadena78(4) = ""
             Loop Until EOF(numfichasc)
             '+++++++++++++++++++
             palabra = nomseccion2.Text
