@@ -75,7 +75,7 @@ inicioplanta:
         Do
             linea = LineInput(numfichasc)
             h = h + 1
-            If h = 1 Or h = 2 Then
+            If h = 1 Or h = 2 Or Trim(linea) = "" Then
 
             Else
                 longlinea = Len(linea)
@@ -941,7 +941,7 @@ finplanta:
             Do
                 linea2 = LineInput(numfichasc)
                 h2 = h2 + 1
-                If h2 = 1 Then
+                If h2 = 1 Or Trim(linea2) = "" Then
 
                 Else
                     longlinea2 = Len(linea2)
@@ -1233,7 +1233,7 @@ finplanta:
                         linea2 = "          </VerticalLine>"
                         PrintLine(numfichasc2, linea2)
                     End If
-                    If ialz = numalz Then Exit For
+                    If ialz = numalz And kvant <> 0 Then Exit For
                     linea2 = "          <VerticalLine style=" & estilo2 & " length=" & longrectastr & " grade=" & pendstr & ">"
                     PrintLine(numfichasc2, linea2)
                     If ialz = 4 Then
@@ -1356,6 +1356,12 @@ finplanta:
                                 Exit For
                             End If
                         Next
+                    ElseIf ialz = numalz - 1 Then
+                        pksigpvi = pksig
+                        cotasigpvi = cotasig
+                    Else
+                        pksigpvi = pkfintram
+                        cotasigpvi = cotav + (pkfintram - pkv) * (pensal / 100)
                     End If
                     difcotaade = cotasigpvi - cotav
                     difcotaadestr = Format(difcotaade, "0.000000")
