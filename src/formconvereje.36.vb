@@ -152,7 +152,7 @@ Partial Public Class formconvereje
             xstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
-        Do Until lineatxt = "          </Start>"
+        Do Until lineatxt.Trim() = "</Start>"
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 posicio = InStr(1, lineatxt, "station internalStation", vbTextCompare)
@@ -180,7 +180,7 @@ Partial Public Class formconvereje
             xendstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
-        Do Until lineatxt = "          </End>"
+        Do Until lineatxt.Trim() = "</End>"
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 posicio = InStr(1, lineatxt, "station internalStation", vbTextCompare)
