@@ -218,12 +218,13 @@ Public Class AxisConversionTests
     ''' <summary>
     ''' The plan leaves as HTRAZADO whole: one row per element and one for the axis end, each with
     ''' the P.K., length, X, Y and azimuth of its start, and the radius of an arc or the parameter
-    ''' of a clothoid; the run ends with the end-of-conversion message.
+    ''' of a clothoid; the run ends with the end-of-conversion message. Blank lines at the end of
+    ''' the plan file add no row.
     ''' </summary>
     <Fact>
     Public Sub LaPlantaSaleEnHtrazadoConTodosSusElementos()
         Dim raiz As String = Carpeta()
-        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), Planta & vbCrLf & vbCrLf & vbCrLf)
         File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
         ' No longer working file left by an earlier conversion: its records would lie past this plan's.
         File.Delete(Path.Combine(Application.StartupPath, "intermedio.mpl"))
@@ -526,5 +527,19 @@ Public Class AxisConversionTests
         Convierte("DATACONVERT", "SPECTRA PRECISION FOCUS2", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"))
         Assert.Equal({"START", "STRAIGHT", "ARC", "SPIRAL", "STRAIGHT", "ARC", "STRAIGHT"},
                      File.ReadAllLines(Path.Combine(raiz, "eje.hf2")).Select(Function(l) l.Split(" "c)(0)))
+    End Sub
+
+    ''' <summary>
+    ''' A Geodimeter 3D profile of two points, a curve and two points leaves as DATACONVERT whole,
+    ''' with the grade before the curve.
+    ''' </summary>
+    <Fact>
+    Public Sub UnAlzadoGeodimeter3DSaleEnteroConSuRasanteAntesDelAcuerdo()
+        Dim raiz As String = Carpeta()
+        File.WriteAllLines(Path.Combine(raiz, "perfil#2"), {"15=perfil", "80=0", "39=100", "80=100", "39=102", "80=200", "39=104", "84=0.0001", "80=300", "39=104", "80=400", "39=104", "80=500", "39=106"})
+        Convierte("GEODIMETER CU-ROAD 3D", "DATACONVERT", "", Path.Combine(raiz, "perfil#2"))
+        Dim filas = Numeros(Path.Combine(raiz, "perfil#2.maz"))
+        Assert.Equal({0.0, 100, 250, 400, 500}, filas.Select(Function(c) c(0)))
+        Assert.Equal(2, filas(1)(5), 4)
     End Sub
 End Class
