@@ -68,7 +68,7 @@ Partial Public Class formconvereje
                 ' line. The first two lines are headers and are never parsed.
                 linea = LineInput(numfichasc)
                 numlinea = numlinea + 1
-                If numlinea = 1 Or numlinea = 2 Then
+                If numlinea = 1 Or numlinea = 2 Or Trim(linea) = "" Then
                     GoTo salta
                 End If
                 largo = Len(linea)
@@ -85,8 +85,8 @@ Partial Public Class formconvereje
                 ' Fields are stored in campoplanta from index 1.
                 Do
                     letra2 = Mid(linea, fin, 1)
-                    ' An empty line gives Asc an empty string, which raises an error, so no
-                    ' parsed line may be blank.
+                    ' Blank lines are skipped above, as Asc raises an error on the empty string
+                    ' Mid returns for them.
                     dato = Asc(letra2)
 
                     If letra2 = " " Or letra2 = "," Or dato < 33 Then
