@@ -92,7 +92,7 @@ Partial Public Class formconvereje
 11:             lineazz = LineInput(numfichasc)
                 numlin = numlin + 1
                 ' The first two lines of the file are headings and are skipped.
-                If numlin = 1 Or numlin = 2 Then
+                If numlin = 1 Or numlin = 2 Or Trim(lineazz) = "" Then
 
                 Else
 
