@@ -68,7 +68,7 @@ Partial Public Class formconvereje
                 textolinea = LineInput(numfichasc)
                 numlinea = numlinea + 1
                 ' The first two input lines are headers and produce no record.
-                If numlinea = 1 Or numlinea = 2 Then
+                If numlinea = 1 Or numlinea = 2 Or Trim(textolinea) = "" Then
                 Else
                     numcaract = Len(textolinea)
                     inicio = 1
