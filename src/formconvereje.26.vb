@@ -51,7 +51,7 @@ Partial Public Class formconvereje
             x = x + 1
 
             ' The first two lines are headers.
-            If x = 1 Or x = 2 Then
+            If x = 1 Or x = 2 Or Trim(reg0) = "" Then
                 GoTo 3857
 
             End If
