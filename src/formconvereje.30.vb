@@ -35,7 +35,7 @@ Partial Public Class formconvereje
                     i = i + 1
                     ' The plan input has two heading lines, the profile input one and the section
                     ' input none.
-                    If i = 1 Or i = 2 Then
+                    If i = 1 Or i = 2 Or Trim(aux2) = "" Then
                         'no hacer nada: son rótulos iniciales
                     Else
                         ' Splits the line into fields at spaces, commas and any character below
