@@ -57,7 +57,7 @@ salta:
                 linea = LineInput(numfichasc)
                 j = j + 1
                 ' The first two input lines are headers and are skipped.
-                If j = 1 Or j = 2 Then
+                If j = 1 Or j = 2 Or Trim(linea) = "" Then
                 Else
                     longlinea = Len(linea)
                     n = 1
