@@ -68,7 +68,7 @@ Partial Public Class formconvereje
 
                 n = n + 1
                 ' The first two lines of the alignment file are headers.
-                If n = 1 Or n = 2 Then
+                If n = 1 Or n = 2 Or Trim(lonfile) = "" Then
                     'No procesamos esa línea.
                 Else
 
@@ -84,9 +84,9 @@ Partial Public Class formconvereje
                     Dim caradd As String
                     caradd = ""
                     ' Splits the line into fields at spaces, commas and control characters. The
-                    ' first field goes to frase(1) and index 0 is never used. An empty line makes
-                    ' Asc raise an error, because Mid returns an empty string. More than 12 fields
-                    ' overflow frase.
+                    ' first field goes to frase(1) and index 0 is never used. Blank lines are
+                    ' skipped above, as Asc raises an error on the empty string Mid returns for
+                    ' them. More than 12 fields overflow frase.
                     While 1
                         punter = Mid(lonfile, inni, 1) 'carácter.
                         posiesp = Asc(punter)
