@@ -527,6 +527,9 @@ Public Class AxisConversionTests
         Convierte("DATACONVERT", "SPECTRA PRECISION FOCUS2", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"))
         Assert.Equal({"START", "STRAIGHT", "ARC", "SPIRAL", "STRAIGHT", "ARC", "STRAIGHT"},
                      File.ReadAllLines(Path.Combine(raiz, "eje.hf2")).Select(Function(l) l.Split(" "c)(0)))
+        ' As HTRAZADO, too, the blank line is skipped.
+        Convierte("DATACONVERT", "HTRAZADO", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"))
+        Assert.Equal({"CIRC.", "CLOT.", "RECTA", "CIRC.", "RECTA", "RECTA"}, File.ReadAllLines(Path.Combine(raiz, "eje_pl.sal")).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(c) c.Length = 8).Select(Function(c) c(1)))
     End Sub
 
     ''' <summary>
