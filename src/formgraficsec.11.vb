@@ -75,6 +75,8 @@ punto3:
                     End If
                     i = i + 1
                 End While
+                ' No further "<" on the line: the rest is text after the last tag.
+                If nfcorchete < k2 Then Continue While
 
                 For i3 = nfcorchete + 1 To z
                     If Val(Asc(Mid(lineatxt, i3, 1))) = Asc(">") Then
