@@ -423,10 +423,10 @@ Partial Public Class formgraficsec
                     FilePut(numfichmedio, regmediosecc, secuencial2)
                 End With
                 puntoperfil = puntoperfil - 1
-                ' Only the fields a point row uses are cleared. This stops a shorter next line
-                ' from inheriting values from this one.
-                cc(1) = "" : cc(2) = "" : cc(3) = "" : cc(4) = ""
             End If
+            ' Only the fields a point row uses are cleared, after every line, the header too. This
+            ' stops a shorter next line from inheriting values from this one.
+            cc(1) = "" : cc(2) = "" : cc(3) = "" : cc(4) = ""
         Loop While Not (EOF(numfich))
         FileClose(numfich)
 
