@@ -65,21 +65,21 @@ Partial Public Class formgraficsec
             'LEE ALZADO________________________________________________________
 
             maxpkpk = 0
-            ' Every line must have the form code=value; without "=", Mid gets a length of -1 and
-            ' fails. The file must hold at least one line, because EOF is tested only after
+            ' A line without "=", such as a blank one, is skipped, as Mid would get a length of
+            ' -1. The file must hold at least one line, because EOF is tested only after
             ' LineInput.
             Do
                 cadena = LineInput(numfichasc) 'lee una linea (nombre=dato) del fichero
                 cadena = Trim(cadena)
                 posicio = InStr(1, cadena, "=", CompareMethod.Text)
+                If posicio = 0 Then Continue Do
                 codi = Mid(cadena, 1, posicio - 1)
                 codi1 = Mid(cadena, posicio + 1, Len(cadena) - posicio)
                 rutpunto(codi1)
                 maxpkpk = maxpkpk + 1
                 graficsec(maxpkpk, 0) = Val(codi)
                 graficsec(maxpkpk, 1) = Val(codi1)
-                If EOF(numfichasc) Then Exit Do
-            Loop
+            Loop Until EOF(numfichasc)
 
             FileClose(numfichasc)
 
@@ -103,10 +103,9 @@ Partial Public Class formgraficsec
             'Esta parte pasa las cotas de los vectores ABS a entidad grafica ALZADO
             cont = 1
             Do While cont + 1 <= totpunoalza
-                ' A pair is handled when the current line is code 80 or the next line is code 39.
-                ' Otherwise the scan moves one line on. If only one of the two matches, pk or
-                ' alzado1 keeps its earlier value.
-                If graficsec(cont, 0) <> 80 And graficsec(cont + 1, 0) <> 39 Then
+                ' A pair is handled only when the current line is code 80 and the next line is
+                ' code 39. Otherwise the scan moves one line on.
+                If graficsec(cont, 0) <> 80 Or graficsec(cont + 1, 0) <> 39 Then
                     If cont + 2 <= totpunoalza Then
                         cont = cont + 1
                         Continue Do
@@ -140,7 +139,7 @@ Partial Public Class formgraficsec
                     Exit Do
                 Else
 
-                    If cont + 3 < totpunoalza And graficsec(cont + 2, 0) = 80 Then
+                    If cont + 3 <= totpunoalza And graficsec(cont + 2, 0) = 80 Then
                         limpal = limpal + 1
                         limp.apk = pk
                         limp.acota = alzado1
@@ -386,6 +385,7 @@ Partial Public Class formgraficsec
             cadena = LineInput(numfichasc) 'lee una linea (nombre=dato) del fichero
             cadena = Trim(cadena)
             posicio = InStr(1, cadena, "=", CompareMethod.Text)
+            If posicio = 0 Then Continue Do
             codi = Mid(cadena, 1, posicio - 1)
             codi1 = Mid(cadena, posicio + 1, Len(cadena) - posicio)
             rutpunto(codi1)
@@ -405,14 +405,14 @@ Partial Public Class formgraficsec
             cadena = LineInput(numfichgeodimet1) 'lee una linea (nombre=dato) del fichero
             cadena = Trim(cadena)
             posicio = InStr(1, cadena, "=", CompareMethod.Text)
+            If posicio = 0 Then Continue Do
             codi = Mid(cadena, 1, posicio - 1)
             codi1 = Mid(cadena, posicio + 1, Len(cadena) - posicio)
             rutpunto(codi1)
             maxpkpk = maxpkpk + 1
             matgeodimet0(maxpkpk, 0) = Val(codi)
             matgeodimet0(maxpkpk, 1) = Val(codi1)
-            If EOF(numfichgeodimet1) Then Exit Do
-        Loop
+        Loop Until EOF(numfichgeodimet1)
         FileClose(numfichgeodimet1)
         totpunoalza1 = maxpkpk 'esta variable guarda el total de puntos digitalizados del alzado
 
@@ -425,14 +425,14 @@ Partial Public Class formgraficsec
             cadena = LineInput(numfichgeodimet2) 'lee una linea (nombre=dato) del fichero
             cadena = Trim(cadena)
             posicio = InStr(1, cadena, "=", CompareMethod.Text)
+            If posicio = 0 Then Continue Do
             codi = Mid(cadena, 1, posicio - 1)
             codi1 = Mid(cadena, posicio + 1, Len(cadena) - posicio)
             rutpunto(codi1)
             maxpkpk = maxpkpk + 1
             matgeodimet1(maxpkpk, 0) = Val(codi)
             matgeodimet1(maxpkpk, 1) = Val(codi1)
-            If EOF(numfichgeodimet2) Then Exit Do
-        Loop
+        Loop Until EOF(numfichgeodimet2)
 
         FileClose(numfichgeodimet2)
         totpunoalza2 = maxpkpk 'esta variable guarda el total de puntos digitalizados del alzado
