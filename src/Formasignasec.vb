@@ -179,8 +179,9 @@ Partial Public Class Formasignasec
             ca = LineInput(q)
             c = c + 1
             ' The first two lines are a header. c is reused by the For loops below, so after the
-            ' first element it is always above 3 and no later line is skipped.
-            If c < 3 Then Continue Do
+            ' first element it is always above 3 and no later line is skipped but an empty one,
+            ' as Asc raises on the empty text Mid returns there.
+            If c < 3 Or Len(ca) = 0 Then Continue Do
 
             lon = Len(ca) : p = 1 : indi = 0 : dato = ""
             Do        ' Parse at comma.
