@@ -735,4 +735,21 @@ Public Class EditorTunnelTests
                 Pulsa(f.SalirToolStripMenuItem)
             End Sub))
     End Sub
+
+    ' A plan file that ends with an empty line is read by the tunnel assignment, which shows its
+    ' first and last chainage.
+    <Fact>
+    Public Sub EjeConLineaVaciaAlFinalSeLeeEnLaAsignacion()
+        fichero = Path.Combine(carpeta, "eje_asig.mpl")
+        File.WriteAllLines(fichero, {"eje", "p.i 0.000000 1000.000000 2000.000000 50.0000000000 0.000000 0.00000 0.000000",
+            "rec 0.000000 1000.000000 2000.000000 50.0000000000 100.000000 0.00000 0.000000",
+            "p.f 100.000000 1070.710678 2070.710678 50.0000000000 0.000000 0.00000 0.000000", ""})
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+            Sub(a)
+                Pulsa(a.eligeplanta)
+                Assert.Equal("0.000", a.textpkmin.Text)
+                Assert.Equal("100.000", a.textpkmax.Text)
+                Pulsa(a.salir)
+            End Sub))
+    End Sub
 End Class
