@@ -20,7 +20,7 @@ Partial Module Modul_rutinas
         Dim frase29 As String
         Dim frase41 As String
         Dim cadena As String
-        Dim cadena1 As String
+        Dim cadena1, cadenaini As String
         Dim cadena2 As String
         Dim i As Integer
         Dim ipos As Integer
@@ -175,6 +175,7 @@ siguetratalanco1:
                         ' alignment with the same name would also be appended.
                         If nombreeje = vcadena11 Then
                             casovarios = True
+                            cadenaini = cadena1
                             bloqueproceso = nombreeje
                         Else
                             casovarios = False
@@ -598,7 +599,7 @@ siguetratalanco1:
                         FileGet(filenum, registroInterno, i) : incmodulo = registroInterno.ppk : longitlinea = registroInterno.plongi : incx = registroInterno.paz : flecha = registroInterno.pradio : radio = registroInterno.pparam
 
                         If i = 4 Then
-                            incmodulo = Val(cadena1)
+                            incmodulo = Val(cadenaini)
                             FileGet(filenum, registroInterno, i)
                             registroInterno.ppk = incmodulo
                             FilePut(filenum, registroInterno, i)
