@@ -146,7 +146,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = posicio + 1
         Loop
         ' Returns with lineatxt on the closing Start line. The caller's loop then reads past it.
-        Do Until lineatxt = "          </Start>"
+        Do Until lineatxt.Trim() = "</Start>"
             lineatxt = LineInput(numfichasc)
             ' The station child is expected at column 13, after 12 spaces. "station
             ' internalStation" is 23 + 2 = 25.
@@ -176,7 +176,7 @@ Partial Public Class FormProyeccion_puntos
         Loop
         ' Mirrors the Start block but fills the end fields. The closing End line is left in
         ' lineatxt.
-        Do Until lineatxt = "          </End>"
+        Do Until lineatxt.Trim() = "</End>"
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 posicio = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
