@@ -262,10 +262,9 @@ Partial Public Class Formlistreplan
         Loop
 
 
-        ' The loop ends only on a line exactly equal to the closing tag with 8 leading spaces, and
-        ' children are recognised at fixed columns, so the file's indentation must match.
-        ' LineInput raises an error if the end of file comes first.
-        Do Until lineatxt = "        </HorizontalLine>" 'trataa l'eix de la recta
+        ' The closing tag ends the loop whatever whitespace surrounds it, but children are
+        ' recognised at fixed columns. LineInput raises an error if the end of file comes first.
+        Do Until lineatxt.Trim() = "</HorizontalLine>" 'trataa l'eix de la recta
             lineatxt = LineInput(numfichasc)
 
             If Mid(lineatxt, 11, 12) = "<Start style" Then
@@ -340,7 +339,7 @@ Partial Public Class Formlistreplan
 
         End If
 
-        Do Until lineatxt = "        </HorizontalSpiral>"
+        Do Until lineatxt.Trim() = "</HorizontalSpiral>"
             lineatxt = LineInput(numfichasc)
 
             If Mid(lineatxt, 11, 12) = "<Start style" Then
@@ -399,7 +398,7 @@ Partial Public Class Formlistreplan
             radistr = Trim("-" & radistr)
         End If
 
-        Do Until lineatxt = "        </HorizontalCircle>"
+        Do Until lineatxt.Trim() = "</HorizontalCircle>"
             lineatxt = LineInput(numfichasc)
 
             If Mid(lineatxt, 11, 12) = "<Start style" Then
@@ -432,7 +431,7 @@ Partial Public Class Formlistreplan
             xstr = xstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
-        Do Until lineatxt = "          </Start>"
+        Do Until lineatxt.Trim() = "</Start>"
             lineatxt = LineInput(numfichasc)
             ' The start station is read from the station child at column 13, until the closing
             ' </Start> line.
@@ -466,7 +465,7 @@ Partial Public Class Formlistreplan
             xendstr = xendstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
-        Do Until lineatxt = "          </End>"
+        Do Until lineatxt.Trim() = "</End>"
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 p = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
