@@ -87,10 +87,9 @@ Partial Module Modul_rutinas
         End If
 
 
-        ' The closing tag must match the whole line, including its eight leading spaces, and child
-        ' tags are looked for at column 11. With other indentation, reading goes on until
-        ' LineInput throws at end of file.
-        Do While lineatxt <> "        </HorizontalSpiral>" 'Leo todo lo que hay hasta llegar a </HorizontalSpiral>
+        ' The closing tag ends the loop whatever whitespace surrounds it. Child tags are looked
+        ' for at column 11.
+        Do While lineatxt.Trim() <> "</HorizontalSpiral>" 'Leo todo lo que hay hasta llegar a </HorizontalSpiral>
 
             lineatxt = LineInput(numfichasc)
             If Mid$(lineatxt, 11, 12) = "<Start style" Then procesa_hz_startstyle_Inroads(numfichasc, lineatxt, pkstr, xstr, ystr)
@@ -154,7 +153,7 @@ Partial Module Modul_rutinas
             radistr = Trim("-" & radistr)
         End If
 
-        Do While lineatxt <> "        </HorizontalCircle>" 'Leo todo lo que hay hasta llegar a </HorizontalCircle>
+        Do While lineatxt.Trim() <> "</HorizontalCircle>" 'Leo todo lo que hay hasta llegar a </HorizontalCircle>
 
             lineatxt = LineInput(numfichasc)
             If Mid$(lineatxt, 11, 12) = "<Start style" Then procesa_hz_startstyle_Inroads(numfichasc, lineatxt, pkstr, xstr, ystr)
@@ -181,9 +180,9 @@ Partial Module Modul_rutinas
             xstr = xstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
-        ' Only the station line inside Start is used. Lines are consumed up to the closing tag at
-        ' its exact indentation, so the next read in the caller starts after it.
-        Do While lineatxt <> "          </Start>"
+        ' Only the station line inside Start is used. Lines are consumed up to the closing tag,
+        ' so the next read in the caller starts after it.
+        Do While lineatxt.Trim() <> "</Start>"
             lineatxt = LineInput(numfichasc)
 
             If Mid$(lineatxt, 13, 24) = "<station internalStation" Then
@@ -213,7 +212,7 @@ Partial Module Modul_rutinas
             xendstr = xendstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
-        Do While lineatxt <> "          </End>"
+        Do While lineatxt.Trim() <> "</End>"
             lineatxt = LineInput(numfichasc)
 
             If Mid$(lineatxt, 13, 24) = "<station internalStation" Then
