@@ -316,6 +316,10 @@ Partial Module Modul_rutinas
             If tabulador <> 0 Then
                 latitud = Mid(datum, cont2, tabulador - cont2)
                 cont2 = tabulador + 1
+            ElseIf cont2 > 1 Then
+                ' With one comma the rest is the latitude and the height is left empty.
+                latitud = Mid(datum, cont2)
+                cont2 = Len(datum) + 1
             End If
             gh = Mid(datum, cont2, Len(datum) - (cont2 - 1))
             cont = cont + 1
