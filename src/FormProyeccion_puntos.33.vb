@@ -85,9 +85,13 @@ Partial Public Class FormProyeccion_puntos
                 If c_fin <> 0 Then
                     min_aux = Mid(texto_leer, cont, c_fin - cont)
                     cont = c_fin + 1
+                ElseIf cont > 1 Then
+                    ' With one comma the rest is the latitude and the height is left empty.
+                    min_aux = Mid(texto_leer, cont)
+                    cont = Len(texto_leer) + 1
                 End If
 
-                ' Whatever follows the last comma found becomes the third field.
+                ' Whatever follows the second comma becomes the third field.
                 seg_aux = Mid(texto_leer, cont, Len(texto_leer) - (cont - 1))
 
                 filas = filas + 1
