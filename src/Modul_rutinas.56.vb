@@ -213,7 +213,7 @@ Partial Module Modul_rutinas
             longitud = registro.alongi
             canal = registro.apenentra
             canalant = registro.apensale
-            altura = Val(registro.columna7)
+            altura = registro.akv
 
             '------------------------------------------------------------  
             postotal = Format((cota), "0.0000")
@@ -280,9 +280,8 @@ Partial Module Modul_rutinas
                     fichsierrasoft = "39=" + sentido
                     PrintLine(numfich2, fichsierrasoft)
 
-                    ' With columna7 = 5000 the value is 1/10000 = 0.0001, written with nine
-                    ' decimals. columna7 must parse to a nonzero number whenever alongi is
-                    ' nonzero.
+                    ' With akv = 5000 the value is 1/10000 = 0.0001, written with nine
+                    ' decimals. akv must be nonzero whenever alongi is nonzero.
                     valor = 1 / (2 * altura)
                     sentido = Format((valor), "0.000000000")
                     rutpunto(sentido)
