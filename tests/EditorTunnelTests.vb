@@ -569,7 +569,8 @@ Public Class EditorTunnelTests
     End Sub
 
     ' A vertex whose elevation equals the end of the curve before it, at another station (a level
-    ' grade after the curve), is exported to Geodimeter 3D too.
+    ' grade after the curve), is exported to Geodimeter 3D too, and the curve's code 84 comes
+    ' from its kv.
     <Fact>
     Public Sub AlzadoExportadoAGeodimeter3DConservaElVerticeTrasUnaRasanteLlana()
         fichero = Path.Combine(carpeta, "llano.maz")
@@ -587,6 +588,7 @@ Public Class EditorTunnelTests
                 Pulsa(f.SalirToolStripMenuItem)
             End Sub))
         Assert.Contains("80=500.0000", File.ReadAllLines(Path.Combine(carpeta, "llano#2")))
+        Assert.Contains("84=-0.000100000", File.ReadAllLines(Path.Combine(carpeta, "llano#2")))
     End Sub
 
     ' A LandXML file with two alignments, each with its own profile: the second profile is listed
