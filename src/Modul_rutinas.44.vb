@@ -232,8 +232,8 @@ Partial Module Modul_rutinas
             Next
         End If
 4444:
-        FileClose(uu)
-        FileClose(ee)
+        If uu <> 0 Then FileClose(uu)
+        If ee <> 0 Then FileClose(ee)
         ' This is the last record number, not the element count. Six elements give 9.
         totinterAlza = i2real
         sserror = ""
