@@ -377,8 +377,8 @@ L838:
             Next regal
         End If
 fin3:
-        FileClose(ficherosal)
-        FileClose(dat)
+        If ficherosal <> 0 Then FileClose(ficherosal)
+        If dat <> 0 Then FileClose(dat)
         ' This is the last record number, not the number of points. The points are records 4 to
         ' renti.
         totinterAlza = renti
