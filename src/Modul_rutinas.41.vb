@@ -353,7 +353,6 @@ Partial Module Modul_rutinas
                 FileClose(f3)
                 mensaje(msg3, "A", mens3, respuesta)
                 finalizar = True
-                FileClose()
                 Exit Sub
                 daxml:
                 ' The file is opened again so that reading restarts from the first line after the
@@ -776,8 +775,8 @@ seguirc:
         End If
 
         saleralz:
-        FileClose(f3)
-        FileClose(f4)
+        If f3 > 0 Then FileClose(f3)
+        If f4 > 0 Then FileClose(f4)
         ' totinterAlza receives the number of the last record, not a count. The data runs from
         ' record 4 to this number.
         totinterAlza = contrec
