@@ -250,12 +250,13 @@ Public Class EditorTunnelTests
             End Sub))
     End Sub
 
-    ' A Google Earth path whose coordinates end without a space keeps its last point.
+    ' A Google Earth path whose coordinates end without a space keeps its last point, and a point
+    ' without height keeps its latitude.
     <Fact>
     Public Sub UnaLineaDeGoogleEarthConservaSuUltimoPunto()
         Dim kml = Path.Combine(carpeta, "eje.kml")
         File.WriteAllLines(kml, {"<?xml version=""1.0"" encoding=""UTF-8""?>", "<kml xmlns=""http://www.opengis.net/kml/2.2"">", "<Document>", "<Folder>", "<name>Ejes</name>",
-            "<Placemark>", "<name>Eje</name>", "<LineString>", "<coordinates>", vbTab & "-3.700000,40.400000,0 -3.699000,40.400000,0 -3.698000,40.401000,0", "</coordinates>",
+            "<Placemark>", "<name>Eje</name>", "<LineString>", "<coordinates>", vbTab & "-3.700000,40.400000 -3.699000,40.400000,0 -3.698000,40.401000,0", "</coordinates>",
             "</LineString>", "</Placemark>", "</Folder>", "</Document>", "</kml>"})
         filtro = 6
         responderNo = True
@@ -266,6 +267,7 @@ Public Class EditorTunnelTests
             Sub(f)
                 fichero = kml : Pulsa(f.ImportarToolStripMenuItem)
                 Assert.Equal(3, f.Datagrid1.RowCount)
+                Assert.InRange(Celda(f.Datagrid1, 3, 0), 4400000, 4500000)
                 Pulsa(f.SalirToolStripMenuItem)
             End Sub))
     End Sub
