@@ -756,4 +756,34 @@ Public Class EditorTunnelTests
                 Pulsa(a.salir)
             End Sub))
     End Sub
+
+    ' An InRoads plan whose closing arc, Start and End tags are indented otherwise is imported whole.
+    <Fact>
+    Public Sub PlantaInroadsConOtraSangriaSeImporta()
+        Dim xml = Path.Combine(carpeta, "sangria.xml")
+        fichero = xml
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                f.oppkini.Checked = True
+                f.Textpk.Text = "0" : f.Textx.Text = "1000" : f.Texty.Text = "2000" : f.Textacimut.Text = "50"
+                Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                f.opcircu.Checked = True : f.Textrad.Text = "200" : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                f.dialogoguarda.FilterIndex = 3
+                Pulsa(f.ExportarToolStripMenuItem)
+                fichero = Path.Combine(carpeta, "sangria.mpl")
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+        File.WriteAllText(xml, File.ReadAllText(xml).Replace("          </", vbTab & "</").Replace("        </HorizontalCircle>", vbTab & "</HorizontalCircle>"))
+        filtro = 3
+        responderNo = True
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                fichero = xml : Pulsa(f.ImportarToolStripMenuItem)
+                Assert.Equal(3, f.Datagrid1.RowCount)
+                Assert.Equal(200, Celda(f.Datagrid1, 6, 1), 3)
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+    End Sub
 End Class
