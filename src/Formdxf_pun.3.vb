@@ -135,12 +135,13 @@ Partial Public Class Formdxf_pun
                         ' The line is split on commas and on characters below 32. Runs of
                         ' separators count as one, and spaces stay inside a field. Example:
                         ' "MURO,MUROS,2,1,ARBOL" gives fields 1 to 5 as MURO, MUROS, 2, 1 and
-                        ' ARBOL. A line must not be empty, since Asc of an empty string raises an
-                        ' error that goes to 5000. campos holds at most 10 fields.
+                        ' ARBOL. campos holds at most 10 fields.
                         ltotal = Len(linea)
                         puntero = 1
                         campo = 0
                         letra1 = ""
+                        ' A blank line holds no code and is skipped.
+                        If ltotal = 0 Then GoTo 44
 1024:
                         letra = Mid(linea, puntero, 1)
                         num = Asc(letra)
@@ -732,8 +733,9 @@ Partial Public Class Formdxf_pun
                     progresopun.Minimum = 0
                     progresopun.Maximum = totmedio
                     progresopun.Value = 0
-                    ' Handles restart at 600 for the ENTITIES section.
-                    incremento = 600
+                    ' Handles move up to 600 for the ENTITIES section unless the table and block
+                    ' count has already gone past it.
+                    If incremento < 600 Then incremento = 600
                     ' Str puts a leading space before a positive number. tama is the text height
                     ' passed to every label.
                     tama = Str(s)
