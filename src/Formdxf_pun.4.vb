@@ -335,6 +335,7 @@ Partial Public Class Formdxf_pun
 
         incremento = incremento + 1
         vertistr = Trim(Str(incremento))
+        cabeceraPolilinea = vertistr
         linea = 0
         PrintLine(numfichdxf, linea)
         linea = "POLYLINE"

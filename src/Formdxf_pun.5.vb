@@ -2,6 +2,9 @@ Imports Microsoft.VisualBasic.FileIO
 Partial Public Class Formdxf_pun
     Inherits System.Windows.Forms.Form
 
+    ' Handle of the POLYLINE header being written, the owner (group 330) of its vertices and SEQEND.
+    Private cabeceraPolilinea As String
+
     ''' <summary>
     ''' Writes one VERTEX of a 3D polyline as DXF group-code/value line pairs. Each code must come
     ''' before its value, and the subclass markers must stay in this order.
@@ -26,7 +29,7 @@ Partial Public Class Formdxf_pun
         PrintLine(numfichdxf, linea)
         linea = 330
         PrintLine(numfichdxf, linea)
-        linea = "8F"
+        linea = cabeceraPolilinea
         PrintLine(numfichdxf, linea)
         linea = 100
         PrintLine(numfichdxf, linea)
@@ -89,7 +92,7 @@ Partial Public Class Formdxf_pun
         PrintLine(numfichdxf, linea)
         linea = 330
         PrintLine(numfichdxf, linea)
-        linea = "8F"
+        linea = cabeceraPolilinea
         PrintLine(numfichdxf, linea)
         linea = 100
         PrintLine(numfichdxf, linea)
