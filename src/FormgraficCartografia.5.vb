@@ -483,6 +483,10 @@ Partial Public Class FormgraficCartografia
             If pos <> 0 Then
                 cadenalon = Mid(cadena1, inicio, pos - inicio)
                 inicio = pos + 1
+            ElseIf inicio > 1 Then
+                ' With one comma the rest is the latitude and the height is left empty.
+                cadenalon = Mid(cadena1, inicio)
+                inicio = Len(cadena1) + 1
             End If
             cadenainc = Mid(cadena1, inicio, Len(cadena1) - inicio + 1)
 
