@@ -430,6 +430,10 @@ Partial Public Class formgraficpunto
                 If pos <> 0 Then
                     ccad2 = Mid(cadena, punto, pos - punto)
                     punto = pos + 1
+                ElseIf punto > 1 Then
+                    ' With one comma the rest is the latitude and the height is left empty.
+                    ccad2 = Mid(cadena, punto)
+                    punto = Len(cadena) + 1
                 End If
 
                 ccad3 = Mid(cadena, punto, Len(cadena) - (punto - 1))
