@@ -107,6 +107,10 @@ Partial Public Class Formgraficpunt
                 If coma <> 0 Then
                     lsur = Mid(lest, uno, coma - uno)
                     uno = coma + 1
+                ElseIf uno > 1 Then
+                    ' With one comma the rest is the latitude and the height is left empty.
+                    lsur = Mid(lest, uno)
+                    uno = Len(lest) + 1
                 End If
                 lat = Mid(lest, uno, Len(lest) - (uno - 1))
                 i = i + 1
