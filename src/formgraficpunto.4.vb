@@ -316,6 +316,7 @@ ok534:
 
                             'lectura del codigo
 
+                            codigo = ""
                             p1 = InStr(1, linea, "code", CompareMethod.Text)
                             If p1 <> 0 Then
                                 codigo = ""
@@ -392,8 +393,9 @@ ok534:
 
 
                                 totmedio = totmedio + 1
-                                matnomcod(totmedio, 0) = tex2
-                                matnomcod(totmedio, 1) = codigo
+                                ' Entities such as &amp; in the attributes are decoded, as the LandXML writer escapes them.
+                                matnomcod(totmedio, 0) = System.Net.WebUtility.HtmlDecode(tex2)
+                                matnomcod(totmedio, 1) = System.Net.WebUtility.HtmlDecode(codigo)
                                 matvalxyz(totmedio, 0) = coordx
                                 matvalxyz(totmedio, 1) = coordy
                                 matvalxyz(totmedio, 2) = coordz
