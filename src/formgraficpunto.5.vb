@@ -262,7 +262,8 @@ laycod:
 										yy = matcoorde(1, 5)
 										z = matcoorde(1, 3)
 										
-										caux = cespa
+										' Entities such as &amp; are decoded, as the KML writer escapes them.
+										caux = System.Net.WebUtility.HtmlDecode(cespa)
 										
 										' Rows start at 1. Row 0 is never filled, so combo index
 										' i-1 matches row i.
