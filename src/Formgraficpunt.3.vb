@@ -455,8 +455,9 @@ L180:                               valor3lx = ""
                                 valor3 = Val(Trim(valor3lx$))
 
                                 totmedio = totmedio + 1
-                                matnomcod(totmedio, 0) = nombrelx
-                                matnomcod(totmedio, 1) = codigolx
+                                ' Entities such as &amp; in the attributes are decoded, as the LandXML writer escapes them.
+                                matnomcod(totmedio, 0) = System.Net.WebUtility.HtmlDecode(nombrelx)
+                                matnomcod(totmedio, 1) = System.Net.WebUtility.HtmlDecode(codigolx)
                                 matvalxyz(totmedio, 0) = valor1
                                 matvalxyz(totmedio, 1) = valor2
                                 matvalxyz(totmedio, 2) = valor3
