@@ -568,8 +568,9 @@ Partial Public Class Formgraficpunt
                                 totmedio = totmedio + 1
                                 ' In this layout, column 0 takes the point name and column 1 takes
                                 ' the code.
-                                matnomcod(totmedio, 0) = nom
-                                matnomcod(totmedio, 1) = codigo
+                                ' Entities such as &amp; in the attributes are decoded, as the LandXML writer escapes them.
+                                matnomcod(totmedio, 0) = System.Net.WebUtility.HtmlDecode(nom)
+                                matnomcod(totmedio, 1) = System.Net.WebUtility.HtmlDecode(codigo)
 
                                 matvalxyz(totmedio, 0) = vx
                                 matvalxyz(totmedio, 1) = vy
@@ -852,7 +853,8 @@ Partial Public Class Formgraficpunt
                             vx = matpri(1, 4)
                             vy = matpri(1, 5)
                             vz = matpri(1, 3)
-                            nom = codigo
+                            ' Entities such as &amp; are decoded, as the KML writer escapes them.
+                            nom = System.Net.WebUtility.HtmlDecode(codigo)
                             totmedio = totmedio + 1
                             matnomcod(totmedio, 0) = numpunto
                             matnomcod(totmedio, 1) = nom
