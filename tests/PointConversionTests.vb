@@ -235,8 +235,8 @@ Public Class PointConversionTests
     Public Sub ElDxfDelGraficoConTablaDeCodigosLlegaAlFinal()
         Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt"), tabla = Path.Combine(dir, "obra.cod"), salida = Path.Combine(dir, "grafico.dxf")
         File.WriteAllLines(entrada, Puntos)
-        ' EJE has no block; BORDE's block ARBOL has no file, and the user goes on without it.
-        File.WriteAllLines(tabla, {"Tabla", "codigo,capa,tipo,color,bloque", "EJE,EJES,1,1", "BORDE,BORDES,1,2,ARBOL"})
+        ' EJE has no block; BORDE's block ARBOL has no file, and the user goes on without it. A blank line is skipped.
+        File.WriteAllLines(tabla, {"Tabla", "codigo,capa,tipo,color,bloque", "EJE,EJES,1,1", "", "BORDE,BORDES,1,2,ARBOL"})
         Try
             Convierte(entrada, "ASCII", despues:=Sub(f)
                                                     Pulsa(f.graficpunt)
@@ -304,7 +304,12 @@ Public Class PointConversionTests
         Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt")
         File.WriteAllLines(entrada, {"P1 441250.125 4474820.500 652.310 A&B"})
         Try
-            Convierte(entrada, "LandXML")
+            ' The point graphic of the LandXML shows the code as it was.
+            Convierte(entrada, "LandXML", despues:=Sub(f)
+                                                      Pulsa(f.graficpunt)
+                                                      Assert.Equal("A&B", Application.OpenForms.OfType(Of formgraficpunto)().Single().graficgridpunt(1, 4).Value)
+                                                      Application.OpenForms.OfType(Of formgraficpunto)().Single().Close()
+                                                  End Sub)
             Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
             Assert.Equal("A&B", XDocument.Load(Path.Combine(dir, "obra.xml")).Descendants(ns + "CgPoint").Single().@code)
             Convierte(Path.Combine(dir, "obra.xml"), "ASCII", formato:="LandXML")
