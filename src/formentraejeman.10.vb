@@ -215,8 +215,8 @@ Partial Public Class formentraejeman
                     paramtraz = vtr_param
                     isal = xtr
                     vsal = ytr
-                    ' At j = 4 there is no earlier element record to read, so trazoant keeps
-                    ' whatever value it already holds.
+                    ' At j = 4 there is no earlier element record to read, so the first
+                    ' element has no previous element.
                     If j > 4 Then
                         FileGet(numfichmedio, regmedioplan, j - 1)
                         radioanttraz = regmedioplan.pradio
@@ -224,6 +224,10 @@ Partial Public Class formentraejeman
                         If regmedioplan.ptipo = 1 Then trazoant = "recta"
                         If regmedioplan.ptipo = 2 Then trazoant = "arco"
                         If regmedioplan.ptipo = 3 Then trazoant = "clotoide"
+                    Else
+                        trazoant = ""
+                        radioanttraz = 0
+                        paramanttraz = 0
                     End If
                     FileGet(numfichmedio, regmedioplan, j + 1)
                     pkpostraz = regmedioplan.ppk
@@ -467,6 +471,10 @@ Partial Public Class formentraejeman
                             If regmedioplan.ptipo = 1 Then trazoant = "recta"
                             If regmedioplan.ptipo = 2 Then trazoant = "arco"
                             If regmedioplan.ptipo = 3 Then trazoant = "clotoide"
+                        Else
+                            trazoant = ""
+                            radioanttraz = 0
+                            paramanttraz = 0
                         End If
                         FileGet(numfichmedio, regmedioplan, j + 1)
                         pkpostraz = regmedioplan.ppk
