@@ -240,10 +240,11 @@ Partial Public Class formentraalzaman
                 ' New. Any other answer moves on to the next question without saving.
                 mensaje(frase7, "SNC", frase0, respuesta)
                 If respuesta = 6 Then
-                    ' cambios is cleared before saving, so a save that returns early still leaves
-                    ' the profile marked as unchanged.
-                    cambios = False
+                    ' recienguardado is cleared before saving, so a cancelled Save As leaves it
+                    ' False and abandons the New, keeping the profile.
+                    recienguardado = False
                     rut_guardar()
+                    If recienguardado = False Then Exit Sub
                     ' Jumping straight to continuar also skips the background question, so a
                     ' loaded background profile and its list survive the New.
                     GoTo continuar
@@ -258,6 +259,7 @@ Partial Public Class formentraalzaman
                 mensaje(frase22, "SNC", frase0, respuesta)
                 If respuesta = 6 Then
                     rut_guardar()
+                    If recienguardado = False Then Exit Sub
                     GoTo continuar
                 ElseIf respuesta = 8 Then
                     Exit Sub
