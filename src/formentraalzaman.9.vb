@@ -509,6 +509,9 @@ Partial Public Class formentraalzaman
                 .alARpkinitram = pkinite
                 .alARpkfintram = pkfine
             End With
+            While ARlist.Count > posicionAR + 1
+                Call ARlist.RemoveAt(ARlist.Count - 1)
+            End While
             ARlist.Add(elementoAR)
             ' Points at the newest entry so the first deletion can also be undone. A new deletion
             ' turns redo off.
