@@ -786,4 +786,31 @@ Public Class EditorTunnelTests
                 Pulsa(f.SalirToolStripMenuItem)
             End Sub))
     End Sub
+
+    ' A deletion after an undo: what was undone leaves the undo history, so undoing back from the
+    ' deletion stops at the first point, and the profile goes on from it.
+    <Fact>
+    Public Sub BorradoTrasDeshacerNoDejaDeshacerLoDeshecho()
+        fichero = Path.Combine(carpeta, "alz8.maz")
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                For Each v In {"0|100|0", "200|104|0", "500|98|0"}
+                    Dim d = v.Split("|"c)
+                    f.TextPk.Text = d(0) : f.Textcota.Text = d(1) : f.Textkv.Text = d(2)
+                    Pulsa(f.insertar)
+                Next
+                Pulsa(f.ToolDeshacer)
+                f.Datagrid1(0, 1).Selected = True
+                Pulsa(f.ToolBorrar)
+                ' Mono runs the click of a disabled tool button: pressed only as a user can.
+                For i = 1 To 3
+                    If f.ToolDeshacer.Enabled Then Pulsa(f.ToolDeshacer)
+                Next
+                f.TextPk.Text = "200" : f.Textcota.Text = "104" : Pulsa(f.insertar)
+                Assert.Equal(2, f.Datagrid1.RowCount)
+                Assert.Equal(2, Celda(f.Datagrid1, 5, 0), 4)
+                Pulsa(f.SalirToolStripMenuItem)
+            End Sub))
+    End Sub
 End Class
