@@ -504,8 +504,8 @@ ERRORCAP:
             k = k + 1
         End While
 
-        ' The end of the block is recognised only by this exact line, including its indentation.
-        While lineatxt <> "        </HorizontalLine>"
+        ' The end of the block is recognised by its closing tag, whatever its indentation.
+        While lineatxt.Trim() <> "</HorizontalLine>"
 
 
             lineatxt = LineInput(numfichasc)
