@@ -413,9 +413,9 @@ espalz:
             posicio = posicio + 1
         Loop
 
-        ' The current line is tested first, then lines are read until the closing tag indented by
-        ' exactly eight spaces. Start and End tags are matched only when they begin at column 11.
-        Do While Not (lineatxt = "        </HorizontalLine>")
+        ' The current line is tested first, then lines are read until the closing tag, whatever
+        ' its indentation. Start and End tags are matched only when they begin at column 11.
+        Do While Not (lineatxt.Trim() = "</HorizontalLine>")
             lineatxt = LineInput(numfichasc)
             If Mid(lineatxt, 11, 12) = "<Start style" Then Call procesa_hz_startstyle()
             If Mid(lineatxt, 11, 10) = "<End style" Then Call procesa_hz_endstyle()
