@@ -757,7 +757,8 @@ Public Class EditorTunnelTests
             End Sub))
     End Sub
 
-    ' An InRoads plan whose closing arc, Start and End tags are indented otherwise is imported whole.
+    ' An InRoads plan whose closing line, arc, Start and End tags are indented otherwise is imported
+    ' whole.
     <Fact>
     Public Sub PlantaInroadsConOtraSangriaSeImporta()
         Dim xml = Path.Combine(carpeta, "sangria.xml")
@@ -775,7 +776,7 @@ Public Class EditorTunnelTests
                 fichero = Path.Combine(carpeta, "sangria.mpl")
                 Pulsa(f.SalirToolStripMenuItem)
             End Sub))
-        File.WriteAllText(xml, File.ReadAllText(xml).Replace("          </", vbTab & "</").Replace("        </HorizontalCircle>", vbTab & "</HorizontalCircle>"))
+        File.WriteAllText(xml, File.ReadAllText(xml).Replace("          </", vbTab & "</").Replace("        </Horizontal", vbTab & "</Horizontal"))
         filtro = 3
         responderNo = True
         Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
