@@ -1472,6 +1472,7 @@ Partial Public Class formconvereje
                 paso2 = LineInput(numfichasc)
                 paso2 = Trim(paso2)
                 posicio = InStr(1, paso2, "=", CompareMethod.Text)
+                If posicio = 0 Then Continue Do
                 inst2 = Mid(paso2, 1, posicio - 1)
                 paso2 = Mid(paso2, posicio + 1, Len(paso2) - posicio)
                 rutpunto(paso2)
@@ -1499,6 +1500,7 @@ Partial Public Class formconvereje
                 paso2 = LineInput(numfich2)
                 paso2 = Trim(paso2)
                 posicio = InStr(1, paso2, "=", CompareMethod.Text)
+                If posicio = 0 Then Continue Do
 
                 inst2 = Mid(paso2, 1, posicio - 1)
                 paso2 = Mid(paso2, posicio + 1, Len(paso2) - posicio)
@@ -1523,6 +1525,7 @@ Partial Public Class formconvereje
                 paso2 = LineInput(numfich3)
                 paso2 = Trim(paso2)
                 posicio = InStr(1, paso2, "=", CompareMethod.Text)
+                If posicio = 0 Then Continue Do
                 inst2 = Mid(paso2, 1, posicio - 1)
                 paso2 = Mid(paso2, posicio + 1, Len(paso2) - posicio)
                 rutpunto(paso2)
