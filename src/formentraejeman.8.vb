@@ -451,8 +451,10 @@ Partial Public Class formentraejeman
             If cambios Then
                 mensaje(frase7, "SNC", frase0, respuesta)
                 If respuesta = 6 Then
-                    cambios = False
+                    ' A cancelled Save As leaves recienguardado False and abandons the New.
+                    recienguardado = False
                     rut_guardar()
+                    If Not recienguardado Then Exit Sub
                     ' Saving jumps past the remaining prompts, including the background one, so a
                     ' loaded background stays.
                     GoTo continuar
@@ -465,6 +467,7 @@ Partial Public Class formentraejeman
                 mensaje(frase30, "SNC", frase0, respuesta)
                 If respuesta = 6 Then
                     rut_guardar()
+                    If Not recienguardado Then Exit Sub
                     GoTo continuar
                 ElseIf respuesta = 8 Then
                     Exit Sub
