@@ -36,11 +36,14 @@ Partial Public Class formentraejeman
                 mensaje(frase7, "SNC", frase0, respuesta)
                 If respuesta = 6 Then rut_guardar()
                 If respuesta = 8 Then cerrarformulario = False : Exit Sub 'selecciono cancelar no hacer nada 
+                ' A cancelled Save As keeps the form open.
+                If respuesta = 6 And Not recienguardado Then cerrarformulario = False : Exit Sub
             ElseIf Not cambios Then
                 cerrarformulario = True
                 mensaje(frase30, "SNC", frase0, respuesta)
                 If respuesta = 6 Then rut_guardar()
                 If respuesta = 8 Then cerrarformulario = False : Exit Sub 'selecciono cancelar no hacer nada 
+                If respuesta = 6 And Not recienguardado Then cerrarformulario = False : Exit Sub
             End If
         End If
 guardat:
