@@ -659,12 +659,10 @@ Partial Module Modul_rutinas
                 peatonHeight = Chr(34) & peatonHeight & Chr(34)
 
                 devia = peraltsale - peraltentra
-                ' Convex means the grade falls through the curve: positive to negative, or two
-                ' grades of the same sign with the exit lower than the entry. Concave means the
-                ' grade rises: negative to positive, or two grades of the same sign with the exit
-                ' higher than the entry.
-                If peraltentra > 0 And peraltsale < 0 Or peraltentra < 0 And peraltsale < 0 And peraltentra > peraltsale Or peraltentra > 0 And peraltsale > 0 And peraltentra > peraltsale Then configura = "convexa"
-                If peraltentra < 0 And peraltsale > 0 Or peraltentra > 0 And peraltsale > 0 And peraltentra < peraltsale Or peraltentra < 0 And peraltsale < 0 And peraltentra < peraltsale Then configura = "concava"
+                ' Convex means the grade falls through the curve, the exit lower than the entry,
+                ' whatever their signs, a level grade included. Concave means the grade rises.
+                If peraltentra > peraltsale Then configura = "convexa"
+                If peraltentra < peraltsale Then configura = "concava"
 
                 ' Concave headlight distance from the closed form. Example: length 200, grade
                 ' change 4 gives (800 + 121.92) / (8 − 3.5) ≈ 204.87. That is longer than the
