@@ -595,8 +595,9 @@ Partial Public Class formentraejeman
                         End If
                         ' The crossing counts only if it lies on the bottom segment itself. The
                         ' ranges are half-open, so a crossing exactly at the segment's second
-                        ' endpoint is not taken. A north-south segment is checked on y alone.
-                        If (xanta <= xcruce And xcruce < ksal Or ksal <= xcruce And xcruce < xanta Or xanta = ksal) And (yanta <= dk And dk < isal Or isal <= dk And dk < yanta) Then
+                        ' endpoint is not taken. A north-south segment is checked on y alone, and an
+                        ' east-west one on x alone.
+                        If (xanta <= xcruce And xcruce < ksal Or ksal <= xcruce And xcruce < xanta Or xanta = ksal) And (yanta <= dk And dk < isal Or isal <= dk And dk < yanta Or yanta = isal) Then
                             ' The crossing must also lie on the chord, with a slack of margen
                             ' (0.004) so crossings at a shared chord endpoint are not lost to
                             ' rounding.
