@@ -116,8 +116,9 @@ lee:
                                     vcota = Val(Trim(cota))
                                     ' Rows start at 1; row 0 of both arrays is never filled.
                                     totmedio = totmedio + 1
-                                    matnomcod(totmedio, 0) = cont
-                                    matnomcod(totmedio, 1) = letra
+                                    ' Entities such as &amp; are decoded, as the JXL writer escapes them.
+                                    matnomcod(totmedio, 0) = System.Net.WebUtility.HtmlDecode(cont)
+                                    matnomcod(totmedio, 1) = System.Net.WebUtility.HtmlDecode(letra)
                                     matvalxyz(totmedio, 0) = vnorte
                                     matvalxyz(totmedio, 1) = veste
                                     matvalxyz(totmedio, 2) = vcota
