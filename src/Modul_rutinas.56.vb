@@ -199,9 +199,8 @@ Partial Module Modul_rutinas
         fichsierrasoft = "15=" + nombrefich
         PrintLine(numfich2, fichsierrasoft)
 
-        Dim azimutantstart, azimutantend As String
+        Dim azimutantstart As String
         azimutantstart = ""
-        azimutantend = ""
 
         ' Records 1 to 3 are not vertices; the profile starts at record 4.
         For indice = 4 To contafich
@@ -306,8 +305,6 @@ Partial Module Modul_rutinas
 
                     fichsierrasoft = "39=" + sentido
                     PrintLine(numfich2, fichsierrasoft)
-
-                    azimutantend = sentido
 
 
                 End If
