@@ -1160,6 +1160,7 @@ Partial Public Class formconvereje
                     paso = LineInput(numfichasc)
                     paso = Trim(paso)
                     posicio = InStr(1, paso, "=", CompareMethod.Text)
+                    If posicio = 0 Then Continue Do
                     Dim inst As String
                     inst = Mid(paso, 1, posicio - 1)
                     paso = Mid(paso, posicio + 1, Len(paso) - posicio)
