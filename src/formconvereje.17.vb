@@ -1197,7 +1197,7 @@ Partial Public Class formconvereje
                 i = 1
                 ' This is the same pair parsing as the profile step.
                 Do While i + 1 <= np
-                    If asc(i, 0) <> 80 And asc(i + 1, 0) <> 39 Then
+                    If asc(i, 0) <> 80 Or asc(i + 1, 0) <> 39 Then
                         If i + 2 <= np Then
                             i = i + 1
                             Continue Do
