@@ -95,8 +95,9 @@ Partial Public Class formconverpuntos
                 rutpunto(vy)
                 vz = Format(valorz, "###0.000")
                 rutpunto(vz)
-                ' j is 6 after the header loops and the layout dialogs fill only tipodatosal(1..5),
-                ' so every number is padded on the left (right-aligned), as the other writers do.
+                ' j is 6 after the header loops. FormMultiple10 fills only tipodatosal(1..5), so
+                ' every number is padded on the left (right-aligned), as the other writers do,
+                ' unless an earlier stake-out or geodesic layout left X, Y or Z in tipodatosal(6).
                 Do While Len(vx) < 10
                     If tipodatosal(j) = "X" Then
                         vx = vx + " "
