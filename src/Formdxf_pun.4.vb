@@ -148,7 +148,8 @@ Partial Public Class Formdxf_pun
         ' holds only digits.
         linea = Trim(Str(incremento))
         PrintLine(numfichdxf, linea)
-        ' Group 330 is the owner handle; every entity gets the same literal.
+        ' Group 330 is the owner handle; every entity but a polyline's VERTEX and SEQEND gets the
+        ' same literal.
         linea = 330
         PrintLine(numfichdxf, linea)
         linea = "1F"
