@@ -332,7 +332,6 @@ sal2:
                 End If
             Loop
         End If
-salir:
         FileClose(fil)
 
     End Sub
