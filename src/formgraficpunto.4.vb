@@ -319,7 +319,6 @@ ok534:
                             codigo = ""
                             p1 = InStr(1, linea, "code", CompareMethod.Text)
                             If p1 <> 0 Then
-                                codigo = ""
                                 p1 = p1 + 6
                                 cadena2 = Mid(linea, p1 - 1, 1)
                                 Do While p1 <= Len(linea) And Mid(linea, p1, 1) <> cadena2
