@@ -420,7 +420,6 @@ GoControl_1:
 					codextras = ""
 					pass = InStr(1, frasedat, "code", CompareMethod.Text)
 					If pass <> 0 Then
-						codextras = ""
 						pass = pass + 6
 						carac = Mid(frasedat, pass - 1, 1)
 3000:					If pass > Len(frasedat) Or Mid(frasedat, pass, 1) = carac Then
