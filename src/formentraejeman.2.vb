@@ -291,7 +291,7 @@ Partial Public Class formentraejeman
             End If
         Loop
         Catch
-            FileClose(numfich, numfichmedio)
+            FileClose(numfich)
             Throw
         End Try
 
