@@ -99,7 +99,7 @@ Partial Public Class formentraalzaman
             trozo = ""
 
             ' Splits the line into fields. Spaces, commas and any character below code 33 all act
-            ' as separators, and runs of them count as one. A line must carry at most ten fields,
+            ' as separators, and runs of them count as one. Fields past the tenth are dropped,
             ' since v only has slots 1 to 10.
             While True
 
