@@ -152,7 +152,7 @@ Partial Public Class formentraalzaman
 
     ''' <summary>
     ''' Right click leaves edit mode through the Cancel button's own handler and selects the last
-    ''' row, which needs at least one row in the grid.
+    ''' row, if the grid has one.
     ''' </summary>
     Private Sub Datagrid1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Datagrid1.MouseDown
         If MouseButtons = Windows.Forms.MouseButtons.Right Then 'BOTON DERECHO
