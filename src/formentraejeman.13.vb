@@ -626,8 +626,6 @@ Partial Public Class formentraejeman
                 utmyfin = elemento.fy2
                 difcirpun = elemento.fz2
                 If idfondoant = "recta" Then
-                    recta1M = (utmyini - utmyfin) / (utmxini - utmxfin)
-                    recta1N = (utmxini * utmyfin - utmxfin * utmyini) / (utmxini - utmxfin)
                     Dim fraccion As Double = ((coorXpun - utmxini) * (utmxfin - utmxini) + (coorYpun - utmyini) * (utmyfin - utmyini)) / ((utmxfin - utmxini) ^ 2.0# + (utmyfin - utmyini) ^ 2.0#)
                     redX = utmxini + fraccion * (utmxfin - utmxini)
                     redY = utmyini + fraccion * (utmyfin - utmyini)
