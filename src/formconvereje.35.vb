@@ -120,8 +120,9 @@ esp:
 
             ' Each pass checks three consecutive elements. A non-zero parameter marks a spiral,
             ' and zero radius with zero parameter marks a straight. Windows start at 4 through
-            ' i-2, so with i = 10 the checks run from 4-6 up to 8-10.
-            For punto = 4 To i - 2
+            ' i-3, so with i = 10 the checks run from 4-6 up to 7-9: record i is the end point
+            ' (p.f), not an element, and an axis may end in a clothoid.
+            For punto = 4 To i - 3
                 Rad1 = 0
                 Rad2 = 0
                 Rad3 = 0

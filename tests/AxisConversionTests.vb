@@ -533,6 +533,24 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' A plan that ends in a clothoid leaves as SPECTRA PRECISION FOCUS2 whole: the end point
+    ''' (p.f) is not taken for a straight after the clothoid.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaPlantaQueAcabaEnClotoideSaleEnFocus2()
+        Dim raiz As String = Carpeta()
+        Dim lineas = Planta.Split({vbCrLf}, StringSplitOptions.None).Take(4).ToList()
+        lineas.Add("p.f   150.000000    1107.482310    2104.539319  57.9577471546       0.000000        0.00000       0.000000")
+        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), String.Join(vbCrLf, lineas))
+        File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
+        mensajes.Clear()
+        Convierte("DATACONVERT", "SPECTRA PRECISION FOCUS2", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"))
+        Assert.DoesNotContain(leeretiqueta("conver_ejes", "frase92"), mensajes)
+        Assert.Equal({"START", "STRAIGHT", "SPIRAL"},
+                     File.ReadAllLines(Path.Combine(raiz, "eje.hf2")).Select(Function(l) l.Split(" "c)(0)))
+    End Sub
+
+    ''' <summary>
     ''' A Geodimeter 3D profile of two points, a curve and two points leaves as DATACONVERT whole,
     ''' with the grade before the curve.
     ''' </summary>
