@@ -280,9 +280,9 @@ Partial Public Class formconvereje
                 GoTo ucte169
             End If
 
-            ' This checks each run of three consecutive elements. The window stops at reg-2, so
-            ' the last stored record is the third member of the final run.
-            For k = 4 To reg - 2
+            ' This checks each run of three consecutive elements. Record reg is the end point
+            ' (p.f), not an element, so the last run ends at reg-1; an axis may end in a clothoid.
+            For k = 4 To reg - 3
                 radio1 = 0
                 radio2 = 0
                 radio3 = 0
