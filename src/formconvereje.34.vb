@@ -177,7 +177,7 @@ Partial Public Class formconvereje
                 GoTo Ignore170
             End If
 
-            If Len(linea1) = 0 Then
+            If Trim(linea1) = "" Then
                 GoTo Ignore170
             End If
 
