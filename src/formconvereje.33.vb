@@ -493,8 +493,6 @@ INICIO4:
             progreso1.Minimum = 0
             progreso1.Maximum = 100
             progreso1.Value = 0
-            FileClose(numfichasc2)
-            FileClose(numfichmedioalza)
             Finally
                 FileClose(numfichasc)
                 FileClose(numfichasc2)
