@@ -11,7 +11,8 @@ Partial Public Class formconvereje
         Dim xc, yc, al, az1, xc1, yc1, al1, az2 As Double
         Dim xt, yt, az1a, xt1, yt1, az2a As Double
         Dim m1, b1, m2, b2, nx, ny As Double
-        ' The For limit is fixed on entry, so later changes to totmedio do not shorten it.
+        ' The For limit is fixed on entry, so the check below ends the loop once totmedio has
+        ' dropped.
         For i = 4 To totmedio - 1
             If i >= totmedio Then Exit For
             tip1 = matplanta(i).pmtipo
