@@ -201,7 +201,7 @@ esp:
             progreso1.Minimum = 4
             progreso1.Maximum = Math.Max(i, 4)
             progreso1.Value = 4
-            ' Records 4 to i are written.
+            ' Records 4 to i are read; the end point (p.f) at i is of type 5 and writes no line.
             For punto = 4 To i
                 progreso1.Value = punto
                 FileGet(numfichmedio, registro, punto)
