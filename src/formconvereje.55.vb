@@ -190,7 +190,7 @@ tercera:
                 GoTo tercera
             End If
 
-            If RAC(p0, 2) > 1.2207E-05 And z < 10 Then GoTo tercera
+            If RAC(1, 2) > 1.2207E-05 And z < 10 Then GoTo tercera
 
             totmedio = ptotmed
 
