@@ -23,10 +23,13 @@ Partial Public Class formconvereje
             numfichasc2 = FreeFile()
             FileOpen(numfichasc2, direccionbase & "\intermedio2.mpl", OpenMode.Output)
             ' The loop reads a line before it tests EOF, so each input file must hold at least one
-            ' line. Blank lines are not copied.
+            ' line. Blank lines after the title line are not copied; the title line is, blank or
+            ' not, as the readers skip the first two lines.
+            Dim titulo As Boolean = True
             Do
                 linea = LineInput(numfichasc)
-                If Trim(linea) = "" Then Continue Do
+                If Trim(linea) = "" And Not titulo Then Continue Do
+                titulo = False
                 PrintLine(numfichasc2, linea)
             Loop While EOF(numfichasc) = False
             verplanta2.Enabled = True
