@@ -143,7 +143,7 @@ Partial Public Class FormCalTop
     ''' least two readings. Angles are in gons, so 400 is a full circle.
     ''' </summary>
     Private Sub comprobacion_errores_tomapuntos()
-        Dim i, j As Integer
+        Dim j As Integer
         Dim dif_Hra As Double
         Dim reng As Integer
         Dim registro As Integer
@@ -158,7 +158,6 @@ Partial Public Class FormCalTop
         Dim npto1, npto2 As String
         Dim ib As Integer
         Dim H1, H2 As Double
-        Dim npto3 As String
         Dim s1, s2, s3, s4 As Double
 
         If ListaPtos_ACU.Count < 2 Then
@@ -248,12 +247,7 @@ Partial Public Class FormCalTop
                     ib = registro - 1
                     cod = cod + 1
                     cod_arreglado = "_" & Chr(cod)
-                    For i = reng To ib Step 1
-                        Punto_ACU = ListaPtos_ACU.Item(i)
-                        npto3 = Punto_ACU.Npunto
-                        Punto_ACU.Npunto = npto3 & cod_arreglado
-                        ListaPtos_ACU.Item(i) = Punto_ACU
-                    Next
+                    sufija_puntos(ListaPtos_ACU, reng, ib, cod_arreglado)
                     ' Changing the For variable re-examines the current row against the renamed
                     ' previous row. Because the names now differ, that row then becomes the new
                     ' reference.
@@ -279,12 +273,7 @@ Partial Public Class FormCalTop
                     ib = registro - 1
                     cod = cod + 1
                     cod_arreglado = "_" & Chr(cod)
-                    For i = reng To ib Step 1
-                        Punto_ACU = ListaPtos_ACU.Item(i)
-                        npto3 = Punto_ACU.Npunto
-                        Punto_ACU.Npunto = npto3 & cod_arreglado
-                        ListaPtos_ACU.Item(i) = Punto_ACU
-                    Next
+                    sufija_puntos(ListaPtos_ACU, reng, ib, cod_arreglado)
                     registro = registro - 1
                     Punto_ACU = ListaPtos_ACU.Item(registro)
                     esta1 = Punto_ACU.Estacion
@@ -304,12 +293,7 @@ lectura_correcta:
             ib = ListaPtos_ACU.Count - 1
             cod = cod + 1
             cod_arreglado = "_" & Chr(cod)
-            For i = reng To ib Step 1
-                Punto_ACU = ListaPtos_ACU.Item(i)
-                npto3 = Punto_ACU.Npunto
-                Punto_ACU.Npunto = npto3 & cod_arreglado
-                ListaPtos_ACU.Item(i) = Punto_ACU
-            Next
+            sufija_puntos(ListaPtos_ACU, reng, ib, cod_arreglado)
         End If
     End Sub
     Private Sub procesar_EstacionCoordenadas(ByVal linea As String)

@@ -371,7 +371,7 @@ Partial Public Class FormDatosCDCI
         ' Chr(punteretes + 1) gives the suffix letter: the first run gets "_A", the next "_B", and
         ' so on across the whole list.
         Dim punteretes As Integer = 64
-        Dim nombre, nombre2, nombrenew As String
+        Dim nombre, nombrenew As String
         Dim AHb4, AVb4, AHa4, AVa4, dife, difsuma, difsuma2 As Double
         Dim letae As Integer
         Dim letap As String
@@ -464,13 +464,7 @@ Partial Public Class FormDatosCDCI
                         FPR = I - 1
                         punteretes = punteretes + 1
                         letap = "_" & Chr(punteretes)
-                        Dim jI As Integer
-                        For jI = punterobase To FPR
-                            Punto_ACU = ListaPtos_ACU.Item(jI)
-                            nombre2 = Punto_ACU.Npunto
-                            Punto_ACU.Npunto = nombre2 & letap
-                            ListaPtos_ACU.Item(jI) = Punto_ACU
-                        Next jI
+                        sufija_puntos(ListaPtos_ACU, punterobase, FPR, letap)
 
                         I = I - 1
                         Punto_ACU = ListaPtos_ACU.Item(I)
@@ -498,13 +492,7 @@ Partial Public Class FormDatosCDCI
                     FPR = I - 1
                     punteretes = punteretes + 1
                     letap = "_" & Chr(punteretes)
-                    Dim jI As Integer
-                    For jI = punterobase To FPR
-                        Punto_ACU = ListaPtos_ACU.Item(jI)
-                        nombre2 = Punto_ACU.Npunto
-                        Punto_ACU.Npunto = nombre2 & letap
-                        ListaPtos_ACU.Item(jI) = Punto_ACU
-                    Next jI
+                    sufija_puntos(ListaPtos_ACU, punterobase, FPR, letap)
 
                     I = I - 1
                     Punto_ACU = ListaPtos_ACU.Item(I)
@@ -524,12 +512,7 @@ Partial Public Class FormDatosCDCI
         If estadentror Then
             punteretes = punteretes + 1
             letap = "_" & Chr(punteretes)
-            For I = punterobase To ListaPtos_ACU.Count - 1
-                Punto_ACU = ListaPtos_ACU.Item(I)
-                nombre2 = Punto_ACU.Npunto
-                Punto_ACU.Npunto = nombre2 & letap
-                ListaPtos_ACU.Item(I) = Punto_ACU
-            Next I
+            sufija_puntos(ListaPtos_ACU, punterobase, ListaPtos_ACU.Count - 1, letap)
         End If
 
     End Sub

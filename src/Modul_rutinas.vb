@@ -96,5 +96,18 @@ fin:
         miwait = 0
     End Sub
 
+    ''' <summary>
+    ''' Adds sufijo to the point name of rows desde to hasta of a list of raw readings
+    ''' (ACU_Pto_CDCI), as a run of repeated readings is labelled.
+    ''' </summary>
+    Sub sufija_puntos(ByVal lista As ArrayList, ByVal desde As Integer, ByVal hasta As Integer, ByVal sufijo As String)
+        Dim punto As ACU_Pto_CDCI
+        For i As Integer = desde To hasta
+            punto = lista.Item(i)
+            punto.Npunto = punto.Npunto & sufijo
+            lista.Item(i) = punto
+        Next
+    End Sub
+
 
 End Module
