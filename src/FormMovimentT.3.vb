@@ -1,6 +1,15 @@
 Partial Public Class FormMovimentT
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Sets xbueno and ybueno: the computed end (valorxp, valoryp) lies strictly within
+    ''' tolerancia of the next record's start (x, y), tested on x and y separately.
+    ''' </summary>
+    Private Sub comprueba_final(ByVal x As Double, ByVal y As Double, ByVal tolerancia As Single)
+        xbueno = x - tolerancia < valorxp And valorxp < x + tolerancia
+        ybueno = y - tolerancia < valoryp And valoryp < y + tolerancia
+    End Sub
+
     Private Sub abrir_analizar_planta()
         Dim palabras(10) As String
         Dim numfichlect As Integer = FreeFile()
@@ -159,17 +168,7 @@ Partial Public Class FormMovimentT
                 ' computed 100.014 passes and 100.015 fails.
                 acimutmedio = 0.015
 
-                If x - acimutmedio < valorxp And valorxp < x + acimutmedio Then
-                    xbueno = True
-                Else
-                    xbueno = False
-                End If
-
-                If y - acimutmedio < valoryp And valoryp < y + acimutmedio Then
-                    ybueno = True
-                Else
-                    ybueno = False
-                End If
+                comprueba_final(x, y, acimutmedio)
 
                 ' A mismatch is passed to formerrores_plan through shared variables. "cancelar"
                 ' sets finalizar and abandons the whole analysis.
@@ -220,17 +219,7 @@ Partial Public Class FormMovimentT
 
                 acimutmedio = 0.015
 
-                If x - acimutmedio < valorxp And valorxp < x + acimutmedio Then
-                    xbueno = True
-                Else
-                    xbueno = False
-                End If
-
-                If y - acimutmedio < valoryp And valoryp < y + acimutmedio Then
-                    ybueno = True
-                Else
-                    ybueno = False
-                End If
+                comprueba_final(x, y, acimutmedio)
 
                 If xbueno = False Or ybueno = False Then
                     valtipo = "arco"
@@ -316,17 +305,7 @@ Partial Public Class FormMovimentT
 
                 acimutmedio = 0.015
 
-                If x - acimutmedio < valorxp And valorxp < x + acimutmedio Then
-                    xbueno = True
-                Else
-                    xbueno = False
-                End If
-
-                If y - acimutmedio < valoryp And valoryp < y + acimutmedio Then
-                    ybueno = True
-                Else
-                    ybueno = False
-                End If
+                comprueba_final(x, y, acimutmedio)
 
                 If xbueno = False Or ybueno = False Then
                     valtipo = "clotoide"
