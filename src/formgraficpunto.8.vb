@@ -241,6 +241,9 @@ Partial Public Class formgraficpunto
                     End If
                 End If
             End If
+            lapiz1.Dispose()
+            lapiz2.Dispose()
+            lapiz3.Dispose()
         End If
 
         If accionmom = 2012 Then
@@ -268,6 +271,8 @@ Partial Public Class formgraficpunto
                     cyy3mom = ycap
                 End If
             End If
+            lapiz5.Dispose()
+            lapiz6.Dispose()
             xa = (cxx2mom - xmin) * escala + increx
             ya = -((cyy2mom - ymin) * escala + increy + 3 - ventapunt.Height)
             xb = (cxx3mom - xmin) * escala + increx
@@ -288,8 +293,8 @@ Partial Public Class formgraficpunto
             If Not (distanciamedida = 0) Then
                 dinamicDist.Visible = True
                 dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
-                dinamicDist.Top = yb + 20
-                dinamicDist.Left = xb + 20
+                dinamicDist.Top = yb + ventapunt.Top + 20
+                dinamicDist.Left = xb + ventapunt.Left + 20
             End If
         End If
 
@@ -320,6 +325,8 @@ Partial Public Class formgraficpunto
                 Else
                     dinamicDist.Visible = False
                 End If
+                lapiz7.Dispose()
+                lapiz8.Dispose()
             End If
         End If
     End Sub
