@@ -11,6 +11,8 @@ Partial Public Class formgraficpunto
         Dim cont As Integer
         Dim aa1 As String, aa2 As String
         Dim primervertice As Boolean
+        Dim cerrada As Boolean
+        Dim px0 As Double, py0 As Double
 
         Dim canalfondo As Integer = FreeFile()
         ' Every read from here on takes two lines, group code then value, which keeps code and
@@ -42,6 +44,7 @@ otraentidad:
                         ' adds one segment when its group 70 arrives, so 10 and 20 must come
                         ' before 70.
                         primervertice = True
+                        cerrada = False
 
                         Do While Not EOF(canalfondo)
                             aa1 = LineInput(canalfondo)
@@ -51,11 +54,27 @@ otraentidad:
                                 FileClose(canalfondo)
                                 GoTo otro
                             End If
-                            If Trim(aa1) = "0" And aa2 = "SEQEND" Then GoTo siguiente
+                            If Trim(aa1) = "0" And aa2 = "SEQEND" Then
+                                If cerrada = True Then
+                                    reg.ftipo = "recta"
+                                    reg.fx1 = dx1
+                                    reg.fy1 = dy1
+                                    reg.fx2 = px0
+                                    reg.fy2 = py0
+                                    reg.fgrosor = dgrosor
+                                    reg.ftexto = ""
+                                    reg.fnumcolor = dcolor
+                                    alist.Add(reg)
+                                End If
+                                GoTo siguiente
+                            End If
                             ' The lineweight from group 370 of the POLYLINE header is used for all
                             ' its segments.
                             If Trim(aa1) = "370" Then
                                 dgrosor = CDbl(Val(aa2))
+                            End If
+                            If Trim(aa1) = "70" And primervertice = True Then
+                                cerrada = ((CInt(Val(aa2)) And 1) = 1)
                             End If
                             If Trim(aa1) = "0" And aa2 = "VERTEX" Then
                                 Do While Not EOF(canalfondo)
@@ -67,6 +86,8 @@ otraentidad:
                                     End If
                                     If Trim(aa1) = "20" And primervertice = True Then
                                         dy1 = CDbl(Val(aa2))
+                                        px0 = dx1
+                                        py0 = dy1
                                         primervertice = False
                                         Exit Do
                                     End If
@@ -112,6 +133,7 @@ otraentidad:
                             If Trim(aa1) = "0" Then
                                 GoTo otraentidad   'hay un dos ceros
                             End If
+                            If Trim(aa1) = "62" Then dcolor = CInt(Val(aa2))
                             If Trim(aa1) = "90" Then
                                 ' Group 90 is the vertex count. cont counts vertices, starting at
                                 ' 1 for the first, and loading stops when it reaches cont3, so 4
@@ -157,6 +179,8 @@ otraentidad:
                                             End If
                                             If Trim(aa1) = "20" Then
                                                 dy2 = CDbl(Val(aa2))
+                                            Else
+                                                Continue Do
                                             End If
                                             cont = cont + 1
                                             reg.ftipo = "recta"
