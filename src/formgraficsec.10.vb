@@ -56,7 +56,7 @@ Partial Public Class formgraficsec
             If totreg = 1 Then
             Else
 
-                If Len(linea) = 0 Then GoTo x
+                If Len(Trim(linea)) = 0 Then GoTo x
                 ' Once either word appears, every remaining line is read in the V7 layout.
                 If InStr(1, linea, "Tramo", vbTextCompare) <> 0 Or
                 InStr(1, linea, "Anchura", vbTextCompare) <> 0 Then tipo = "V7"
@@ -73,7 +73,7 @@ Partial Public Class formgraficsec
                 i = 1
                 Dim k As Integer = 0
                 Dim cadena As String = ""
-                Dim anterior As Integer
+                Dim anterior As Integer = 0
                 ' Splits the line on tabs. Two tabs in a row yield a "0" field, so an empty column
                 ' keeps the later columns in place. A line with more than 15 fields would run past
                 ' lineas.
@@ -338,7 +338,7 @@ act:
                         binis = regismedioalza.apkinitram
                         bfi = regismedioalza.apkfintram
                         ' pendte is 0 only when the curve length is 0, which is a bare vertex.
-                        pendte = blong / (bensa - benen)
+                        If blong = 0 Then pendte = 0 Else pendte = blong / (bensa - benen)
 
                         If binis <= pkant1 And pkant1 <= bfi Then
                             If binis = pkant1 And bfi = pkant1 Then tocado = bcota
