@@ -182,12 +182,13 @@ punto3:
         '---------------------------------------------------------------------------
         formconvereje.proceso.Text = frase17
         formrepregraf.proceso.Text = frase17
+        numnind = 3
         ' localizar los elementos "StationOffsetPoint" y "surfaceName" apareados 
         While Not EOF(numfichasc)
             lineatxt = LineInput(numfichasc)
             p = InStr(1, lineatxt, "<StationOffsetPoint", 1)
             s = InStr(1, lineatxt, "surfaceName", 1)
-            If p <> 0 And s <> 0 Then
+            If p <> 0 And s <> 0 AndAlso Mid(lineatxt, s + 12, Len(nom1) + 2) = Chr(34) & nom1 & Chr(34) Then
                 pkstr = ""
                 codicstr = ""
                 distastr = ""
@@ -334,7 +335,7 @@ salto3:
         ' in pkunico are not copied.
         For j = 1 To i
             pkbus = pkunico(j)
-            For j3 = 1 To numnind
+            For j3 = 4 To numnind
                 pk = pkmuestra(j3)
                 cota = coticb(j3)
                 dista = distamuestra(j3)
