@@ -94,7 +94,7 @@ Partial Public Class formgraficsec
                         .acota = Val(cotastr)
                         .alongi = 0
                         .apenentra = Val(pendientrastr)
-                        .apensale = .apensale = Val(pendisalstr)
+                        .apensale = Val(pendisalstr)
                         .apkinitram = 0
                         .apkfintram = 0
                         .columna1 = ""
