@@ -286,10 +286,18 @@ slope:
     End Sub
 
     Private Sub ordena_guarda_sec()
-        Dim n, ipun As Integer
+        Dim n, ipun, nini As Integer
         cuenta = cuenta + 1
+        ' The right side starts at its second point only where its first point is the left side's
+        ' first one, written with the offset negated; then that point is counted once.
+        If matsecI(1, 1) * (-1) = matsecD(1, 1) And matsecI(1, 2) = matsecD(1, 2) And ordenIant > 1 And ordenDant > 1 Then
+            nini = 2
+        Else
+            nini = 1
+        End If
         ipun = ordenDant + ordenIant
         If Not ordenDant = 0 And Not ordenIant = 0 Then ipun = ipun - 1
+        If nini = 1 And ordenIant > 1 And ordenDant > 1 Then ipun = ipun + 1
         ' Header record: station, elevation and point count. senumpun is 0 on every point record,
         ' which tells points apart from headers.
         regmediosecc.sepk = pkseccionant
@@ -315,13 +323,6 @@ slope:
                 FilePut(numfichmediosecc, regmediosecc, cuenta)
             Next
         End If
-        Dim nini As Integer
-        If matsecI(n, 1) = matsecD(n, 1) And matsecI(n, 2) = matsecD(n, 2) And ordenIant > 1 And ordenDant > 1 Then
-            nini = 2
-        Else
-            nini = 1
-        End If
-
         If ordenDant > 1 Then
             For n = nini To ordenDant
                 cuenta = cuenta + 1
@@ -441,7 +442,7 @@ noesmes:
                     Loop
 linx2:
                     Do
-                        If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
+                        If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc) Else Exit Sub
                         n = InStr(1, lineatxt, "<Feature", vbTextCompare)
                         If n Then
                             ' Skips to the end of the opening tag. The codes follow, separated by
@@ -472,6 +473,7 @@ noesmesinc:
                                 n = n + 1
                             Loop
                         End If
+                        If InStr(1, lineatxt, "</CrossSectSurf", vbTextCompare) Then Exit Sub
                     Loop
                 End If
             Loop
