@@ -240,6 +240,7 @@ Partial Public Class formgraficsec
         ' ShowDialog blocks, so the redraw below runs only after the dialog closes. vcadena4 is
         ' set before it opens.
         dlgcfg.ShowDialog()
+        dlgcfg.Dispose()
         dibuja_seccion()
     End Sub
 
@@ -284,7 +285,14 @@ Partial Public Class formgraficsec
                 matcortes(0, 2) = cotarasan
                 ' Records are read by record number from contador2+1 to
                 ' contador2+final_cota_aprov. With a count of 0 the loop does not run, and
-                ' totcortes keeps its previous value.
+                ' totcortes stays at 0.
+                totcortes = 0
+                For fila = 1 To 2
+                    matcortes(fila, 1) = 0
+                    matcortes(fila, 2) = 0
+                    matcortes(fila, 3) = 0
+                    matcortesstr(fila) = ""
+                Next
                 For fila = contador2 + 1 To contador2 + final_cota_aprov
 
                     FileGet(numfichmediosecc, regmediosecc, fila)
@@ -303,8 +311,8 @@ Partial Public Class formgraficsec
                 Next
 
                 ' Rows 1 and 2 are taken as the left and right points for the cross-fall.
-                ' matcortes is never cleared, so with fewer than two points read these rows still
-                ' hold an earlier section's values.
+                ' Rows 1 and 2 are cleared before reading, so with fewer than two points read the
+                ' missing rows hold zeros.
                 distai = matcortes(1, 1)
                 cotai = matcortes(1, 2)
                 codici = matcortesstr(1)
