@@ -40,6 +40,7 @@ Partial Public Class formgraficsec
         Modul_variables.convereje.graficsec2.Enabled = True
         Modul_variables.convereje.graficsec3.Enabled = True
         Modul_variables.repregraf.graficsec2.Enabled = True
+        Modul_variables.repregraf.graficsec3.Enabled = True
         Me.Hide()
     End Sub
 
