@@ -96,6 +96,7 @@ Partial Public Class formgraficsec
         ' and colour settings.
         FileOpen(archivo, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , renombre)
 
+        FileGet(archivo, registre, 1)
         registre.ccheck1 = True
         ' Record 1 is rewritten with ccheck1 set before the settings records are read.
         FilePut(archivo, registre, 1)
@@ -126,9 +127,14 @@ Partial Public Class formgraficsec
         If totcortes = Nothing Then Exit Sub
 
         ventasec.BackColor = colorvent
+        If g IsNot Nothing Then g.Dispose()
+        If gmom IsNot Nothing Then gmom.Dispose()
+        ' Only the bitmap this box shows is released; other graphic windows may still show theirs.
+        Dim bmpant As Image = ventasec.Image
         bmp = New Bitmap(ventasec.Width, ventasec.Height)
         g = Graphics.FromImage(bmp)
         ventasec.Image = bmp
+        If bmpant IsNot Nothing Then bmpant.Dispose()
         gmom = ventasec.CreateGraphics
 
         'POSA ELS VALORS MAXIMS I MINMS DE LA VISUALIZACIO
