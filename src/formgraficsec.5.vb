@@ -283,6 +283,7 @@ Partial Public Class formgraficsec
                 Else
                     dinamicDist.Visible = False
                 End If
+                reproxima.Dispose()
             End If
 
         End If
@@ -349,10 +350,12 @@ Partial Public Class formgraficsec
         puntoperfil = 0
         formconvereje.proceso.Text = frase17
         formrepregraf.proceso.Text = frase17
+        Try
         Do
             ' aquí leemos cada perfil (a partir del siguiente a la cabecera)
             c1 = LineInput(numfich)
             numdatos = Len(c1)
+            If numdatos = 0 Then Continue Do
             ' Tokens are split on spaces, commas and any character below code 33. For example,
             ' "12.5, 100.2  3" gives cc(1) = "12.5", cc(2) = "100.2" and cc(3) = "3".
             cotaperfil = 1 : clave = 0 : dato = ""
@@ -428,6 +431,10 @@ Partial Public Class formgraficsec
             ' stops a shorter next line from inheriting values from this one.
             cc(1) = "" : cc(2) = "" : cc(3) = "" : cc(4) = ""
         Loop While Not (EOF(numfich))
+        Catch
+            FileClose(numfich)
+            Throw
+        End Try
         FileClose(numfich)
 
         ' The intermediate file stays open here, and later reads go through numfichmediosecc.
