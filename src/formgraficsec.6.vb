@@ -62,6 +62,7 @@ Partial Public Class formgraficsec
                 car = LineInput(fichalzado)
 
                 longitud = Len(car)
+                If longitud = 0 Then Continue Do
                 p = 1 : n = 0 : caracter = ""
 recogedatos_fich_mt1:
                 codigo = Mid(car, p, 1) : numascii = Asc(codigo)
@@ -260,6 +261,7 @@ recogedatos_fich_mt2:
         Do
             car = LineInput(anasc)
             longitud = Len(car)
+            If longitud = 0 Then Continue Do
             p = 1 : n = 0 : caracter = ""
 recogedatos_fich_mts:
             codigo = Mid(car, p, 1) : numascii = Asc(codigo)
@@ -295,7 +297,7 @@ recogedatos_fich_mt2s:
             totmediosecc = totmediosecc + 1
             FilePut(anseparacion, regismediosecc, totmediosecc)
 
-            palabra_punto(1) = "" : palabra_punto(2) = "" : palabra_punto(3) = "" : palabra_punto(4) = ""
+            palabra_punto(1) = "" : palabra_punto(2) = "" : palabra_punto(3) = "" : palabra_punto(4) = "" : palabra_punto(5) = ""
 
         Loop While EOF(anasc) = False
 
@@ -366,6 +368,19 @@ recogedatos_fich_mt2s:
 
                 Next m
                 ab = ab2 : ab1 = ab2 : pkbus = pkini30000 : tramo = 1
+                If ab = totmediosecc Then
+                    d = d + 1
+                    regismediosecc.sepk = pkbus
+                    regismediosecc.senumpun = tramo : 'numero de puntos
+                    regismediosecc.sedista = 0 : 'es la distancia entre pks
+                    regismediosecc.secodig = "" : 'campo de codigo puntual
+                    FilePut(numfichmediosecc, regismediosecc, d)
+                    FileGet(anseparacion, regismediosecc, ab)
+                    d = d + 1
+                    FilePut(numfichmediosecc, regismediosecc, d)
+                    totmediosecc = d
+                    Exit Do
+                End If
             End If
 
         Loop
