@@ -112,8 +112,11 @@ Partial Public Class formgraficsec
             k = k + 1
             longituddos = Len(auxdatos)
             ' An empty line ends the read of the alignment file; later lines are not loaded.
-            If longituddos = 0 Then GoTo end_omitir
+            If longituddos = 0 Then Exit Do
             If Mid(auxdatos, 1, 1) = "#" Then GoTo omitir
+            For c = 1 To 8
+                linea(c) = ""
+            Next
             pos = 1
             ta = 0
             trozoalza = ""
@@ -334,14 +337,14 @@ end_omitir:
                 ' after the chosen name and before the next name are stored.
                 If Not aut AndAlso auxdatos <> "" AndAlso Asc(Mid(auxdatos, 1, 1)) > 57 Then
                     If Trim(auxdatos) = nomprov Then alz = True Else alz = False
-
+                    GoTo fincurso
                 End If
 
                 If Not alz Then GoTo fincurso
 
 
                 ' An empty line ends the read of the section file; later lines are not loaded.
-                If longituddos = 0 Then GoTo fincursoo
+                If longituddos = 0 Then Exit Do
                 pos = 1
                 ta = 0
                 trozoalza = ""
@@ -469,7 +472,7 @@ esta:
                 auxp2x = regalz.apkfintram
                 ' pend is nonzero only when the vertex has a curve length from the second pass;
                 ' without one, the tangent formula below is used.
-                pend = longi / (apensale - p1x1)
+                If longi = 0.0# Then pend = 0.0# Else pend = longi / (apensale - p1x1)
                 If auxp1x <= auxkm And auxkm <= auxp2x Then ' La seccion si esta en el rango de la polilinea ini del tramo seccion
                     If auxp1x = auxkm And auxp2x = auxkm Then
                         cr = cota1
