@@ -620,6 +620,7 @@ loop01:
                         Loop
 
                     Loop
+                    FileClose(numfichasc)
 
                 End If
 
@@ -797,6 +798,7 @@ loop01:
                         Loop
 
                     Loop
+                    FileClose(numfichasc)
 
                 End If
                 ' ************************************************************************ 
