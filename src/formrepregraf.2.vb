@@ -220,8 +220,11 @@ Partial Public Class formrepregraf
         nomjob.Text = ""
         verplanta3.Enabled = False
         graficplan3.Enabled = False
+        graficplan3.BackgroundImage = My.Resources.planta_333
         graficalza3.Enabled = False
+        graficalza3.BackgroundImage = My.Resources.alzado_3
         graficsec3.Enabled = False
+        graficsec3.BackgroundImage = My.Resources.seccion_tipo_3
 
         nomjob4.Text = ""
         verplanta4.Enabled = False
