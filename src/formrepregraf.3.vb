@@ -402,6 +402,7 @@ Partial Public Class formrepregraf
             nomantmenu = nomperalte2tot
             halla_solo_path()
             camino = solopath
+            rut_guardacamino(camino)
         End If
     End Sub
 
