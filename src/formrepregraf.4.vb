@@ -204,6 +204,13 @@ Partial Public Class formrepregraf
                     Call buscar_plantasLandXML(nomplantatot)
                     If finalizar = True Then
                         finalizar = False
+                        proceso.Text = ""
+                        graficplan4.Enabled = False
+                        graficplan4.BackgroundImage = My.Resources.planta_333
+                        graficalza4.Enabled = False
+                        graficalza4.BackgroundImage = My.Resources.alzado_3
+                        graficsec4.Enabled = False
+                        graficsec4.BackgroundImage = My.Resources.seccion_tipo_3
                         Exit Sub
                     End If
                     proceso.Text = frase2
@@ -514,8 +521,8 @@ Partial Public Class formrepregraf
                     ' `<Alignment name="A1"` "name" is at position 12, and 12 + 6 = 18 is the "A".
                     res = res + 6
                     matriunom = ""
-                    ' Characters are copied until the next double quote.
-                    Do While Mid(registre, res, 1) <> "" & Chr(34) & ""
+                    ' Characters are copied until the next double quote or the end of the line.
+                    Do While res <= Len(registre) AndAlso Mid(registre, res, 1) <> "" & Chr(34) & ""
                         matriunom = matriunom & Mid(registre, res, 1)
                         res = res + 1
                     Loop
@@ -542,7 +549,7 @@ Partial Public Class formrepregraf
                 Else
                     Call mensaje("Realice la conversión o visualización, con este nuevo fichero descompactado.", "A", "Atención", respuesta)
                     finalizar = True
-                    Stop
+                    Exit Sub
                 End If
             End If
             If respuesta = 7 Then
