@@ -48,8 +48,8 @@ Public Class vent_tipolinea
         List1.Items.Add(" 15  __ __ . . . __ __ . . . __ __ ")
 
         caracter = Val(vcadena4)
-        ' Numbers above 15 fall back to style 1.
-        If caracter < 0 Or caracter > 15 Then caracter = 1
+        ' Numbers outside 1 to 15, such as 0 from an empty value, fall back to style 1.
+        If caracter < 1 Or caracter > 15 Then caracter = 1
         List1.SelectedIndex = caracter - 1
     End Sub
     Private Sub aceptar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles aceptar.Click
