@@ -67,7 +67,7 @@ Partial Public Class formgraficpunto
                         GoTo 1000
                     End If
 
-                    If Trim(cadena1) = "0" And cadena2 = "POINT" Then
+20:                 If Trim(cadena1) = "0" And cadena2 = "POINT" Then
 
                         Do While Not EOF(numfichas)
                             cadena1 = LineInput(numfichas)
@@ -77,7 +77,8 @@ Partial Public Class formgraficpunto
                                 GoTo 1000
                             End If
 
-
+                            ' A group code 0 starts the next entity: a POINT on another layer ends here.
+                            If Trim(cadena1) = "0" Then GoTo 20
                             If Trim(cadena1) = "8" And cadena2 = capasimb Then
                                 Do While Not EOF(numfichas)
                                     cadena1 = LineInput(numfichas)
@@ -113,6 +114,8 @@ Partial Public Class formgraficpunto
                                 GoTo 1000
                             End If
 
+                            ' A group code 0 starts the next entity: a TEXT on another layer ends here.
+                            If Trim(cadena1) = "0" Then GoTo 20
                             If Trim(cadena1) = "8" And cadena2 = nomcapa1 Then 'solo se acepta el tipo texto
                                 Do While Not EOF(numfichas)
                                     cadena1 = LineInput(numfichas)
@@ -226,13 +229,15 @@ salir:
         ' example, and FileClose(0) would close every open file.
         If numfichas <> 0 Then FileClose(numfichas)
         ' Error 9 is subscript out of range. It is raised, for example, once more than 22000
-        ' entries are stored, and it shows a message and sets finalizar. Any other error leaves
-        ' the sub with no message.
+        ' entries are stored, and it shows a message and sets finalizar. Any other error shows
+        ' its description and sets finalizar.
         If k = 9 Then
             mensaje(frase16, "A", frase0, respuesta)
             finalizar = True
             Exit Sub
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
             Exit Sub
         End If
 
@@ -300,9 +305,9 @@ ok534:
                         If InStr(1, linea, "<CgPoint ", CompareMethod.Text) <> 0 Then
 
                             'lectura nombre del punto 
+                            tex2 = ""
                             p1 = InStr(1, linea, "name", CompareMethod.Text)
                             If p1 <> 0 Then
-                                tex2 = ""
                                 ' Adding 6 skips the attribute name and the =" after it, so
                                 ' name="P1" yields P1. This relies on having no spaces around the
                                 ' equals sign.
@@ -448,13 +453,15 @@ ok534:
 salir:
 4402:   i = Err.Number
         FileClose(numfichasc)
-        ' Error 9 shows the LandXML message and sets finalizar. Other errors leave the sub with no
-        ' message.
+        ' Error 9 shows the LandXML message and sets finalizar. Other errors show their
+        ' description and set finalizar.
         If i = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
             Exit Sub
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
             Exit Sub
         End If
 
