@@ -161,11 +161,14 @@ siguientecarpeta:
 								nombrecarp = nombrecarp & Mid(linea, auxespa, 1)
 								auxespa = auxespa + 1
 							Loop
+							' Only the folder's own name, the first after <Folder>, is compared, as the
+							' list offered above; a placemark's name is not a folder.
 							If nombrecarp = carpetaelegida Then
 								encontradata = True
 								GoTo carpetaencontrada
 							Else
 								encontradata = False
+								Exit Do
 							End If
 						End If
 					Loop
@@ -338,8 +341,8 @@ salidaarch:
 		ToolComboNP.SelectedIndex = 0
 		Exit Sub
 salerr:
-		' Only error 9 (subscript out of range) is reported, e.g. more points than the arrays
-		' hold. Other errors leave the routine with no message.
+		' Error 9 (subscript out of range) is reported with frase12, e.g. more points than the
+		' arrays hold. Other errors are reported with their own description.
 		longi = Err.Number
 		FileClose(numfichasc)
 		If longi = 9 Then
@@ -347,6 +350,8 @@ salerr:
 			finalizar = True
 			Exit Sub
 		End If
+		mensaje(Err.Description, "A", frase0, respuesta)
+		finalizar = True
 	End Sub
 	
 	Private Sub modelo_DC()
@@ -560,6 +565,8 @@ salerr:
 			finalizar = True
 			Exit Sub
 		Else
+			mensaje(Err.Description, "A", frase0, respuesta)
+			finalizar = True
 		End If
 	End Sub
 End Class
