@@ -171,6 +171,8 @@ error_lectura:
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
     End Sub
 
