@@ -767,4 +767,54 @@ Public Class UtilitiesGraphicsTests
         Assert.Equal(esperado, File.ReadAllLines(salida))
     End Sub
 
+    ''' <summary>Opens the point graphic of <paramref name="fichero"/> in <paramref name="formato"/>, answering its dialogs with <paramref name="otro"/>.</summary>
+    Private Shared Function GraficoPuntos(f As formrepregraf, formato As String, fichero As String, otro As Action(Of Form)) As formgraficpunto
+        f.opcionpuntos.Checked = True
+        f.formatopun.SelectedItem = formato
+        nompuntostot = fichero
+        f.nompunt.Text = Path.GetFileName(fichero)
+        Contestando(New List(Of String), Sub() Pulsa(f.graficpunt), otro:=otro)
+        Return Application.OpenForms.OfType(Of formgraficpunto)().Single()
+    End Function
+
+    <Fact>
+    Public Sub Grafico_de_puntos_dxf_con_entidades_de_otras_capas()
+        ' A point on another layer and a note on another layer, each followed by an entity that is read.
+        Dim pt = Function(capa As String, x As String) {"0", "POINT", "8", capa, "10", x, "20", x}
+        Dim tx = Function(capa As String, t As String) {"0", "TEXT", "8", capa, "1", t}
+        Dim dxf = Fichero("otras.dxf", {"0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER", "0", "LAYER", "2", "PUNTO", "0", "LAYER", "2", "N_PUNTO",
+                                        "0", "ENDTAB", "0", "ENDSEC", "0", "SECTION", "2", "ENTITIES"}.Concat(tx("N_PUNTO", "P1")).Concat(pt("PUNTO", "1000")).Concat(pt("CROQUIS", "0")).
+                                        Concat(tx("N_PUNTO", "P2")).Concat(pt("PUNTO", "1010")).Concat(tx("NOTAS", "n")).Concat(pt("PUNTO", "1020")).Concat(tx("N_PUNTO", "P3")).
+                                        Concat({"0", "ENDSEC", "0", "EOF"}).ToArray())
+        Graficos(Sub(f)
+                     Dim grafico = GraficoPuntos(f, "DXF", dxf, Sub(d)
+                                                                 Dim capas = TryCast(d, FormCapas_DXF)
+                                                                 If capas Is Nothing Then Return
+                                                                 capas.Combopunto.SelectedItem = "PUNTO" : capas.ComboNP.SelectedItem = "N_PUNTO"
+                                                                 capas.aceptar.PerformClick()
+                                                             End Sub)
+                     Assert.Equal({"P1", "P2", "P3"}, grafico.ToolComboNP.Items.Cast(Of String)())
+                     grafico.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Grafico_de_puntos_kml_lee_la_carpeta_elegida()
+        ' Folder A holds a placemark named B; the user chooses folder B.
+        Dim marca = Function(nombre As String, c As String) {"<Placemark>", "<name>" & nombre & "</name>", "<description>" & c & "</description>", "<Point>", "<coordinates>-3.7,40.4,0</coordinates>", "</Point>", "</Placemark>"}
+        Dim kml = Fichero("carpetas.kml", {"<kml>", "<Document>", "<Folder>", "<name>A</name>"}.Concat(marca("B", "EJE")).Concat(marca("2", "EJE")).
+                                          Concat({"</Folder>", "<Folder>", "<name>B</name>"}).Concat(marca("1", "BORDE")).Concat({"</Folder>", "</Document>", "</kml>"}).ToArray())
+        Graficos(Sub(f)
+                     Dim grafico = GraficoPuntos(f, "Google Earth", kml, Sub(d)
+                                                                          Dim carpeta = TryCast(d, FormSelec_4)
+                                                                          If carpeta Is Nothing Then Return
+                                                                          carpeta.combobox1.SelectedItem = "B"
+                                                                          carpeta.aceptar.PerformClick()
+                                                                      End Sub)
+                     Assert.Equal(1, grafico.ToolComboNP.Items.Count)
+                     Assert.Equal("BORDE", grafico.graficgridpunt(1, 4).Value)
+                     grafico.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
 End Class
