@@ -120,6 +120,7 @@ otraentidad:
                     'polilinia
                     If Trim(aa1) = "0" And aa2 = "LWPOLYLINE" Then
                         Dim cont3 As Integer
+                        cerrada = False
                         Do While Not EOF(canalfondo)
                             aa1 = LineInput(canalfondo)
                             aa2 = LineInput(canalfondo)
@@ -150,6 +151,8 @@ otraentidad:
                                         primervertice = True
                                         GoTo otraentidad
                                     End If
+                                    ' Bit 1 of the flag in group 70 marks a closed polyline.
+                                    If Trim(aa1) = "70" Then cerrada = ((CInt(Val(aa2)) And 1) = 1)
 
                                     If Trim(aa1) = "10" Then
                                         dx1 = CDbl(Val(aa2))
@@ -159,6 +162,8 @@ otraentidad:
                                         aa1 = LineInput(canalfondo)
                                         aa2 = LineInput(canalfondo)
                                         dy1 = CDbl(Val(aa2))
+                                        px0 = dx1
+                                        py0 = dy1
                                         cont = 1
                                         Do While Not EOF(canalfondo)
                                             aa1 = LineInput(canalfondo)
@@ -172,7 +177,7 @@ otraentidad:
                                                 GoTo otraentidad
                                             End If
                                             ' An X alone waits for its Y; the segment is added on
-                                            ' the pair that follows.
+                                            ' its 20, and other pairs (width, bulge) are skipped.
                                             If Trim(aa1) = "10" Then
                                                 dx2 = CDbl(Val(aa2))
                                                 Continue Do
@@ -197,6 +202,15 @@ otraentidad:
 
                                             dx1 = dx2
                                             dy1 = dy2
+                                            ' A closed polyline adds the segment from its last vertex
+                                            ' back to the first.
+                                            If cont = cont3 And cerrada = True Then
+                                                reg.fx1 = dx1
+                                                reg.fy1 = dy1
+                                                reg.fx2 = px0
+                                                reg.fy2 = py0
+                                                alist.Add(reg)
+                                            End If
                                             If cont = cont3 Then GoTo siguiente
                                         Loop
                                     End If
