@@ -359,4 +359,40 @@ Public Class PointConversionTests
             Cierra()
         End Try
     End Sub
+    ' A DXF background in the point graphic: a closed POLYLINE and a closed LWPOLYLINE, with its own
+    ' colour and a bulge on its first vertex, are each drawn whole, back to their first vertex.
+    <Fact>
+    Public Sub UnFondoDxfConPolilineasCerradasSeCargaEntero()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.txt"), dxf = Path.Combine(dir, "fondo.dxf")
+        File.WriteAllLines(entrada, Puntos)
+        File.WriteAllLines(dxf, {"0", "SECTION", "2", "ENTITIES", "0", "POLYLINE", "8", "0", "66", "1", "70", "1",
+                                 "0", "VERTEX", "8", "0", "10", "0", "20", "0", "30", "0", "70", "0", "0", "VERTEX", "8", "0", "10", "10", "20", "0", "30", "0", "70", "0",
+                                 "0", "VERTEX", "8", "0", "10", "10", "20", "10", "30", "0", "70", "0", "0", "SEQEND",
+                                 "0", "LWPOLYLINE", "8", "0", "62", "3", "90", "3", "70", "1", "10", "20", "20", "0", "42", "0.5", "10", "30", "20", "0", "10", "30", "20", "10",
+                                 "0", "ENDSEC", "0", "EOF"})
+        Dim eligeFondo As New Timer With {.Interval = 150}
+        AddHandler eligeFondo.Tick, Sub()
+                                        Dim s = Application.OpenForms.OfType(Of FormSelec_nom)().FirstOrDefault(Function(x) x.Visible)
+                                        If s Is Nothing Then Exit Sub
+                                        eligeFondo.Stop()
+                                        Pulsa(s.eligeasc)
+                                        Pulsa(s.aceptar)
+                                    End Sub
+        Try
+            Convierte(entrada, "ASCII", despues:=Sub(f)
+                                                    Pulsa(f.graficpunt)
+                                                    Dim grafico = Application.OpenForms.OfType(Of formgraficpunto)().Single()
+                                                    ruta = dxf
+                                                    eligeFondo.Start()
+                                                    Pulsa(grafico.ImportarCartografíaDeFondoToolStripMenuItem)
+                                                    Dim fondo = DirectCast(GetType(formgraficpunto).GetField("alist", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(grafico), ArrayList)
+                                                    Assert.Equal({"0,0 10,0 0", "10,0 10,10 0", "10,10 0,0 0", "20,0 30,0 3", "30,0 30,10 3", "30,10 20,0 3"},
+                                                                 fondo.Cast(Of regisfondo)().Select(Function(r) r.fx1 & "," & r.fy1 & " " & r.fx2 & "," & r.fy2 & " " & r.fnumcolor))
+                                                    grafico.Close()
+                                                End Sub)
+        Finally
+            eligeFondo.Stop()
+            Cierra()
+        End Try
+    End Sub
 End Class
