@@ -377,4 +377,37 @@ Public Class AxisGraphicsTests
                  End Sub)
         t.Stop()
     End Sub
+
+    ''' <summary>
+    ''' ISPOL sections of a set whose name holds a space, drawn from Utilities > Gráficos: the name
+    ''' line is no section, and a station at a vertex without curve whose grade goes on unchanged
+    ''' gets its grade-line elevation.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionesIspolDeConjuntoConEspacioSobreVerticeSinAcuerdo()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        File.WriteAllLines(Path.Combine(d, "perfil.ras"), {"0.000 100.000 0.000 100.000 0.000 100.000 0.000 0.000",
+            "200.000 104.000 200.000 104.000 200.000 104.000 2.000 0.000", "400.000 108.000 400.000 108.000 400.000 108.000 2.000 0.000"})
+        File.WriteAllLines(Path.Combine(d, "secc.sc1"), {"#PK DespHz DespVrt Codigo", "EJE 1",
+            "100.000 5.000 -0.100 T1 -5.000 -0.100 T1", "300.000 5.000 -0.100 T1 -5.000 -0.100 T1"})
+        seccionElegida = "EJE 1"
+        Graficos(Sub(r)
+                     r.formatoeje.SelectedItem = "ISPOL"
+                     nomalzado2tot = Path.Combine(d, "perfil.ras")
+                     r.Checkal.Checked = True
+                     r.nomalzado2.Text = "perfil.ras"
+                     nomseccion2tot = Path.Combine(d, "secc.sc1")
+                     r.Checkse.Checked = True
+                     r.nomseccion2.Text = "secc.sc1"
+                     r.graficsec2.PerformClick()
+                     Dim g = Abierta(Of formgraficsec)()
+
+                     Assert.Equal({100.0, 300}, g.ToolComboPK.Items.Cast(Of Double)())
+                     g.ToolMasPerfil.PerformClick()
+                     Assert.Equal("106.0", g.graficgridsec.Item(1, 1).Value)
+                     g.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+        t.Stop()
+    End Sub
 End Class
