@@ -410,4 +410,44 @@ Public Class AxisGraphicsTests
                  End Sub)
         t.Stop()
     End Sub
+
+    ''' <summary>
+    ''' A Trimble RXL section whose sides start 3.5 m each side of the axis: both first points are
+    ''' drawn, the right one too, and the section counts all four points.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionRxlConLosPrimerosPuntosDistintosLosDibujaTodos()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        Dim lineas As New List(Of String) From {"<VerticalAlignment>"}
+        For Each estacion In {"0", "100"}
+            lineas.AddRange({"<VerticalPoint>", "<Point>", "<IntersectionPoint>", "<Station>" & estacion & "</Station>", "<Elevation>100</Elevation>", "</IntersectionPoint>", "</VerticalPoint>"})
+        Next
+        lineas.AddRange({"</VerticalAlignment>", "<TemplatePositioning>", "<ApplyTemplates>", "<Station>50</Station>",
+                         "<LeftSide>", "<Type>T</Type>", "<Name>0010XI</Name>", "</LeftSide>",
+                         "<RightSide>", "<Type>T</Type>", "<Name>0020XD</Name>", "</RightSide>", "</ApplyTemplates>", "</TemplatePositioning>"})
+        For Each lado In {"0010XI", "0020XD"}
+            lineas.AddRange({"<TemplateRecord>", "<Name>" & lado & "</Name>"})
+            For Each tramo In {"3.5 -0.07", "2 -1"}
+                lineas.AddRange({"<DistanceAndVerticalDistance>", "<HorizontalDistance>" & tramo.Split(" "c)(0) & "</HorizontalDistance>",
+                                 "<VerticalDistance>" & tramo.Split(" "c)(1) & "</VerticalDistance>", "</DistanceAndVerticalDistance>"})
+            Next
+            lineas.Add("</TemplateRecord>")
+        Next
+        File.WriteAllLines(Path.Combine(d, "via.rxl"), lineas)
+        UtilitiesGraphicsTests.Graficos(
+            Sub(r)
+                r.opcionejes.Checked = True
+                r.formatoeje.SelectedItem = "TRIMBLE ROADS (RXL/DC)"
+                nomjobtot = Path.Combine(d, "via.rxl")
+                r.nomjob.Text = "via.rxl"
+                Pulsa(r.graficsec3)
+                Dim g = Abierta(Of formgraficsec)()
+                Dim m = DirectCast(Privado(g, "matcortes"), Double(,))
+                Assert.Equal(4, CInt(Privado(g, "totcortes")))
+                Assert.Equal({-5.5, -3.5, 3.5, 5.5}, Enumerable.Range(1, 4).Select(Function(i) Math.Round(m(i, 1), 3)))
+                g.SalirToolStripMenuItem.PerformClick()
+            End Sub)
+        t.Stop()
+    End Sub
 End Class
