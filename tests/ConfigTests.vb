@@ -273,4 +273,35 @@ Public Class ConfigTests
         Assert.Equal("ingles", ini.IniGet(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "idiomas", "GB.ini"), "entra_clave", "idioma", ""))
     End Sub
 
+    ''' <summary>An empty line type opens the picker on style 1, and Aceptar keeps style 1.</summary>
+    <Fact>
+    Public Sub Codificacion_tipo_de_linea_vacio_elige_el_estilo_1()
+        Programa.Arrancar()
+        File.WriteAllLines(Path.Combine(direccionbase, "codigos_tipo.txt"), {"P1,EJES,2,7,BLQ1,"})
+        Dim elegido As Integer = -2
+        Dim tipo As String = Nothing
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG_3)(m.confcodificacionico,
+                    Sub(f)
+                        AlAbrir(Of selec_cod)(Sub(s)
+                                                  s.nomASC.Text = direccionbase & "\codigos_tipo.txt"
+                                                  s.nomCOD.Text = direccionbase & "\codigos_tipo.cod"
+                                                  s.aceptar.PerformClick()
+                                              End Sub)
+                        f.importar.PerformClick()
+                        f.Texttiplinea.Text = ""
+                        AlAbrir(Of vent_tipolinea)(Sub(v)
+                                                       elegido = v.List1.SelectedIndex
+                                                       v.aceptar.PerformClick()
+                                                   End Sub)
+                        Pulsa(f.elige_tipolin)
+                        tipo = f.Texttiplinea.Text
+                        Pulsa(f.salir)
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal(0, elegido)
+        Assert.Equal(1, CInt(Val(tipo)))
+    End Sub
 End Class
