@@ -31,7 +31,7 @@ Partial Public Class formrepregraf
                     ij = ij + 6
                     nomalza = ""
 
-                    Do While Mid(registroalza, ij, 1) <> Chr(34)
+                    Do While ij <= Len(registroalza) AndAlso Mid(registroalza, ij, 1) <> Chr(34)
                         nomalza = nomalza & Mid(registroalza, ij, 1)
                         ij = ij + 1
                     Loop
