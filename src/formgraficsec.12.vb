@@ -266,7 +266,7 @@ Partial Public Class formgraficsec
                         If pendienteplat2 = 0 Then
                             punsalmed = (alzado2 - alzado1) / (pkalza2 - pk) * 100
                         Else
-                            punsalmed = (cotapl3 - cotapl2) / (pkinitramo2 - pkfintramo) * 100
+                            punsalmed = (cotapl3 - alzado1) / (pkinitramo2 - pk) * 100
                         End If
                         FileGet(numfichmedio, regalzadolimp, cont)
                         regalzadolimp.apenentra = lejado
