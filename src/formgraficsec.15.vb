@@ -151,7 +151,7 @@ Partial Public Class formgraficsec
                 ' The offset of 5 assumes "Type" is followed directly by ">".
                 i = InStr(1, lineatxt, "Type", CompareMethod.Text)
                 i = i + 5
-                While Not Mid(lineatxt, i, 1) = "<"
+                While i <= Len(lineatxt) AndAlso Not Mid(lineatxt, i, 1) = "<"
                     tipoIstr = tipoIstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 End While
@@ -182,11 +182,12 @@ Partial Public Class formgraficsec
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
             End If
-            ' Parsing ends only at "</ApplyTemplates>".
+            ' Parsing ends at "</ApplyTemplates>" or at the end of the file.
             i = InStr(1, lineatxt, "</ApplyTemplates>", CompareMethod.Text)
             If Not i = 0 Then
                 Exit Do
             End If
+            If EOF(numfichasc) Then Exit Do
         Loop
     End Sub
 End Class
