@@ -40,7 +40,7 @@ Partial Public Class formgraficsec
                 j = InStr(1, lineatxt, "<Elevation", CompareMethod.Text)
                 ' Skips the 11 characters of "<Elevation>".
                 j = j + 11
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     cotastr = cotastr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
@@ -50,7 +50,7 @@ Partial Public Class formgraficsec
             If Not j = 0 Then
                 ' Skips the 8 characters of "<Length>".
                 j = j + 8
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     longitudstr = longitudstr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
@@ -60,14 +60,14 @@ Partial Public Class formgraficsec
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 j = InStr(1, lineatxt, "<Station", CompareMethod.Text)
                 j = j + 9
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     pkinitramstr = pkinitramstr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 j = InStr(1, lineatxt, "<Elevation", CompareMethod.Text)
                 j = j + 11
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     cotainitramstr = cotainitramstr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
@@ -78,14 +78,14 @@ Partial Public Class formgraficsec
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 j = InStr(1, lineatxt, "<Station>", CompareMethod.Text)
                 j = j + 9
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     pkfintramstr = pkfintramstr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 j = InStr(1, lineatxt, "<Elevation>", CompareMethod.Text)
                 j = j + 11
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     cotafintramstr = cotafintramstr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
@@ -94,7 +94,7 @@ Partial Public Class formgraficsec
             j = InStr(1, lineatxt, "<GradeIn>", CompareMethod.Text)
             If Not j = 0 Then
                 j = j + 9
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     pendientrastr = pendientrastr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
@@ -103,7 +103,7 @@ Partial Public Class formgraficsec
             If Not j = 0 Then
                 ' Skips the 10 characters of "<GradeOut>".
                 j = j + 10
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     pendisalstr = pendisalstr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
@@ -111,7 +111,7 @@ Partial Public Class formgraficsec
             j = InStr(1, lineatxt, "<KFactor>", CompareMethod.Text)
             If Not j = 0 Then
                 j = j + 9
-                While Not Mid(lineatxt, j, 1) = "<"
+                While j <= Len(lineatxt) AndAlso Not Mid(lineatxt, j, 1) = "<"
                     kvstr = kvstr & Mid(lineatxt, j, 1)
                     j = j + 1
                 End While
@@ -140,7 +140,7 @@ Partial Public Class formgraficsec
             i = InStr(1, lineatxt, "Station", CompareMethod.Text)
             If Not i = 0 Then
                 i = i + 8
-                While Not Mid(lineatxt, i, 1) = "<"
+                While i <= Len(lineatxt) AndAlso Not Mid(lineatxt, i, 1) = "<"
                     pkstr = pkstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 End While
@@ -158,7 +158,7 @@ Partial Public Class formgraficsec
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 i = InStr(1, lineatxt, "Name", CompareMethod.Text)
                 i = i + 5
-                While Not Mid(lineatxt, i, 1) = "<"
+                While i <= Len(lineatxt) AndAlso Not Mid(lineatxt, i, 1) = "<"
                     nombreIstr = nombreIstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 End While
@@ -169,14 +169,14 @@ Partial Public Class formgraficsec
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 i = InStr(1, lineatxt, "Type", CompareMethod.Text)
                 i = i + 5
-                While Not Mid(lineatxt, i, 1) = "<"
+                While i <= Len(lineatxt) AndAlso Not Mid(lineatxt, i, 1) = "<"
                     tipoDstr = tipoDstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 End While
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 i = InStr(1, lineatxt, "Name", CompareMethod.Text)
                 i = i + 5
-                While Not Mid(lineatxt, i, 1) = "<"
+                While i <= Len(lineatxt) AndAlso Not Mid(lineatxt, i, 1) = "<"
                     nombreDstr = nombreDstr & Mid(lineatxt, i, 1)
                     i = i + 1
                 End While
