@@ -587,7 +587,7 @@ cuatro:
                 posi = InStr(1, lineatxt, "<Elevation", 1)
                 ' Skips the 11 characters of "<Elevation>".
                 posi = posi + 11
-                While Not (Mid(lineatxt, posi, 1) = "<")
+                While posi <= Len(lineatxt) AndAlso Not (Mid(lineatxt, posi, 1) = "<")
                     cotastr = cotastr & Mid(lineatxt, posi, 1)
                     posi = posi + 1
                 End While
@@ -601,7 +601,7 @@ cuatro:
             posi = InStr(1, lineatxt, "<GradeIn>", 1)
             If posi Then
                 posi = posi + 9
-                While Not (Mid(lineatxt, posi, 1) = "<")
+                While posi <= Len(lineatxt) AndAlso Not (Mid(lineatxt, posi, 1) = "<")
                     pendientrastr = pendientrastr & Mid(lineatxt, posi, 1)
                     posi = posi + 1
                 End While
@@ -610,7 +610,7 @@ cuatro:
             posi = InStr(1, lineatxt, "<GradeOut>", 1)
             If posi Then
                 posi = posi + 10
-                While Not (Mid(lineatxt, posi, 1) = "<")
+                While posi <= Len(lineatxt) AndAlso Not (Mid(lineatxt, posi, 1) = "<")
                     pendisalstr = pendisalstr & Mid(lineatxt, posi, 1)
                     posi = posi + 1
                 End While
