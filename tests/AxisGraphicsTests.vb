@@ -450,4 +450,93 @@ Public Class AxisGraphicsTests
             End Sub)
         t.Stop()
     End Sub
+
+    ''' <summary>Sets formrepregraf to <paramref name="formato"/> and draws the sections of <paramref name="seccion"/>.</summary>
+    Shared Function Secciones(r As formrepregraf, formato As String, seccion As String) As formgraficsec
+        r.formatoeje.SelectedItem = formato
+        nomseccion2tot = seccion
+        r.Checkse.Checked = True
+        r.nomseccion2.Text = ""
+        r.nomseccion2.Text = Path.GetFileName(seccion)
+        r.graficsec2.PerformClick()
+        Return Abierta(Of formgraficsec)()
+    End Function
+
+    ''' <summary>
+    ''' CARTOMAP sections: a line of spaces is passed over, and a point line that starts with the
+    ''' two tabs of its empty columns reads the same after a line that ends in a tab.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionesCartomapConLineaDeEspaciosSeDibujan()
+        Dim t = Arranca()
+        Dim d = Carpeta(), T9 = vbTab
+        File.WriteAllLines(Path.Combine(d, "secc.txt"), {"Secciones", "P.K." & T9 & "Nivel" & T9 & "X" & T9 & "Y" & T9 & "Distancia",
+            "0+100.000" & T9 & "Nivel 1" & T9 & "1000" & T9 & "2000" & T9 & "-5.000" & T9 & "99.9" & T9 & "100.000" & T9 & "0.000" & T9,
+            T9 & T9 & "1005" & T9 & "2000" & T9 & "5.000" & T9 & "99.9" & T9 & "100.100" & T9 & "0.000", "   ",
+            "0+120.000" & T9 & "Nivel 1" & T9 & "1000" & T9 & "2020" & T9 & "-4.000" & T9 & "99.9" & T9 & "100.200" & T9 & "0.000",
+            T9 & T9 & "1004" & T9 & "2020" & T9 & "4.000" & T9 & "99.9" & T9 & "100.300" & T9 & "0.000"})
+        Graficos(Sub(r)
+                     Dim g = Secciones(r, "CARTOMAP", Path.Combine(d, "secc.txt"))
+                     Assert.Equal({100.0, 120}, g.ToolComboPK.Items.Cast(Of Double)())
+                     Assert.Equal({"5.0", "100.1"}, {g.graficgridsec.Item(1, 7).Value, g.graficgridsec.Item(1, 8).Value})
+                     g.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' InRoads sections of two surfaces: only the surface chosen in selec_secc is drawn, from its
+    ''' first point on.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionesInroadsDibujanSoloLaSuperficieElegida()
+        Dim t = Arranca()
+        Dim d = Carpeta(), lineas As New List(Of String) From {"<?xml version=""1.0""?>", "<Sections>"}
+        For Each p In {"A 10 -5 100", "A 10 5 100.1", "A 20 -5 101", "B 20 0 200", "A 20 5 101.1"}
+            Dim c = p.Split(" "c)
+            lineas.AddRange({"<StationOffsetPoint origin=""feature"" surfaceName=""" & c(0) & """ offsetAlignmentName=""C1"" firstOffset=""" & c(2) & """>",
+                             "<offsetPoint elevation=""" & c(3) & """/>", "<centerLinePoint>", "<point>",
+                             "<station internalStation=""" & c(1) & """/>", "</point>", "</centerLinePoint>", "</StationOffsetPoint>"})
+        Next
+        File.WriteAllLines(Path.Combine(d, "secc.xml"), lineas.Concat({"</Sections>"}))
+        seccionElegida = "A"
+        Graficos(Sub(r)
+                     r.formatoeje.SelectedItem = "INROADS"
+                     nomjobtot = Path.Combine(d, "secc.xml")
+                     r.nomjob4.Text = "secc.xml"
+                     r.graficsec4.PerformClick()
+                     Dim g = Abierta(Of formgraficsec)()
+                     Assert.Equal("A|B", seccionesOfrecidas)
+                     Assert.Equal({10.0, 20}, g.ToolComboPK.Items.Cast(Of Double)())
+                     Assert.Equal(2.0, DirectCast(Privado(g, "localpk"), Double(,))(2, 3))
+                     g.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' A Geodimeter CU-ROAD 3D profile with a plain vertex before a platform: a section on the
+    ''' platform takes its level from the grade, 1 % from 101 at 100 to 102 at 200 and on.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionGeodimeter3DEnPlataformaTomaSuRasante()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        File.WriteAllLines(Path.Combine(d, "eje#2"), {"15=perfil", "80=0", "39=100", "80=100", "39=101", "80=200", "39=102", "84=5000", "80=300", "39=103", "80=400", "39=104"})
+        File.WriteAllLines(Path.Combine(d, "eje#3"), {"88=1", "1=C1", "2=5.000", "3=0.100"})
+        File.WriteAllLines(Path.Combine(d, "eje#4"), {"5=1", "80=250"})
+        File.WriteAllLines(Path.Combine(d, "eje#5"), {"6=0"})
+        nomalzado2tot = Path.Combine(d, "eje#2")
+        Try
+            Graficos(Sub(r)
+                         Dim g = Secciones(r, "GEODIMETER CU-ROAD 3D", Path.Combine(d, "eje#3"))
+                         Assert.Equal({250.0}, g.ToolComboPK.Items.Cast(Of Double)())
+                         Assert.Equal(102.5, DirectCast(Privado(g, "localpk"), Double(,))(1, 2), 6)
+                         g.SalirToolStripMenuItem.PerformClick()
+                     End Sub)
+        Finally
+            nomalzado2tot = ""
+        End Try
+        t.Stop()
+    End Sub
 End Class
