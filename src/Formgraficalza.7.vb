@@ -289,8 +289,8 @@ Partial Public Class Formgraficalza
             If distanciamedida <> 0 Then 'añadido: 6/3/06
                 dinamicDist.Visible = True
                 dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
-                dinamicDist.Top = picy3 + 20
-                dinamicDist.Left = picx3 + 20
+                dinamicDist.Top = picy3 + ventaalza.Top + 20
+                dinamicDist.Left = picx3 + ventaalza.Left + 20
             End If
         End If
         ' Idle hover with snapping on: a red box marks a nearby vertex and its chainage and
