@@ -299,8 +299,8 @@ Partial Public Class Formgrafictunel
             If distanciamedida <> 0 Then
                 dinamicDist.Visible = True
                 dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
-                dinamicDist.Top = CInt(cyyf2 + 20)
-                dinamicDist.Left = CInt(cxxf2 + 20)
+                dinamicDist.Top = CInt(cyyf2 + ventatu.Top + 20)
+                dinamicDist.Left = CInt(cxxf2 + ventatu.Left + 20)
             End If
         End If
 
