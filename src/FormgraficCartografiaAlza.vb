@@ -1992,8 +1992,8 @@ A2:
             If distanciamedida <> 0 Then
                 dinamicDist.Visible = True
                 dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
-                dinamicDist.Top = yt2_1 + 20
-                dinamicDist.Left = xt2_1 + 20
+                dinamicDist.Top = yt2_1 + ventaalza.Top + 20
+                dinamicDist.Left = xt2_1 + ventaalza.Left + 20
             End If
             ppmag.Dispose()
 
