@@ -304,6 +304,9 @@ Partial Public Class FormReplanProyec_Puntos
                     End If
                 End If
             End If
+            pincelNEGRO2.Dispose()
+            pincelTRANSPARENT2.Dispose()
+            pincelROJO2.Dispose()
         End If
 
         If accionmom = 2012 Then
@@ -348,6 +351,8 @@ Partial Public Class FormReplanProyec_Puntos
                     cyy3mom = segYbuscar
                 End If
             End If
+            pincelTRANSPARENT2.Dispose()
+            pincelROJO2.Dispose()
 
             d1p = (((cxx2mom - xmin) * escala) + increx)
             c2p = -(((cyy2mom - ymin) * escala) + increy + 3 - ventapunt.Height)
@@ -380,8 +385,8 @@ Partial Public Class FormReplanProyec_Puntos
             If distanciamedida <> 0 Then
                 dinamicDist.Visible = True
                 dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
-                dinamicDist.Top = c1p + 20
-                dinamicDist.Left = d2p + 20
+                dinamicDist.Top = c1p + ventapunt.Top + 20
+                dinamicDist.Left = d2p + ventapunt.Left + 20
             Else
                 dinamicDist.Visible = False
             End If
