@@ -328,6 +328,8 @@ Partial Public Class FormgraficCartografia
                         End If
                     End If
                 End If
+                penmom.Dispose()
+                penlin.Dispose()
             End If
             If accionmom = 2012 Then
                 penmom = New Pen(Color.Orange, 1)
@@ -351,6 +353,7 @@ Partial Public Class FormgraficCartografia
                         cyy3mom = cyy1
                     End If
                 End If
+                penlin.Dispose()
                 xmi = (cxx2mom - xmin) * escala + increx
                 ymi = -((cyy2mom - ymin) * escala + increy + 3 - ventaplan.Height)
                 xmi2 = (cxx3mom - xmin) * escala + increx
@@ -369,8 +372,8 @@ Partial Public Class FormgraficCartografia
                 If distanciamedida <> 0 Then
                     dinamicDist.Visible = True
                     dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
-                    dinamicDist.Top = ymi2 + 20
-                    dinamicDist.Left = xmi2 + 20
+                    dinamicDist.Top = ymi2 + ventaplan.Top + 20
+                    dinamicDist.Left = xmi2 + ventaplan.Left + 20
                 End If
             End If
             ' When idle with snapping on, the nearest endpoint is marked and its coordinates are
@@ -395,6 +398,7 @@ Partial Public Class FormgraficCartografia
                     Else
                         dinamicDist.Visible = False
                     End If
+                    penlin.Dispose()
                 End If
             End If
         End If
