@@ -802,8 +802,8 @@ Partial Public Class formentraalzaman
                 dinamicDist.Visible = True
                 dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
 
-                dinamicDist.Top = CInt(y2 + 20)
-                dinamicDist.Left = CInt(x2 + 291)
+                dinamicDist.Top = CInt(y2 + ventaalza.Top + 20)
+                dinamicDist.Left = CInt(x2 + ventaalza.Left + 20)
 
             End If
             pmrojo.Dispose()
