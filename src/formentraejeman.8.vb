@@ -157,6 +157,8 @@ Partial Public Class formentraejeman
                     End If
                 End If
             End If
+            ppon.Dispose()
+            ppred.Dispose()
         End If
         'MOVIENDO EN EL SEGUNDO PUNTO
         If accionmom = 2012 Then
@@ -183,6 +185,7 @@ Partial Public Class formentraejeman
                     cyy3mom = besty
                 End If
             End If
+            ppred.Dispose()
             Dim xx2mom As Single
             Dim yy2mom As Single
             Dim xx3mom As Single
@@ -241,6 +244,7 @@ Partial Public Class formentraejeman
                 Else
                     dinamicDist.Visible = False
                 End If
+                ppred.Dispose()
             End If
         End If
     End Sub
