@@ -316,6 +316,7 @@ Partial Public Class formgraficplan
                 End If
 
             End If
+            pincel2.Dispose()
 
             xcuad = (cxx2mom - xmin) * escala + increx
             ycuad = -((cyy2mom - ymin) * escala + increy + 3 - ventaplan.Height)
