@@ -557,7 +557,7 @@ Module Modul_grafic
         Dim filenumfondo As Integer
         Dim espaciox As Single
         Dim espacioy As Single
-        Dim x11, y11 As Double
+        Dim x11, y11, z11 As Double
         conta = 0
         ' Holds the layer colours from the TABLES section: index 1 to conta, column 1 the name,
         ' column 2 the colour number. A file with more than 1000 layer entries overflows this
@@ -677,6 +677,7 @@ sali5:
                     ' at the previous vertex.
                     If Trim(lin) = "0" And lin2 = "POLYLINE" Then
                         activauno = True
+                        esathick = 0
                         Do While Not EOF(filenumfondo)
                             lin = LineInput(filenumfondo)
                             lin2 = LineInput(filenumfondo)
@@ -685,8 +686,30 @@ sali5:
                                 GoTo sali
                             End If
 
+                            ' A closed polyline (bit 1 of the header's 70) adds the segment from
+                            ' its last vertex back to the first.
+cierrapoli:
                             If Trim(lin) = "0" And lin2 = "SEQEND" Then
+                                If (esathick And 1) = 1 And activauno = False Then
+                                    regfondo.factivado = True
+                                    regfondo.ftipo = "recta"
+                                    regfondo.fx1 = x1
+                                    regfondo.fy1 = y1
+                                    regfondo.fz1 = z1
+                                    regfondo.fx2 = x11
+                                    regfondo.fy2 = y11
+                                    regfondo.fz2 = z11
+                                    regfondo.fgrosor = grosor
+                                    regfondo.ftexto = ""
+                                    regfondo.fnumcolor = numcolor
+                                    regfondo.ftipoori = "Polyline"
+                                    regfondo.fcapa = capa
+                                    alist.Add(regfondo)
+                                End If
                                 GoTo sali4
+                            End If
+                            If Trim(lin) = "70" And activauno = True Then
+                                esathick = Val(lin2)
                             End If
 
                             ' Code 370 is the lineweight. It is kept as read, unlike the
@@ -747,6 +770,9 @@ noloescribash44x:
                                     ' captured once its 30 is read.
                                     If Trim(lin) = "30" And activauno = True Then
                                         z1 = Val(lin2)
+                                        x11 = x1
+                                        y11 = y1
+                                        z11 = z1
                                         activauno = False
                                         GoTo sali42
                                     End If
@@ -827,7 +853,8 @@ noloescribash44x:
 
                                         x1 = x2
                                         y1 = y2
-                                        GoTo sali4
+                                        z1 = z2
+                                        GoTo cierrapoli
                                     End If
                                 Loop
                             End If
@@ -839,6 +866,7 @@ sali42:
                     ' LWPOLYLINE keeps all vertices inside one entity. Code 90 gives the count,
                     ' and each vertex is a 10/20 pair.
                     If Trim(lin) = "0" And lin2 = "LWPOLYLINE" Then 'esto es si campa una linea simple
+                        esathick = 0
                         Do While Not EOF(filenumfondo)
                             lin = LineInput(filenumfondo)
                             lin2 = LineInput(filenumfondo)
@@ -860,8 +888,8 @@ sali42:
                                 grosor = Val(lin2) * 10
                             End If
 
-                            ' A flag value of exactly 1 marks the polyline as closed. Values with
-                            ' other bits also set, such as 129, do not add the closing segment.
+                            ' Bit 1 of the flag marks the polyline as closed, also with other
+                            ' bits set, such as 129.
                             If Trim(lin) = "70" Then
                                 esathick = Val(lin2)
                             End If
@@ -939,9 +967,9 @@ noloescribash44jp:
                                         GoTo sali5
                                     End If
 
-                                    ' Pairs with code 10, 40, 41 (widths) or 42 (bulge) skip the write below. Any
-                                    ' other code, normally the 20 that completes a vertex, writes
-                                    ' the segment from the previous vertex.
+                                    ' Only the 20 that completes a vertex writes the segment from the
+                                    ' previous vertex. Other pairs (10, 91 vertex id, 40/41 widths,
+                                    ' 42 bulge) skip the write below.
                                     If Trim(lin) = "10" Then
                                         x2 = Val(lin2)
                                         GoTo sali9d
@@ -949,10 +977,8 @@ noloescribash44jp:
                                     End If
                                     If Trim(lin) = "20" Then
                                         y2 = Val(lin2)
-                                    End If
-                                    If Trim(lin) = "40" Or Trim(lin) = "41" Or Trim(lin) = "42" Then
+                                    Else
                                         GoTo sali9d
-
                                     End If
 
                                     ' conpolili counts vertices, with the first one already
@@ -983,7 +1009,7 @@ noloescribash44jp:
                                     If conpolili = nvertices Then
                                         ' The closing record sets no Z, so it keeps the Z values
                                         ' of the previous segment.
-                                        If esathick = 1 Then
+                                        If (esathick And 1) = 1 Then
                                             regfondo.factivado = True
                                             regfondo.ftipo = "recta"
                                             regfondo.fx1 = x1
