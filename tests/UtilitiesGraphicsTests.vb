@@ -642,10 +642,14 @@ Public Class UtilitiesGraphicsTests
 
     <Fact>
     Public Sub Grafico_de_cartografia_dxf_con_sus_capas()
-        ' Three lines on two layers, each layer with its colour in the LAYER table.
+        ' Three lines on two layers, each layer with its colour in the LAYER table, after two closed
+        ' triangles: a POLYLINE (70 = 1) and an LWPOLYLINE (70 = 129) with vertex ids (91).
         Dim dxf = Fichero("carto.dxf", "0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER",
                           "0", "LAYER", "2", "CASAS", "62", "1", "0", "LAYER", "2", "CAMINOS", "62", "3", "0", "ENDTAB", "0", "ENDSEC",
-                          "0", "SECTION", "2", "ENTITIES",
+                          "0", "SECTION", "2", "ENTITIES", "0", "POLYLINE", "8", "CASAS", "66", "1", "70", "1",
+                          "0", "VERTEX", "10", "0", "20", "0", "30", "0", "70", "0", "0", "VERTEX", "10", "9", "20", "0", "30", "0", "70", "0",
+                          "0", "VERTEX", "10", "9", "20", "9", "30", "0", "70", "0", "0", "SEQEND",
+                          "0", "LWPOLYLINE", "8", "CAMINOS", "90", "3", "70", "129", "10", "0", "20", "0", "91", "1", "10", "9", "20", "0", "91", "2", "10", "9", "20", "9", "91", "3",
                           "0", "LINE", "8", "CASAS", "10", "1000", "20", "1000", "30", "0", "11", "1100", "21", "1000", "31", "0",
                           "0", "LINE", "8", "CAMINOS", "10", "1000", "20", "1000", "30", "0", "11", "1050", "21", "1080", "31", "0",
                           "0", "LINE", "8", "CAMINOS", "10", "1050", "20", "1080", "30", "0", "11", "1100", "21", "1000", "31", "0",
@@ -655,7 +659,7 @@ Public Class UtilitiesGraphicsTests
                      Assert.Equal({"CAMINOS", "CASAS"}, grafico.CheckList.Items.Cast(Of String)().ToArray())
                      Assert.True(grafico.CheckList.GetItemChecked(0) And grafico.CheckList.GetItemChecked(1))
                      ' The last LINE, ended by ENDSEC, is loaded too.
-                     Assert.Equal(3, DirectCast(Leer(grafico, "alist"), ArrayList).Count)
+                     Assert.Equal(9, DirectCast(Leer(grafico, "alist"), ArrayList).Count)
                      grafico.SalirToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub
