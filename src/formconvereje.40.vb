@@ -51,7 +51,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <Elevation>
                 posicio = posicio + 11
                 'Comienza a leer los caracteres del Elevation
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     ' The offset is 11, the length of "<Elevation>".
                     cotastr = cotastr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
@@ -70,7 +70,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <GradeIn>
                 posicio = posicio + 9
                 'Comienza a leer los caracteres de la pendiente entrante
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pendentstr = pendentstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -82,7 +82,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <GradeOut>
                 posicio = posicio + 10
                 'Comienza a leer los caracteres de la pendiente saliente
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     ' The offset is 10, the length of "<GradeOut>". CompareMethod.Text makes all
                     ' tag searches case-insensitive.
                     pendentfinalstr = pendentfinalstr & Mid(lineatxt, posicio, 1)
@@ -143,7 +143,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <Elevation>
                 posicio = posicio + 11
                 'Comienza a leer los caracteres del Elevation
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     cotastr = cotastr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -159,7 +159,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <Length>
                 posicio = posicio + 8
                 'Comienza a leer los caracteres de la longitud
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     ' The offset is 8, the length of "<Length>".
                     longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
@@ -172,7 +172,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <GradeIn>
                 posicio = posicio + 9
                 'Comienza a leer los caracteres de la pendiente entrante
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pendentstr = pendentstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -184,7 +184,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <GradeOut>
                 posicio = posicio + 10
                 'Comienza a leer los caracteres de la pendiente saliente
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pendentfinalstr = pendentfinalstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -196,7 +196,7 @@ Partial Public Class formconvereje
                 'Se sitúa al final de la palabra <KFactor>
                 posicio = posicio + 9
                 'Comienza a leer los caracteres del KFactor
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     kvstr = kvstr & Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
