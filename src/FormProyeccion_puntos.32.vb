@@ -398,7 +398,7 @@ TornaverticeRXL:
                 End If
                 posicio = InStr(1, lineatxt, "<Elevation>", CompareMethod.Text)
                 posicio = posicio + Len("<Elevation>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     cotastr = cotastr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -411,7 +411,7 @@ TornaverticeRXL:
             posicio = InStr(1, lineatxt, "<GradeIn>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<GradeIn>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pendentstr = pendentstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -421,7 +421,7 @@ TornaverticeRXL:
             posicio = InStr(1, lineatxt, "<GradeOut>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<GradeOut>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pendentfinalstr = pendentfinalstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -480,7 +480,7 @@ TornaAcuerdoRXL:
                 End If
                 posicio = InStr(1, lineatxt, "<Elevation>", CompareMethod.Text)
                 posicio = posicio + Len("<Elevation>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     cotastr = cotastr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -493,7 +493,7 @@ TornaAcuerdoRXL:
             posicio = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<Length>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -503,7 +503,7 @@ TornaAcuerdoRXL:
             posicio = InStr(1, lineatxt, "<GradeIn>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<GradeIn>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pendentstr = pendentstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -513,7 +513,7 @@ TornaAcuerdoRXL:
             posicio = InStr(1, lineatxt, "<GradeOut>", CompareMethod.Text)
             If posicio <> 0 Then
                 posicio = posicio + Len("<GradeOut>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     pendentfinalstr = pendentfinalstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -524,7 +524,7 @@ TornaAcuerdoRXL:
 
             If posicio <> 0 Then
                 posicio = posicio + Len("<KFactor>")
-                Do While Mid(lineatxt, posicio, 1) <> "<"
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> "<"
                     kvstr = kvstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
