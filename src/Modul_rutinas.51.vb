@@ -318,7 +318,7 @@ Sguiente:
             If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
             ua = InStr(1, lineatxt, "<Elevation>", CompareMethod.Text)
             ua = ua + 11
-            Do While (Mid(lineatxt, ua, 1) <> "<")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> "<")
                 cotastr = cotastr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
@@ -330,7 +330,7 @@ Sguiente:
         ua = InStr(1, lineatxt, "<GradeIn>", CompareMethod.Text)
         If ua <> 0 Then
             ua = ua + 9
-            Do While (Mid(lineatxt, ua, 1) <> "<")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> "<")
                 pendentstr = pendentstr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
@@ -338,7 +338,7 @@ Sguiente:
         ua = InStr(1, lineatxt, "<GradeOut>", CompareMethod.Text)
         If ua <> 0 Then
             ua = ua + 10
-            Do While (Mid(lineatxt, ua, 1) <> "<")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> "<")
                 pendentfinalstr = pendentfinalstr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
@@ -382,7 +382,7 @@ Sguiente:
             If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
             ua = InStr(1, lineatxt, "<Elevation>", CompareMethod.Text)
             ua = ua + 11
-            Do While (Mid(lineatxt, ua, 1) <> "<")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> "<")
                 cotastr = cotastr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
@@ -391,7 +391,7 @@ Sguiente:
         ua = InStr(1, lineatxt, "<Length>", CompareMethod.Text)
         If ua <> 0 Then
             ua = ua + 8
-            Do While (Mid(lineatxt, ua, 1) <> "<")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> "<")
                 longitudstr = longitudstr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
@@ -399,7 +399,7 @@ Sguiente:
         ua = InStr(1, lineatxt, "<GradeIn>", CompareMethod.Text)
         If ua <> 0 Then
             ua = ua + 9
-            Do While (Mid(lineatxt, ua, 1) <> "<")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> "<")
                 pendentstr = pendentstr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
@@ -407,7 +407,7 @@ Sguiente:
         ua = InStr(1, lineatxt, "<GradeOut>", CompareMethod.Text)
         If ua <> 0 Then
             ua = ua + 10
-            Do While (Mid(lineatxt, ua, 1) <> "<")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> "<")
                 pendentfinalstr = pendentfinalstr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
@@ -415,7 +415,7 @@ Sguiente:
         ua = InStr(1, lineatxt, "<KFactor>", CompareMethod.Text)
         If ua <> 0 Then
             ua = ua + 9
-            Do While (Mid(lineatxt, ua, 1) <> "<")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> "<")
                 kvstr = kvstr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
