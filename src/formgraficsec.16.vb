@@ -24,9 +24,9 @@ Partial Public Class formgraficsec
             End If
             numstr = InStr(1, lineatxt, "<Name", vbTextCompare)
             If numstr Then                                              'hem trobat l'etiqueta de codi de punt
-                ' 6 skips "<Name>". The value runs up to the next "<" on the same line.
+                ' 6 skips "<Name>". The value runs up to the next "<" or the end of the line.
                 numstr = numstr + 6
-                Do While Not Mid(lineatxt, numstr, 1) = "<"
+                Do While numstr <= Len(lineatxt) AndAlso Not Mid(lineatxt, numstr, 1) = "<"
                     descrip = descrip + Mid(lineatxt, numstr, 1)
                     numstr = numstr + 1
                 Loop
@@ -62,7 +62,7 @@ slope:
                             cota = " "
                         Else
                             numstr = numstr + 6
-                            Do While Not Mid(lineatxt, numstr, 1) = "<"
+                            Do While numstr <= Len(lineatxt) AndAlso Not Mid(lineatxt, numstr, 1) = "<"
                                 cota = cota + Mid(lineatxt, numstr, 1)
                                 numstr = numstr + 1
                             Loop
@@ -72,7 +72,7 @@ slope:
                         If numstr Then
                             ' 20 is the length of "<HorizontalDistance>".
                             numstr = numstr + 20
-                            Do While Not Mid(lineatxt, numstr, 1) = "<"
+                            Do While numstr <= Len(lineatxt) AndAlso Not Mid(lineatxt, numstr, 1) = "<"
                                 ang = ang + Mid(lineatxt, numstr, 1)
                                 numstr = numstr + 1
                             Loop
@@ -81,7 +81,7 @@ slope:
                             If numstr Then
                                 ' 18 is the length of "<VerticalDistance>".
                                 numstr = numstr + 18
-                                Do While Not Mid(lineatxt, numstr, 1) = "<"
+                                Do While numstr <= Len(lineatxt) AndAlso Not Mid(lineatxt, numstr, 1) = "<"
                                     dist = dist + Mid(lineatxt, numstr, 1)
                                     numstr = numstr + 1
                                 Loop
@@ -179,7 +179,7 @@ slope:
                             cota = " "
                         Else
                             numstr = numstr + 6
-                            Do While Not Mid(lineatxt, numstr, 1) = "<"
+                            Do While numstr <= Len(lineatxt) AndAlso Not Mid(lineatxt, numstr, 1) = "<"
                                 cota = cota + Mid(lineatxt, numstr, 1)
                                 numstr = numstr + 1
                             Loop
@@ -189,7 +189,7 @@ slope:
                         If numstr Then
                             ' 10 is the length of "<CutGrade>".
                             numstr = numstr + 10
-                            Do While Not Mid(lineatxt, numstr, 1) = "<"
+                            Do While numstr <= Len(lineatxt) AndAlso Not Mid(lineatxt, numstr, 1) = "<"
                                 pendcut = pendcut + Mid(lineatxt, numstr, 1)
                                 numstr = numstr + 1
                             Loop
@@ -198,7 +198,7 @@ slope:
                             If numstr Then
                                 ' 11 is the length of "<FillGrade>".
                                 numstr = numstr + 11
-                                Do While Not Mid(lineatxt, numstr, 1) = "<"
+                                Do While numstr <= Len(lineatxt) AndAlso Not Mid(lineatxt, numstr, 1) = "<"
                                     pendfill = pendfill + Mid(lineatxt, numstr, 1)
                                     numstr = numstr + 1
                                 Loop
