@@ -1820,13 +1820,15 @@ Partial Public Class formconvereje
                 End If
 
                 ' With names, a line whose first character code is above 57 is a name line. It
-                ' switches reading on for the chosen section and off for any other.
+                ' switches reading on for the chosen section and off for any other, and is itself
+                ' no section.
                 If vacio1 = False AndAlso numcarsecc > 0 AndAlso Asc(Mid(lineasecc, 1, 1)) > 57 Then
                     If Trim(lineasecc) = codigosecc Then
                         leileroto = True
                     Else
                         leileroto = False
                     End If
+                    GoTo 4044
                 End If
 
                 If leileroto = False Then GoTo 4044
