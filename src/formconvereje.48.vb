@@ -112,13 +112,20 @@ Partial Public Class formconvereje
     Private Sub ordena_guarda_sec()
         'ordena secciones de rasante con las de media seccion y las guarda
         cuenta = cuenta + 1
-        Dim j, npun As Integer
-        ' When both sides have points, the shared axis point is counted once. For example, 4 left
-        ' and 5 right points give 8.
+        Dim j, npun, x As Integer
+        ' The right side starts at its second point only where its first point is the left side's
+        ' first one, written with the offset negated; then that point is counted once. For
+        ' example, 4 left and 5 right points that start at the same point give 8.
+        If matsecI(1, 1) * -1 = matsecD(1, 1) And matsecI(1, 2) = matsecD(1, 2) And ordenIant > 1 And ordenDant > 1 Then
+            x = 2
+        Else
+            x = 1
+        End If
         npun = ordenDant + ordenIant
         If Not ordenDant = 0 And Not ordenIant = 0 Then
             npun = npun - 1
         End If
+        If x = 1 And ordenIant > 1 And ordenDant > 1 Then npun = npun + 1
         'guarda el último punto
         regmediosecc.sepk = pkseccionant
         regmediosecc.secota = cotaseccionant
@@ -144,14 +151,6 @@ Partial Public Class formconvereje
                 regmediosecc.senumpun = 0
                 FilePut(numfichmediosecc, regmediosecc, cuenta)
             Next
-        End If
-        Dim x As Integer
-        ' If the coinciding point is already written from the left side, the right side starts at
-        ' its second point.
-        If matsecI(j, 1) = matsecD(j, 1) And matsecI(j, 2) = matsecD(j, 2) And ordenIant > 1 And ordenDant > 1 Then
-            x = 2
-        Else
-            x = 1
         End If
         If ordenDant > 1 Then
             For j = x To ordenDant
