@@ -136,7 +136,7 @@ Partial Public Class formrepregraf
                     ij = ij + 6
                     nomsecc = ""
 
-                    Do While Mid(registrosecc, ij, 1) <> Chr(34)
+                    Do While ij <= Len(registrosecc) AndAlso Mid(registrosecc, ij, 1) <> Chr(34)
                         nomsecc = nomsecc & Mid(registrosecc, ij, 1)
                         ij = ij + 1
                     Loop
@@ -185,7 +185,7 @@ Partial Public Class formrepregraf
                         ij = ij + 6
                         nomsecc = ""
 
-                        Do While Mid(registrosecc, ij, 1) <> Chr(34)
+                        Do While ij <= Len(registrosecc) AndAlso Mid(registrosecc, ij, 1) <> Chr(34)
                             nomsecc = nomsecc & Mid(registrosecc, ij, 1)
                             ij = ij + 1
                         Loop
@@ -239,7 +239,7 @@ Partial Public Class formrepregraf
                 Else
                     ij = ij + 6
                     nomplan = ""
-                    Do While Mid(registroplan, ij, 1) <> Chr(34)
+                    Do While ij <= Len(registroplan) AndAlso Mid(registroplan, ij, 1) <> Chr(34)
                         nomplan = nomplan & Mid(registroplan, ij, 1)
                         ij = ij + 1
                     Loop
@@ -273,7 +273,7 @@ Partial Public Class formrepregraf
                 Else
                     ij = ij + 6
                     nomalza = ""
-                    Do While Mid(registroalza, ij, 1) <> Chr(34)
+                    Do While ij <= Len(registroalza) AndAlso Mid(registroalza, ij, 1) <> Chr(34)
                         nomalza = nomalza & Mid(registroalza, ij, 1)
                         ij = ij + 1
                     Loop
@@ -310,7 +310,7 @@ Partial Public Class formrepregraf
                     ' the quote) to reach the first character of the value.
                     ij = ij + 13
                     nomsecc = ""
-                    Do While Mid(registrosecc, ij, 1) <> Chr(34)
+                    Do While ij <= Len(registrosecc) AndAlso Mid(registrosecc, ij, 1) <> Chr(34)
                         nomsecc = nomsecc & Mid(registrosecc, ij, 1)
                         ij = ij + 1
                     Loop
