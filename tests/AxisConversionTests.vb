@@ -563,4 +563,48 @@ Public Class AxisConversionTests
         Assert.Equal({0.0, 100, 250, 400, 500}, filas.Select(Function(c) c(0)))
         Assert.Equal(2, filas(1)(5), 4)
     End Sub
+
+    ''' <summary>
+    ''' ISPOL sections of the chosen set, named with a space, leave as MDT without a section at
+    ''' chainage 0 made of the set's name line.
+    ''' </summary>
+    <Fact>
+    Public Sub LasSeccionesIspolDeUnConjuntoConEspacioSalenSinSuNombre()
+        Dim raiz As String = Carpeta()
+        File.WriteAllText(Path.Combine(raiz, "eje.ras"), "0.000 100.000 0.000 100.000 0.000 100.000 0.000 0.000" & vbCrLf & "550.000 111.000 550.000 111.000 550.000 111.000 2.000 0.000")
+        File.WriteAllText(Path.Combine(raiz, "eje.sc1"), "EJE 1" & vbCrLf & "100.000 -4.000 100.000 1.00 4.000 100.000 1.00" & vbCrLf & "EJE 2" & vbCrLf & "200.000 2.000 100.000 1.00")
+        Convierte("ISPOL", "MDT", "", Path.Combine(raiz, "eje.ras"), Path.Combine(raiz, "eje.sc1"),
+                  Sub(f)
+                      vcadena1 = "EJE 1" : vcadena4 = "igual"
+                  End Sub)
+        Assert.Equal({100.0, 100}, Numeros(Path.Combine(raiz, "eje.tra")).Select(Function(c) c(0)))
+    End Sub
+
+    ''' <summary>
+    ''' A Trimble RXL section whose sides start 3.5 m each side of the axis leaves as DATACONVERT
+    ''' with the right side's first point too, and its header counts it.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaSeccionRxlConLadosQueEmpiezanApartadosSaleEntera()
+        Dim raiz As String = Carpeta()
+        Dim lineas As New List(Of String) From {"<TrimbleRoad>", "<VerticalAlignment>"}
+        For Each estacion In {"0", "100"}
+            lineas.AddRange({"<VerticalPoint>", "<Point>", "<IntersectionPoint>", "<Station>" & estacion & "</Station>", "<Elevation>100</Elevation>", "</IntersectionPoint>", "</VerticalPoint>"})
+        Next
+        lineas.AddRange({"</VerticalAlignment>", "<TemplatePositioning>", "<ApplyTemplates>", "<Station>50</Station>", "<LeftSide>", "<Type>T</Type>", "<Name>0010XI</Name>", "</LeftSide>",
+                         "<RightSide>", "<Type>T</Type>", "<Name>0020XD</Name>", "</RightSide>", "</ApplyTemplates>", "</TemplatePositioning>"})
+        For Each lado In {"0010XI", "0020XD"}
+            lineas.AddRange({"<TemplateRecord>", "<Name>" & lado & "</Name>"})
+            For Each tramo In {"3.5 -0.07", "2 -1"}
+                lineas.AddRange({"<DistanceAndVerticalDistance>", "<HorizontalDistance>" & tramo.Split(" "c)(0) & "</HorizontalDistance>", "<VerticalDistance>" & tramo.Split(" "c)(1) & "</VerticalDistance>", "</DistanceAndVerticalDistance>"})
+            Next
+            lineas.Add("</TemplateRecord>")
+        Next
+        lineas.Add("</TrimbleRoad>")
+        File.WriteAllLines(Path.Combine(raiz, "via.rxl"), lineas)
+        Convierte("TRIMBLE ROADS (RXL)", "DATACONVERT", "", Path.Combine(raiz, "via.rxl"), Path.Combine(raiz, "via.rxl"), Sub(f) f.nomEjeUnic.Text = "via.rxl")
+        Dim filas = File.ReadAllLines(Path.Combine(raiz, "via.mse")).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(c) c.Length > 0).ToList()
+        Assert.Equal("5", filas(0)(2))
+        Assert.Equal({-5.5, -3.5, 0, 3.5, 5.5}, filas.Skip(1).Select(Function(c) Val(c(0))))
+    End Sub
 End Class
