@@ -144,10 +144,9 @@ Partial Public Class formconvereje
             dummy = InStr(1, lineatxt, "<Name", vbTextCompare)
             If dummy <> 0 Then
                 ' Each offset added to an InStr result is the length of the opening tag. So tags
-                ' must carry no attributes, and the value must end with "<" on the same line, as
-                ' the scan has no other stop.
+                ' must carry no attributes, and the value runs up to "<" or the end of its line.
                 dummy = dummy + 6
-                While Mid(lineatxt, dummy, 1) <> "<"
+                While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                     pksecstr = pksecstr + Mid(lineatxt, dummy, 1)
                     dummy = dummy + 1
                 End While
@@ -193,7 +192,7 @@ Partial Public Class formconvereje
                                 codestr = ""
                             Else
                                 dummy = dummy + 6
-                                While Mid(lineatxt, dummy, 1) <> "<"
+                                While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                                     codestr = codestr + Mid(lineatxt, dummy, 1)
                                     dummy = dummy + 1
                                 End While
@@ -202,7 +201,7 @@ Partial Public Class formconvereje
                             dummy = InStr(1, lineatxt, "<HorizontalDistance", vbTextCompare)
                             If dummy <> 0 Then
                                 dummy = dummy + 20
-                                While Mid(lineatxt, dummy, 1) <> "<"
+                                While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                                     distastr = distastr + Mid(lineatxt, dummy, 1)
                                     dummy = dummy + 1
                                 End While
@@ -210,7 +209,7 @@ Partial Public Class formconvereje
                                 dummy = InStr(1, lineatxt, "<VerticalDistance", vbTextCompare)
                                 If dummy <> 0 Then
                                     dummy = dummy + 18
-                                    While Mid(lineatxt, dummy, 1) <> "<"
+                                    While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                                         cotastr = cotastr + Mid(lineatxt, dummy, 1)
                                         dummy = dummy + 1
                                     End While
@@ -294,7 +293,7 @@ Partial Public Class formconvereje
                                 codestr = ""
                             Else
                                 dummy = dummy + 6
-                                While Mid(lineatxt, dummy, 1) <> "<"
+                                While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                                     codestr = codestr + Mid(lineatxt, dummy, 1)
                                     dummy = dummy + 1
                                 End While
@@ -303,7 +302,7 @@ Partial Public Class formconvereje
                             dummy = InStr(1, lineatxt, "<HorizontalDistance", vbTextCompare)
                             If dummy <> 0 Then
                                 dummy = dummy + 20
-                                While Mid(lineatxt, dummy, 1) <> "<"
+                                While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                                     distastr = distastr + Mid(lineatxt, dummy, 1)
                                     dummy = dummy + 1
                                 End While
@@ -311,7 +310,7 @@ Partial Public Class formconvereje
                                 dummy = InStr(1, lineatxt, "<Grade", vbTextCompare)
                                 If dummy <> 0 Then
                                     dummy = dummy + 7
-                                    While Mid(lineatxt, dummy, 1) <> "<"
+                                    While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                                         codestr8 = codestr8 + Mid(lineatxt, dummy, 1)
                                         dummy = dummy + 1
                                     End While
@@ -395,7 +394,7 @@ Partial Public Class formconvereje
                         dummy = InStr(1, lineatxt, "<Code>", vbTextCompare)
                         If dummy <> 0 Then
                             dummy = dummy + 6
-                            While Mid(lineatxt, dummy, 1) <> "<"
+                            While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                                 codestr = codestr + Mid(lineatxt, dummy, 1)
                                 dummy = dummy + 1
                             End While
@@ -403,7 +402,7 @@ Partial Public Class formconvereje
                             dummy = InStr(1, lineatxt, "<CutGrade", vbTextCompare)
                             If dummy <> 0 Then
                                 dummy = dummy + 10
-                                While Mid(lineatxt, dummy, 1) <> "<"
+                                While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                                     dummymoservalor6 = dummymoservalor6 + Mid(lineatxt, dummy, 1)
                                     dummy = dummy + 1
                                 End While
@@ -411,7 +410,7 @@ Partial Public Class formconvereje
                                 dummy = InStr(1, lineatxt, "<FillGrade", vbTextCompare)
                                 If dummy <> 0 Then
                                     dummy = dummy + 11
-                                    While Mid(lineatxt, dummy, 1) <> "<"
+                                    While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> "<"
                                         dummymoservalor5 = dummymoservalor5 + Mid(lineatxt, dummy, 1) '28sep16
                                         dummy = dummy + 1
                                     End While
