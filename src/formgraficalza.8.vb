@@ -32,7 +32,7 @@ Partial Public Class Formgraficalza
                 cont = InStr(1, lineatxt, "<Elevation", vbTextCompare)
                 ' Adds 11 to skip "<Elevation>".
                 cont = cont + 11
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     cotastr = cotastr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -42,7 +42,7 @@ Partial Public Class Formgraficalza
             If cont <> 0 Then
                 ' Adds 8 to skip "<Length>".
                 cont = cont + 8
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     longitudstr = longitudstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -52,14 +52,14 @@ Partial Public Class Formgraficalza
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 cont = InStr(1, lineatxt, "<Station", vbTextCompare)
                 cont = cont + 9
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     pkinitramstr = pkinitramstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 cont = InStr(1, lineatxt, "<Elevation", vbTextCompare)
                 cont = cont + 11
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     cotainitramstr = cotainitramstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -70,14 +70,14 @@ Partial Public Class Formgraficalza
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 cont = InStr(1, lineatxt, "<Station", vbTextCompare)
                 cont = cont + 9
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     pkfintramstr = pkfintramstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
                 If Not EOF(numfichasc) Then lineatxt = LineInput(numfichasc)
                 cont = InStr(1, lineatxt, "<Elevation", vbTextCompare)
                 cont = cont + 11
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     cotafintramstr = cotafintramstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -86,7 +86,7 @@ Partial Public Class Formgraficalza
             cont = InStr(1, lineatxt, "<GradeIn>", vbTextCompare)
             If cont <> 0 Then
                 cont = cont + 9
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     pendientrastr = pendientrastr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -94,7 +94,7 @@ Partial Public Class Formgraficalza
             cont = InStr(1, lineatxt, "<GradeOut>", vbTextCompare)
             If cont <> 0 Then
                 cont = cont + 10
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     pendisalstr = pendisalstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -103,7 +103,7 @@ Partial Public Class Formgraficalza
             cont = InStr(1, lineatxt, "<KFactor", vbTextCompare)
             If cont <> 0 Then
                 cont = cont + 9
-                Do Until Mid(lineatxt, cont, 1) = "<"
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = "<"
                     kvstr = kvstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
