@@ -12,16 +12,16 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "startRadius", vbTextCompare)
         ' Skips the attribute name, the equals sign and the opening quote: "startRadius" is 11
         ' characters, so +13 lands on the first character of the value, which is copied up to the
-        ' closing quote.
+        ' closing quote or the end of the line.
         posicio = posicio + 13
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             radioinicio += Mid(lineatxt, posicio, 1)
             radioiniciostr = radioinicio
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "endRadius", vbTextCompare)
         posicio = posicio + 11
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             radioiniciostr1 += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -36,25 +36,25 @@ Partial Public Class formconvereje
 
         posicio = InStr(1, lineatxt, "length", vbTextCompare)
         posicio = posicio + 8
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             longitudstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "aConstant", vbTextCompare)
         posicio = posicio + 11
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             parametrestr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "tangentialDirectionStart", vbTextCompare)
         posicio = posicio + 26
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             azimutstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "tangentialDirectionEnd", vbTextCompare)
         posicio = posicio + 24
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             azimutsalidastr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -87,31 +87,31 @@ Partial Public Class formconvereje
 
         posicio = InStr(1, lineatxt, "rotationDirection", vbTextCompare)
         posicio = posicio + 19
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             estadoarco += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "radius", vbTextCompare)
         posicio = posicio + 8
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             radistr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "length", vbTextCompare)
         posicio = posicio + 8
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             longitudstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "tangentialDirectionStart", vbTextCompare)
         posicio = posicio + 26
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             azimutstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "tangentialDirectionEnd", vbTextCompare)
         posicio = posicio + 24
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             azimutsalidastr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -142,13 +142,13 @@ Partial Public Class formconvereje
     Private Sub procesa_hz_startstyle()
         posicio = InStr(1, lineatxt, "northing", vbTextCompare)
         posicio = posicio + 10
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             ystr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "easting", vbTextCompare)
         posicio = posicio + 9
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             xstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -159,7 +159,7 @@ Partial Public Class formconvereje
                 ' "station internalStation" is 23 characters, so +25 skips the equals sign and the
                 ' quote.
                 posicio = posicio + 25
-                Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                     pkstr += Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -170,13 +170,13 @@ Partial Public Class formconvereje
     Private Sub procesa_hz_endstyle()
         posicio = InStr(1, lineatxt, "northing", vbTextCompare)
         posicio = posicio + 10
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             yendstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "easting", vbTextCompare)
         posicio = posicio + 9
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             xendstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -185,7 +185,7 @@ Partial Public Class formconvereje
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 posicio = InStr(1, lineatxt, "station internalStation", vbTextCompare)
                 posicio = posicio + 25
-                Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                     pkendstr += Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -198,13 +198,13 @@ Partial Public Class formconvereje
     Private Sub procesa_hz_centerstyle()
         posicio = InStr(1, lineatxt, "northing", vbTextCompare)
         posicio = posicio + 10
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             ycenstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "easting", vbTextCompare)
         posicio = posicio + 9
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             xcenstr += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -219,7 +219,7 @@ Partial Public Class formconvereje
         If posicio <> 0 Then
             longitudstr = ""
             posicio = posicio + 8
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 longitudstr += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -230,7 +230,7 @@ Partial Public Class formconvereje
         If posicio <> 0 Then
             azimutstr = ""
             posicio = posicio + 5
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 azimutstr += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -239,7 +239,7 @@ Partial Public Class formconvereje
         If posicio <> 0 Then
             pkstr = ""
             posicio = posicio + 10
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 pkstr += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -265,14 +265,14 @@ Partial Public Class formconvereje
         Dim girocambio As String = ""
         posicio = InStr(1, lineatxt, "rot", vbTextCompare)
         posicio = posicio + 5
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             gii += Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "length", vbTextCompare)
         If posicio <> 0 Then
             posicio = posicio + 8
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 longitudstr += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -280,7 +280,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "radiusEnd", vbTextCompare)
         If posicio <> 0 Then
             posicio = posicio + 11
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 girostr += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -288,7 +288,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "radiusStart", vbTextCompare)
         If posicio <> 0 Then
             posicio = posicio + 13
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 girocambio += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -305,7 +305,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "dirStart", vbTextCompare)
         If posicio <> 0 Then
             posicio = posicio + 10
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 azimutstr += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -313,7 +313,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "dirEnd", vbTextCompare)
         If posicio <> 0 Then
             posicio = posicio + 8
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 azimutsalidastr += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -326,7 +326,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "staStart", vbTextCompare)
         If posicio <> 0 Then
             posicio = posicio + 10
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 pkstr += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -334,7 +334,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "constant", vbTextCompare)
         If posicio <> 0 Then
             posicio = posicio + 10
-            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                 parametrestr += Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
