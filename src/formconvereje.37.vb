@@ -18,11 +18,12 @@ Partial Public Class formconvereje
         sentido = ""
         ' The offsets skip the attribute name plus the '="' that follows it. For example, 3 for
         ' "rot" plus 2 gives 5, 6 for "length" or "radius" plus 2 gives 8, and 8 for "dirStart" or
-        ' "staStart" plus 2 gives 10. The value then runs up to the closing quote.
+        ' "staStart" plus 2 gives 10. The value then runs up to the closing quote or the end of
+        ' the line.
         posicio = InStr(1, lineatxt, "rot", CompareMethod.Text)
         If posicio <> 0 Then
             posicio = posicio + 5
-            Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+            Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                 sentido = sentido & Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -30,7 +31,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         If posicio <> 0 Then
             posicio = posicio + 8
-            Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+            Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                 longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -38,7 +39,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "radius", CompareMethod.Text)
         If posicio <> 0 Then
             posicio = posicio + 8
-            Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+            Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                 radistr = radistr & Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -46,7 +47,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "dirStart", CompareMethod.Text)
         If posicio <> 0 Then
             posicio = posicio + 10
-            Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+            Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                 azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -54,7 +55,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "dirEnd", CompareMethod.Text)
         If posicio <> 0 Then
             posicio = posicio + 8
-            Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+            Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                 azimutsalidastr = azimutsalidastr & Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -62,7 +63,7 @@ Partial Public Class formconvereje
         posicio = InStr(1, lineatxt, "staStart", CompareMethod.Text)
         If posicio <> 0 Then
             posicio = posicio + 10
-            Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+            Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                 pkstr = pkstr & Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
