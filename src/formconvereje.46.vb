@@ -494,7 +494,7 @@ Partial Public Class formconvereje
             ' reach the first character of the chainage. With sta="120.5", pkstr becomes 120.5.
             ' This assumes no spaces around "=".
             separador1 += +16
-            Do Until Mid(lineatxt, separador1, 1) = Chr(34)
+            Do Until separador1 > Len(lineatxt) OrElse Mid(lineatxt, separador1, 1) = Chr(34)
                 pkstr = pkstr & Mid(lineatxt, separador1, 1)
                 separador1 = separador1 + 1
             Loop
@@ -522,7 +522,7 @@ Partial Public Class formconvereje
                     ' '<CrossSectSurf name="' is 21 characters, so this lands on the first
                     ' character of the surface name.
                     separador1 += 21
-                    Do Until Mid(lineatxt, separador1, 1) = Chr(34)
+                    Do Until separador1 > Len(lineatxt) OrElse Mid(lineatxt, separador1, 1) = Chr(34)
                         valor = valor & Mid(lineatxt, separador1, 1)
                         separador1 = separador1 + 1
                     Loop
