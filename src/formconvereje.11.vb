@@ -116,13 +116,13 @@ Partial Public Class formconvereje
 
                     If InStr(1, lineatxt, "<Alignment ", CompareMethod.Text) Then
                         ' The value starts 10 characters past the match, skipping staStart=",
-                        ' and runs to the next double quote. cadena5 keeps the start station
-                        ' of the last Alignment tag read.
+                        ' and runs to the next double quote or the end of the line. cadena5
+                        ' keeps the start station of the last Alignment tag read.
                         posicio = InStr(1, lineatxt, "staStart", CompareMethod.Text)
                         If posicio <> 0 Then
                             cadena5 = ""
                             posicio = posicio + 10
-                            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+                            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                                 cadena5 = cadena5 + Mid(lineatxt, posicio, 1)
                                 posicio = posicio + 1
                             Loop
@@ -134,7 +134,7 @@ Partial Public Class formconvereje
                         If posicio <> 0 Then
                             nomaux = ""
                             posicio = posicio + 6
-                            Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+                            Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                                 nomaux = nomaux + Mid(lineatxt, posicio, 1)
                                 posicio = posicio + 1
                             Loop
@@ -1300,7 +1300,7 @@ Partial Public Class formconvereje
                                 ' <CrossSect sta=". Only CrossSect tags with sta as their
                                 ' first attribute are listed.
                                 posicio = posicio + 16
-                                Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+                                Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
                                     pkstr = pkstr + Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
