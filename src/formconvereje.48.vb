@@ -31,9 +31,9 @@ Partial Public Class formconvereje
             If Not i = 0 Then
                 ' The +8 skips "Station" and the one character after it. In
                 ' "<Station>12.5</Station>" the match is at 2, so reading starts at 10, the first
-                ' digit, and stops at the next "<".
+                ' digit, and stops at the next "<" or the end of the line.
                 i = i + 8
-                Do Until Mid(lineatxt, i, 1) = "<"
+                Do Until i > Len(lineatxt) OrElse Mid(lineatxt, i, 1) = "<"
                     pkstr = pkstr + Mid(lineatxt, i, 1)
                     i = i + 1
                 Loop
@@ -52,7 +52,7 @@ Partial Public Class formconvereje
                         ' The +5 skips "Type" and the character after it. With "<Type>" the match
                         ' is at 2, so the value starts at 7.
                         i = i + 5
-                        Do Until Mid(lineatxt, i, 1) = "<"
+                        Do Until i > Len(lineatxt) OrElse Mid(lineatxt, i, 1) = "<"
                             tipoIstr = tipoIstr + Mid(lineatxt, i, 1)
                             i = i + 1
                         Loop
@@ -65,7 +65,7 @@ Partial Public Class formconvereje
                     i = InStr(1, lineatxt, "Name", CompareMethod.Text)
                     If Not i = 0 Then
                         i = i + 5
-                        Do Until Mid(lineatxt, i, 1) = "<"
+                        Do Until i > Len(lineatxt) OrElse Mid(lineatxt, i, 1) = "<"
                             nombreIstr = nombreIstr + Mid(lineatxt, i, 1)
                             i = i + 1
                         Loop
@@ -80,7 +80,7 @@ Partial Public Class formconvereje
                         i = InStr(1, lineatxt, "Type", CompareMethod.Text)
                         If Not i = 0 Then
                             i = i + 5
-                            Do Until Mid(lineatxt, i, 1) = "<"
+                            Do Until i > Len(lineatxt) OrElse Mid(lineatxt, i, 1) = "<"
                                 tipoDstr = tipoDstr + Mid(lineatxt, i, 1)
                                 i = i + 1
                             Loop
@@ -93,7 +93,7 @@ Partial Public Class formconvereje
                         i = InStr(1, lineatxt, "Name", CompareMethod.Text)
                         If Not i = 0 Then
                             i = i + 5
-                            Do Until Mid(lineatxt, i, 1) = "<"
+                            Do Until i > Len(lineatxt) OrElse Mid(lineatxt, i, 1) = "<"
                                 nombreDstr = nombreDstr + Mid(lineatxt, i, 1)
                                 i = i + 1
                             Loop
