@@ -106,14 +106,16 @@ plantaencontrada:
                             nombre = nombre + Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
-                        ' Only the folder whose name equals vcadena11 is used. Other folders are
-                        ' skipped by continuing the line scan.
+                        ' Only the folder whose own name (the first <name> after <Folder>, as
+                        ' formBusqueda_entradaUnica lists them) equals vcadena11 is used; a
+                        ' placemark's name is not a folder.
                         If nombre = vcadena11 Then
                             found = True
                             cabinaTwo = nombre
                             GoTo carpeta1
                         Else
                             found = False
+                            Exit Do
                         End If
                     End If
                 Loop
@@ -215,6 +217,7 @@ conclusion1:
                             GoTo carpeta2
                         Else
                             found = False
+                            Exit Do
                         End If
                     End If
                 Loop
