@@ -99,13 +99,15 @@ Partial Module Modul_rutinas
                                 Comando = Comando + 1
                             Loop
                             ' The folder match is exact and case-sensitive against the name chosen
-                            ' in the search form.
+                            ' in the search form, and only the folder's own name, the first after
+                            ' <Folder>, is compared, as that form lists them.
                             If cadena12 = vcadena11 Then
                                 elemento = True
                                 cadena13 = cadena12
                                 GoTo 455
                             End If
                             elemento = False
+                            Exit Do
                         End If
                     Loop
                 End If
@@ -195,6 +197,7 @@ Partial Module Modul_rutinas
                                 GoTo 4455
                             End If
                             elemento = False
+                            Exit Do
                         End If
                     Loop
                 End If
