@@ -64,8 +64,9 @@ Partial Public Class formconvereje
                 proceso.BackColor = colorfase1
                 Do While Not EOF(numfichasc)
                     lineatxt = LineInput(numfichasc)
-                    ' The folder whose <name> equals vcadena11 is the one searched. A name is read
-                    ' up to the first double quote or '<'.
+                    ' The folder whose own <name>, the first after <Folder> (as the search form
+                    ' lists them), equals vcadena11 is the one searched. A name is read up to the
+                    ' first double quote or '<'.
                     If InStr(1, lineatxt, "<Folder>", CompareMethod.Text) Then
                         Do While Not EOF(numfichasc)
                             lineatxt = LineInput(numfichasc)
@@ -83,6 +84,7 @@ Partial Public Class formconvereje
                                     GoTo 455
                                 Else
                                     salir = False
+                                    Exit Do
                                 End If
                             End If
                         Loop
@@ -167,6 +169,7 @@ Partial Public Class formconvereje
                                     GoTo 4455
                                 Else
                                     salir = False
+                                    Exit Do
                                 End If
                             End If
                         Loop
