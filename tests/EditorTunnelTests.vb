@@ -814,4 +814,38 @@ Public Class EditorTunnelTests
                 Pulsa(f.SalirToolStripMenuItem)
             End Sub))
     End Sub
+
+    ' A Google Earth file whose first folder holds a path named like the second folder: choosing
+    ' that folder imports its own path, not the first folder's.
+    <Fact>
+    Public Sub GoogleEarthImportaLaCarpetaElegidaNoUnaMarcaDeSuNombre()
+        Dim marca = Function(n As String, c As String) {"<Placemark>", "<name>" & n & "</name>", "<LineString>", "<coordinates>", c, "</coordinates>", "</LineString>", "</Placemark>"}
+        fichero = Path.Combine(carpeta, "carpetas.kml")
+        File.WriteAllLines(fichero, {"<kml>", "<Document>", "<Folder>", "<name>A</name>"}.Concat(marca("B", "-3.7,40.4,0 -3.699,40.4,0")).Concat(marca("C", "-3.7,40.4,0 -3.699,40.4,0")).
+            Concat({"</Folder>", "<Folder>", "<name>B</name>"}).Concat(marca("Eje", "-3.7,40.4,0 -3.699,40.4,0 -3.698,40.401,0")).Concat({"</Folder>", "</Document>", "</kml>"}))
+        filtro = 6
+        responderNo = True
+        ' The search dialog is answered here (the second folder, B); every other window as usual.
+        reloj.Stop()
+        Dim busca As New Timer With {.Interval = 100}
+        AddHandler busca.Tick, Sub()
+                                   Dim b = Application.OpenForms.OfType(Of formBusqueda_entradaUnica)().FirstOrDefault(Function(x) x.Visible)
+                                   If b Is Nothing Then reloj_Tick(Nothing, EventArgs.Empty) : Return
+                                   b.Checkplan.Checked = True
+                                   b.listplan.SelectedIndex = 1
+                                   b.aceptar.PerformClick()
+                               End Sub
+        busca.Start()
+        Try
+            Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+                Sub(f)
+                    Pulsa(f.ImportarToolStripMenuItem)
+                    Assert.Equal(3, f.Datagrid1.RowCount)
+                    Pulsa(f.SalirToolStripMenuItem)
+                End Sub))
+        Finally
+            busca.Stop()
+            reloj.Start()
+        End Try
+    End Sub
 End Class
