@@ -94,7 +94,7 @@ Partial Module Modul_rutinas
                         If Comando Then
                             Comando = Comando + 6
                             cadena12 = ""
-                            Do While Not (Mid(input_file, Comando, 1) = """") And Not (Mid(input_file, Comando, 1) = "<")
+                            Do While Comando <= Len(input_file) AndAlso Not (Mid(input_file, Comando, 1) = """") And Not (Mid(input_file, Comando, 1) = "<")
                                 cadena12 = cadena12 & Mid(input_file, Comando, 1)
                                 Comando = Comando + 1
                             Loop
@@ -142,7 +142,7 @@ Partial Module Modul_rutinas
                         If Comando Then
                             Comando = Comando + 6
                             cadena12 = ""
-                            Do While Not (Mid(input_file, Comando, 1) = """") And Not (Mid(input_file, Comando, 1) = "<")
+                            Do While Comando <= Len(input_file) AndAlso Not (Mid(input_file, Comando, 1) = """") And Not (Mid(input_file, Comando, 1) = "<")
                                 ' cadena14 is cleared per placemark, not per <name> line, so
                                 ' several name lines in one placemark are joined.
                                 cadena14 = cadena14 & Mid(input_file, Comando, 1)
@@ -187,7 +187,7 @@ Partial Module Modul_rutinas
                         If Comando Then
                             Comando = Comando + 6
                             cadena12 = ""
-                            Do While Not (Mid(input_file, Comando, 1) = """") And Not (Mid(input_file, Comando, 1) = "<")
+                            Do While Comando <= Len(input_file) AndAlso Not (Mid(input_file, Comando, 1) = """") And Not (Mid(input_file, Comando, 1) = "<")
                                 cadena12 = cadena12 & Mid(input_file, Comando, 1)
                                 Comando = Comando + 1
                             Loop
@@ -227,7 +227,7 @@ Partial Module Modul_rutinas
                         If Comando Then
                             Comando = Comando + 6
                             cadena14 = ""
-                            Do While Not (Mid(input_file, Comando, 1) = """") And Not (Mid(input_file, Comando, 1) = "<")
+                            Do While Comando <= Len(input_file) AndAlso Not (Mid(input_file, Comando, 1) = """") And Not (Mid(input_file, Comando, 1) = "<")
                                 cadena14 = cadena14 & Mid(input_file, Comando, 1)
                                 Comando = Comando + 1
                             Loop
