@@ -539,4 +539,67 @@ Public Class AxisGraphicsTests
         End Try
         t.Stop()
     End Sub
+
+    ''' <summary>
+    ''' A DATACONVERT section file with a blank line between stations, drawn from Utilities >
+    ''' Gráficos while a plan graphic stays open: both stations are listed and the plan keeps its picture.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionDataConvertConLineaEnBlancoJuntoAPlanta()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        File.WriteAllText(Path.Combine(d, "eje.mpl"), Planta)
+        File.WriteAllLines(Path.Combine(d, "secc.sec"), {"100.000 100.000 2", "-5.000 99.900 T1 A", "5.000 99.900 T2 B", "",
+                                                         "200.000 101.000 2", "-5.000 100.900 T1 A", "5.000 100.900 T2 B"})
+        Graficos(Sub(r)
+                     nomplanta2tot = Path.Combine(d, "eje.mpl")
+                     r.Checkpl.Checked = True
+                     r.nomplanta2.Text = ""
+                     r.nomplanta2.Text = "eje.mpl"
+                     r.graficplan2.PerformClick()
+                     Dim gp = Abierta(Of formgraficplan)()
+                     nomseccion2tot = Path.Combine(d, "secc.sec")
+                     r.Checkse.Checked = True
+                     r.nomseccion2.Text = ""
+                     r.nomseccion2.Text = "secc.sec"
+                     r.graficsec2.PerformClick()
+                     Dim g = Abierta(Of formgraficsec)()
+
+                     Assert.Equal({100.0, 200}, g.ToolComboPK.Items.Cast(Of Double)())
+                     gp.Refresh()
+                     Application.DoEvents()
+                     g.SalirToolStripMenuItem.PerformClick()
+                     gp.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' An MDT section file whose last station has a single row, after rows with two code words and
+    ''' rows with one and a blank line: every station is listed and each row keeps its own codes.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionMDTConUltimaEstacionDeUnaFila()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        File.WriteAllLines(Path.Combine(d, "secc.mdt"), {"100.000 -5.000 99.900 T1 X", "100.000 5.000 99.900 T2", "",
+                                                         "200.000 -5.000 100.900 T1 X", "200.000 5.000 100.900 T2", "300.000 0.000 101.000 EJE"})
+        Graficos(Sub(r)
+                     r.formatoeje.SelectedItem = "MDT"
+                     nomalzado2tot = ""
+                     nomseccion2tot = Path.Combine(d, "secc.mdt")
+                     r.Checkse.Checked = True
+                     r.nomseccion2.Text = ""
+                     r.nomseccion2.Text = "secc.mdt"
+                     r.graficsec2.PerformClick()
+                     Dim g = Abierta(Of formgraficsec)()
+
+                     Assert.Equal({100.0, 200, 300}, g.ToolComboPK.Items.Cast(Of Double)())
+                     Assert.Equal("T2", g.graficgridsec.Item(1, 9).Value)
+                     g.SalirToolStripMenuItem.PerformClick()
+                     ' modelofin is shared with formconvereje: the other tests expect DATACONVERT.
+                     r.formatoeje.SelectedItem = "DATACONVERT"
+                 End Sub)
+        t.Stop()
+    End Sub
 End Class
