@@ -14,10 +14,11 @@ Partial Public Class Formgrafictunel
         ' Nothing in this form should read from it after this line.
         FileClose(numfichmedio)
         ' The section-graph buttons are re-enabled on both calling windows, including graficsec3
-        ' on convereje, so the section graph can be requested again from either one.
+        ' on both, so the section graph can be requested again from either one.
         convereje.graficsec2.Enabled = True
         convereje.graficsec3.Enabled = True
         repregraf.graficsec2.Enabled = True
+        repregraf.graficsec3.Enabled = True
         Me.Hide()
     End Sub
 
