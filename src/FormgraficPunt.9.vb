@@ -305,7 +305,7 @@ Partial Public Class Formgraficpunt
     Private Sub procesa_linea()
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        Do Until Mid(lineatxt, posicio, 1) = """"
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = """"
             longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -313,7 +313,7 @@ Partial Public Class Formgraficpunt
         ' 11 is Len("direction") + 2. The value goes into azimutstr.
         posicio = InStr(1, lineatxt, "direction", CompareMethod.Text)
         posicio = posicio + 11
-        Do Until Mid(lineatxt, posicio, 1) = """"
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = """"
             azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -345,7 +345,7 @@ Partial Public Class Formgraficpunt
         ' replaced rather than appended to.
         posicio = InStr(1, lineatxt, "startRadius", CompareMethod.Text)
         posicio = posicio + 13
-        Do Until Mid(lineatxt, posicio, 1) = """"
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = """"
             radioiniciostrauxi = radioiniciostrauxi + Mid(lineatxt, posicio, 1)
             radioiniciostr = radioiniciostrauxi
             posicio = posicio + 1
@@ -353,7 +353,7 @@ Partial Public Class Formgraficpunt
 
         posicio = InStr(1, lineatxt, "endRadius", CompareMethod.Text)
         posicio = posicio + 11
-        Do Until Mid(lineatxt, posicio, 1) = """"
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = """"
             radiosalidastr = radiosalidastr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -367,7 +367,7 @@ Partial Public Class Formgraficpunt
 
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        Do Until Mid(lineatxt, posicio, 1) = """"
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = """"
             longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -375,7 +375,7 @@ Partial Public Class Formgraficpunt
         ' 11 is Len("aConstant") + 2.
         posicio = InStr(1, lineatxt, "aConstant", CompareMethod.Text)
         posicio = posicio + 11
-        Do Until Mid(lineatxt, posicio, 1) = """"
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = """"
             parametrestr = parametrestr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -384,14 +384,14 @@ Partial Public Class Formgraficpunt
         ' + 2.
         posicio = InStr(1, lineatxt, "tangentialDirectionStart", CompareMethod.Text)
         posicio = posicio + 26
-        Do Until Mid(lineatxt, posicio, 1) = """"
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = """"
             azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
 
         posicio = InStr(1, lineatxt, "tangentialDirectionEnd", CompareMethod.Text)
         posicio = posicio + 24
-        Do Until Mid(lineatxt, posicio, 1) = """"
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = """"
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
