@@ -17,8 +17,9 @@ Partial Public Class Formgraficpunt
         posicio = InStr(1, lineatxt, "rotationDirection", CompareMethod.Text)
         ' Skips the 17-character name plus '="' to land on the first character of the value.
         posicio = posicio + 19
-        ' Chr(34) is the closing double quote, so the value is everything up to it.
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        ' Chr(34) is the closing double quote, so the value is everything up to it or to the end
+        ' of the line.
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             dir_rotacion = dir_rotacion + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -26,27 +27,27 @@ Partial Public Class Formgraficpunt
         ' "radius" comes first in the line is the one read.
         posicio = InStr(1, lineatxt, "radius", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             radistr = radistr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
 
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
 
         posicio = InStr(1, lineatxt, "tangentialDirectionStart", CompareMethod.Text)
         posicio = posicio + 26
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "tangentialDirectionEnd", CompareMethod.Text)
         posicio = posicio + 24
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -76,13 +77,13 @@ Partial Public Class Formgraficpunt
 
         posicio = InStr(1, lineatxt, "northing", CompareMethod.Text)
         posicio = posicio + 10
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             ystr = ystr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "easting", CompareMethod.Text)
         posicio = posicio + 9
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             xstr = xstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -93,7 +94,7 @@ Partial Public Class Formgraficpunt
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 posicio = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 posicio = posicio + 25
-                Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+                Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
                     pkstr = pkstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -104,13 +105,13 @@ Partial Public Class Formgraficpunt
     Private Sub procesa_hz_endstyle()
         posicio = InStr(1, lineatxt, "northing", CompareMethod.Text)
         posicio = posicio + 10
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             yendstr = yendstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "easting", CompareMethod.Text)
         posicio = posicio + 9
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             xendstr = xendstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -119,7 +120,7 @@ Partial Public Class Formgraficpunt
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 posicio = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 posicio = posicio + 25
-                Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+                Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
                     pkendstr = pkendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -132,13 +133,13 @@ Partial Public Class Formgraficpunt
     Private Sub procesa_hz_centerstyle()
         posicio = InStr(1, lineatxt, "northing", CompareMethod.Text)
         posicio = posicio + 10
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             ycenstr = ycenstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "easting", CompareMethod.Text)
         posicio = posicio + 9
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             xcenstr = xcenstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -151,7 +152,7 @@ Partial Public Class Formgraficpunt
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
 
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -160,14 +161,14 @@ Partial Public Class Formgraficpunt
         posicio = InStr(1, lineatxt, "dir", CompareMethod.Text)
         posicio = posicio + 5
 
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "staStart", CompareMethod.Text)
         posicio = posicio + 10
 
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             pkstr = pkstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -202,25 +203,25 @@ Partial Public Class Formgraficpunt
         ' Skips "rot" plus '="' (5 characters).
         posicio = InStr(1, lineatxt, "rot", CompareMethod.Text)
         posicio = posicio + 5
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             dir_rotacion = dir_rotacion + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "radiusEnd", CompareMethod.Text)
         posicio = posicio + 11
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             radio_arriba = radio_arriba + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "radiusStart", CompareMethod.Text)
         posicio = posicio + 13
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             radio_abajo = radio_abajo + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -234,13 +235,13 @@ Partial Public Class Formgraficpunt
 
         posicio = InStr(1, lineatxt, "dirStart", CompareMethod.Text)
         posicio = posicio + 10
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "dirEnd", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -255,7 +256,7 @@ Partial Public Class Formgraficpunt
         posicio = InStr(1, lineatxt, "staStart", CompareMethod.Text)
         posicio = posicio + 10
 
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             pkstr = pkstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -263,7 +264,7 @@ Partial Public Class Formgraficpunt
         posicio = InStr(1, lineatxt, "constant", CompareMethod.Text)
         If posicio <> 0 Then
             posicio = posicio + 10
-            Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+            Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
                 parametrestr = parametrestr + Mid(lineatxt, posicio, 1)
                 posicio = posicio + 1
             Loop
@@ -289,37 +290,37 @@ Partial Public Class Formgraficpunt
         Dim dir_rotacion As String = ""
         posicio = InStr(1, lineatxt, "rot", CompareMethod.Text)
         posicio = posicio + 5
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             dir_rotacion = dir_rotacion + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "radius", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             radistr = radistr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "dirStart", CompareMethod.Text)
         posicio = posicio + 10
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "dirEnd", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "staStart", CompareMethod.Text)
         posicio = posicio + 10
-        Do While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             pkstr = pkstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
