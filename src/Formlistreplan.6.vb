@@ -112,8 +112,8 @@ Partial Public Class Formlistreplan
                     posi2 = posi2 + 6
                     lnplanta = ""
 
-                    ' The closing quote must be on the same line, or the scan never ends.
-                    Do While Not Mid(lineatxt, posi2, 1) = Chr(34) ' es un "
+                    ' The value runs up to the closing quote or the end of the line.
+                    Do While posi2 <= Len(lineatxt) AndAlso Not Mid(lineatxt, posi2, 1) = Chr(34) ' es un "
                         lnplanta = lnplanta & Mid(lineatxt, posi2, 1)
                         posi2 = posi2 + 1
                     Loop
@@ -188,7 +188,7 @@ Partial Public Class Formlistreplan
                     vc3 = ""
                     ' Skips the 8 letters of "staStart" plus =".
                     posi2 = posi2 + 10
-                    Do While Not Mid(lineatxt, posi2, 1) = Chr(34) ' es un "
+                    Do While posi2 <= Len(lineatxt) AndAlso Not Mid(lineatxt, posi2, 1) = Chr(34) ' es un "
                         vc3 = vc3 & Mid(lineatxt, posi2, 1)
                         posi2 = posi2 + 1
                     Loop
@@ -198,7 +198,7 @@ Partial Public Class Formlistreplan
                     'extrae el nombre de la alineacion
                     vc4 = ""
                     posi2 = posi2 + 6
-                    Do While Not Mid(lineatxt, posi2, 1) = Chr(34) ' es un "
+                    Do While posi2 <= Len(lineatxt) AndAlso Not Mid(lineatxt, posi2, 1) = Chr(34) ' es un "
                         vc4 = vc4 & Mid(lineatxt, posi2, 1)
                         posi2 = posi2 + 1
                     Loop
