@@ -25,9 +25,9 @@ Partial Module Modul_rutinas
         punteromem = InStr(1, lineatxt, "startRadius", CompareMethod.Text)
         ' The offset is the attribute name length plus two, which skips the equals sign and the
         ' opening quote. The value must therefore follow the name as name="value" with nothing
-        ' between. It runs up to the next double quote.
+        ' between. It runs up to the next double quote or the end of the line.
         punteromem = punteromem + 13
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             radenstr = radenstr & Mid$(lineatxt, punteromem, 1)
             radioiniciostr = radenstr
             punteromem = punteromem + 1
@@ -35,7 +35,7 @@ Partial Module Modul_rutinas
 
         punteromem = InStr(1, lineatxt, "endRadius", CompareMethod.Text)
         punteromem = punteromem + 11
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             radenini = radenini & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
@@ -51,28 +51,28 @@ Partial Module Modul_rutinas
 
         punteromem = InStr(1, lineatxt, "length", CompareMethod.Text)
         punteromem = punteromem + 8
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             longitudstr = longitudstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
 
         punteromem = InStr(1, lineatxt, "aConstant", CompareMethod.Text)
         punteromem = punteromem + 11
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             parametrestr = parametrestr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
 
         punteromem = InStr(1, lineatxt, "tangentialDirectionStart", CompareMethod.Text)
         punteromem = punteromem + 26
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             azimutstr = azimutstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
 
         punteromem = InStr(1, lineatxt, "tangentialDirectionEnd", CompareMethod.Text)
         punteromem = punteromem + 24
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             azimutsalidastr = azimutsalidastr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
@@ -115,35 +115,35 @@ Partial Module Modul_rutinas
 
         punteromem = InStr(1, lineatxt, "rotationDirection", CompareMethod.Text)
         punteromem = punteromem + 19
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             rotacion = rotacion & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
 
         punteromem = InStr(1, lineatxt, "radius", CompareMethod.Text)
         punteromem = punteromem + 8
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             radistr = radistr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
 
         punteromem = InStr(1, lineatxt, "length", CompareMethod.Text)
         punteromem = punteromem + 8
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             longitudstr = longitudstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
 
         punteromem = InStr(1, lineatxt, "tangentialDirectionStart", CompareMethod.Text)
         punteromem = punteromem + 26
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             azimutstr = azimutstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
 
         punteromem = InStr(1, lineatxt, "tangentialDirectionEnd", CompareMethod.Text)
         punteromem = punteromem + 24
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             azimutsalidastr = azimutsalidastr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
@@ -170,13 +170,13 @@ Partial Module Modul_rutinas
         ' Northing goes to the Y output and easting to the X output.
         punteromem = InStr(1, lineatxt, "northing", CompareMethod.Text)
         punteromem = punteromem + 10
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             ystr = ystr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
         punteromem = InStr(1, lineatxt, "easting", CompareMethod.Text)
         punteromem = punteromem + 9
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             xstr = xstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
@@ -188,7 +188,7 @@ Partial Module Modul_rutinas
             If Mid$(lineatxt, 13, 24) = "<station internalStation" Then
                 punteromem = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 punteromem = punteromem + 25
-                Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+                Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                     pkstr = pkstr & Mid$(lineatxt, punteromem, 1)
                     punteromem = punteromem + 1
                 Loop
@@ -202,13 +202,13 @@ Partial Module Modul_rutinas
 
         punteromem = InStr(1, lineatxt, "northing", CompareMethod.Text)
         punteromem = punteromem + 10
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             yendstr = yendstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
         punteromem = InStr(1, lineatxt, "easting", CompareMethod.Text)
         punteromem = punteromem + 9
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             xendstr = xendstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
@@ -218,7 +218,7 @@ Partial Module Modul_rutinas
             If Mid$(lineatxt, 13, 24) = "<station internalStation" Then
                 punteromem = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 punteromem = punteromem + 25
-                Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+                Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                     pkendstr = pkendstr & Mid$(lineatxt, punteromem, 1)
                     punteromem = punteromem + 1
                 Loop
@@ -236,13 +236,13 @@ Partial Module Modul_rutinas
 
         punteromem = InStr(1, lineatxt, "northing", CompareMethod.Text)
         punteromem = punteromem + 10
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             ycenstr = ycenstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
         punteromem = InStr(1, lineatxt, "easting", CompareMethod.Text)
         punteromem = punteromem + 9
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             xcenstr = xcenstr & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
@@ -264,7 +264,7 @@ Partial Module Modul_rutinas
         If punteromem <> 0 Then
             longitudstr = ""
             punteromem = punteromem + 8
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 longitudstr = longitudstr & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
@@ -274,7 +274,7 @@ Partial Module Modul_rutinas
         If punteromem <> 0 Then
             azimutstr = ""
             punteromem = punteromem + 5
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 azimutstr = azimutstr & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
@@ -284,7 +284,7 @@ Partial Module Modul_rutinas
         If punteromem <> 0 Then
             pkstr = ""
             punteromem = punteromem + 10
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 pkstr = pkstr & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
@@ -329,7 +329,7 @@ Partial Module Modul_rutinas
 
         punteromem = InStr(1, lineatxt, "rot", CompareMethod.Text)
         punteromem = punteromem + 5
-        Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+        Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
             rotacion = rotacion & Mid$(lineatxt, punteromem, 1)
             punteromem = punteromem + 1
         Loop
@@ -339,7 +339,7 @@ Partial Module Modul_rutinas
         punteromem = InStr(1, lineatxt, "length", CompareMethod.Text)
         If punteromem <> 0 Then
             punteromem = punteromem + 8
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 longitudstr = longitudstr & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
@@ -348,7 +348,7 @@ Partial Module Modul_rutinas
         punteromem = InStr(1, lineatxt, "radiusEnd", CompareMethod.Text)
         If punteromem <> 0 Then
             punteromem = punteromem + 11
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 radenini = radenini & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
@@ -358,7 +358,7 @@ Partial Module Modul_rutinas
         punteromem = InStr(1, lineatxt, "radiusStart", CompareMethod.Text)
         If punteromem <> 0 Then
             punteromem = punteromem + 13
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 radenstr = radenstr & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
@@ -380,7 +380,7 @@ Partial Module Modul_rutinas
         punteromem = InStr(1, lineatxt, "dirStart", CompareMethod.Text)
         If punteromem <> 0 Then
             punteromem = punteromem + 10
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 azimutstr = azimutstr & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
@@ -389,7 +389,7 @@ Partial Module Modul_rutinas
         punteromem = InStr(1, lineatxt, "dirEnd", CompareMethod.Text)
         If punteromem <> 0 Then
             punteromem = punteromem + 8
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 azimutsalidastr = azimutsalidastr & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
@@ -408,7 +408,7 @@ Partial Module Modul_rutinas
         punteromem = InStr(1, lineatxt, "staStart", CompareMethod.Text)
         If punteromem <> 0 Then
             punteromem = punteromem + 10
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 pkstr = pkstr & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
@@ -418,7 +418,7 @@ Partial Module Modul_rutinas
         punteromem = InStr(1, lineatxt, "constant", CompareMethod.Text)
         If punteromem <> 0 Then
             punteromem = punteromem + 10
-            Do While Mid$(lineatxt, punteromem, 1) <> Chr(34)
+            Do While punteromem <= Len(lineatxt) AndAlso Mid$(lineatxt, punteromem, 1) <> Chr(34)
                 parametrestr = parametrestr & Mid$(lineatxt, punteromem, 1)
                 punteromem = punteromem + 1
             Loop
