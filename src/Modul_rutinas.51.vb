@@ -18,13 +18,13 @@ Partial Module Modul_rutinas
         ' skips the six letters plus =". For example, length="120.5" gives "120.5".
         ua = InStr(1, lineatxt, "length", CompareMethod.Text)
         ua = ua + 8
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             longitudstr = longitudstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
         ua = InStr(1, lineatxt, "grade", CompareMethod.Text)
         ua = ua + 7
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             pendentstr = pendentstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
@@ -54,35 +54,35 @@ Partial Module Modul_rutinas
         ' Each offset is the attribute name's length plus 2 for =": 19+2, 10+2, 8+2, 6+2 and 16+2.
         ua = InStr(1, lineatxt, "verticalCurveLength", CompareMethod.Text)
         ua = ua + 21
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             longitudstr = longitudstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
 
         ua = InStr(1, lineatxt, "startGrade", CompareMethod.Text)
         ua = ua + 12
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             pendentstr = pendentstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
 
         ua = InStr(1, lineatxt, "endGrade", CompareMethod.Text)
         ua = ua + 10
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             pendentfinalstr = pendentfinalstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
 
         ua = InStr(1, lineatxt, "kvalue", CompareMethod.Text)
         ua = ua + 8
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             kvstr = kvstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
 
         ua = InStr(1, lineatxt, "externalDistance", CompareMethod.Text)
         ua = ua + 18
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             flechastr = flechastr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
@@ -112,13 +112,13 @@ Partial Module Modul_rutinas
         Dim ua As Integer
         ua = InStr(1, lineatxt, "elevation", CompareMethod.Text)
         ua = ua + 11
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             cotastr = cotastr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
         ua = InStr(1, lineatxt, "type", CompareMethod.Text)
         ua = ua + 6
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             tipoinistr = tipoinistr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
@@ -131,7 +131,7 @@ Partial Module Modul_rutinas
                 ua = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 ' The 23 characters of "station internalStation" plus =".
                 ua = ua + 25
-                Do While (Mid(lineatxt, ua, 1) <> """")
+                Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
                     pkstr = pkstr & Mid(lineatxt, ua, 1)
                     ua = ua + 1
                 Loop
@@ -147,7 +147,7 @@ Partial Module Modul_rutinas
         Dim tipo_vtx$ = ""
         ua = InStr(1, lineatxt, "elevation", CompareMethod.Text)
         ua = ua + 11
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             cotaendstr = cotaendstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
@@ -156,7 +156,7 @@ Partial Module Modul_rutinas
             tipo_vtx = ""
             ua = InStr(1, lineatxt, "type", CompareMethod.Text)
             ua = ua + 6
-            Do While (Mid(lineatxt, ua, 1) <> """")
+            Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
                 tipofinstr = tipofinstr & Mid(lineatxt, ua, 1)
                 ua = ua + 1
             Loop
@@ -166,7 +166,7 @@ Partial Module Modul_rutinas
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 ua = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 ua = ua + 25
-                Do While (Mid(lineatxt, ua, 1) <> """")
+                Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
                     pkendstr = pkendstr & Mid(lineatxt, ua, 1)
                     ua = ua + 1
                 Loop
@@ -184,7 +184,7 @@ Partial Module Modul_rutinas
         Dim ua As Integer
         ua = InStr(1, lineatxt, "elevation", CompareMethod.Text)
         ua = ua + 11
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             cotavtx = cotavtx & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
@@ -194,7 +194,7 @@ Partial Module Modul_rutinas
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 ua = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 ua = ua + 25
-                Do While (Mid(lineatxt, ua, 1) <> """")
+                Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
                     pkv = pkv & Mid(lineatxt, ua, 1)
                     ua = ua + 1
                 Loop
@@ -249,14 +249,14 @@ Partial Module Modul_rutinas
         ' The match ignores case, so this finds a lowercase length attribute; +8 skips Length=".
         ua = InStr(1, lineatxt, "Length", CompareMethod.Text)
         ua = ua + 8
-        Do While (Mid(lineatxt, ua, 1) <> """")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> """")
             longitudstr = longitudstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
         ' Moves to the ">" that closes the ParaCurve opening tag. When the closing tag is on the
         ' same line, the station starts right after it. For example, '<ParaCurve length="80">1500
         ' 352.1</ParaCurve>' yields 80, 1500 and 352.1.
-        While Mid(lineatxt, ua, 1) <> ">"
+        While ua <= Len(lineatxt) AndAlso Mid(lineatxt, ua, 1) <> ">"
             ua = ua + 1
         End While
         If InStr(1, lineatxt, "</ParaCurve>", CompareMethod.Text) = 0 Then
