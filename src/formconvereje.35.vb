@@ -394,11 +394,11 @@ espalz:
 
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         ' Adding 8 skips the text `length="`, so reading starts at the first character of the
-        ' value and stops at the closing quote. This only works with no spaces around the equals
-        ' sign.
+        ' value and stops at the closing quote or the end of the line. This only works with no
+        ' spaces around the equals sign.
         posicio = posicio + 8
 
-        Do While Not (Mid(lineatxt, posicio, 1) = Chr(34))
+        Do While posicio <= Len(lineatxt) AndAlso Not (Mid(lineatxt, posicio, 1) = Chr(34))
             ' The value is appended, so longitudstr and azimutstr must be cleared before each
             ' call.
             longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
@@ -409,7 +409,7 @@ espalz:
         posicio = InStr(1, lineatxt, "direction", CompareMethod.Text)
         ' Adding 11 skips `direction="` in the same way.
         posicio = posicio + 11
-        Do While Not (Mid(lineatxt, posicio, 1) = Chr(34))
+        Do While posicio <= Len(lineatxt) AndAlso Not (Mid(lineatxt, posicio, 1) = Chr(34))
             azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
