@@ -370,9 +370,9 @@ slope:
         If n Then
             pkstr = ""
             ' 16 is the length of <CrossSect sta=", so reading starts at the station value and
-            ' stops at the closing quote.
+            ' stops at the closing quote or the end of the line.
             n = n + 16
-            Do While Not Mid(lineatxt, n, 1) = Chr(34)
+            Do While n <= Len(lineatxt) AndAlso Not Mid(lineatxt, n, 1) = Chr(34)
                 pkstr = pkstr + Mid(lineatxt, n, 1)
                 n = n + 1
             Loop
@@ -391,7 +391,7 @@ slope:
                     tipusec = ""
                     ' 21 is the length of <CrossSectSurf name=".
                     n = n + 21
-                    Do While Not Mid(lineatxt, n, 1) = Chr(34)
+                    Do While n <= Len(lineatxt) AndAlso Not Mid(lineatxt, n, 1) = Chr(34)
                         tipusec = tipusec + Mid(lineatxt, n, 1)
                         n = n + 1
                     Loop
@@ -486,7 +486,7 @@ noesmesinc:
         ' 8 skips Length=". longitudstr, pkstr and cotastr are not cleared here, so the text read
         ' is appended to whatever they already hold.
         n = n + 8
-        Do While Not Mid(lineatxt, n, 1) = Chr(34)
+        Do While n <= Len(lineatxt) AndAlso Not Mid(lineatxt, n, 1) = Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, n, 1)
             n = n + 1
         Loop
