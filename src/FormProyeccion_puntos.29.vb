@@ -6,10 +6,10 @@ Partial Public Class FormProyeccion_puntos
         Dim radistr2 As String = ""
         ' Each offset is the attribute name's length plus 2, which skips the = and the opening
         ' quote. "startRadius" is 11 + 2 = 13. The value is then copied up to the closing quote,
-        ' Chr(34).
+        ' Chr(34), or the end of the line.
         posicio = InStr(1, lineatxt, "startRadius", CompareMethod.Text)
         posicio = posicio + 13
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             radistr1 = radistr1 + Mid(lineatxt, posicio, 1)
             ' Always equals radistr1, so it keeps the start radius apart from the larger one
             ' chosen below.
@@ -18,7 +18,7 @@ Partial Public Class FormProyeccion_puntos
         Loop
         posicio = InStr(1, lineatxt, "endRadius", CompareMethod.Text)
         posicio = posicio + 11
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             radistr2 = radistr2 + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -33,13 +33,13 @@ Partial Public Class FormProyeccion_puntos
         ' together, e.g. "12.5" then "30" gives "12.530".
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "aConstant", CompareMethod.Text)
         posicio = posicio + 11
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             parametrestr = parametrestr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -47,13 +47,13 @@ Partial Public Class FormProyeccion_puntos
         ' 24.
         posicio = InStr(1, lineatxt, "tangentialDirectionStart", CompareMethod.Text)
         posicio = posicio + 26
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "tangentialDirectionEnd", CompareMethod.Text)
         posicio = posicio + 24
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -82,32 +82,32 @@ Partial Public Class FormProyeccion_puntos
         ' "rotationDirection" is 17 + 2 = 19.
         posicio = InStr(1, lineatxt, "rotationDirection", CompareMethod.Text)
         posicio = posicio + 19
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             sentido = sentido + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         ' "radius" is 6 + 2 = 8.
         posicio = InStr(1, lineatxt, "radius", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             radistr = radistr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "tangentialDirectionStart", CompareMethod.Text)
         posicio = posicio + 26
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             azimutstr = azimutstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "tangentialDirectionEnd", CompareMethod.Text)
         posicio = posicio + 24
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -135,13 +135,13 @@ Partial Public Class FormProyeccion_puntos
         ' "northing" is 8 + 2 = 10, and "easting" is 7 + 2 = 9.
         posicio = InStr(1, lineatxt, "northing", CompareMethod.Text)
         posicio = posicio + 10
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             ystr = ystr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "easting", CompareMethod.Text)
         posicio = posicio + 9
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             xstr = xstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -153,7 +153,7 @@ Partial Public Class FormProyeccion_puntos
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 posicio = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 posicio = posicio + 25
-                Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                     pkstr = pkstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -164,13 +164,13 @@ Partial Public Class FormProyeccion_puntos
     Private Sub procesa_hz_endstyle(ByVal numfichasc As Integer)
         posicio = InStr(1, lineatxt, "northing", CompareMethod.Text)
         posicio = posicio + 10
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             yendstr = yendstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "easting", CompareMethod.Text)
         posicio = posicio + 9
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             xendstr = xendstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -181,7 +181,7 @@ Partial Public Class FormProyeccion_puntos
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 posicio = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 posicio = posicio + 25
-                Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                     pkendstr = pkendstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 Loop
@@ -192,13 +192,13 @@ Partial Public Class FormProyeccion_puntos
     Private Sub procesa_hz_centerstyle()
         posicio = InStr(1, lineatxt, "northing", CompareMethod.Text)
         posicio = posicio + 10
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             ycenstr = ycenstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "easting", CompareMethod.Text)
         posicio = posicio + 9
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             xcenstr = xcenstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -207,7 +207,7 @@ Partial Public Class FormProyeccion_puntos
     Private Sub procesa_pendent(ByVal numfichasc As Integer)
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -215,7 +215,7 @@ Partial Public Class FormProyeccion_puntos
         ' match in the line.
         posicio = InStr(1, lineatxt, "grade", CompareMethod.Text)
         posicio = posicio + 7
-        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             pendentstr = pendentstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -238,32 +238,32 @@ Partial Public Class FormProyeccion_puntos
         ' "startGrade" is 10 + 2 = 12, and "endGrade" is 8 + 2 = 10.
         p = InStr(1, lineatxt, "verticalCurveLength", CompareMethod.Text)
         p = p + 21
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "startGrade", CompareMethod.Text)
         p = p + 12
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             pendentstr = pendentstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "endGrade", CompareMethod.Text)
         p = p + 10
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             pendentfinalstr = pendentfinalstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         ' "kvalue" is 6 + 2 = 8, and "externalDistance" is 16 + 2 = 18.
         p = InStr(1, lineatxt, "kvalue", CompareMethod.Text)
         p = p + 8
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             kvstr = kvstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "externalDistance", CompareMethod.Text)
         p = p + 18
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             flechastr = flechastr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -294,13 +294,13 @@ Partial Public Class FormProyeccion_puntos
         ' "elevation" is 9 + 2 = 11, and "type" is 4 + 2 = 6.
         p = InStr(1, lineatxt, "elevation", CompareMethod.Text)
         p = p + 11
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             cotastr = cotastr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "type", CompareMethod.Text)
         p = p + 6
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             tipoinistr = tipoinistr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -310,7 +310,7 @@ Partial Public Class FormProyeccion_puntos
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 p = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 p = p + 25
-                Do While Mid(lineatxt, p, 1) <> Chr(34)
+                Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
                     pkstr = pkstr + Mid(lineatxt, p, 1)
                     p = p + 1
                 Loop
@@ -323,7 +323,7 @@ Partial Public Class FormProyeccion_puntos
         Dim p As Integer
         p = InStr(1, lineatxt, "elevation", CompareMethod.Text)
         p = p + 11
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             cotaendstr = cotaendstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -331,7 +331,7 @@ Partial Public Class FormProyeccion_puntos
             tipofin = ""
             p = InStr(1, lineatxt, "type", CompareMethod.Text)
             p = p + 6
-            Do While Mid(lineatxt, p, 1) <> Chr(34)
+            Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
                 tipofinstr = tipofinstr + Mid(lineatxt, p, 1)
                 p = p + 1
             Loop
@@ -341,7 +341,7 @@ Partial Public Class FormProyeccion_puntos
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 p = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 p = p + 25
-                Do While Mid(lineatxt, p, 1) <> Chr(34)
+                Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
                     ' The end station goes into pkendstr, shared with the horizontal End block.
                     pkendstr = pkendstr + Mid(lineatxt, p, 1)
                     p = p + 1
@@ -354,7 +354,7 @@ Partial Public Class FormProyeccion_puntos
         Dim p As Integer
         p = InStr(1, lineatxt, "elevation", CompareMethod.Text)
         p = p + 11
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             ' The PVI elevation and station are kept apart from the start and end values in
             ' cotavtx and pkv.
             cotavtx = cotavtx + Mid(lineatxt, p, 1)
@@ -365,7 +365,7 @@ Partial Public Class FormProyeccion_puntos
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 p = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 p = p + 25
-                Do While Mid(lineatxt, p, 1) <> Chr(34)
+                Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
                     pkv = pkv + Mid(lineatxt, p, 1)
                     p = p + 1
                 Loop
