@@ -52,12 +52,12 @@ salirxml:
                         lineatxt = LineInput(lectura)
                         If InStr(1, lineatxt, "<Alignment ", 1) <> 0 Then
                             ' The name is read from six characters after the first occurrence of
-                            ' "name" on the line, up to the next double quote. This assumes the
+                            ' "name" on the line, up to the next double quote or the end of the line. This assumes the
                             ' form name="...".
                             Dim puntra As Integer = InStr(1, lineatxt, "name", 1)
                             puntra = puntra + 6
                             Dim simplificado As String = ""
-                            Do While Mid(lineatxt, puntra, 1) <> Chr(34)
+                            Do While puntra <= Len(lineatxt) AndAlso Mid(lineatxt, puntra, 1) <> Chr(34)
                                 simplificado = simplificado & Mid(lineatxt, puntra, 1)
                                 puntra = puntra + 1
                             Loop
