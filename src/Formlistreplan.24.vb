@@ -244,10 +244,10 @@ Partial Public Class Formlistreplan
         Dim p As Integer
         ' Each field is read by finding the attribute name and skipping its letters plus =". Since
         ' length has 6 letters, +8 lands on the first character of the value, which is copied up
-        ' to the closing quote. That quote must be on the same line.
+        ' to the closing quote or the end of the line. That quote must be on the same line.
         p = InStr(1, lineatxt, "length", CompareMethod.Text)
         p = p + 8
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             ' The value is appended rather than assigned, so the string fields must be cleared
             ' before each element is parsed.
             longitudstr = longitudstr + Mid(lineatxt, p, 1)
@@ -256,7 +256,7 @@ Partial Public Class Formlistreplan
 
         p = InStr(1, lineatxt, "direction", CompareMethod.Text) 'dir=" azimut
         p = p + 11
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             azimutstr = azimutstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -286,14 +286,14 @@ Partial Public Class Formlistreplan
         Dim p As Integer
         p = InStr(1, lineatxt, "startRadius", CompareMethod.Text)
         p = p + 13
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             rad1char = rad1char + Mid(lineatxt, p, 1)
             radioiniciostr = rad1char
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "endRadius", CompareMethod.Text)
         p = p + 11
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             rad2char = rad2char + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -306,27 +306,27 @@ Partial Public Class Formlistreplan
 
         p = InStr(1, lineatxt, "length", CompareMethod.Text)
         p = p + 8
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
 
         p = InStr(1, lineatxt, "aConstant", CompareMethod.Text)
         p = p + 11
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             parametrestr = parametrestr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
 
         p = InStr(1, lineatxt, "tangentialDirectionStart", CompareMethod.Text) 'dir=" azimut
         p = p + 26
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             azimutstr = azimutstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "tangentialDirectionEnd", CompareMethod.Text) 'dir=" azimut
         p = p + 24
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -361,7 +361,7 @@ Partial Public Class Formlistreplan
         Dim arc As String = ""
         p = InStr(1, lineatxt, "rotationDirection", CompareMethod.Text)
         p = p + 19
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             arc = arc + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -370,26 +370,26 @@ Partial Public Class Formlistreplan
         ' radiusStart and radiusEnd, as in the sample line above.
         p = InStr(1, lineatxt, "radius", CompareMethod.Text)
         p = p + 8
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             radistr = radistr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
 
         p = InStr(1, lineatxt, "length", CompareMethod.Text)
         p = p + 8
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             longitudstr = longitudstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "tangentialDirectionStart", CompareMethod.Text) 'dir=" azimut
         p = p + 26
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             azimutstr = azimutstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "tangentialDirectionEnd", CompareMethod.Text) 'dir=" azimut
         p = p + 24
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             azimutsalidastr = azimutsalidastr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -421,13 +421,13 @@ Partial Public Class Formlistreplan
         ' northing feeds the y string and easting the x string.
         p = InStr(1, lineatxt, "northing", CompareMethod.Text)
         p = p + 10
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             ystr = ystr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "easting", CompareMethod.Text)
         p = p + 9
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             xstr = xstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -438,7 +438,7 @@ Partial Public Class Formlistreplan
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 p = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 p = p + 25
-                Do While Mid(lineatxt, p, 1) <> Chr(34)
+                Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
                     pkstr = pkstr + Mid(lineatxt, p, 1)
                     p = p + 1
                 Loop
@@ -455,13 +455,13 @@ Partial Public Class Formlistreplan
 
         p = InStr(1, lineatxt, "northing", CompareMethod.Text)
         p = p + 10
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             yendstr = yendstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "easting", CompareMethod.Text)
         p = p + 9
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             xendstr = xendstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -470,7 +470,7 @@ Partial Public Class Formlistreplan
             If Mid(lineatxt, 13, 24) = "<station internalStation" Then
                 p = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 p = p + 25
-                Do While Mid(lineatxt, p, 1) <> Chr(34)
+                Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
                     pkendstr = pkendstr + Mid(lineatxt, p, 1)
                     p = p + 1
                 Loop
@@ -485,13 +485,13 @@ Partial Public Class Formlistreplan
         Dim p As Integer
         p = InStr(1, lineatxt, "northing", CompareMethod.Text)
         p = p + 10
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             ycenstr = ycenstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "easting", CompareMethod.Text)
         p = p + 9
-        Do While Mid(lineatxt, p, 1) <> Chr(34)
+        Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
             xcenstr = xcenstr + Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -507,7 +507,7 @@ Partial Public Class Formlistreplan
         If p <> 0 Then
             longitudstr = ""
             p = p + 8
-            Do While Mid(lineatxt, p, 1) <> Chr(34)
+            Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
                 longitudstr = longitudstr + Mid(lineatxt, p, 1)
                 p = p + 1
             Loop
@@ -518,7 +518,7 @@ Partial Public Class Formlistreplan
         If p <> 0 Then
             azimutstr = ""
             p = p + 5
-            Do While Mid(lineatxt, p, 1) <> Chr(34)
+            Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
                 azimutstr = azimutstr + Mid(lineatxt, p, 1)
                 p = p + 1
             Loop
@@ -527,7 +527,7 @@ Partial Public Class Formlistreplan
         If p <> 0 Then
             pkstr = ""
             p = p + 10
-            Do While Mid(lineatxt, p, 1) <> Chr(34)
+            Do While p <= Len(lineatxt) AndAlso Mid(lineatxt, p, 1) <> Chr(34)
                 pkstr = pkstr + Mid(lineatxt, p, 1)
                 p = p + 1
             Loop
