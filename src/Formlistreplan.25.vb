@@ -30,14 +30,14 @@ Partial Public Class Formlistreplan
         ' Skips the name and the =" after it: "rot" is 3 characters plus 2. Attributes must be
         ' written name="value" with no spaces around the equals sign.
         j += 5
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             orientacion = orientacion & Mid(lineatxt, j, 1)
             j += 1
         Loop
 
         j = InStr(1, lineatxt, "length", vbTextCompare)
         j += 8
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, j, 1)
             j += 1
         Loop
@@ -45,14 +45,14 @@ Partial Public Class Formlistreplan
         j = InStr(1, lineatxt, "radiusEnd", vbTextCompare)
         ' 9 characters for "radiusEnd" plus 2 for the =".
         j += 11
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             radistrfin = radistrfin & Mid(lineatxt, j, 1)
             j += 1
         Loop
 
         j = InStr(1, lineatxt, "radiusStart", vbTextCompare)
         j += 13
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             radistrini = radistrini & Mid(lineatxt, j, 1)
             j += 1
         Loop
@@ -71,14 +71,14 @@ Partial Public Class Formlistreplan
 
         j = InStr(1, lineatxt, "dirStart", vbTextCompare)
         j += 10
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             azimutstr = azimutstr & Mid(lineatxt, j, 1)
             j += 1
         Loop
 
         j = InStr(1, lineatxt, "dirEnd", vbTextCompare)
         j += 8
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             azimutsalidastr = azimutsalidastr & Mid(lineatxt, j, 1)
             j += 1
         Loop
@@ -91,7 +91,7 @@ Partial Public Class Formlistreplan
 
         j = InStr(1, lineatxt, "staStart", vbTextCompare)
         j += 10
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             pkstr = pkstr & Mid(lineatxt, j, 1)
             j += 1
         Loop
@@ -99,7 +99,7 @@ Partial Public Class Formlistreplan
         j = InStr(1, lineatxt, "constant", vbTextCompare)
         If j <> 0 Then
             j += 10
-            Do While Mid(lineatxt, j, 1) <> Chr(34)
+            Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
                 parametrestr = parametrestr & Mid(lineatxt, j, 1)
                 j += 1
             Loop
@@ -124,35 +124,35 @@ Partial Public Class Formlistreplan
 
         j = InStr(1, lineatxt, "rot", vbTextCompare)
         j += 5
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             orientacion = orientacion & Mid(lineatxt, j, 1)
             j += 1
         Loop
 
         j = InStr(1, lineatxt, "length", vbTextCompare)
         j += 8
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, j, 1)
             j += 1
         Loop
 
         j = InStr(1, lineatxt, "radius", vbTextCompare)
         j += 8
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             radistr = radistr & Mid(lineatxt, j, 1)
             j += 1
         Loop
 
         j = InStr(1, lineatxt, "dirStart", vbTextCompare)
         j += 10
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             azimutstr = azimutstr & Mid(lineatxt, j, 1)
             j += 1
         Loop
 
         j = InStr(1, lineatxt, "dirEnd", vbTextCompare)
         j += 8
-        Do While Mid(lineatxt, j, 1) <> Chr(34)
+        Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
             azimutsalidastr = azimutsalidastr & Mid(lineatxt, j, 1)
             j += 1
         Loop
@@ -160,7 +160,7 @@ Partial Public Class Formlistreplan
         j = InStr(1, lineatxt, "staStart", vbTextCompare)
         If j <> 0 Then
             j += 10
-            Do While Mid(lineatxt, j, 1) <> Chr(34)
+            Do While j <= Len(lineatxt) AndAlso Mid(lineatxt, j, 1) <> Chr(34)
                 pkstr = pkstr & Mid(lineatxt, j, 1)
                 j += 1
             Loop
