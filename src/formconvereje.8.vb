@@ -2576,9 +2576,10 @@ Partial Public Class formconvereje
                     lineatxt = LineInput(numfichasc)
                     ' Point form: a line containing both "<StationOffsetPoint" and
                     ' "surfaceName". Each value starts after the attribute name plus two
-                    ' characters for =" and runs to the next double quote. offsetAlignmentName
-                    ' (19 + 2 = 21) gives the code and firstOffset (11 + 2 = 13) the offset,
-                    ' so attributes must be written exactly as name="value".
+                    ' characters for =" and runs to the next double quote or the end of the
+                    ' line. offsetAlignmentName (19 + 2 = 21) gives the code and firstOffset
+                    ' (11 + 2 = 13) the offset, so attributes must be written exactly as
+                    ' name="value".
                     If InStr(1, lineatxt, "<StationOffsetPoint", CompareMethod.Text) <> 0 And InStr(1, lineatxt, "surfaceName", CompareMethod.Text) <> 0 Then
                         pkstr = ""
                         codicstr = ""
@@ -2586,13 +2587,13 @@ Partial Public Class formconvereje
                         cotastr = ""
                         posicio = InStr(1, lineatxt, "offsetAlignmentName", CompareMethod.Text)
                         posicio = posicio + 21
-                        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                             codicstr = codicstr & Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
                         posicio = InStr(1, lineatxt, "firstOffset", CompareMethod.Text)
                         posicio = posicio + 13
-                        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                             distastr = distastr & Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
@@ -2604,7 +2605,7 @@ Partial Public Class formconvereje
                             If InStr(1, lineatxt, "offsetPoint", CompareMethod.Text) <> 0 Then
                                 posicio = InStr(1, lineatxt, "elevation", CompareMethod.Text)
                                 posicio = posicio + 11
-                                Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                                     cotastr = cotastr & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
@@ -2621,7 +2622,7 @@ Partial Public Class formconvereje
                             If InStr(1, lineatxt, "station", CompareMethod.Text) <> 0 Then
                                 posicio = InStr(1, lineatxt, "internalStation", CompareMethod.Text)
                                 posicio = posicio + 17
-                                Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                                     pkstr = pkstr & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
@@ -2998,7 +2999,7 @@ Partial Public Class formconvereje
                             posicio = InStr(1, lineatxt, "elevation=", CompareMethod.Text)
                             If posicio <> 0 Then
                                 posicio = posicio + 11
-                                Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                                     zstr = zstr & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
@@ -3009,7 +3010,7 @@ Partial Public Class formconvereje
                             posicio = InStr(1, lineatxt, "<Station internalStation=", CompareMethod.Text)
                             If posicio <> 0 Then
                                 posicio = posicio + 26
-                                Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                                     pkstr = pkstr & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
@@ -3038,7 +3039,7 @@ Partial Public Class formconvereje
                                     posicio = InStr(1, lineatxt, "offset=", CompareMethod.Text)
                                     If posicio <> 0 Then
                                         posicio = posicio + 8
-                                        Do
+                                        Do While posicio <= Len(lineatxt)
                                             If Mid(lineatxt, posicio, 1) = Chr(34) Then Exit Do
                                             distastr = distastr & Mid(lineatxt, posicio, 1)
                                             posicio = posicio + 1
@@ -3047,7 +3048,7 @@ Partial Public Class formconvereje
                                     posicio = InStr(1, lineatxt, "elevation=", CompareMethod.Text)
                                     If posicio <> 0 Then
                                         posicio = posicio + 11
-                                        Do
+                                        Do While posicio <= Len(lineatxt)
                                             If Mid(lineatxt, posicio, 1) = Chr(34) Then Exit Do
                                             cotastr = cotastr & Mid(lineatxt, posicio, 1)
                                             posicio = posicio + 1
@@ -3062,7 +3063,7 @@ Partial Public Class formconvereje
                                     posicio = InStr(1, lineatxt, "<CrossSectionFeature name=", CompareMethod.Text)
                                     If posicio <> 0 Then
                                         posicio = posicio + 27
-                                        Do
+                                        Do While posicio <= Len(lineatxt)
                                             If Mid(lineatxt, posicio, 1) = Chr(34) Then Exit Do
                                             codicstr = codicstr & Mid(lineatxt, posicio, 1)
                                             posicio = posicio + 1
@@ -3295,7 +3296,7 @@ Partial Public Class formconvereje
                         posicio = InStr(1, lineatxt, "internalStation", CompareMethod.Text)
                         posicio = posicio + 17
 
-                        Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                        Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                             pkstr = pkstr & Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         Loop
@@ -3332,7 +3333,7 @@ Partial Public Class formconvereje
                                 posicio = InStr(1, lineatxt, "crossSlope", CompareMethod.Text)
                                 posicio = posicio + 12
 
-                                Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                                     perfilizqstr = perfilizqstr & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
@@ -3347,7 +3348,7 @@ Partial Public Class formconvereje
                                 posicio = InStr(1, lineatxt, "crossSlope", CompareMethod.Text)
                                 posicio = posicio + 12
 
-                                Do While Mid(lineatxt, posicio, 1) <> Chr(34)
+                                Do While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                                     perfilderstr = perfilderstr & Mid(lineatxt, posicio, 1)
                                     posicio = posicio + 1
                                 Loop
