@@ -83,14 +83,14 @@ Partial Public Class formconvereje
         ' 8 = Len("length") + 2 skips the name, '=' and the opening quote. Each offset below
         ' follows the same rule; for example, "verticalCurveLength" + 21 = 19 + 2.
         posicio = posicio + 8
-        ' Copies up to the closing quote, which must be on the same line.
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        ' Copies up to the closing quote or the end of the line.
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "grade", CompareMethod.Text)
         posicio = posicio + 7
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             pendentstr = pendentstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -105,31 +105,31 @@ Partial Public Class formconvereje
     Private Sub procesa_acord()
         Dim p As Integer = InStr(1, lineatxt, "verticalCurveLength", CompareMethod.Text)
         p = p + 21
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "startGrade", CompareMethod.Text)
         p = p + 12
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             pendentstr = pendentstr & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "endGrade", CompareMethod.Text)
         p = p + 10
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             pendentfinalstr = pendentfinalstr & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "kvalue", CompareMethod.Text)
         p = p + 8
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             kvstr = kvstr & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "externalDistance", CompareMethod.Text)
         p = p + 18
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             flechastr = flechastr & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -154,13 +154,13 @@ Partial Public Class formconvereje
     Private Sub procesa_acord_landxml()
         Dim p As Integer = InStr(1, lineatxt, "Length", CompareMethod.Text)
         p = p + 8
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         ' Skips to the end of the start tag. The station and elevation come after it, either on
         ' the same line or, when the closing tag is elsewhere, on the next line.
-        Do Until Mid(lineatxt, p, 1) = ">"
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = ">"
             p = p + 1
         Loop
         If InStr(1, lineatxt, "</ParaCurve>", CompareMethod.Text) = 0 Then
@@ -220,13 +220,13 @@ Partial Public Class formconvereje
     Private Sub procesa_verticalstartstyle()
         Dim p As Integer = InStr(1, lineatxt, "elevation", CompareMethod.Text)
         p = p + 11
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             cotastr = cotastr & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
         p = InStr(1, lineatxt, "type", CompareMethod.Text)
         p = p + 6
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             ' Appends to tipoinistr without clearing it first.
             tipoinistr = tipoinistr & Mid(lineatxt, p, 1)
             p = p + 1
@@ -236,7 +236,7 @@ Partial Public Class formconvereje
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 p = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 p = p + 25
-                Do Until Mid(lineatxt, p, 1) = Chr(34)
+                Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
                     pkstr = pkstr & Mid(lineatxt, p, 1)
                     p = p + 1
                 Loop
@@ -247,7 +247,7 @@ Partial Public Class formconvereje
     Private Sub procesa_verticalendstyle()
         Dim p As Integer = InStr(1, lineatxt, "elevation", CompareMethod.Text)
         p = p + 11
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             cotaendstr = cotaendstr & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -257,7 +257,7 @@ Partial Public Class formconvereje
             tipo = ""
             p = InStr(1, lineatxt, "type", CompareMethod.Text)
             p = p + 6
-            Do Until Mid(lineatxt, p, 1) = Chr(34)
+            Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
                 tipofinstr = tipofinstr & Mid(lineatxt, p, 1)
                 p = p + 1
             Loop
@@ -268,7 +268,7 @@ Partial Public Class formconvereje
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 p = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 p = p + 25
-                Do Until Mid(lineatxt, p, 1) = Chr(34)
+                Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
                     pkendstr = pkendstr & Mid(lineatxt, p, 1)
                     p = p + 1
                 Loop
@@ -283,7 +283,7 @@ Partial Public Class formconvereje
     Private Sub procesa_verticalpvi()
         Dim p As Integer = InStr(1, lineatxt, "elevation", CompareMethod.Text)
         p = p + 11
-        Do Until Mid(lineatxt, p, 1) = Chr(34)
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
             cotavtx = cotavtx & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -292,7 +292,7 @@ Partial Public Class formconvereje
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 p = InStr(1, lineatxt, "station internalStation", CompareMethod.Text)
                 p = p + 25
-                Do Until Mid(lineatxt, p, 1) = Chr(34)
+                Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = Chr(34)
                     pkv = pkv & Mid(lineatxt, p, 1)
                     p = p + 1
                 Loop
