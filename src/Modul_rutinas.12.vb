@@ -147,12 +147,12 @@ siguetratalanco1:
                     If InStr(1, cadena, "<Alignment ", CompareMethod.Text) <> Nothing Then
 
                         ' ipos+10 skips staStart=" so the loop collects the value up to the
-                        ' closing quote.
+                        ' closing quote or the end of the line.
                         ipos = InStr(1, cadena, "staStart", CompareMethod.Text)
                         If ipos <> Nothing Then
                             cadena1 = ""
                             ipos = ipos + 10
-                            Do While Mid(cadena, ipos, 1) <> Chr(34)
+                            Do While ipos <= Len(cadena) AndAlso Mid(cadena, ipos, 1) <> Chr(34)
                                 cadena1 = cadena1 & Mid(cadena, ipos, 1)
 
                                 ipos = ipos + 1
@@ -164,7 +164,7 @@ siguetratalanco1:
                             nombreeje = ""
                             ' ipos+6 skips name=" in the same way.
                             ipos = ipos + 6
-                            Do While Mid(cadena, ipos, 1) <> Chr(34)
+                            Do While ipos <= Len(cadena) AndAlso Mid(cadena, ipos, 1) <> Chr(34)
                                 nombreeje = nombreeje & Mid(cadena, ipos, 1)
                                 ipos = ipos + 1
                             Loop
