@@ -25,7 +25,7 @@ Partial Module Modul_rutinas
             ' The offsets skip the attribute name plus ="; here 3 + 2 = 5. They assume no spaces
             ' around the equals sign.
             cont = cont + 5
-            Do While Mid(lineatxt, cont, 1) <> Chr(34)
+            Do While cont <= Len(lineatxt) AndAlso Mid(lineatxt, cont, 1) <> Chr(34)
                 giro = giro & Mid(lineatxt, cont, 1)
                 cont += 1
             Loop
@@ -34,7 +34,7 @@ Partial Module Modul_rutinas
         cont = InStr(1, lineatxt, "length", CompareMethod.Text)
         If cont <> 0 Then
             cont = cont + 8
-            Do While Mid(lineatxt, cont, 1) <> Chr(34)
+            Do While cont <= Len(lineatxt) AndAlso Mid(lineatxt, cont, 1) <> Chr(34)
                 longitudstr = longitudstr & Mid(lineatxt, cont, 1)
                 cont += 1
             Loop
@@ -43,7 +43,7 @@ Partial Module Modul_rutinas
         cont = InStr(1, lineatxt, "radius", CompareMethod.Text)
         If cont <> 0 Then
             cont = cont + 8
-            Do While Mid(lineatxt, cont, 1) <> Chr(34)
+            Do While cont <= Len(lineatxt) AndAlso Mid(lineatxt, cont, 1) <> Chr(34)
                 radistr = radistr & Mid(lineatxt, cont, 1)
                 cont += 1
             Loop
@@ -52,7 +52,7 @@ Partial Module Modul_rutinas
         cont = InStr(1, lineatxt, "dirStart", CompareMethod.Text)
         If cont <> 0 Then
             cont = cont + 10
-            Do While Mid(lineatxt, cont, 1) <> Chr(34)
+            Do While cont <= Len(lineatxt) AndAlso Mid(lineatxt, cont, 1) <> Chr(34)
                 azimutstr = azimutstr & Mid(lineatxt, cont, 1)
                 cont += 1
             Loop
@@ -61,7 +61,7 @@ Partial Module Modul_rutinas
         cont = InStr(1, lineatxt, "dirEnd", CompareMethod.Text)
         If cont <> 0 Then
             cont = cont + 8
-            Do While Mid(lineatxt, cont, 1) <> Chr(34)
+            Do While cont <= Len(lineatxt) AndAlso Mid(lineatxt, cont, 1) <> Chr(34)
                 azimutsalidastr = azimutsalidastr & Mid(lineatxt, cont, 1)
                 cont += 1
             Loop
@@ -70,7 +70,7 @@ Partial Module Modul_rutinas
         cont = InStr(1, lineatxt, "staStart", CompareMethod.Text)
         If cont <> 0 Then
             cont = cont + 10
-            Do While Mid(lineatxt, cont, 1) <> Chr(34)
+            Do While cont <= Len(lineatxt) AndAlso Mid(lineatxt, cont, 1) <> Chr(34)
                 pkstr = pkstr & Mid(lineatxt, cont, 1)
                 cont += 1
             Loop
