@@ -214,7 +214,7 @@ Public Class formBusqueda_entradaUnica
                     ' the same line as the tag.
                     variconta = variconta + 6
                     nomplan = ""
-                    Do While Mid(lin, variconta, 1) <> Chr(34)
+                    Do While variconta <= Len(lin) AndAlso Mid(lin, variconta, 1) <> Chr(34)
                         nomplan = nomplan & Mid(lin, variconta, 1)
                         variconta = variconta + 1
                     Loop
@@ -269,7 +269,7 @@ RE:
                     variconta = InStr(1, lin, "name", CompareMethod.Text)
                     variconta = variconta + 6
                     nomalza = ""
-                    Do While Mid(lin, variconta, 1) <> Chr(34)
+                    Do While variconta <= Len(lin) AndAlso Mid(lin, variconta, 1) <> Chr(34)
                         nomalza = nomalza & Mid(lin, variconta, 1)
                         variconta = variconta + 1
                     Loop
@@ -365,7 +365,7 @@ sal2:
                 Else
                     variconta = variconta + 6
                     nomsecc = ""
-                    Do While Mid(lin, variconta, 1) <> Chr(34)
+                    Do While variconta <= Len(lin) AndAlso Mid(lin, variconta, 1) <> Chr(34)
                         nomsecc = nomsecc & Mid(lin, variconta, 1)
                         variconta = variconta + 1
                     Loop
@@ -402,7 +402,7 @@ SALTO:
                     Else
                         variconta = variconta + 6
                         nomsecc = ""
-                        Do While Mid(lin, variconta, 1) <> Chr(34)
+                        Do While variconta <= Len(lin) AndAlso Mid(lin, variconta, 1) <> Chr(34)
                             nomsecc = nomsecc & Mid(lin, variconta, 1)
                             variconta = variconta + 1
                         Loop
@@ -533,7 +533,7 @@ Errhandler:
                     If variconta <> 0 Then
                         variconta = variconta + 6
                         nomplan = ""
-                        Do While Mid(lin, variconta, 1) <> Chr(34) And Mid(lin, variconta, 1) <> "<"
+                        Do While variconta <= Len(lin) AndAlso Mid(lin, variconta, 1) <> Chr(34) And Mid(lin, variconta, 1) <> "<"
                             nomplan = nomplan & Mid(lin, variconta, 1)
                             variconta = variconta + 1
                         Loop
