@@ -122,13 +122,13 @@ Partial Public Class Formgraficalza
     Private Sub procesa_pendent()
         posicio = InStr(1, lineatxt, "length", vbTextCompare)
         posicio = posicio + 8
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
         posicio = InStr(1, lineatxt, "grade", vbTextCompare)
         posicio = posicio + 7
-        Do Until Mid(lineatxt, posicio, 1) = Chr(34)
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(34)
             pendentstr = pendentstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -155,31 +155,31 @@ Partial Public Class Formgraficalza
         Dim cont As Integer
         cont = InStr(1, lineatxt, "verticalCurveLength", vbTextCompare)
         cont = cont + 21
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
         cont = InStr(1, lineatxt, "startGrade", vbTextCompare)
         cont = cont + 12
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             pendentstr = pendentstr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
         cont = InStr(1, lineatxt, "endGrade", vbTextCompare)
         cont = cont + 10
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             pendentfinalstr = pendentfinalstr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
         cont = InStr(1, lineatxt, "kvalue", vbTextCompare)
         cont = cont + 8
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             kvstr = kvstr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
         cont = InStr(1, lineatxt, "externalDistance", vbTextCompare)
         cont = cont + 18
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             flechastr = flechastr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
@@ -210,13 +210,13 @@ Partial Public Class Formgraficalza
         Dim cont As Integer
         cont = InStr(1, lineatxt, "elevation", vbTextCompare)
         cont = cont + 11
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             cotastr = cotastr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
         cont = InStr(1, lineatxt, "type", vbTextCompare)
         cont = cont + 6
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             tipostr = tipostr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
@@ -228,7 +228,7 @@ Partial Public Class Formgraficalza
                 cont = InStr(1, lineatxt, "station internalStation", vbTextCompare)
                 ' Adds 25 to skip `station internalStation="`, which is 23 + 2 characters.
                 cont = cont + 25
-                Do Until Mid(lineatxt, cont, 1) = Chr(34)
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
                     pkstr = pkstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -239,7 +239,7 @@ Partial Public Class Formgraficalza
         Dim cont As Integer
         cont = InStr(1, lineatxt, "elevation", vbTextCompare)
         cont = cont + 11
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             cotaendstr = cotaendstr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
@@ -249,7 +249,7 @@ Partial Public Class Formgraficalza
             tipostr = ""
             cont = InStr(1, lineatxt, "type", vbTextCompare)
             cont = cont + 6
-            Do Until Mid(lineatxt, cont, 1) = Chr(34)
+            Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
                 tipostr = tipostr & Mid(lineatxt, cont, 1)
                 cont = cont + 1
             Loop
@@ -259,7 +259,7 @@ Partial Public Class Formgraficalza
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 cont = InStr(1, lineatxt, "station internalStation", vbTextCompare)
                 cont = cont + 25
-                Do Until Mid(lineatxt, cont, 1) = Chr(34)
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
                     pkendstr = pkendstr & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -271,7 +271,7 @@ Partial Public Class Formgraficalza
         Dim cont As Integer
         cont = InStr(1, lineatxt, "elevation", vbTextCompare)
         cont = cont + 11
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             cotavtx = cotavtx & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
@@ -280,7 +280,7 @@ Partial Public Class Formgraficalza
             If Mid(lineatxt, 15, 24) = "<station internalStation" Then
                 cont = InStr(1, lineatxt, "station internalStation", vbTextCompare)
                 cont = cont + 25
-                Do Until Mid(lineatxt, cont, 1) = Chr(34)
+                Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
                     pkv = pkv & Mid(lineatxt, cont, 1)
                     cont = cont + 1
                 Loop
@@ -328,13 +328,13 @@ Partial Public Class Formgraficalza
         Dim cont As Integer
         cont = InStr(1, lineatxt, "Length", vbTextCompare)
         cont = cont + 8
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
         ' Moves to the ">" that ends the opening tag, so the text content starts one character
         ' later.
-        Do Until Mid(lineatxt, cont, 1) = ">"
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = ">"
             cont = cont + 1
         Loop
         ' If "</ParaCurve>" is not on this line, the values are taken from the next line instead.
@@ -368,7 +368,7 @@ Partial Public Class Formgraficalza
         Dim cont As Integer
         cont = InStr(1, lineatxt, "Length", vbTextCompare)
         cont = cont + 8
-        Do Until Mid(lineatxt, cont, 1) = Chr(34)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
