@@ -42,7 +42,7 @@ Partial Public Class formconvereje
             ' Skips the 14 characters of the match and the =" after them. The station must follow
             ' sta=" directly and end with a quote on this line.
             dummy = dummy + 16
-            While Mid(lineatxt, dummy, 1) <> Chr(34)
+            While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> Chr(34)
                 pkstr = pkstr + Mid(lineatxt, dummy, 1)
                 dummy = dummy + 1
             End While
@@ -62,7 +62,7 @@ Partial Public Class formconvereje
                     dummy = InStr(1, lineatxt, "name", vbTextCompare)
                     codestr = ""
                     dummy = dummy + 6
-                    While Mid(lineatxt, dummy, 1) <> Chr(34)
+                    While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> Chr(34)
                         codestr = codestr + Mid(lineatxt, dummy, 1)
                         dummy = dummy + 1
                     End While
@@ -80,24 +80,24 @@ Partial Public Class formconvereje
                         codicstr = ""
                         If dummy <> 0 Then
                             dummy = dummy + 6
-                            While Mid(lineatxt, dummy, 1) <> Chr(34)
+                            While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> Chr(34)
                                 codicstr = codicstr + Mid(lineatxt, dummy, 1)
                                 dummy = dummy + 1
                             End While
                         End If
                         ' The point text follows the first ">" in the line: the offset runs up to
-                        ' the first space and the elevation up to "<". A content of -3.5 102.25
-                        ' gives offset -3.5 and elevation 102.25.
+                        ' the first space and the elevation up to "<", or each to the end of the
+                        ' line. A content of -3.5 102.25 gives offset -3.5 and elevation 102.25.
                         dummy = InStr(1, lineatxt, ">", vbTextCompare)
                         dummy = dummy + 1
                         distastr = ""
                         cotastr = ""
-                        While Mid(lineatxt, dummy, 1) <> Chr(32)
+                        While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> Chr(32)
                             distastr = distastr + Mid(lineatxt, dummy, 1)
                             dummy = dummy + 1
                         End While
                         dummy = dummy + 1
-                        While Mid(lineatxt, dummy, 1) <> Chr(60)
+                        While dummy <= Len(lineatxt) AndAlso Mid(lineatxt, dummy, 1) <> Chr(60)
                             cotastr = cotastr + Mid(lineatxt, dummy, 1)
                             dummy = dummy + 1
                         End While
