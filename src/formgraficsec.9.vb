@@ -511,7 +511,7 @@ loop01:
                         ' Skips the 16 characters of <CrossSect sta=", so sta must be the
                         ' first attribute and must be double-quoted.
                         v1 = v1 + 16
-                        Do Until Mid(lineatxt, v1, 1) = Chr(34)
+                        Do Until v1 > Len(lineatxt) OrElse Mid(lineatxt, v1, 1) = Chr(34)
                             pkstr = pkstr & Mid(lineatxt, v1, 1)
                             v1 = v1 + 1
                         Loop
