@@ -663,10 +663,10 @@ Partial Public Class FormProyeccion_puntos
 
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         ' Skips the 8 characters of length=" so posicio lands on the first value character. The
-        ' value must end with a quote on the same line. The string is only appended to, so it must
+        ' value ends at a quote or at the end of the line. The string is only appended to, so it must
         ' be empty on entry.
         posicio = posicio + 8
-        While Mid(lineatxt, posicio, 1) <> Chr(34)
+        While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
@@ -674,7 +674,7 @@ Partial Public Class FormProyeccion_puntos
         ' Skips the 11 characters of direction=" in the same way. azimutstr must also be empty on
         ' entry.
         posicio = posicio + 11
-        While Mid(lineatxt, posicio, 1) <> Chr(34)
+        While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
             azimutstr = azimutstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
