@@ -14,7 +14,7 @@ Partial Public Class FormProyeccion_puntos
         If posicio <> 0 Then
             longitudstr = ""
             posicio = posicio + 8
-            While Mid$(lineatxt, posicio, 1) <> """"
+            While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
                 longitudstr = longitudstr & Mid$(lineatxt, posicio, 1)
                 posicio = posicio + 1
             End While
@@ -24,7 +24,7 @@ Partial Public Class FormProyeccion_puntos
         If posicio <> 0 Then
             azimutstr = ""
             posicio = posicio + 5
-            While Mid$(lineatxt, posicio, 1) <> """"
+            While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
                 azimutstr = azimutstr & Mid$(lineatxt, posicio, 1)
                 posicio = posicio + 1
             End While
@@ -33,7 +33,7 @@ Partial Public Class FormProyeccion_puntos
         If posicio <> 0 Then
             pkstr = ""
             posicio = posicio + 10
-            While Mid$(lineatxt, posicio, 1) <> """"
+            While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
                 pkstr = pkstr & Mid$(lineatxt, posicio, 1)
                 posicio = posicio + 1
             End While
@@ -71,25 +71,25 @@ Partial Public Class FormProyeccion_puntos
 
         posicio = InStr(1, lineatxt, "rot", CompareMethod.Text)
         posicio = posicio + 5
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             giro = giro & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             longitudstr = longitudstr & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "radiusEnd", CompareMethod.Text)
         posicio = posicio + 11
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             radiofinalstr = radiofinalstr & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "radiusStart", CompareMethod.Text)
         posicio = posicio + 13
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             radioinicio = radioinicio & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
@@ -111,13 +111,13 @@ Partial Public Class FormProyeccion_puntos
         End If
         posicio = InStr(1, lineatxt, "dirStart", CompareMethod.Text)
         posicio = posicio + 10
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             azimutstr = azimutstr & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "dirEnd", CompareMethod.Text)
         posicio = posicio + 8
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             azimutsalidastr = azimutsalidastr & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
@@ -129,14 +129,14 @@ Partial Public Class FormProyeccion_puntos
 
         posicio = InStr(1, lineatxt, "staStart", CompareMethod.Text)
         posicio = posicio + 10
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             pkstr = pkstr & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "constant", CompareMethod.Text)
         If posicio <> 0 Then
             posicio = posicio + 10
-            While Mid$(lineatxt, posicio, 1) <> """"
+            While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
                 parametrestr = parametrestr & Mid$(lineatxt, posicio, 1)
                 posicio = posicio + 1
             End While
@@ -165,39 +165,39 @@ Partial Public Class FormProyeccion_puntos
         giro = ""
         posicio = InStr(1, lineatxt, "rot", CompareMethod.Text)
         posicio = posicio + 5
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             giro = giro & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "length", CompareMethod.Text)
         posicio = posicio + 8
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             longitudstr = longitudstr & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         ' This is the first match of "radius" on the line, and the offset of 8 skips radius=".
         posicio = InStr(1, lineatxt, "radius", CompareMethod.Text)
         posicio = posicio + 8
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             radistr = radistr & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "dirStart", CompareMethod.Text)
         posicio = posicio + 10
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             azimutstr = azimutstr & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "dirEnd", CompareMethod.Text)
         posicio = posicio + 8
-        While Mid$(lineatxt, posicio, 1) <> """"
+        While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
             azimutsalidastr = azimutsalidastr & Mid$(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         posicio = InStr(1, lineatxt, "staStart", CompareMethod.Text)
         If posicio <> 0 Then
             posicio = posicio + 10
-            While Mid$(lineatxt, posicio, 1) <> """"
+            While posicio <= Len(lineatxt) AndAlso Mid$(lineatxt, posicio, 1) <> """"
                 pkstr = pkstr & Mid$(lineatxt, posicio, 1)
                 posicio = posicio + 1
             End While
