@@ -10,15 +10,15 @@ Partial Public Class FormProyeccion_puntos
 
         posicio = InStr(1, lineatxt, "Length", CompareMethod.Text)
         ' Skips the 8 characters of Length=", so if Length starts at column 20 the value starts at
-        ' column 28 and runs to the closing quote.
+        ' column 28 and runs to the closing quote or the end of the line.
         posicio = posicio + 8
 
-        While Not Mid(lineatxt, posicio, 1) = Chr(34)
+        While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = Chr(34)
             longitudstr = longitudstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
         ' Moves to the end of the opening tag, where the element text starts.
-        While Mid(lineatxt, posicio, 1) <> ">"
+        While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> ">"
             posicio = posicio + 1
         End While
 
