@@ -71,10 +71,10 @@ lee_unidades:
                         If posicio = 0 Then
                             nombre_eje = "sin_nombre"
                         Else
-                            ' Skips name=" (6 characters); the name ends at the next double quote.
+                            ' Skips name=" (6 characters); the name ends at the next double quote or the line's end.
                             posicio = posicio + 6
                             nombre_eje = ""
-                            While Mid(lineatxt, posicio, 1) <> Chr(34)
+                            While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                                 nombre_eje = nombre_eje & Mid(lineatxt, posicio, 1)
                                 posicio = posicio + 1
                             End While
@@ -121,7 +121,7 @@ lee_unidades:
                         If posicio <> 0 Then
                             pkstrtot = ""
                             posicio = posicio + 10
-                            While Mid(lineatxt, posicio, 1) <> Chr(34)
+                            While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                                 pkstrtot = pkstrtot & Mid(lineatxt, posicio, 1)
                                 posicio = posicio + 1
                             End While
@@ -130,7 +130,7 @@ lee_unidades:
                         If posicio <> 0 Then
                             nombre_eje = ""                                                             'si tiene nombre extrae su nombre
                             posicio = posicio + 6
-                            While Mid(lineatxt, posicio, 1) <> Chr(34)
+                            While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                                 nombre_eje = nombre_eje & Mid(lineatxt, posicio, 1)
                                 posicio = posicio + 1
                             End While
