@@ -488,9 +488,9 @@ ERRORCAP:
 
         Dim k As Integer = InStr(1, lineatxt, "length", CompareMethod.Text)
         ' Skips past the attribute name and its opening `="` (8 characters). The value is then
-        ' copied up to the closing quote.
+        ' copied up to the closing quote or the end of the line.
         k = k + 8
-        While Mid(lineatxt, k, 1) <> """"
+        While k <= Len(lineatxt) AndAlso Mid(lineatxt, k, 1) <> """"
             ' The value is appended to the ByRef argument, so the caller has to pass it in empty.
             longitudstr = longitudstr + Mid(lineatxt, k, 1)
             k = k + 1
@@ -499,7 +499,7 @@ ERRORCAP:
         k = InStr(1, lineatxt, "direction", CompareMethod.Text)
         ' Same for `direction="`, which is 11 characters.
         k = k + 11
-        While Mid(lineatxt, k, 1) <> """"
+        While k <= Len(lineatxt) AndAlso Mid(lineatxt, k, 1) <> """"
             azimutstr = azimutstr + Mid(lineatxt, k, 1)
             k = k + 1
         End While
