@@ -130,7 +130,7 @@ punto3:
                     ' quote, 13 characters in all.
                     posicio = posicio + 13
                     seccionact = ""
-                    While Mid(lineatxt, posicio, 1) <> Chr(34)
+                    While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                         seccionact = seccionact + Mid(lineatxt, posicio, 1)
                         posicio = posicio + 1
                     End While
@@ -195,17 +195,17 @@ punto3:
                 cotastr = ""
                 ' Each offset (21, 13, 11, 17) is the attribute name plus =". For example,
                 ' offsetAlignmentName has 19 characters, so its value starts 21 after the match.
-                ' The value must close with a double quote on the same line.
+                ' The value runs to a double quote or to the end of the line.
                 posicio = InStr(1, lineatxt, "offsetAlignmentName", 1)
                 posicio = posicio + 21
-                While Mid(lineatxt, posicio, 1) <> Chr(34)
+                While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                     codicstr = codicstr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
 
                 posicio = InStr(1, lineatxt, "firstOffset", 1)
                 posicio = posicio + 13
-                While Mid(lineatxt, posicio, 1) <> Chr(34)
+                While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                     distastr = distastr + Mid(lineatxt, posicio, 1)
                     posicio = posicio + 1
                 End While
@@ -218,7 +218,7 @@ punto3:
                     If p <> 0 Then
                         posicio = InStr(1, lineatxt, "elevation", 1)
                         posicio = posicio + 11
-                        While Mid(lineatxt, posicio, 1) <> Chr(34)
+                        While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                             cotastr = cotastr + Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         End While
@@ -236,7 +236,7 @@ punto3:
                     If p <> 0 Then
                         posicio = InStr(1, lineatxt, "internalStation", 1)
                         posicio = posicio + 17
-                        While Mid(lineatxt, posicio, 1) <> Chr(34)
+                        While posicio <= Len(lineatxt) AndAlso Mid(lineatxt, posicio, 1) <> Chr(34)
                             pkstr = pkstr + Mid(lineatxt, posicio, 1)
                             posicio = posicio + 1
                         End While
