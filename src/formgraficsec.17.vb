@@ -24,7 +24,7 @@ Partial Public Class formgraficsec
         ' 10, the value starts at 18.
         posi = posi + 8
         'aquest while recolleix la llargada que esta entre cometes de l'string
-        While Mid(lineatxt, posi, 1) <> """"
+        While posi <= Len(lineatxt) AndAlso Mid(lineatxt, posi, 1) <> """"
             longitudstr = longitudstr & Mid(lineatxt, posi, 1)
             posi = posi + 1
         End While
@@ -617,7 +617,7 @@ Partial Public Class formgraficsec
                 ' 16 is the length of the CrossSect tag, a space, sta, an equals sign and the
                 ' opening quote. X then lands on the first character of the station value.
                 X = X + 16
-                While (Mid(lineatxt, X, 1) <> """")
+                While X <= Len(lineatxt) AndAlso (Mid(lineatxt, X, 1) <> """")
                     pkstr = pkstr + Mid(lineatxt, X, 1)
                     X = X + 1
                 End While
@@ -643,7 +643,7 @@ Partial Public Class formgraficsec
                         nombre_sec_actual = ""
                         ' 6 skips the word name, the equals sign and the opening quote.
                         X = X + 6
-                        While (Mid(lineatxt, X, 1) <> """")
+                        While X <= Len(lineatxt) AndAlso (Mid(lineatxt, X, 1) <> """")
                             nombre_sec_actual = nombre_sec_actual + Mid(lineatxt, X, 1)
                             X = X + 1
                         End While
@@ -667,7 +667,7 @@ Partial Public Class formgraficsec
                                 codicstr = ""
                                 If Not (X = 0) Then 'lo hemos encontrado, tiene codigo
                                     X = X + 6
-                                    While (Mid(lineatxt, X, 1) <> """")
+                                    While X <= Len(lineatxt) AndAlso (Mid(lineatxt, X, 1) <> """")
                                         codicstr = codicstr + Mid(lineatxt, X, 1)
                                         X = X + 1
                                     End While
