@@ -279,8 +279,7 @@ L66:        If totmedio = 0 Then
         FileClose(numfichmedio)
         Exit Sub
 
-' Only error 9 gets a message and stops the conversion. Any other error leaves the routine without
-' a message.
+' Error 9 gets frase12 and any other error its own description; both stop the conversion.
 errores:
         errors = Err.Number
         FileClose(numfichasc)
@@ -289,6 +288,8 @@ errores:
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
 
     End Sub
@@ -491,6 +492,8 @@ errores:
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
 
 
