@@ -110,13 +110,14 @@ Partial Public Class Formgraficpunt
                                 carpeta1 = carpeta1 & Mid(linest, posic, 1)
                                 posic = posic + 1
                             Loop
-                            ' The comparison is exact and case-sensitive, and the first folder
-                            ' with that name wins.
+                            ' Only the folder's own name, the first after <Folder>, is compared,
+                            ' exactly and case-sensitively, as the list offered above.
                             If carpeta1 = carpsel Then
                                 carpetis = True
                                 GoTo 4455
                             End If
                             carpetis = False
+                            Exit Do
                         End If
                     Loop
                 End If
@@ -224,6 +225,8 @@ L4:
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
         Else
+            mensaje(Err.Description, "A", frase0, respuesta)
+            finalizar = True
         End If
     End Sub
 
