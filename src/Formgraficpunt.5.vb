@@ -414,6 +414,7 @@ Partial Public Class Formgraficpunt
                             'del punto
 
 305:
+                            nom = ""
                             pos = InStr(1, linea, "name", CompareMethod.Text)
 
                             If pos <> 0 Then
@@ -421,7 +422,6 @@ Partial Public Class Formgraficpunt
                                 'Se lee el número
                                 'Demarcamos las comillas en los atributos 
                                 pos = pos + 6
-                                nom = ""
                                 datsal = Mid(linea, pos - 1, 1)
 
                                 Do Until pos > Len(linea) Or Mid(linea, pos, 1) = datsal
@@ -433,11 +433,9 @@ Partial Public Class Formgraficpunt
                             'Hemos encontrado el campo que buscábamos
                             'Se lee el código
                             'Demarcamos las comillas en los atributos
+                            codigo = ""
                             pos = InStr(1, linea, "code", CompareMethod.Text)
-                            ' If a point has no code attribute, codigo keeps the previous point's
-                            ' code. nom behaves the same way for name.
                             If pos <> 0 Then
-                                codigo = ""
                                 pos = pos + 6
                                 datsal = Mid(linea, pos - 1, 1)
 
@@ -724,6 +722,8 @@ Partial Public Class Formgraficpunt
                                 pos = pos + 1
                             Loop
 
+                            ' Only the folder's own name, the first after <Folder>, is compared,
+                            ' as the list offered above; a placemark's name is not a folder.
                             If dato = fichcarpeta Then
 4053:
                                 letra = True
@@ -731,6 +731,7 @@ Partial Public Class Formgraficpunt
                                 GoTo 4055
                             Else
                                 letra = False
+                                Exit Do
                             End If
 
                         End If
