@@ -403,9 +403,9 @@ GoControl_1:
 				If InStr(1, frasedat, "</CgPoints>", CompareMethod.Text) <> 0 Then
 					GoTo 7260
 				ElseIf InStr(1, frasedat, "<CgPoint ", CompareMethod.Text) <> 0 Then
+					normcodhead = ""
 					pass = InStr(1, frasedat, "name", CompareMethod.Text)
 					If pass <> 0 Then
-						normcodhead = ""
 						' Adding 6 skips over name=" and its quote. The value is read up to the
 						' next quote, so it assumes no spaces around the equals sign.
 						pass = pass + 6
