@@ -395,4 +395,20 @@ Public Class PointConversionTests
             Cierra()
         End Try
     End Sub
+    ' A LandXML point without name takes no name from the point before it.
+    <Fact>
+    Public Sub UnPuntoLandxmlSinNombreNoTomaElDelAnterior()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "obra.xml")
+        File.WriteAllLines(entrada, {"<?xml version=""1.0""?>", "<LandXML>", "<CgPoints>",
+                                     "<CgPoint name=""P1"" code=""EJE"">4474820.500 441250.125 652.310</CgPoint>",
+                                     "<CgPoint code=""BORDE"">4474835.250 441262.750 652.880</CgPoint>",
+                                     "</CgPoints>", "</LandXML>"})
+        Try
+            Convierte(entrada, "ASCII", formato:="LandXML")
+            Dim fila = File.ReadAllLines(Path.Combine(dir, "obra.asc"))(2).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal({"441262.750", "4474835.250", "652.880", "BORDE"}, fila)
+        Finally
+            Cierra()
+        End Try
+    End Sub
 End Class
