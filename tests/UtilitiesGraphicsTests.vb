@@ -759,7 +759,11 @@ Public Class UtilitiesGraphicsTests
                                  otro:=Sub(d)
                                            Dim desc = TryCast(d, FormDescompactar)
                                            If desc Is Nothing Then Return
-                                           If hecho Then desc.salir.PerformClick() : Return
+                                           ' Left once generar (whose DoEvents lets ticks in) has ended.
+                                           If hecho Then
+                                               If vcadena00 = "Descompactado" Then desc.salir.PerformClick()
+                                               Return
+                                           End If
                                            hecho = True
                                            Poner(desc, "nomfichtotout", salida)
                                            desc.nomfichout.Text = salida
