@@ -35,8 +35,8 @@ Partial Public Class FormProyeccion_puntos
             posicio = posicio + 1
         End While
 
-        ' The station runs to the first space, so it must be followed by a space on the same line.
-        While Not Mid(lineatxt, posicio, 1) = " "
+        ' The station runs to the first space or the end of the line.
+        While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = " "
             pkstr = pkstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
@@ -74,7 +74,7 @@ Partial Public Class FormProyeccion_puntos
             posicio = posicio + 1
         End While
 
-        While Not Mid(lineatxt, posicio, 1) = " "
+        While posicio <= Len(lineatxt) AndAlso Not Mid(lineatxt, posicio, 1) = " "
             pkstr = pkstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
