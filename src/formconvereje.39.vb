@@ -174,8 +174,8 @@ Partial Public Class formconvereje
         Do Until Mid(lineatxt, p, 1) <> " "
             p = p + 1
         Loop
-        ' The station must be followed by a space for this loop to stop.
-        Do Until Mid(lineatxt, p, 1) = " "
+        ' The station runs to the first space or the end of the line.
+        Do Until p > Len(lineatxt) OrElse Mid(lineatxt, p, 1) = " "
             pkstr = pkstr & Mid(lineatxt, p, 1)
             p = p + 1
         Loop
@@ -203,7 +203,7 @@ Partial Public Class formconvereje
         Do Until Mid(lineatxt, posicio, 1) <> " "
             posicio = posicio + 1
         Loop
-        Do Until Mid(lineatxt, posicio, 1) = " "
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = " "
             pkstr = pkstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
