@@ -223,7 +223,7 @@ Partial Module Modul_rutinas
         While Mid(lineatxt, ua, 1) = " "
             ua = ua + 1
         End While
-        Do While (Mid(lineatxt, ua, 1) <> " ")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> " ")
             pkstr = pkstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
@@ -268,7 +268,7 @@ Partial Module Modul_rutinas
         While Mid(lineatxt, ua, 1) = " "
             ua = ua + 1
         End While
-        Do While (Mid(lineatxt, ua, 1) <> " ")
+        Do While ua <= Len(lineatxt) AndAlso (Mid(lineatxt, ua, 1) <> " ")
             pkstr = pkstr & Mid(lineatxt, ua, 1)
             ua = ua + 1
         Loop
