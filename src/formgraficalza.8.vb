@@ -303,8 +303,8 @@ Partial Public Class Formgraficalza
         Do While (Mid(lineatxt, posicio, 1) = Chr(32))
             posicio = posicio + 1
         Loop
-        ' The station must be followed by a space. This scan stops at nothing else.
-        Do Until Mid(lineatxt, posicio, 1) = Chr(32)
+        ' The station runs to the first space or the end of the line.
+        Do Until posicio > Len(lineatxt) OrElse Mid(lineatxt, posicio, 1) = Chr(32)
             pkstr = pkstr & Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         Loop
@@ -347,7 +347,7 @@ Partial Public Class Formgraficalza
         Do While (Mid(lineatxt, cont, 1) = Chr(32))
             cont = cont + 1
         Loop
-        Do Until Mid(lineatxt, cont, 1) = Chr(32)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(32)
             pkstr = pkstr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
@@ -377,7 +377,7 @@ Partial Public Class Formgraficalza
         Do While (Mid(lineatxt, cont, 1) = Chr(32))
             cont = cont + 1
         Loop
-        Do Until Mid(lineatxt, cont, 1) = Chr(32)
+        Do Until cont > Len(lineatxt) OrElse Mid(lineatxt, cont, 1) = Chr(32)
             pkstr = pkstr & Mid(lineatxt, cont, 1)
             cont = cont + 1
         Loop
