@@ -47,7 +47,7 @@ Partial Public Class formgraficsec
         While (Mid(lineatxt, posi, 1) = " ")
             posi = posi + 1
         End While
-        While (Mid(lineatxt, posi, 1) <> " ")
+        While posi <= Len(lineatxt) AndAlso (Mid(lineatxt, posi, 1) <> " ")
             pkstr = pkstr + Mid(lineatxt, posi, 1)
             posi = posi + 1
         End While
@@ -80,7 +80,7 @@ Partial Public Class formgraficsec
             posicio = posicio + 1
         End While
 
-        While (Mid(lineatxt, posicio, 1) <> " ")
+        While posicio <= Len(lineatxt) AndAlso (Mid(lineatxt, posicio, 1) <> " ")
             pkstr = pkstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
@@ -114,7 +114,7 @@ Partial Public Class formgraficsec
             posicio = posicio + 1
         End While
 
-        While (Mid(lineatxt, posicio, 1) <> " ")
+        While posicio <= Len(lineatxt) AndAlso (Mid(lineatxt, posicio, 1) <> " ")
             pkstr = pkstr + Mid(lineatxt, posicio, 1)
             posicio = posicio + 1
         End While
@@ -679,7 +679,7 @@ Partial Public Class formgraficsec
                                 '--cuidado lo que encontraremos entre dos espacios es la distancia y la cota es todo lo que hay hasta <
                                 distastr = ""
                                 cotastr = ""
-                                While (Mid(lineatxt, X, 1) <> " ")
+                                While X <= Len(lineatxt) AndAlso (Mid(lineatxt, X, 1) <> " ")
                                     distastr = distastr + Mid(lineatxt, X, 1)
                                     X = X + 1
                                 End While
