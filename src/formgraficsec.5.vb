@@ -257,8 +257,8 @@ Partial Public Class formgraficsec
             If distanciamedida <> 0.0 Then
                 dinamicDist.Visible = True
                 dinamicDist.Text = "dist: " & Format(distanciamedida, "0.000")
-                dinamicDist.Top = y2 + 20
-                dinamicDist.Left = x2 + 20
+                dinamicDist.Top = y2 + ventasec.Top + 20
+                dinamicDist.Left = x2 + ventasec.Left + 20
             End If
         End If
 
