@@ -112,6 +112,8 @@ Public Class AxisGraphicsTests
                 r.formatoeje.SelectedIndex = -1
                 r.formatoeje.SelectedItem = "DATACONVERT"
                 trabajo(r)
+                ' Left as found: the format chosen here is shared with axis conversion.
+                r.formatoeje.SelectedItem = "DATACONVERT"
             End Sub)
     End Sub
 
