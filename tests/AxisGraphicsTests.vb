@@ -599,8 +599,6 @@ Public Class AxisGraphicsTests
                      Assert.Equal({100.0, 200, 300}, g.ToolComboPK.Items.Cast(Of Double)())
                      Assert.Equal("T2", g.graficgridsec.Item(1, 9).Value)
                      g.SalirToolStripMenuItem.PerformClick()
-                     ' modelofin is shared with formconvereje: the other tests expect DATACONVERT.
-                     r.formatoeje.SelectedItem = "DATACONVERT"
                  End Sub)
         t.Stop()
     End Sub
