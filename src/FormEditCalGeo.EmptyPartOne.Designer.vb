@@ -1,4 +1,0 @@
-Partial Class FormEditCalGeo
-    Inherits System.Windows.Forms.Form
-
-End Class

@@ -1,4 +1,0 @@
-Partial Class formentraejeman
-    Inherits System.Windows.Forms.Form
-
-End Class
