@@ -43,7 +43,7 @@ Public Class FormMultiple8
     ''' Closing the window runs the cancel handler, so it reports finalizar = True just like the
     ''' cancel button.
     ''' </summary>
-    Private Sub FormMultiple5_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FormMultiple8_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         cancelar.PerformClick()
     End Sub
 

@@ -6,7 +6,7 @@ Partial Public Class FormReplanProyec_Puntos
     ''' The flag is cleared before FileClose runs, so it is already reset even if closing the file
     ''' throws.
     ''' </summary>
-    Private Sub formgraficpunto_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FormReplanProyec_Puntos_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         llamarepregrafpunt = False
         ' Closes the VB file number stored in numfichmedio, which releases the data file when the
         ' window closes. The value must still be the number the file was opened with.

@@ -4,7 +4,7 @@ Partial Public Class FormReplanProyec_Puntos
     'varibles per poder sortir
 
 
-    Private Sub formgraficpunto_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormReplanProyec_Puntos_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim j As Integer
         Dim i As Integer

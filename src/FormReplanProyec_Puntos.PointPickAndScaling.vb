@@ -192,14 +192,14 @@ Partial Public Class FormReplanProyec_Puntos
         End If
     End Sub
 
-    Private Sub formgraficpunto_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub FormReplanProyec_Puntos_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         ' Wheel messages go to the focused control, so focus is kept on Panel1 while the mouse
         ' moves over the form.
         Panel1.Focus()
 
     End Sub
 
-    Private Sub formgraficpunto_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel ' eventos rueda raton
+    Private Sub FormReplanProyec_Puntos_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel ' eventos rueda raton
 
 
         ' The wheel position is in form coordinates and is checked against the picture bounds.
@@ -221,7 +221,7 @@ Partial Public Class FormReplanProyec_Puntos
         End If
     End Sub
 
-    Private Sub formgraficpunto_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub FormReplanProyec_Puntos_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         ventapunt.Top = 44
         ventapunt.Left = 12

@@ -240,7 +240,7 @@ Partial Public Class Formdxf_eje_puntproyec
         If deci3.Enabled = True Then deci3.ForeColor = Color.Orange
     End Sub
 
-    Private Sub Formdxf_plan_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub Formdxf_eje_puntproyec_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         Panel1.Focus()
     End Sub
 

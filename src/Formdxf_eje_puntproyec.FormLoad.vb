@@ -14,10 +14,10 @@ Partial Public Class Formdxf_eje_puntproyec
     ''' Every way of closing the form runs the exit button's handler, so vcadena3 always ends up as
     ''' "importarNO" when this screen goes away.
     ''' </summary>
-    Private Sub Formdxf_plan_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub Formdxf_eje_puntproyec_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         salir.PerformClick()
     End Sub
-    Private Sub Formdxf_plan_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Formdxf_eje_puntproyec_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' If formatover is neither 1 nor 2, AAboton and AAcarpeta keep whatever values they
         ' already held.
         If formatover = 1 Then

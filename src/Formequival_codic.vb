@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class Formequival_codic
     Dim aaboton As String
-    Private Sub Formequival_ispol_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Formequival_codic_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Only formatover 1 or 2 names an image; any other value leaves aaboton as Nothing and
         ' GetObject throws on a null name.
         If formatover = 1 Then aaboton = "boto-1"

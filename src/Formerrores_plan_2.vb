@@ -1,6 +1,6 @@
 Public Class Formerrores_plan_2
 	Dim aaboton As String
-    Private Sub Formerrores__plan_2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Formerrores_plan_2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim colorfil As System.Drawing.Color
 
         ' Only formatover values 1 and 2 set a resource name; the GetObject calls below and in

@@ -188,7 +188,7 @@ Partial Public Class Formgraficalza
         End If
     End Sub
 
-    Private Sub formgraficplan_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub Formgraficalza_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         VentaFondo.Top = 44
         VentaFondo.Left = 12
         ' The width leaves a 12 px left margin, a 4 px gap, the grid's width and 25 px for the

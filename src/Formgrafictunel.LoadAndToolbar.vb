@@ -511,7 +511,7 @@ Partial Public Class Formgrafictunel
     End Sub
 
 
-    Private Sub antsec_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles antsec.Click
+    Private Sub antsec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles antsec.Click
         Panel1.Focus()
 
         If posicortes - 1 < iniposicortes Then Return
@@ -524,7 +524,7 @@ Partial Public Class Formgrafictunel
 
     End Sub
 
-    Private Sub primerasec_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles primerasec.Click
+    Private Sub primerasec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles primerasec.Click
         Panel1.Focus()
 
         posicortes = iniposicortes
@@ -537,7 +537,7 @@ Partial Public Class Formgrafictunel
 
     End Sub
 
-    Private Sub ultimasec_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ultimasec.Click
+    Private Sub ultimasec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ultimasec.Click
         Panel1.Focus()
 
         posicortes = finposicortes

@@ -319,7 +319,7 @@ Partial Public Class formconvereje
 
 #Region "graficos en planta y alzado"
 
-    Private Sub graficpla2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles graficplan2.Click
+    Private Sub graficplan2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles graficplan2.Click
 
         Dim form As New formgraficplan
 

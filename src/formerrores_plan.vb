@@ -9,7 +9,7 @@ Public Class formerrores_plan
     Dim frase1 As String
     Dim aaboton As String
 
-    Private Sub formerrores_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub formerrores_plan_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' aaboton names the resting button image for the current formatover; the MouseLeave
         ' handlers restore it after a hover.
         If formatover = 1 Then aaboton = "boto-1"
