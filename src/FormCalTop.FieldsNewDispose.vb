@@ -14,7 +14,7 @@ Partial Public Class FormCalTop
     ''' </summary>
     Dim matResumen(15000, 15) As String
 
-    Dim datagrid2cargado As Boolean = False
+    Dim gridpuntcargado As Boolean = False
 
     Dim completado As Boolean = False
 

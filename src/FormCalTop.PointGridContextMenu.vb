@@ -88,7 +88,7 @@ Partial Public Class FormCalTop
     ''' </summary>
     Private Sub rut_modificaciones(ByVal fila As Integer, ByVal columna As Integer)
         Dim nuevovalor As String
-        If datagrid2cargado = False Then Exit Sub
+        If gridpuntcargado = False Then Exit Sub
         nuevovalor = ContextMenu1.Items(0).Text
         valoranterior = CStr(GridPunt.Item(columna, fila).Value)
         For a As Integer = 0 To GridPunt.RowCount - 1

@@ -936,7 +936,7 @@ Partial Public Class FormCalTop
 
 
         GridPunt.Item(0, 0).Selected = False
-        datagrid2cargado = True
+        gridpuntcargado = True
 
         completado = True
         primeravez = False

@@ -509,7 +509,7 @@ saltosi:
         ' Clears the default selection of the first cell. The list is non-empty here, so row 0
         ' exists.
         GridPunt.Item(0, 0).Selected = False
-        datagrid2cargado = True
+        gridpuntcargado = True
         completado = True
         primeravez = False
 

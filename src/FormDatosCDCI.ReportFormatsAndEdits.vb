@@ -307,7 +307,7 @@ Partial Public Class FormDatosCDCI
     End Sub
 
     ''' <summary>
-    ''' Does nothing until datagrid2cargado is set. The mode strings compared here must match the
+    ''' Does nothing until gridpuntcargado is set. The mode strings compared here must match the
     ''' literals set by the menu handlers exactly. An unmatched mode changes no cells but still
     ''' locks the column and runs the process list.
     ''' </summary>
@@ -316,7 +316,7 @@ Partial Public Class FormDatosCDCI
         Dim Chr13 As String = ""
 
         ''confirmamos que esta cargado el datagrid2 
-        If datagrid2cargado = True Then
+        If gridpuntcargado = True Then
             ' The new value is the text of the first context-menu item, used as it is for every
             ' mode.
             nuevovalor = Me.ContextMenu1.Items(0).Text ' cogemos el valor del menu del raton que lleva el nuevo valor

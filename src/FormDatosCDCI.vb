@@ -151,7 +151,7 @@ Partial Public Class FormDatosCDCI
     Dim unidadAngulos, unidadDistancia, unidadPresion, unidadTemperatura As String
     Dim ordenEjes As String
 
-    Dim datagrid2cargado As Boolean = False
+    Dim gridpuntcargado As Boolean = False
 
     Dim numceldasselec As Integer
 
