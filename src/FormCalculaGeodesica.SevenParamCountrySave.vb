@@ -99,7 +99,7 @@ Partial Public Class FormCalculaGeodesica
 
     End Sub
 
-    Private Sub aaaaaarut_añadirPais_7param()
+    Private Sub rut_añadirPais_7param()
         Dim file As Integer
         Dim Row As Integer
         Dim MyRecord As regisCalGeo ' //Crear la variable para el buffer

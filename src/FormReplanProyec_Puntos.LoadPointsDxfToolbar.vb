@@ -141,7 +141,7 @@ noabrirficheroX:
         Cursor.Current = Cursors.Default
     End Sub
 
-    Private Sub xxcargar_fondoDXF()
+    Private Sub cargar_fondoDXF_anterior()
         Dim valy As String
         Dim valcolor As Integer
         Dim regisf As regisfondo

@@ -480,7 +480,7 @@ noesmesinc:
         End If
     End Sub
 
-    Private Sub xxxxprocesa_acord_landxml()
+    Private Sub procesa_acord_landxml_anterior()
 
         Dim n As Integer = InStr(1, lineatxt, "Length", vbTextCompare)
         ' 8 skips Length=". longitudstr, pkstr and cotastr are not cleared here, so the text read
