@@ -11,7 +11,7 @@ Partial Public Class FormCalculaGeodesica
     Private Sub Calcular(ByVal direccion As String)
         Dim valida As Boolean
         Dim geoH, Helip, K, geoBg, latGrad, geoBm, latMin, geoBs, latSeg, geoLg, lonGrad, geoLm, lonMin, geoLs, lonSeg, NN As Double
-        Dim Bg, Lg, Hg, Bm, Hs_dummy_unused_removed As Double
+        Dim Bg, Lg, Hg, Bm As Double
         Dim i As Integer
         Dim altura, varlon, hemisferio As String
         Dim sist_diedro As String = ""

@@ -12,7 +12,7 @@ Partial Module Modul_rutinas
         Dim apensalrec As Double
         Dim logirec As Double
         Dim itot As Integer
-        Dim error_Renamed As Integer
+        Dim numerror As Integer
         Dim frase_Renamed As String
         Dim frase24 As String
         Dim frase29 As String
@@ -386,7 +386,7 @@ fin3:
         Exit Sub
 
 fin1:
-        error_Renamed = Err.Number
+        numerror = Err.Number
         sserror = Err.Description
         totinterAlza = 0
         If ficherosal <> 0 Then
@@ -397,7 +397,7 @@ fin1:
         End If
         ' Only error 9 shows a message. Any other error leaves without one, with totinterAlza
         ' at 0 and the error text in sserror.
-        If error_Renamed = 9 Then
+        If numerror = 9 Then
             mensaje(frase24, "A", frase_Renamed, respuesta)
         End If
         Exit Sub

@@ -3,7 +3,7 @@ Partial Public Class formgraficpunto
 
     Private Sub modelo_JXL()
         'LECTURA FICHERO DE DATOS DE PUNTOS JXL 
-        Dim I As Integer, cont As String, letra As String, error_Renamed As Integer, linea As String
+        Dim I As Integer, cont As String, letra As String, numerror As Integer, linea As String
         Dim matmedio As regismediopuntos
         Dim matnum(30) As String
         ReDim matcadena(100)
@@ -163,11 +163,11 @@ fin_lectura:
         ToolComboNP.SelectedIndex = 0
         Exit Sub
 error_lectura:
-        error_Renamed = Err.Number
+        numerror = Err.Number
         FileClose(numfichasc)
         ' Error 9 is subscript out of range, raised when the file holds more points than matnomcod
         ' or matvalxyz can index.
-        If error_Renamed = 9 Then
+        If numerror = 9 Then
             mensaje(frase12, "A", frase0, respuesta)
             finalizar = True
         Else
