@@ -133,7 +133,7 @@ Partial Public Class FormProyeccion_puntos
     Private Sub calcular_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles calcular.Click
         Dim contpun As Integer
         Dim contpun2 As Integer
-        Dim cota As Double
+        Dim pkfintramo As Double
         Dim pkini As Double
         Dim pkfin As Double
         Dim pkini2 As Double
@@ -146,11 +146,11 @@ Partial Public Class FormProyeccion_puntos
         Dim radio As Double
         Dim param As Double
         Dim tipelem As Integer
-        Dim pkapoyoini As Double
-        Dim pkapoyofin As Double
+        Dim xpunto As Double
+        Dim ypunto As Double
         Dim dis As Double
         Dim pkcalzada As Double
-        Dim pkpista As Double
+        Dim pkinitramo As Double
         Dim cotacalzada As Double
 
         If calculando Then Exit Sub
@@ -205,15 +205,15 @@ Partial Public Class FormProyeccion_puntos
         'calculo puntos
         elementopun = alistpun.Item(0)
         ' With no points loaded, Item(0) raises an exception before any conversion starts.
-        pkapoyoini = elementopun.punproX
-        pkapoyofin = elementopun.punproY
+        xpunto = elementopun.punproX
+        ypunto = elementopun.punproY
         pkcalzada = elementopun.punpropk
         dis = elementopun.punprodista
 
         ' The direction of the whole run is decided by the first point only. If it has X or Y and
         ' both chainage and offset are zero, every point is converted from coordinates to chainage
         ' and offset. Otherwise every point is converted from chainage and offset to coordinates.
-        If (pkapoyoini <> 0 Or pkapoyofin <> 0) And pkcalzada = 0 And dis = 0 Then   '------ Pasar coord X e Y a pk y distales
+        If (xpunto <> 0 Or ypunto <> 0) And pkcalzada = 0 And dis = 0 Then   '------ Pasar coord X e Y a pk y distales
             Progres.Minimum = 0
             ' The maximum is totpuntos - 1 to match the last value of contpun. With one point,
             ' both are 0.
@@ -226,10 +226,10 @@ Partial Public Class FormProyeccion_puntos
                 Application.DoEvents()
                 If Me.IsDisposed OrElse Not Me.Visible Then Exit Sub
                 elementopun = alistpun.Item(contpun)
-                pkapoyoini = elementopun.punproX
-                pkapoyofin = elementopun.punproY
+                xpunto = elementopun.punproX
+                ypunto = elementopun.punproY
 
-                Call rutlocaliza_dista_xyproyec(pkapoyoini, pkapoyofin, distaproye, xproye, yproye, ntraz, pkcalzada, acimut, radio, param, tipelem, pkpista, cota)
+                Call rutlocaliza_dista_xyproyec(xpunto, ypunto, distaproye, xproye, yproye, ntraz, pkcalzada, acimut, radio, param, tipelem, pkinitramo, pkfintramo)
                 elementopun.punpropk = pkcalzada 'pkcalzada
                 elementopun.punprodista = distaproye 'dis
                 elementopun.punproXpro = xproye
@@ -239,11 +239,8 @@ Partial Public Class FormProyeccion_puntos
                 elementopun.punproRadio = radio
                 elementopun.punproParam = param 'tipo de curva
                 elementopun.punproTipo = tipelem '0 planta,1 alzado--->tipo elemento (recta,acuerdo,longitudinal)
-                ' These two fields hold pkpista and cota, not the start and end chainage of a
-                ' stretch. Anything that reads them, such as the grid fill, must read them that
-                ' way.
-                elementopun.punproPKinitramplan = pkpista 'pk inicial poyo
-                elementopun.punproPKfintramplan = cota 'pk  final apoyo
+                elementopun.punproPKinitramplan = pkinitramo 'pk inicial poyo
+                elementopun.punproPKfintramplan = pkfintramo 'pk  final apoyo
                 alistpun.Item(contpun) = elementopun
 
             Next
@@ -258,9 +255,9 @@ Partial Public Class FormProyeccion_puntos
                 elementopun = alistpun.Item(contpun)
                 pkcalzada = elementopun.punpropk
                 dis = elementopun.punprodista
-                Call rutlocaliza_xyproyec_xy(pkcalzada, dis, xproye, yproye, pkapoyoini, pkapoyofin, ntraz, acimut, radio, param, tipelem, pkpista, cota)
-                elementopun.punproX = pkapoyoini
-                elementopun.punproY = pkapoyofin
+                Call rutlocaliza_xyproyec_xy(pkcalzada, dis, xproye, yproye, xpunto, ypunto, ntraz, acimut, radio, param, tipelem, pkinitramo, pkfintramo)
+                elementopun.punproX = xpunto
+                elementopun.punproY = ypunto
                 elementopun.punproXpro = xproye
                 elementopun.punproYpro = yproye
                 elementopun.punproNtraz = ntraz 'carril
@@ -270,8 +267,8 @@ Partial Public Class FormProyeccion_puntos
                 elementopun.punproTipo = tipelem
                 ' The same field use as in the other branch, so the grid shows the same columns
                 ' for both directions.
-                elementopun.punproPKinitramplan = pkpista
-                elementopun.punproPKfintramplan = cota
+                elementopun.punproPKinitramplan = pkinitramo
+                elementopun.punproPKfintramplan = pkfintramo
                 ' Only this direction renumbers the points, 1-based in list order. The other
                 ' direction keeps the numbers the loader gave.
                 elementopun.punproNP = contpun + 1
