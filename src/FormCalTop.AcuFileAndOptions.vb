@@ -593,7 +593,7 @@ Partial Public Class FormCalTop
     ''' The label and the text box share position 283, 28, and only one of them is visible at a
     ''' time.
     ''' </summary>
-    Private Sub form1Rbtn2CorrecAngRef_CheckedChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles form1Rbtn2CorrecAngRef.CheckedChanged
+    Private Sub form1Rbtn2CorrecAngRef_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles form1Rbtn2CorrecAngRef.CheckedChanged
         If form1Rbtn2CorrecAngRef.Checked = True Then
 
             form1txtCorrAngRefrK.Enabled = False

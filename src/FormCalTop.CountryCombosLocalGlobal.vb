@@ -5,7 +5,7 @@ Partial Public Class FormCalTop
 #Region "CONVERSION DE UTM  -  GEODESICAS"
 #Region "Datos de la proyeccion y datum"
 
-    Private Sub form1Rbtn2CorrecAngRef_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles form1Rbtn2CorrecAngRef.Click
+    Private Sub form1Rbtn2CorrecAngRef_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles form1Rbtn2CorrecAngRef.Click
 
     End Sub
 
