@@ -4,12 +4,12 @@ Partial Public Class formconverpuntos
 #Region "Rutinas Convertir datos"
 
     Private Sub graficpunt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles graficpunt.Click
-        Dim formgraficpunt As New formgraficpunto
+        Dim formgraficpunto As New formgraficpunto
         Dim listanomdatos As String
         listanomdatos = nomgentot
         nompuntostot = listanomdatos
         llamaconverpunt = True
-        formgraficpunt.Show()
+        formgraficpunto.Show()
     End Sub
     Private Sub FFtrans_Geodesicas_Geocentricas(ByVal ambito As String, ByVal longrados As Double, ByVal lonminutos As Double, ByVal lonsegundos As Double,
                                                 ByVal latgrados As Double, ByVal latminutos As Double, ByVal latsegundos As Double, ByVal Helip As Double,
