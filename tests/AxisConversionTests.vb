@@ -57,8 +57,10 @@ Public Class AxisConversionTests
 
     ''' <summary>
     ''' Answers the program's modal windows as a user would: a message is accepted; the plan error
-    ''' list is noted and its conversion cancelled; the start's warning (no configuration file)
-    ''' is closed. The axis conversion form, modal from the menu, is the job's.
+    ''' list is noted and its conversion cancelled; the profile error list is passed over with
+    ''' Continuar (closed unanswered, it would act on whatever answer an earlier list was given);
+    ''' the start's warning (no configuration file) is closed. The axis conversion form, modal
+    ''' from the menu, is the job's.
     ''' </summary>
     Private Shared Sub Responde(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms
@@ -69,6 +71,9 @@ Public Class AxisConversionTests
             ElseIf TypeOf f Is formerrores_plan Then
                 errores.Add(valtipo & " " & valpkini)
                 DirectCast(f, formerrores_plan).cancelar.PerformClick()
+                Exit For
+            ElseIf TypeOf f Is formerrores_alza Then
+                DirectCast(f, formerrores_alza).continuar.PerformClick()
                 Exit For
             ElseIf f.Modal AndAlso Not TypeOf f Is formclave AndAlso Not TypeOf f Is formconvereje Then
                 f.Close()
