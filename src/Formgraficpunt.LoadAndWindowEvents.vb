@@ -259,7 +259,7 @@ Partial Public Class Formgraficpunt
         End If
     End Sub
 
-    Private Sub formgraficplan_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Formgraficpunt_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 
         Panel1.Focus()
 
