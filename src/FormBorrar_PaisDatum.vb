@@ -158,16 +158,13 @@ Public Class FormBorrar_PaisDatum
                         'empezamos a quitar los caracteres nulos
                         datum_s = Trim(regis.cgDDatum)
                         Dim datum_s_limpio As String = ""
-                        ' Only the characters before the first null are kept here.
+                        ' Every null character is removed, as llenar_lista does.
                         For i1 = 1 To Len(datum_s)
                             asc_codigo = Asc(Mid(datum_s, i1, 1))
                             If asc_codigo <> 0 Then
                                 datum_s_limpio = datum_s_limpio + Mid(datum_s, i1, 1)
-                            Else
-                                GoTo SALTO1
                             End If
                         Next i1
-SALTO1:
                         'preparamos zda y la da
                         zona_s = Trim(regis.cgZona)
                         len_datum = Len(zona_s)

@@ -409,6 +409,57 @@ Public Class UtilitiesCalcTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A user's country whose stored datum holds a null character inside it (zone 30, "ED50", a
+    ''' null, "X"; and zone 31, "ED50") is listed without the null; the entry checked in the delete
+    ''' dialog leaves Geodesica2.tab, and the other stays.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_se_elimina_la_zona_cuyo_datum_guarda_un_caracter_nulo()
+        Programa.Arrancar()
+        Dim tabla = direccionbase & "/Geodesica2.tab"
+        Dim antes = File.ReadAllBytes(tabla)
+        Dim listados As String() = Nothing
+        Dim respuestas = Dialogos(
+            Paso(Of FormBorrar_PaisDatum)(Sub(d)
+                                              listados = d.CheckList.Items.Cast(Of String)().ToArray()
+                                              d.CheckList.SetItemChecked(0, True)
+                                              d.borrar.PerformClick()
+                                              If d.Visible Then d.salir.PerformClick()
+                                          End Sub))
+        Try
+            Dim r As New regisCalGeo, n = FreeFile(), total As Integer
+            FileOpen(n, tabla, OpenMode.Random, OpenAccess.ReadWrite, , Len(r))
+            FileGet(n, r, 1)
+            total = CInt(Val(r.cgPais))
+            For Each datum In {"30|ED50" & Chr(0) & "X", "31|ED50"}
+                total += 1
+                Microsoft.VisualBasic.FileSystem.FilePut(n, New regisCalGeo With {.cgPais = "PaisPrueba", .cgProyeccion = "Transversal Mercator", .cgElipsoide = "Internacional 1924",
+                                                 .cgZona = datum.Split("|"c)(0), .cgDDatum = datum.Split("|"c)(1)}, total)
+            Next
+            r.cgPais = CStr(total)
+            Microsoft.VisualBasic.FileSystem.FilePut(n, r, 1)
+            FileClose(n)
+            Geodesica(Sub(f)
+                          f.CheckDatum.Checked = True
+                          f.ComboPais.SelectedItem = "PaisPrueba"
+                          f.menuPais_eliminar.PerformClick()
+                      End Sub)
+            Assert.Equal({"30/ED50X", "31/ED50"}, listados)
+            n = FreeFile()
+            FileOpen(n, tabla, OpenMode.Random, OpenAccess.ReadWrite, , Len(r))
+            FileGet(n, r, 1)
+            Dim quedan = CInt(Val(r.cgPais))
+            FileGet(n, r, total - 1)
+            FileClose(n)
+            Assert.Equal(total - 1, quedan)
+            Assert.Equal("31", Trim(r.cgZona))
+        Finally
+            respuestas.Stop()
+            File.WriteAllBytes(tabla, antes)
+        End Try
+    End Sub
+
     ''' <summary>A step that answers Mono's file dialog with the file a user types in it.</summary>
     Private Shared Function Archivo(ByVal ruta As String) As KeyValuePair(Of Type, Action(Of Form))
         Return New KeyValuePair(Of Type, Action(Of Form))(GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic),
