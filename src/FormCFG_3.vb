@@ -1007,7 +1007,7 @@ Public Class FormCFG_3
         insertar.Text = frase1
         Grupo2.Text = frase2
 
-        ' Cleared here because llenar_grid does not touch the grid when there are no records.
+        ' Cleared here, because the code file is closed and llenar_grid does not run.
         Datagrid1.RowCount = 0
         cambios = False
 
@@ -1253,8 +1253,13 @@ Public Class FormCFG_3
         Dim col As String
         Dim bloc As String
 
-        ' With no records the grid is left as it is; cerrar clears it by setting RowCount to 0.
-        If totmedio < 4 Then Exit Sub ' Ferho de l'utima linea de codi
+        ' With no records the grid is emptied and totregistro set to -1, so editar and borrar do
+        ' nothing.
+        If totmedio < 4 Then
+            Datagrid1.RowCount = 0
+            totregistro = -1
+            Exit Sub ' Ferho de l'utima linea de codi
+        End If
 
         ' One row per record from 4 to totmedio. Example: totmedio 7 gives 4 rows, indexes 0 to 3.
         Datagrid1.RowCount = totmedio - 3

@@ -165,6 +165,41 @@ Public Class ConfigTests
         Assert.Equal("", guardado(2).Split(","c)(4).Trim())
     End Sub
 
+    ''' <summary>
+    ''' Deleting the only code of a list empties the grid; a second Borrar then finds nothing to
+    ''' delete, and the code inserted next is the one saved.
+    ''' </summary>
+    <Fact>
+    Public Sub Codificacion_borrar_el_unico_codigo_vacia_la_lista()
+        Programa.Arrancar()
+        File.WriteAllLines(Path.Combine(direccionbase, "codigos_uno.txt"), {"P1,EJES,2,7,BLQ1,"})
+        Dim filas As Integer = -1
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG_3)(m.confcodificacionico,
+                    Sub(f)
+                        AlAbrir(Of selec_cod)(Sub(s)
+                                                  s.nomASC.Text = direccionbase & "\codigos_uno.txt"
+                                                  s.nomCOD.Text = direccionbase & "\codigos_uno.cod"
+                                                  s.aceptar.PerformClick()
+                                              End Sub)
+                        f.importar.PerformClick()
+                        Pulsa(f.borrar)
+                        filas = f.Datagrid1.RowCount
+                        Pulsa(f.borrar)
+                        f.Textcodigo.Text = "TAL"
+                        f.Textcapa.Text = "TALUD"
+                        Pulsa(f.insertar)
+                        AlAbrir(Of Formmsgbox)(Sub(x) x.boton1.PerformClick())
+                        Pulsa(f.guardar)
+                        Pulsa(f.salir)
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal(0, filas)
+        Assert.Equal({"TAL"}, File.ReadAllLines(Path.Combine(direccionbase, "codigos_uno.cod")).Skip(2).Select(Function(l) l.Split(","c)(0).Trim()))
+    End Sub
+
     <Fact>
     Public Sub Codificacion_salir_sin_guardar_pregunta_una_sola_vez()
         Programa.Arrancar()
