@@ -320,7 +320,6 @@ Public Class FormTransfer
         Dim sRootDir As String
 
         Try
-            myrapi = New RAPI
             sRootDir = "*"
             Try
                 fl = myrapi.EnumFiles(sRootDir)
