@@ -1345,8 +1345,8 @@ Public Class FormCFG_3
 
             ' The first two lines are the header written by every save, by import and by the
             ' new-file path. They are skipped, so a code file without that header loses its first
-            ' two entries.
-            If linea = 1 Or linea = 2 Then Continue Do
+            ' two entries. A blank line holds no code and is skipped too.
+            If linea = 1 Or linea = 2 Or reg = "" Then Continue Do
 
             longt = Len(reg)
             cont = 1

@@ -200,6 +200,32 @@ Public Class ConfigTests
         Assert.Equal({"TAL"}, File.ReadAllLines(Path.Combine(direccionbase, "codigos_uno.cod")).Skip(2).Select(Function(l) l.Split(","c)(0).Trim()))
     End Sub
 
+    ''' <summary>
+    ''' A list whose last line is blank is imported and opened: the blank line gives no code.
+    ''' </summary>
+    <Fact>
+    Public Sub Codificacion_importa_una_lista_con_una_linea_en_blanco()
+        Programa.Arrancar()
+        File.WriteAllLines(Path.Combine(direccionbase, "codigos_blanco.txt"), {"P1,EJES,2,7,BLQ1,", ""})
+        Dim filas As String() = Nothing
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG_3)(m.confcodificacionico,
+                    Sub(f)
+                        AlAbrir(Of selec_cod)(Sub(s)
+                                                  s.nomASC.Text = direccionbase & "\codigos_blanco.txt"
+                                                  s.nomCOD.Text = direccionbase & "\codigos_blanco.cod"
+                                                  s.aceptar.PerformClick()
+                                              End Sub)
+                        f.importar.PerformClick()
+                        filas = Enumerable.Range(0, f.Datagrid1.RowCount).Select(Function(i) CStr(f.Datagrid1.Item(0, i).Value)).ToArray()
+                        Pulsa(f.salir)
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal({"P1"}, filas)
+    End Sub
+
     <Fact>
     Public Sub Codificacion_salir_sin_guardar_pregunta_una_sola_vez()
         Programa.Arrancar()
