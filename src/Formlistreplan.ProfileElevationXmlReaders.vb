@@ -331,9 +331,9 @@ Partial Public Class Formlistreplan
             p = p + 1
         Loop
 
-        ' If the end direction is smaller than the start direction, both radii become negative.
-        ' Trim only strips spaces around the value.
-        If Val(azimutsalidastr) < Val(azimutstr) Then 'si parametro negativo, radio negativo 
+        ' If the end direction is below the start direction (in radians, taken the short way round
+        ' through zero), both radii become negative. Trim only strips spaces around the value.
+        If Math.Sin(Val(azimutsalidastr) - Val(azimutstr)) < 0 Then 'si parametro negativo, radio negativo 
             radistr = Trim("-" & radistr)
             radioiniciostr = Trim("-" & radioiniciostr)
 
