@@ -32,19 +32,19 @@ Partial Module Modul_rutinas
         pi = Math.PI
 
         ' halla acimut entrada clotoide 1
-        a12 = (yyy1 - yyy2) / (xxx1 - xxx2)
-        b12 = (xxx1 * yyy2 - xxx2 * yyy1) / (xxx1 - xxx2)
+        a12 = xxx2 - xxx1
+        b12 = yyy2 - yyy1
         halla_angulo_centesimal(xxx1, yyy1, xxx2, yyy2, aux3)
         acin2 = aux3
         ' halla acimut salida de clo.2
-        a13 = (yyy5 - yyy6) / (xxx5 - xxx6)
-        b13 = (xxx5 * yyy6 - xxx6 * yyy5) / (xxx5 - xxx6)
+        a13 = xxx6 - xxx5
+        b13 = yyy6 - yyy5
         halla_angulo_centesimal(xxx5, yyy5, xxx6, yyy6, aux3)
         acin6 = aux3
 
         ' hallo valor abcisa y ordenada vertice : xv,yv 
-        Xv = (b12 - b13) / (a13 - a12)
-        Yv = b12 + a12 * Xv
+        Xv = xxx1 + a12 * ((xxx5 - xxx1) * b13 - (yyy5 - yyy1) * a13) / (a12 * b13 - b12 * a13)
+        Yv = yyy1 + b12 * ((xxx5 - xxx1) * b13 - (yyy5 - yyy1) * a13) / (a12 * b13 - b12 * a13)
 
         ' halla acimut salida de clo.1
         acin1 = acin2
@@ -188,11 +188,11 @@ Partial Module Modul_rutinas
         desv1 = Modul_variables.angconvert
 
         ' Point R + ΔR off the first straight along its normal. The parallel through it, with the
-        ' same slope a12, holds the arc centre.
+        ' same direction a12, b12, holds the arc centre.
         x1 = xxx1 + (Radioabs + AR1) * Math.Cos(desv1)
         y1 = yyy1 + (Radioabs + AR1) * Math.Sin(desv1)
         a14 = a12
-        b14 = y1 - a14 * x1
+        b14 = b12
 
         ' hallo ecuación recta tangente 2
         If radio3 > 0 Then
@@ -210,11 +210,11 @@ Partial Module Modul_rutinas
         x2 = xxx5 + (Radioabs + AR2) * Math.Cos(desv1)
         y2 = yyy5 + (Radioabs + AR2) * Math.Sin(desv1)
         a45 = a13
-        b45 = y2 - a45 * x2
+        b45 = b13
 
         ' hallo cordenadas sapa
-        XXo = (b14 - b45) / (a45 - a14)
-        YYo = b14 + a14 * XXo
+        XXo = x1 + a14 * ((x2 - x1) * b45 - (y2 - y1) * a45) / (a14 * b45 - b14 * a45)
+        YYo = y1 + b14 * ((x2 - x1) * b45 - (y2 - y1) * a45) / (a14 * b45 - b14 * a45)
 
         RQ1 = Math.Sqrt((Xv - XXo) ^ 2 + (Yv - YYo) ^ 2)
         ' Distance along each straight from the vertex to the foot of the centre, by Pythagoras.
@@ -348,17 +348,17 @@ Partial Module Modul_rutinas
         pi = Math.PI
 
         ' halla acimut entrada de clo.1 
-        a12 = (yyy1 - yyy2) / (xxx1 - xxx2)
-        b12 = (xxx1 * yyy2 - xxx2 * yyy1) / (xxx1 - xxx2)
+        a12 = xxx2 - xxx1
+        b12 = yyy2 - yyy1
 
         '------------------------------------------------------
         '  halla acimut salida de clo.2
         '------------------------------------------------------
-        a13 = (yyy5 - yyy6) / (xxx5 - xxx6)
-        b13 = (xxx5 * yyy6 - xxx6 * yyy5) / (xxx5 - xxx6)
+        a13 = xxx6 - xxx5
+        b13 = yyy6 - yyy5
 
-        Xv = (b12 - b13) / (a13 - a12)
-        Yv = b12 + a12 * Xv
+        Xv = xxx1 + a12 * ((xxx5 - xxx1) * b13 - (yyy5 - yyy1) * a13) / (a12 * b13 - b12 * a13)
+        Yv = yyy1 + b12 * ((xxx5 - xxx1) * b13 - (yyy5 - yyy1) * a13) / (a12 * b13 - b12 * a13)
 
         Radioabs = Math.Abs(radio3)
 
@@ -486,7 +486,7 @@ Partial Module Modul_rutinas
         x1 = xxx1 + (Radioabs + aur2) * Math.Cos(angaux)
         y1 = yyy1 + (Radioabs + aur2) * Math.Sin(angaux)
         a14 = a12
-        b14 = y1 - a14 * x1
+        b14 = b12
 
         ' hallo ecuación recta tangente 2
         If radio3 > 0 Then
@@ -504,12 +504,12 @@ Partial Module Modul_rutinas
         x2 = xxx5 + (Radioabs + aur4) * Math.Cos(angaux)
         y2 = yyy5 + (Radioabs + aur4) * Math.Sin(angaux)
         a45 = a13
-        b45 = y2 - a45 * x2
+        b45 = b13
 
         ' hallo cordenadas sapa
 
-        XXo = (b14 - b45) / (a45 - a14)
-        YYo = b14 + a14 * XXo
+        XXo = x1 + a14 * ((x2 - x1) * b45 - (y2 - y1) * a45) / (a14 * b45 - b14 * a45)
+        YYo = y1 + b14 * ((x2 - x1) * b45 - (y2 - y1) * a45) / (a14 * b45 - b14 * a45)
 
         'perpendiculares de cuerdas con vertice tangente sa
         halla_angulo_centesimal(XXo, YYo, Xv, Yv, aux3)
