@@ -145,16 +145,15 @@ Partial Module Modul_rutinas
 
         angulo_vuelta = Math.PI
 
-        ' Each straight is taken as y = z·x + ae (and y = ab·x + ag), and Xv, Yv is where they
-        ' cross. A vertical straight (equal x's) gives an infinite slope, and parallel straights
-        ' make ab − z zero, so neither case is handled.
-        z = (yyy1 - yyy2) / (xxx1 - xxx2)
-        ae = ((xxx1 * yyy2) - (xxx2 * yyy1)) / (xxx1 - xxx2)
-        ab = (yyy5 - yyy6) / (xxx5 - xxx6)
-        ag = ((xxx5 * yyy6) - (xxx6 * yyy5)) / (xxx5 - xxx6)
+        ' Each straight is taken as its direction (z, ae) (and (ab, ag)), and Xv, Yv is where they
+        ' cross. Parallel straights make z·ag − ae·ab zero, a case that is not handled.
+        z = xxx2 - xxx1
+        ae = yyy2 - yyy1
+        ab = xxx6 - xxx5
+        ag = yyy6 - yyy5
 
-        Xv = (ae - ag) / (ab - z)
-        Yv = ae + (z * Xv)
+        Xv = xxx1 + z * ((xxx5 - xxx1) * ag - (yyy5 - yyy1) * ab) / (z * ag - ae * ab)
+        Yv = yyy1 + ae * ((xxx5 - xxx1) * ag - (yyy5 - yyy1) * ab) / (z * ag - ae * ab)
 
         ' Only the size of radio3 enters the geometry. Its sign picks the side the centre lies on
         ' and the direction in which angles are measured below.
@@ -302,13 +301,13 @@ Partial Module Modul_rutinas
         acimuto1 = trez1cl
 
         ' The construction steps R + ecur1 along the normal from a point of the first straight and
-        ' draws a parallel through it, with slope aa and intercept af. That parallel is the line
+        ' draws a parallel through it, with direction (aa, af). That parallel is the line
         ' the shifted circle centre must lie on. The matching parallel to the second straight
         ' follows, and the two cross at the arc centre XXo, YYo.
         ai = xxx1 + (m + ecur1) * Cos(acimuto1)
         aj = yyy1 + (m + ecur1) * Sin(acimuto1)
         aa = z
-        af = aj - aa * ai
+        af = ae
 
         If radio3 > 0 Then
             acimuto5 = acimut5 + 100
@@ -330,9 +329,9 @@ Partial Module Modul_rutinas
         al = yyy5 + (m + ecur2) * Sin(acimuto5)
 
         ac = ab
-        ah = al - ac * ak
-        XXo = (af - ah) / (ac - aa)
-        YYo = af + (aa * XXo)
+        ah = ag
+        XXo = ai + aa * ((ak - ai) * ah - (al - aj) * ac) / (aa * ah - af * ac)
+        YYo = aj + af * ((ak - ai) * ah - (al - aj) * ac) / (aa * ah - af * ac)
 
         halla_angulo_centesimal(XXo, YYo, Xv, Yv, angulo)
         acimut4 = angulo
@@ -514,13 +513,13 @@ Partial Module Modul_rutinas
         halla_angulo_centesimal(xxx5, yyy5, xxx6, yyy6, angulo)
         acimut5 = angulo
 
-        z = (yyy1 - yyy2) / (xxx1 - xxx2)
-        ae = ((xxx1 * yyy2) - (xxx2 * yyy1)) / (xxx1 - xxx2)
-        ab = (yyy5 - yyy6) / (xxx5 - xxx6)
-        ag = ((xxx5 * yyy6) - (xxx6 * yyy5)) / (xxx5 - xxx6)
+        z = xxx2 - xxx1
+        ae = yyy2 - yyy1
+        ab = xxx6 - xxx5
+        ag = yyy6 - yyy5
 
-        Xv = (ae - ag) / (ab - z)
-        Yv = ae + (z * Xv)
+        Xv = xxx1 + z * ((xxx5 - xxx1) * ag - (yyy5 - yyy1) * ab) / (z * ag - ae * ab)
+        Yv = yyy1 + ae * ((xxx5 - xxx1) * ag - (yyy5 - yyy1) * ab) / (z * ag - ae * ab)
 
         m = Math.Abs(radio3)
 
@@ -649,7 +648,7 @@ Partial Module Modul_rutinas
         ai = xxx1 + (m + ecur1) * Cos(acimuto1)
         aj = yyy1 + (m + ecur1) * Sin(acimuto1)
         aa = z
-        af = aj - aa * ai
+        af = ae
 
         If radio3 > 0 Then
             acimuto5 = acimut5 + 100
@@ -671,9 +670,9 @@ Partial Module Modul_rutinas
         al = yyy5 + (m + ecur2) * Sin(acimuto5)
 
         ac = ab
-        ah = al - ac * ak
-        XXo = (af - ah) / (ac - aa)
-        YYo = af + (aa * XXo)
+        ah = ag
+        XXo = ai + aa * ((ak - ai) * ah - (al - aj) * ac) / (aa * ah - af * ac)
+        YYo = aj + af * ((ak - ai) * ah - (al - aj) * ac) / (aa * ah - af * ac)
 
         halla_angulo_centesimal(XXo, YYo, Xv, Yv, angulo)
         acimut4 = angulo
