@@ -457,6 +457,7 @@ final3:
                     FileGet(numfichmedio, regplanta, d)
                     radio1 = regplanta.pradio
                     param1 = regplanta.pparam
+                    long1 = regplanta.plongi
                     If radio1 = 0 And param1 = 0 Then tipop = 1
 
                     If Not radio1 = 0 And param1 = 0 Then tipop = 2

@@ -298,6 +298,28 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' A PROTOPO .plt plan whose clothoid lines carry no radius, with a clothoid between arcs that
+    ''' turn opposite ways (R 200, then R -300): that clothoid takes the radius of the arc whose
+    ''' A²/R is its length (A 100 over 33.333 m: R -300).
+    ''' </summary>
+    <Fact>
+    Public Sub UnaClotoideProtopoEntreArcosDeSignoContrarioTomaElRadioDeSuLongitud()
+        Dim raiz As String = Carpeta()
+        File.WriteAllLines(Path.Combine(raiz, "eje.plt"), {"*PLT1", "EJE PLANTA",
+            "0.000 1000.000000 2000.000000 50.0000000000 0.000 0.000",
+            "100.000 1070.710678 2070.710678 50.0000000000 0.000 0.000",
+            "150.000 1107.482310 2104.539319 57.9577471546 0.000 100.000",
+            "230.000 1178.675518 2139.847217 83.4225380493 200.000 0.000",
+            "263.333333 1210.716269 2149.023088 79.8857615361 0.000 100.000",
+            "323.333333 1265.508724 2173.226453 67.1533660888 -300.000 0.000",
+            "413.333333 1343.792757 2217.629270 67.1533660888 0.000 0.000"})
+        Convierte("PROTOPO", "DATACONVERT", Path.Combine(raiz, "eje.plt"), "", antes:=Sub(f) f.Checkalzado.Checked = False)
+        Dim lineas = File.ReadAllLines(Path.Combine(raiz, "eje.mpl")).Skip(2).ToList()
+        Assert.Equal({"rec", "clo", "cir", "clo", "cir", "rec", "p.f"}, lineas.Select(Function(l) l.Substring(0, 3)))
+        Assert.Equal({0.0, 200, 200, -300, -300, 0}, Numeros(Path.Combine(raiz, "eje.mpl")).Skip(1).Take(6).Select(Function(c) c(5)))
+    End Sub
+
+    ''' <summary>
     ''' Sections with too few data are reported; the profile working file is closed again, so the
     ''' next conversion opens it.
     ''' </summary>
