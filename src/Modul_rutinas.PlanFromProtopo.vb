@@ -436,6 +436,7 @@ NEXP:
                 FileGet(archinter, regismedioplanta, i)
                 incremento = regismedioplanta.pradio
                 paritotal = regismedioplanta.pparam
+                longi = regismedioplanta.plongi
 
                 ' The type is decided from the shifted values. Zero radius and zero parameter is a
                 ' tangent, a radius alone is an arc, and any nonzero parameter is a spiral.
