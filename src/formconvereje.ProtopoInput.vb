@@ -1141,14 +1141,14 @@ final6:
                 parte3 = LineInput(numfichasc)
 
                 pre = pre + 1
-                puntoseccion = Len(Trim(parte3))
+                puntoseccion = Len(RTrim(parte3))
 
                 ' A line whose second and third characters are "PK" starts a section. The previous
                 ' header record, reg1, then gets senumpun = pre − 1, which is the number of point
                 ' lines since that header, because pre has already counted this line. Example: a
                 ' header, three point lines and the next header give 3. The count of the last
-                ' section is only written when another header follows. A header whose trimmed
-                ' length is 4 ends the reading after that update.
+                ' section is only written when another header follows. A header whose length
+                ' without trailing spaces is 4 ends the reading after that update.
                 If Mid(parte3, 2, 2) = "PK" Then
                     'entra si detecta la nueva seccion 
                     'si no es la 1ª sección se actualiza la variable del numero total de puntos 

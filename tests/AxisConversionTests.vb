@@ -320,6 +320,27 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' PROTOPO sections whose header and point lines start with spaces read whole: each station
+    ''' keeps its last digit and each point its code.
+    ''' </summary>
+    <Fact>
+    Public Sub LasSeccionesProtopoConLineasSangradasSeLeenEnteras()
+        Dim ida As String = Carpeta(), vuelta As String = Carpeta()
+        File.WriteAllText(Path.Combine(ida, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(ida, "eje.maz"), Alzado)
+        Convierte("DATACONVERT", "PROTOPO", Path.Combine(ida, "eje.mpl"), Path.Combine(ida, "eje.maz"))
+        For Each nombre In {"eje.asc", "eje.dat"}
+            File.Copy(Path.Combine(ida, nombre), Path.Combine(vuelta, nombre))
+        Next
+        File.WriteAllLines(Path.Combine(vuelta, "secc.txt"), {" PK 150.5", "  -4.000 100.000 C1", "  0.000 100.100 C0", "  4.000 100.000 C1",
+                                                              " PK 250.5", "  -4.000 101.000 C1", "  0.000 101.100 C0", "  4.000 101.000 C1", " PK"})
+        Convierte("PROTOPO", "DATACONVERT", Path.Combine(vuelta, "eje.asc"), Path.Combine(vuelta, "eje.dat"), Path.Combine(vuelta, "secc.txt"))
+        Dim filas = File.ReadAllLines(Path.Combine(vuelta, "secc.mse")).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).ToList()
+        Assert.Equal({150.5, 250.5}, filas.Where(Function(c) c.Length = 3 AndAlso c(2) = "3").Select(Function(c) Val(c(0))))
+        Assert.Equal({"C1", "C0", "C1", "C1", "C0", "C1"}, filas.Where(Function(c) c.Length = 3 AndAlso c(2) <> "3").Select(Function(c) c(2)))
+    End Sub
+
+    ''' <summary>
     ''' Sections with too few data are reported; the profile working file is closed again, so the
     ''' next conversion opens it.
     ''' </summary>
