@@ -108,7 +108,7 @@ Partial Public Class formgraficsec
             Next
             cadena = LineInput(numfichasc)
             contlinsecc = contlinsecc + 1
-            longitudlinea = Len(Trim(cadena))
+            longitudlinea = Len(RTrim(cadena))
 
             If Mid(cadena, 2, 2) = "PK" Then
                 If Not seccanterior = 0 Then

@@ -487,6 +487,25 @@ Public Class AxisGraphicsTests
     End Sub
 
     ''' <summary>
+    ''' PROTOPO sections whose header and point lines start with spaces are drawn whole: each
+    ''' station keeps its last digit and each point its code.
+    ''' </summary>
+    <Fact>
+    Public Sub SeccionesProtopoConLineasSangradasSeDibujanEnteras()
+        Dim t = Arranca()
+        Dim d = Carpeta()
+        File.WriteAllLines(Path.Combine(d, "secc.txt"), {" PK 100.5", "  -5.000 99.900 T1", "  5.000 99.900 T2",
+                                                         " PK 120.5", "  -4.000 100.200 T1", "  4.000 100.300 T2", " PK"})
+        Graficos(Sub(r)
+                     Dim g = Secciones(r, "PROTOPO", Path.Combine(d, "secc.txt"))
+                     Assert.Equal({100.5, 120.5}, g.ToolComboPK.Items.Cast(Of Double)())
+                     Assert.Equal({"T1", "T2"}, {g.graficgridsec.Item(1, 5).Value, g.graficgridsec.Item(1, 9).Value})
+                     g.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+        t.Stop()
+    End Sub
+
+    ''' <summary>
     ''' InRoads sections of two surfaces: only the surface chosen in selec_secc is drawn, from its
     ''' first point on.
     ''' </summary>
