@@ -997,8 +997,8 @@ Partial Public Class formconvereje
 
                         ' Only the first step from a negative to a positive offset gets a centre
                         ' point, with code "C", and the header count grows by one. A section with
-                        ' no zero offset and no such step gets nothing written to
-                        ' intermediosal.mse, so it is missing from the rewritten file.
+                        ' no zero offset and no such step, such as one kept on one side only, is
+                        ' copied unchanged after this loop.
                         For contador5 = 1 To ultreg
                             FileGet(numfichmedio, trsm, contador1 + contador5)
                             With trsm
@@ -1066,6 +1066,13 @@ Partial Public Class formconvereje
                             End If
 102:
                         Next
+                        If contador5 > ultreg Then
+                            For contador8 = contador1 To contador1 + ultreg
+                                FileGet(numfichmedio, trsm, contador8)
+                                puntero2 = puntero2 + 1
+                                FilePut(numfichsalida, trsm, puntero2)
+                            Next
+                        End If
                     End If
 
 101:

@@ -560,6 +560,33 @@ Public Class AxisConversionTests
         Assert.Equal(Enumerable.Range(0, 5).SelectMany(Function(k) {"", "C0", "C1"}), codigos)
     End Sub
 
+    ''' <summary>
+    ''' A section with its points on one side only, kept as it is when the check asks, still
+    ''' leaves as LandXML with the others.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaSeccionDeUnSoloLadoQueSeDejaComoEstaSaleEnLandxml()
+        Dim raiz As String = Carpeta()
+        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
+        File.WriteAllText(Path.Combine(raiz, "eje.mse"), Secciones.Replace("300.000 0.000 3" & vbCrLf & "   -4.000 100.000 C1" & vbCrLf & "   0.000 100.100 C0", "300.000 0.000 2" & vbCrLf & "   2.000 100.050 C0"))
+        ' The user keeps the one-sided section as it is (second option).
+        Dim aviso = Data_Convert.My.MyProject.Forms.Formerrores_sec
+        Dim deja As EventHandler = Sub()
+                                       If Not aviso.Visible Then Return
+                                       aviso.opcion2.Checked = True
+                                       aviso.continuar.PerformClick()
+                                   End Sub
+        AddHandler aviso.VisibleChanged, deja
+        Try
+            Convierte("DATACONVERT", "LANDXML", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"), Path.Combine(raiz, "eje.mse"))
+        Finally
+            RemoveHandler aviso.VisibleChanged, deja
+        End Try
+        Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
+        Assert.Equal({100.0, 200, 300, 400, 500}, XDocument.Load(Path.Combine(raiz, "eje.xml")).Descendants(ns + "CrossSect").Select(Function(c) Val(c.@sta)))
+    End Sub
+
     ''' A plan that opens with an arc, and whose file ends with a blank line, leaves as SPECTRA
     ''' PRECISION FOCUS2 whole: the short straight put in front of it does not push the last
     ''' element out.
