@@ -1497,16 +1497,20 @@ Partial Public Class formconvereje
 fin_verificar:
 
         fase0 = Err.Number
-        ' Error 9 comes from an index past the end of mrcampo, listadistnega or miarrayx. Only
-        ' this error gets a message, and FileClose with no argument closes every open file before
-        ' finalizar is set.
+        ' Error 9 comes from an index past the end of mrcampo, listadistnega or miarrayx and gets
+        ' frase24; any other error, such as a blank line or a count larger than the points that
+        ' follow, gets its own description. Either way FileClose with no argument closes every
+        ' open file before finalizar is set.
         If Err.Number = 9 Then
 
-            mensaje(frase24, "A", fase0, respuesta)
+            mensaje(frase24, "A", frase0, respuesta)
             FileClose()
             finalizar = True
             Exit Sub
         End If
+        mensaje(Err.Description, "A", frase0, respuesta)
+        FileClose()
+        finalizar = True
 
     End Sub
 

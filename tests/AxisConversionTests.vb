@@ -587,6 +587,25 @@ Public Class AxisConversionTests
         Assert.Equal({100.0, 200, 300, 400, 500}, XDocument.Load(Path.Combine(raiz, "eje.xml")).Descendants(ns + "CrossSect").Select(Function(c) Val(c.@sta)))
     End Sub
 
+    ''' <summary>
+    ''' Sections whose last one counts more points than follow it: the check that fails on them is
+    ''' reported and the conversion stops, as it says.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaSeccionConMasPuntosDeLosQueTieneParaLaConversion()
+        Dim raiz As String = Carpeta()
+        File.WriteAllText(Path.Combine(raiz, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(raiz, "eje.maz"), Alzado)
+        File.WriteAllText(Path.Combine(raiz, "eje.mse"), Secciones.Replace("500.000 0.000 3", "500.000 0.000 4"))
+        ' No section working file left by an earlier conversion: its records would lie past these.
+        File.Delete(Path.Combine(Application.StartupPath, "intermedio.mse"))
+        mensajes.Clear()
+        Convierte("DATACONVERT", "LANDXML", Path.Combine(raiz, "eje.mpl"), Path.Combine(raiz, "eje.maz"), Path.Combine(raiz, "eje.mse"))
+        Assert.Contains(leeretiqueta("conver_ejes", "frase7"), mensajes)
+        Assert.DoesNotContain(leeretiqueta("conver_ejes", "frase100"), mensajes)
+        Assert.False(File.Exists(Path.Combine(raiz, "eje.xml")))
+    End Sub
+
     ''' A plan that opens with an arc, and whose file ends with a blank line, leaves as SPECTRA
     ''' PRECISION FOCUS2 whole: the short straight put in front of it does not push the last
     ''' element out.
