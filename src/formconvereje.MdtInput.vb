@@ -77,12 +77,11 @@ Partial Public Class formconvereje
 
         '" Desde fichero de medio planta .MPL  AL FICHERO .GTP
         '--------------------------------------------------------------------
+        ' Set before the alignment step, this handler stays active for the whole procedure,
+        ' including the profile, section and superelevation steps, even when that step is skipped.
+        On Error GoTo error1
         If (Checkplanta.Checked = True And Trim(nomplantatot) <> "") Then
             ReDim campos(9)
-            ' Once set, this handler stays active for the rest of the procedure, including the
-            ' profile, section and superelevation steps. It is only set when the alignment
-            ' step runs.
-            On Error GoTo error1
             'abre fichero de medio planta ASC
             numfichasc = FreeFile()
             FileOpen(numfichasc, nomplantatot, OpenMode.Input)
