@@ -23,10 +23,11 @@ Partial Public Class formconvereje
         Dim basi, basi10, opjji, opjjii, pkalz, hgaf, hahj, hae As String
         Dim ch As Integer
 
+        ' Set before the alignment step, so the later steps run with it even when that step is
+        ' skipped.
+        On Error GoTo errorhtra
         If Checkplanta.Checked = True And Trim(nomplantatot) <> "" Then
             ReDim campos(12)
-            ' The error handler is only installed when the alignment step runs.
-            On Error GoTo errorhtra
 
             numfichasc = FreeFile()
             FileOpen(numfichasc, nomplantatot, OpenMode.Input)
