@@ -132,14 +132,14 @@ Partial Public Class formconvereje
 
         Dim coderror As Integer
 
+        ' This handler is armed before the plan step and covers the whole procedure, even when
+        ' that step is skipped. Error 9 (subscript out of range, e.g. a line with more than
+        ' 30 fields) shows frase24. Any other error is reported and sets finalizar. Either way
+        ' the open converter files are closed.
+        On Error GoTo 14464
         'CONVERSION DE FICHERO DE PLANTA
         If Checkplanta.Checked = True And Trim(nomplantatot) <> "" Then
             Dim campoasignado(30) As String
-            ' This handler is armed only when the plan step runs, and from then on it covers the
-            ' rest of the procedure. Error 9 (subscript out of range, e.g. a line with more than
-            ' 30 fields) shows frase24. Any other error is reported and sets finalizar. Either way
-            ' the open converter files are closed.
-            On Error GoTo 14464
             nombrecompletoplanta = Trim(nomplantatot)
             ' The last three characters of the file name pick the reader. ALI and RES are tried in
             ' turn, and at most one matches. With any other extension the counter stays 0, and the
