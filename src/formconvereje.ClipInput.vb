@@ -15,6 +15,9 @@ Partial Public Class formconvereje
     ''' </summary>
     Private Sub entra_clip()
         Dim errores, numfich3 As Integer
+        ' Set before the plan block, so the later blocks run with it even when that block is
+        ' skipped.
+        On Error GoTo errorescribir
         If Checkplanta.Checked = True And Trim(nomplantatot) <> "" Then
             'sustituye los espacios en blanco por comas en la planta
             Dim contador As Integer
@@ -43,7 +46,6 @@ Partial Public Class formconvereje
             '----------------------------------------------------
 
 
-            On Error GoTo errorescribir
             numfichasc = FreeFile()
             FileOpen(numfichasc, nomplantatot, OpenMode.Input)
             ' The random-access record length must equal the size of the structure; every FileGet
