@@ -48,11 +48,11 @@ Partial Public Class formconvereje
         Dim azi111 As Double
         Dim compv4, compv3, vvann02 As Double
         Dim v2, y1, y2, VCA, CL, CP As Double
+        ' Set before the plan block, so the profile and section blocks run with it even when
+        ' that block is skipped.
+        On Error GoTo L5
         If Checkplanta.Checked = True And Not Trim(nomplantatot) = "" Then
             ReDim linea1(11)
-            ' This handler is set only once the plan block runs, and it stays active for the
-            ' profile and section blocks.
-            On Error GoTo L5
             'FICHERO DE DEVIACION
             numfichasc = FreeFile()
             FileOpen(numfichasc, nomplantatot, OpenMode.Input)

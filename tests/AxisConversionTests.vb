@@ -606,6 +606,22 @@ Public Class AxisConversionTests
         Assert.False(File.Exists(Path.Combine(raiz, "eje.xml")))
     End Sub
 
+    ''' <summary>
+    ''' A profile converted alone from a file that cannot be read, by the MXROAD reader and by the
+    ''' readers built like it, is reported, and nothing is written.
+    ''' </summary>
+    <Fact>
+    Public Sub UnAlzadoSoloQueNoSePuedeLeerSeAvisaYNoSeConvierte()
+        For Each caso As String() In {New String() {"MXROAD", "eje.txt"}, New String() {"MDT", "eje.ras"}, New String() {"HTRAZADO", "eje_al.sal"}, New String() {"ISPOL", "eje.ras"}, New String() {"CLIP", "eje.alz"}}
+            Dim raiz As String = Carpeta()
+            mensajes.Clear()
+            Convierte(caso(0), "DATACONVERT", "", Path.Combine(raiz, caso(1)))
+            Assert.Contains(mensajes, Function(m) m.Contains(caso(1)))
+            Assert.DoesNotContain(leeretiqueta("conver_ejes", "frase100"), mensajes)
+            Assert.Empty(Directory.GetFiles(raiz))
+        Next
+    End Sub
+
     ''' A plan that opens with an arc, and whose file ends with a blank line, leaves as SPECTRA
     ''' PRECISION FOCUS2 whole: the short straight put in front of it does not push the last
     ''' element out.
