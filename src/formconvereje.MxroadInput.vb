@@ -261,7 +261,7 @@ Partial Public Class formconvereje
                             rz = ((longiTan * ry) / (rx - ry))
                             snuevo1 = Math.Sqrt(rz * rx)
                         End If
-                        If snuevo < d1 Then
+                        If Math.Abs(snuevo) < Math.Abs(d1) Then
                             rx = Math.Abs(d1)
                             ry = Math.Abs(snuevo)
                             rz = ((longiTan * ry) / (rx - ry))

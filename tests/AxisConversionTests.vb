@@ -622,6 +622,24 @@ Public Class AxisConversionTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' An MXROAD plan turning left from a circle of radius 600 through a clothoid of 50 m into one
+    ''' of radius 300 leaves as DATACONVERT with that clothoid's parameter, √(50 · 600).
+    ''' </summary>
+    <Fact>
+    Public Sub UnaClotoideMxroadEntreDosCirculosAIzquierdaTomaSuParametro()
+        Dim raiz As String = Carpeta()
+        File.WriteAllLines(Path.Combine(raiz, "eje.txt"), {
+            "10 1000.000000 2000.000000 1.000 0.000 50.0000000000 0.000 0 0 ST 0",
+            "10 1070.710678 2070.710678 1.000 100.000 50.0000000000 -600.000 0 0 PC 0",
+            "10 1110.946856 2115.185963 1.000 160.000 43.6338022763 0.000 0 0 CS 0",
+            "10 1140.378496 2155.565425 1.000 210.000 35.6760551217 -300.000 0 0 PC 0",
+            "10 1159.321059 2190.762163 1.000 250.000 27.1877914902 0.000 0 0 ST 0"})
+        Convierte("MXROAD", "DATACONVERT", Path.Combine(raiz, "eje.txt"), "", "", Sub(f) f.Checkalzado.Checked = False)
+        Dim clotoide = Numeros(Path.Combine(raiz, "eje.mpl"))(3)
+        Assert.Equal({160, -300, Math.Round(Math.Sqrt(50 * 600), 3)}, {clotoide(0), clotoide(5), clotoide(6)}.Select(Function(v) Math.Round(v, 3)))
+    End Sub
+
     ''' A plan that opens with an arc, and whose file ends with a blank line, leaves as SPECTRA
     ''' PRECISION FOCUS2 whole: the short straight put in front of it does not push the last
     ''' element out.
