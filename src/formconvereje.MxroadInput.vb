@@ -900,14 +900,15 @@ ptoimr:             'IMPRIMIMOS EN ASCI
                     pk_aux = Z0s.apkinitram
                     rx_prev = Z0s.apkfintram
                     varioaux = cota2 - cota1
-                    ' varicota is 0 only when the vertex has no curve length. In that case the
-                    ' station sits on the straight grades either side of the vertex.
+                    ' A vertex with no curve length (rep 0) has the station on the straight grades
+                    ' either side of it. It is told by rep itself, since with equal grades, as a
+                    ' level first grade, varicota is 0 / 0.
                     varicota = rep / varioaux
                     If pk_aux <= PKINITRAMO And PKINITRAMO <= rx_prev Then
                         If pk_aux = PKINITRAMO And rx_prev = PKINITRAMO Then
                             varoent3 = cota3
                         End If
-                        If varicota = 0 Then
+                        If rep = 0 Then
                             ' Past the vertex the leaving grade applies, before it the entering
                             ' grade. For a vertex at 1000, elevation 100, leaving 2%, station 1030
                             ' gets 100.6.
@@ -921,7 +922,7 @@ ptoimr:             'IMPRIMIMOS EN ASCI
                         ' the entering grade, and CL = x²·Δg/(200·L). For vertex 1050, elevation
                         ' 101, L 100, grades 2% then −2%: CP 100, and at 1050 VCA 1, CL −0.5,
                         ' elevation 100.5.
-                        If Not varicota = 0 Then
+                        If Not rep = 0 Then
                             XP = PKINITRAMO - pk_aux
                             VCA = XP * (cota1 / 100)
                             varoent4 = rep / ((cota2 - cota1) / 100)

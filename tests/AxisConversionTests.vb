@@ -640,6 +640,27 @@ Public Class AxisConversionTests
         Assert.Equal({160, -300, Math.Round(Math.Sqrt(50 * 600), 3)}, {clotoide(0), clotoide(5), clotoide(6)}.Select(Function(v) Math.Round(v, 3)))
     End Sub
 
+    ''' <summary>
+    ''' MXROAD sections on a profile whose first grade is level take their elevation from it.
+    ''' </summary>
+    <Fact>
+    Public Sub LasSeccionesMxroadEnUnAlzadoQueEmpiezaLlanoTomanSuCota()
+        Dim raiz As String = Carpeta()
+        Dim vertice = Function(campos As String()) String.Join("", campos.Select(Function(c) c.PadLeft(12))).Trim()
+        File.WriteAllLines(Path.Combine(raiz, "eje.alz"), {
+            vertice({"1", "0", "0", "100.000", "0.000", "0.000000", "0.000", "0", "IP"}),
+            vertice({"2", "0", "0", "100.000", "250.000", "0.000000", "0.000", "0", "IP"})})
+        Dim secciones As New List(Of String) From {"1", "2", "3", "4", "5", "6", "7"}
+        For Each estacion As String In {"100.000", "200.000"}
+            secciones.AddRange({"D 0 0 3", "P.K. " & estacion, "1 0 0 99.900 -4.000 C1", "2 0 0 100.000 0.000 C0", "3 0 0 99.900 4.000 C1"})
+        Next
+        File.WriteAllLines(Path.Combine(raiz, "eje.sec"), secciones)
+        Convierte("MXROAD", "DATACONVERT", "", Path.Combine(raiz, "eje.alz"), Path.Combine(raiz, "eje.sec"))
+        Dim filas = File.ReadAllLines(Path.Combine(raiz, "eje.mse")).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(c) c.Length = 3 AndAlso c(2) = "3").ToList()
+        Assert.Equal({100.0, 200}, filas.Select(Function(c) Val(c(0))))
+        Assert.Equal({100.0, 100}, filas.Select(Function(c) Val(c(1))))
+    End Sub
+
     ''' A plan that opens with an arc, and whose file ends with a blank line, leaves as SPECTRA
     ''' PRECISION FOCUS2 whole: the short straight put in front of it does not push the last
     ''' element out.
