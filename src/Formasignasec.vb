@@ -774,8 +774,8 @@ amos:
             Next i
             For i = 1 To totecapas
                 capasecpla = totreg(i)
-                ' "None" names no .sec file, so it gets no template block.
-                If capasecpla = "None" Then Continue For
+                ' "None" or no template names no .sec file, so it gets no template block.
+                If capasecpla = "None" Or Trim(capasecpla) = "" Then Continue For
                 carga_plantilla_ver2(capasecpla, totecp)
                 ' The double brackets mark where the reader stops reading row headers.
                 aux = "[[" & capasecpla & "]]       "
@@ -888,6 +888,8 @@ amos:
         Dim dt(10) As String
         Dim car, nomplan, capasnueva, valor, del1, del2 As String
         Dim vfc, lon As Integer
+        ' "None" or no template names no .sec file: no rows.
+        If plantilla = "None" Or Trim(plantilla) = "" Then totmedioplantilla = -1 : Exit Sub
         nomplan = carpetaselec.Text & "\" & plantilla & ".sec"
         vfc = FreeFile()
         FileOpen(vfc, nomplan, OpenMode.Input) ' Open file.
