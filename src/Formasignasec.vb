@@ -1438,9 +1438,9 @@ sigue1:
             ' An empty assignment has no record 4; reading past the end fails on Mono.
             If totmedio > 3 Then FileGet(j, reg, 4)
             pk1Aña = reg.setupk : plantilla1 = Trim(reg.setuplantilla) : capa0 = Trim(reg.setucapas)
-            ' With only one data record this loop never runs, so registro stays -1 and no row is
-            ' shown. For an empty file the same happens.
-            For q = 5 To totmedio
+            ' The loop starts at record 4 itself, so a single data record also gives its row. For
+            ' an empty file it never runs, so registro stays -1 and no row is shown.
+            For q = 4 To totmedio
                 FileGet(j, reg, q)
                 pk0 = reg.setupk : planta0 = Trim(reg.setuplantilla) : capa1 = Trim(reg.setucapas)
                 If plantilla1 = planta0 And capa0 = capa1 Then
