@@ -491,6 +491,63 @@ Public Class EditorTunnelTests
             End Sub))
     End Sub
 
+    ' A range with no section (None, or none chosen) is saved as a block without rows, in either
+    ' assignment format, and the save is reported.
+    <Fact>
+    Public Sub TramoSinSeccionSeGuarda()
+        File.WriteAllLines(Path.Combine(carpeta, "CAPAS.sec"), {"CAPAS_V2", "      [A]         1",
+            "        Punto I    -5.000       0.000     0.000      0.0000     0.000 No"})
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+            Sub(a)
+                nombre = "SINSEC1"
+                Pulsa(a.nuevoAsign)
+                For Each v In {"0|100|None", "150|300|"}
+                    a.Textpkini.Text = v.Split("|"c)(0) : a.Textpkfin.Text = v.Split("|"c)(1) : a.Combosec.Text = v.Split("|"c)(2)
+                    Pulsa(a.Boton1)
+                Next
+                Pulsa(a.guardar)
+                nombre = "SINSEC2"
+                Pulsa(a.nuevoAsign)
+                a.Textpkini.Text = "0" : a.Combosec.Text = "CAPAS"
+                a.ChecklistCap.SetItemChecked(0, True)
+                Pulsa(a.Boton1)
+                a.Textpkini.Text = "100"
+                Pulsa(a.Boton1)
+                Pulsa(a.guardar)
+                Pulsa(a.salir)
+            End Sub))
+        Assert.Equal({"0.000|0|None", "100.000|0|None", "150.000|0", "300.000|0"},
+                     Lineas(Path.Combine(carpeta, "SINSEC1.mtu"), 0).Select(Function(c) String.Join("|", c.Where(Function(x, i) i <> 1))).ToArray())
+        Dim v2 = File.ReadAllLines(Path.Combine(carpeta, "SINSEC2.mtu")).Select(Function(l) l.Trim()).ToArray()
+        Assert.Contains("100.000      0.0000         0", v2)
+        Assert.Contains("[[CAPAS]]", v2)
+        Assert.Equal(2, mensajes.Where(Function(t) t = leeretiqueta("Asign_sec", "frase9")).Count())
+    End Sub
+
+    ' An assignment of one range whose start and end are equal is a single block: it opens with its
+    ' row, and a range added to it is saved after it.
+    <Fact>
+    Public Sub TramoDeUnSoloPkSeAbreConSuFila()
+        File.WriteAllLines(Path.Combine(carpeta, "ARCO.sec"), {"ARCO",
+            "        Punto I    -5.000       0.000     0.000      0.0000     0.000 No"})
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+            Sub(a)
+                nombre = "UNPK"
+                Pulsa(a.nuevoAsign)
+                a.Textpkini.Text = "250" : a.Textpkfin.Text = "250" : a.Combosec.Text = "ARCO"
+                Pulsa(a.Boton1)
+                Pulsa(a.guardar)
+                a.ListAsign.SelectedIndex = -1
+                a.ListAsign.SelectedIndex = a.ListAsign.Items.IndexOf("UNPK")
+                Assert.Equal({"250.000", "250.000", "ARCO"}, {a.grid1(0, 0).Value, a.grid1(1, 0).Value, a.grid1(2, 0).Value})
+                a.Textpkini.Text = "300" : a.Textpkfin.Text = "400" : a.Combosec.Text = "ARCO"
+                Pulsa(a.Boton1)
+                Pulsa(a.guardar)
+                Pulsa(a.salir)
+            End Sub))
+        Assert.Equal({"250.000", "300.000", "400.000"}, Lineas(Path.Combine(carpeta, "UNPK.mtu"), 0).Where(Function(c) c.Length = 4).Select(Function(c) c(0)).ToArray())
+    End Sub
+
     ' An arc whose end lies farther than its diameter cannot be drawn: the user is told.
     <Fact>
     Public Sub ArcoMasCortoQueSuCuerdaSeAvisa()
