@@ -538,8 +538,10 @@ Partial Public Class formconverpuntos
         PrintLine(ficheronu, linea)
 
         ' Output written with PrintLine is only guaranteed to be on disk once the file number is
-        ' closed here. Closing also frees the number for later FreeFile calls.
+        ' closed here. Closing also frees the number for later FreeFile calls. PrintLine writes the
+        ' system's ANSI code page, so the file is then rewritten in the UTF-8 its header declares.
         FileClose(ficheronu)
+        System.IO.File.WriteAllText(nomgentot, System.IO.File.ReadAllText(nomgentot, System.Text.Encoding.Default), New System.Text.UTF8Encoding(False))
 
         mensaje(frase41, "A", frase31, respuesta)
 
