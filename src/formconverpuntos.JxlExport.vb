@@ -30,7 +30,7 @@ Partial Public Class formconverpuntos
         ' This opening tag is built across several PrintLine calls and is closed by the ">" added
         ' further down. The attribute lines must stay in this order and must stay unclosed until
         ' then.
-        linea = "<JOBFile jobName=" & Chr(34) & n2 & Chr(34) & " version=" & Chr(34) & "5.3" & Chr(34) & " product=" & Chr(34) & "Trimble Survey Controller" & Chr(34) & " productVersion=" & Chr(34) & "12.46" & Chr(34) & " productDBVersion=" & Chr(34) & "1246-5"
+        linea = "<JOBFile jobName=" & Chr(34) & System.Security.SecurityElement.Escape(n2) & Chr(34) & " version=" & Chr(34) & "5.3" & Chr(34) & " product=" & Chr(34) & "Trimble Survey Controller" & Chr(34) & " productVersion=" & Chr(34) & "12.46" & Chr(34) & " productDBVersion=" & Chr(34) & "1246-5"
 
         linea = linea & Chr(34) & " TimeStamp=" & Chr(34) & "2016-05-17T17:43:23" & Chr(34)
         PrintLine(ficheronu, linea)
