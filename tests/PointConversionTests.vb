@@ -319,6 +319,22 @@ Public Class PointConversionTests
         End Try
     End Sub
 
+    ' A point file whose name has an ampersand makes a JXL job that an XML reader opens, with its
+    ' job name and an accented point name and code as they were.
+    <Fact>
+    Public Sub UnNombreConAmpersandSaleEnUnJxlValido()
+        Dim dir = Carpeta(), entrada = Path.Combine(dir, "R&D.txt")
+        File.WriteAllLines(entrada, {"Pé1 441250.125 4474820.500 652.310 Cañería"})
+        Try
+            Convierte(entrada, "JXL (Trimble)")
+            Dim jxl = XDocument.Load(Directory.GetFiles(dir, "R&D.*").Single(Function(f) f <> entrada))
+            Assert.Equal("R&D", jxl.Root.@jobName)
+            Assert.Equal({"Pé1", "Cañería"}, {jxl.Descendants("PointRecord").Single().<Name>.Value, jxl.Descendants("PointRecord").Single().<Code>.Value})
+        Finally
+            Cierra()
+        End Try
+    End Sub
+
     ' A blank line in the code table does not stop the DXF before its end.
     <Fact>
     Public Sub UnaLineaEnBlancoEnLaTablaDeCodigosNoCortaElDxf()
