@@ -269,10 +269,12 @@ Partial Public Class formconverpuntos
         linea = "</kml>"
         PrintLine(numfich, linea)
 
-        ' The file is closed only after the message is dismissed.
+        ' The file is closed only after the message is dismissed. PrintLine writes the system's
+        ' ANSI code page, so the file is then rewritten in the UTF-8 its header declares.
         mensaje(frase37, "A", frase31, respuesta)
         progresopun.Value = 0
         FileClose(numfich)
+        System.IO.File.WriteAllText(nomgentot, System.IO.File.ReadAllText(nomgentot, System.Text.Encoding.Default), New System.Text.UTF8Encoding(False))
 
         lonregconfig = Len(regconfig)
         numfichconfig = FreeFile()
