@@ -170,7 +170,7 @@ Partial Public Class formconverpuntos
         PrintLine(numfich, linea)
         linea = "<Document>"
         PrintLine(numfich, linea)
-        linea = vbTab & "<name>" & solonom & "</name>"
+        linea = vbTab & "<name>" & System.Security.SecurityElement.Escape(solonom) & "</name>"
         PrintLine(numfich, linea)
         linea = vbTab & "<open>1</open>"
         PrintLine(numfich, linea)
