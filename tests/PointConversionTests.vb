@@ -319,18 +319,31 @@ Public Class PointConversionTests
         End Try
     End Sub
 
-    ' A point file whose name has an ampersand makes a JXL job that an XML reader opens, with its
-    ' job name and an accented point name and code as they were.
+    ' A point file whose name has an ampersand makes a JXL job and a Google Earth file that an XML
+    ' reader opens, with that name and an accented point name and code as they were.
     <Fact>
-    Public Sub UnNombreConAmpersandSaleEnUnJxlValido()
+    Public Sub UnNombreConAmpersandSaleEnUnJxlYUnKmlValidos()
         Dim dir = Carpeta(), entrada = Path.Combine(dir, "R&D.txt")
         File.WriteAllLines(entrada, {"Pé1 441250.125 4474820.500 652.310 Cañería"})
+        ' The country and datum offered are accepted.
+        Dim datum As New Timer With {.Interval = 150}
+        AddHandler datum.Tick, Sub()
+                                   Dim s = Application.OpenForms.OfType(Of FormSelec_PaisDatum)().FirstOrDefault(Function(x) x.Visible)
+                                   If s IsNot Nothing Then s.aceptar.PerformClick()
+                               End Sub
         Try
             Convierte(entrada, "JXL (Trimble)")
             Dim jxl = XDocument.Load(Directory.GetFiles(dir, "R&D.*").Single(Function(f) f <> entrada))
             Assert.Equal("R&D", jxl.Root.@jobName)
             Assert.Equal({"Pé1", "Cañería"}, {jxl.Descendants("PointRecord").Single().<Name>.Value, jxl.Descendants("PointRecord").Single().<Code>.Value})
+            datum.Start()
+            Convierte(entrada, "Google Earth")
+            Dim ns As XNamespace = "http://www.opengis.net/kml/2.2"
+            Dim kml = XDocument.Load(Path.Combine(dir, "R&D.kml"))
+            Assert.StartsWith("R&D", kml.Root.Element(ns + "Document").Element(ns + "name").Value)
+            Assert.Equal("Pé1", kml.Descendants(ns + "Placemark").Single().Element(ns + "name").Value)
         Finally
+            datum.Stop()
             Cierra()
         End Try
     End Sub
