@@ -56,10 +56,11 @@ Partial Public Class formrepregraf
                             contaalza = contaalza + 1
                             ' The arrays are filled from index 1: the count is raised before
                             ' storing, so the count is also the index of the last name.
+                            If contaalza > UBound(matnomalza) Then ReDim Preserve matnomalza(contaalza)
                             matnomalza(contaalza) = nomalz
-                            ' This jumps past both loops to the file close, so only the first
-                            ' profile found under any alignment is listed.
-                            GoTo 83
+                            ' This resumes the outer loop at the next alignment, so the first
+                            ' profile found under each alignment is listed.
+                            GoTo 82
                         End If
                     Loop
 
