@@ -775,6 +775,24 @@ Public Class UtilitiesGraphicsTests
         Assert.Equal(esperado, File.ReadAllLines(salida))
     End Sub
 
+    <Fact>
+    Public Sub Grafico_de_landxml_lista_la_rasante_de_cada_eje()
+        ' Two alignments, each with its profile: the scan of the file lists both profiles.
+        Dim eje = Function(n As String) {"<Alignment name=""EJE" & n & """ length=""100"" staStart=""0"">", "<CoordGeom>", "</CoordGeom>",
+                                         "<Profile name=""EJE" & n & """>", "<ProfAlign name=""RAS" & n & """>", "<PVI>0 100</PVI>", "<PVI>100 102</PVI>",
+                                         "</ProfAlign>", "</Profile>", "</Alignment>"}
+        Dim xml = Fichero("dos_ejes.xml", {"<?xml version=""1.0""?>", "<LandXML version=""1.2"">", "<Alignments name=""P"">"}.Concat(eje("1")).Concat(eje("2")).Concat({"</Alignments>", "</LandXML>"}).ToArray())
+        Dim rasantes As String() = Nothing
+        Graficos(Sub(f)
+                     f.formatoeje.SelectedItem = "LANDXML"
+                     nomjobtot = xml
+                     f.nomjob4.Text = "dos_ejes.xml"
+                     Assert.True(f.graficalza4.Enabled)
+                     rasantes = Enumerable.Range(1, contaalza).Select(Function(i) matnomalza(i)).ToArray()
+                 End Sub)
+        Assert.Equal({"RAS1", "RAS2"}, rasantes)
+    End Sub
+
     ''' <summary>Opens the point graphic of <paramref name="fichero"/> in <paramref name="formato"/>, answering its dialogs with <paramref name="otro"/>.</summary>
     Private Shared Function GraficoPuntos(f As formrepregraf, formato As String, fichero As String, otro As Action(Of Form)) As formgraficpunto
         f.opcionpuntos.Checked = True
