@@ -325,6 +325,10 @@ Public Class Formdxf_alza
             TextEscala.Text = "1000"
         End If
         escalaH = escala
+        ' A ratio of 0 (an empty box, or a record 58 that holds none) falls back to the default
+        ' 10 : 1, or every height would be divided by 0.
+        If Val(TextrelacionHz.Text) = 0 Then TextrelacionHz.Text = "10"
+        If Val(TextrelacionV.Text) = 0 Then TextrelacionV.Text = "1"
         ' Example: scale 1000 with Hz 10 and V 1 gives escalaV 100. After ESCALARHV, one metre of
         ' height then draws 10 units while one metre of distance draws 1 unit.
         escalaV = escala * (Val(TextrelacionV.Text) / Val(TextrelacionHz.Text))
