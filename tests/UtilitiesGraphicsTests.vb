@@ -728,6 +728,43 @@ Public Class UtilitiesGraphicsTests
     End Sub
 
     <Fact>
+    Public Sub Grafico_de_cartografia_en_alzado_a_dxf_sin_relacion_guardada()
+        ' The profile graphic's DXF, where the ratio boxes show 0 (record 58 of the configuration
+        ' holds no ratio): every coordinate is a number.
+        Dim reg As New regisconfig
+        Dim n = FreeFile()
+        FileOpen(n, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , Len(reg))
+        FileGet(n, reg, 58) : reg.ci1 = 0 : reg.ci2 = 0 : Microsoft.VisualBasic.FileSystem.FilePut(n, reg, 58)
+        FileClose(n)
+        Dim mlo = Fichero("dxf.mlo", "Longitudinal", "------------", "0 100", "50 102.5", "100 101")
+        Dim salida = Path.Combine(Carpeta, "alzado.dxf")
+        If File.Exists(salida) Then File.Delete(salida)
+        Dim textos As New List(Of String)
+        Dim hecho = False
+        Graficos(Sub(f)
+                     Dim grafico = Cartografia(Of FormgraficCartografiaAlza)(f, 1, mlo)
+                     Contestando(textos, AddressOf grafico.ToolDXF.PerformClick,
+                                 otro:=Sub(d)
+                                           Dim dxf = TryCast(d, Formdxf_alza)
+                                           If dxf Is Nothing Then Return
+                                           ' Left once generar (whose message lets ticks in) has ended.
+                                           If hecho Then
+                                               If textos.Count > 0 Then dxf.salir.PerformClick()
+                                               Return
+                                           End If
+                                           hecho = True
+                                           Assert.Equal("0", dxf.TextrelacionHz.Text)
+                                           Poner(dxf, "nomgentot", salida)
+                                           dxf.nomgen.Text = "alzado.dxf"
+                                           dxf.BeginInvoke(New Action(Sub() dxf.generar.PerformClick()))
+                                       End Sub)
+                     grafico.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+        Assert.Equal(1, textos.Count)
+        Assert.DoesNotContain(File.ReadAllLines(salida), Function(l) l.Contains("NaN") Or l.Contains("Infinity"))
+    End Sub
+
+    <Fact>
     Public Sub Grafico_de_landxml_compactado_lo_descompacta()
         ' A LandXML file on one line is taken as compacted; the user agrees to unpack it and
         ' FormDescompactar writes one tag per line.
