@@ -258,7 +258,7 @@ Partial Public Class FormMallas
 
                                 If numerominutos1 >= 59.99 Then
                                     numerominutos1 = 0
-                                    SLonR1 = SLonR1 + 1
+                                    SLonR1 = SLonR1 + Sign(matxcol)
                                 End If
 
                             End If
@@ -303,7 +303,7 @@ Partial Public Class FormMallas
                                 numerominutos11 = numerominutos11 + 1
                                 If numerominutos11 >= 59.99 Then
                                     numerominutos11 = 0
-                                    SLatR1 = SLatR1 + 1
+                                    SLatR1 = SLatR1 + Sign(matycol)
                                 End If
                             End If
 
