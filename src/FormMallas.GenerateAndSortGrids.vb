@@ -224,7 +224,7 @@ Partial Public Class FormMallas
                         ' goes toward zero, so a negative value keeps its sign in all three parts.
                         ' For example, -82.51 gives degrees -82, minutes Truncate(-30.6) = -30 and
                         ' seconds (-30.6 + 30) * 60 = -36. The branches below take the absolute
-                        ' value of minutes and seconds, so the sign stays on the degrees only.
+                        ' value of every part and write the value's sign once, in front.
                         SLonR1 = Truncate(matxcol)
                         g = matxcol - SLonR1
                         numerominutos1 = Truncate(g * 60)
@@ -283,12 +283,12 @@ Partial Public Class FormMallas
                             ' to "05" keeps 82°05'36" as 82.0536, where the unpadded digits would
                             ' give 82.536.
                             If Len(cadmin) = 1 Then cadmin = "0" + cadmin
-                            ' Builds a packed DDD.MMSS value: the degrees, a point, two minute
-                            ' digits, then the seconds digits. Str puts a leading space before a
-                            ' positive number and a minus before a negative one. Val skips the
-                            ' space and keeps the sign, and both always use a period as decimal
-                            ' separator whatever the regional settings.
-                            CadenX = Str(SLonR1) & "." & cadmin & cadnum
+                            ' Builds a packed DDD.MMSS value: the sign, the degrees, a point, two
+                            ' minute digits, then the seconds digits. The sign is taken from the
+                            ' value, because the degrees of a west or south value under one degree
+                            ' are 0 and carry none. Val keeps the sign and always uses a period as
+                            ' decimal separator whatever the regional settings.
+                            CadenX = IIf(matxcol < 0, "-", "") & Abs(SLonR1) & "." & cadmin & cadnum
                             'Aqui ocurre la conversión de la cadena amodo numerico.
                             matxcol = Val(CadenX)
 
@@ -317,7 +317,7 @@ Partial Public Class FormMallas
 
                             cadmin = Trim(Str(numerominutos11))
                             If Len(cadmin) = 1 Then cadmin = "0" + cadmin
-                            CadenY = Str(SLatR1) & "." & cadmin & cadnum
+                            CadenY = IIf(matycol < 0, "-", "") & Abs(SLatR1) & "." & cadmin & cadnum
                             'Aqui ocurre la conversión de la cadena amodo numerico.
                             matycol = Val(CadenY)
 
@@ -347,7 +347,7 @@ Partial Public Class FormMallas
                             elimina_punto(cadenadec)
 
                             'Aqui ocurre la conversión de la cadena amodo numerico.
-                            matxcol = Val(Str(SLonR1) & "." & cadenadec)
+                            matxcol = Val(IIf(matxcol < 0, "-", "") & Abs(SLonR1) & "." & cadenadec)
 
                             '-----------Coordenadas Y
                             '----------------  se verifica el caso de los numeros negativos
@@ -359,7 +359,7 @@ Partial Public Class FormMallas
                             elimina_punto(cadenadec)
 
                             'Aqui ocurre la conversión de la cadena amodo numerico.
-                            matycol = Val(Str(SLatR1) & "." & cadenadec)
+                            matycol = Val(IIf(matycol < 0, "-", "") & Abs(SLatR1) & "." & cadenadec)
                             'Fin de la conversión 
 
                         End If

@@ -208,6 +208,31 @@ Public Class UtilitiesGraphicsTests
         Assert.Equal({"1,3.051375,40.070083,0.000", "2,3.051542,40.070083,0.000"}, lineas(1))
     End Sub
 
+    <Fact>
+    Public Sub Malla_geografica_al_oeste_y_al_sur_cerca_de_un_grado_entero()
+        ' Corner 0° 59' 59.995" W, 0° 59' 59.995" S, step 2.005" by 1", one row of two points. The
+        ' corner's seconds round up to a full degree: -1° 00' 00" is packed -1.000000 on both axes.
+        ' The second point, 0° 59' 57.99" W, lies less than a degree west: -0.595799.
+        Dim salida = Path.Combine(Carpeta, "malla_oeste.asc")
+        Dim textos As New List(Of String)
+        Mallas(salida, Sub(f)
+                           f.ComboTipoCoor.SelectedIndex = 1
+                           f.Comboformatosal.Text = "N , Longitud , Latitud , Z"
+                           f.Combogrados1.SelectedIndex = 0
+                           f.combogrados2.SelectedIndex = 0
+                           f.Combogrados3.SelectedIndex = 0
+                           f.textgradolon1.Text = "0" : f.textminlon1.Text = "59" : f.textseglon1.Text = "59.995" : f.comboLon1.Text = "W"
+                           f.textgradolat1.Text = "0" : f.textminlat1.Text = "59" : f.TextSeglat1.Text = "59.995" : f.comboLat1.Text = "S"
+                           f.Textgradolon2.Text = "0" : f.textminlon2.Text = "0" : f.textseglon2.Text = "2.005"
+                           f.textgradolat2.Text = "0" : f.textminlat2.Text = "0" : f.textSeglat2.Text = "1"
+                           f.textnfil.Text = "1"
+                           f.textncol.Text = "2"
+                           Contestando(textos, Sub() Pulsa(f.generar))
+                       End Sub)
+
+        Assert.Equal({"1,-1.000000,-1.000000,0.000", "2,-0.595799,-1.000000,0.000"}, File.ReadAllLines(salida))
+    End Sub
+
     ' ---------------------------------------------------------------- point projection (FormProyeccion_puntos)
 
     ''' <summary>
