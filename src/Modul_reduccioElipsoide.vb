@@ -123,9 +123,9 @@ Module Modul_reduccioElipsoide
     Public Sub UTM2GEO(ByVal Xval As Double, ByVal Yval As Double, ByVal Fus As Integer, ByVal Hemisferi As String, ByVal aval As Double, ByVal bval As Double, ByRef Latval As Double, ByRef Lonval As Double, ByRef EOval As String, ByRef Kval As Double, ByRef Converval As Double, ByRef Nval As Double)
         'Calculo de la latitud y la longitud
         MeridianoCentral = 6 * Fus - 183
-        ' The hemisphere comes from the module field UtmHemisferi, so set it before calling. South
-        ' removes the 10,000,000 m false northing.
-        If UtmHemisferi = "S" Then YSurEcuador = Yval - 10000000 Else YSurEcuador = Yval
+        ' The hemisphere comes from the Hemisferi argument. South removes the 10,000,000 m false
+        ' northing.
+        If Hemisferi = "S" Then YSurEcuador = Yval - 10000000 Else YSurEcuador = Yval
         Anum = 1 + 3 / 4 * ex ^ 2 + 45.0 / 64.0 * ex ^ 4 + 175.0 / 256.0 * ex ^ 6
         Bnum = 3 / 4 * ex ^ 2 + 15.0 / 16.0 * ex ^ 4 + 525.0 / 512.0 * ex ^ 6
         Cnum = 15.0 / 64.0 * ex ^ 4 + 105.0 / 256.0 * ex ^ 6
