@@ -363,8 +363,14 @@ Partial Public Class FormCalculaGeodesica
         latseg = ((ALFA3 - latgrad) * 60 - latmin) * 60
 
         If ambito = "local" And Not (ComboGeoide.Text = frase37) Then
-            ' Zortogeneral holds the orthometric height last stored by
-            ' trans_Geodesicas_Geocentricas, so this undulation depends on that earlier call.
+            ' Zortogeneral holds the orthometric height the global step of this calculation
+            ' stored (CalOndulacionFets set). Without that step, as from geocentric input, the
+            ' point's own undulation gives it here, when the geoid is in use (its combo enabled).
+            If Not CalOndulacionFets And Not finalizar And ComboGeoide.Enabled Then
+                calcul_ondulacio(ambito, longrad, lonmin, lonseg, latgrad, latmin, latseg, zort)
+                If finalizar = True Then Exit Sub
+                Zortogeneral = cotaelip - zort
+            End If
             zort = cotaelip - Zortogeneral
             textNN2g.Text = Format(zort, "0.000")
             textNN2p.Text = Format(zort, "0.000")

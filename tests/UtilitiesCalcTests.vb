@@ -215,6 +215,39 @@ Public Class UtilitiesCalcTests
     End Sub
 
     ''' <summary>
+    ''' From geocentric coordinates no earlier step gives the point's orthometric height: with a
+    ''' grid of 50 m, WGS84 X 4886078.814, Y -256068.540, Z 4078049.851 (40°N 3°W, h 100 on
+    ''' GRS80) is h 100 on ETRS89, undulation 50 and orthometric height 50 (not from a height an
+    ''' earlier calculation left). The geoid is set back to none.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_ondulacion_del_geoide_desde_geocentricas()
+        Programa.Arrancar()
+        Dim carpeta = direccionbase & "/Geoides"
+        Try
+            Directory.CreateDirectory(carpeta)
+            Dim fila As String = String.Join(" ", Enumerable.Repeat("50.0", 1441))
+            File.WriteAllLines(carpeta & "/EGM96.asc", Enumerable.Repeat(fila, 202))
+            Geodesica(Sub(f)
+                          f.CheckDatum.Checked = True
+                          f.ComboPais.SelectedItem = "Europa"
+                          f.ComboDatum.SelectedItem = "30/ETRS89"
+                          f.ComboGeoide.SelectedItem = "EGM96"
+                          Tipos(f, 0, 1)
+                          f.TextXecef1.Text = "4886078.814"
+                          f.TextYecef1.Text = "-256068.540"
+                          f.TextZecef1.Text = "4078049.851"
+                          f.calcula_Iz_De.PerformClick()
+                          Assert.InRange(Val(f.textHelip2.Text), 99.999, 100.001)
+                          Assert.Equal({"50.000", "50.000"}, {f.textNN2g.Text, f.textZelip2.Text})
+                          f.ComboGeoide.SelectedIndex = 0
+                      End Sub)
+        Finally
+            If Directory.Exists(carpeta) Then Directory.Delete(carpeta, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' A longitude past 360° is reported and set to 360, and a longitude far from the zone's central
     ''' meridian is reported too; nothing is computed.
     ''' </summary>
@@ -534,6 +567,8 @@ Public Class UtilitiesCalcTests
     Public Sub Geodesica_geocentricas_en_el_meridiano_180()
         Geodesica(Sub(f)
                       f.CheckDatum.Checked = False
+                      ' No geoid: the form may start on UTM with EGM96, whose grid is not here.
+                      f.ComboGeoide.SelectedIndex = 0
                       Tipos(f, 0, 1)
                       Dim elipsoide = {f.ComboElipso1, f.ComboElipso2}.Single(Function(c) c.Enabled)
                       elipsoide.SelectedItem = "Internacional 1924"
