@@ -17,10 +17,10 @@ Partial Public Class FormCalculaGeodesica
         Dim type As String
         Dim a, b As Integer
         Dim lin As String
-        ' Rows 1 to 200 are used and row 0 is never filled. A file with more than 200 accepted
-        ' points raises an index-out-of-range error.
-        Dim matprimerOri(200, 1) As String
-        Dim matprimerDesti(200, 1) As String
+        ' Rows from 1 are used and row 0 is never filled. Each is sized below to its file's line
+        ' count, which no count of accepted points can pass.
+        Dim matprimerOri(,) As String
+        Dim matprimerDesti(,) As String
 
         Dim terminacion As String
         Dim filor As Integer
@@ -60,6 +60,8 @@ Partial Public Class FormCalculaGeodesica
             finalizar = True
             Exit Sub
         End If
+        ReDim matprimerOri(IO.File.ReadAllLines(nomentratotOri).Length, 1)
+        ReDim matprimerDesti(IO.File.ReadAllLines(nomentratotDesti).Length, 1)
 
         'leemos el fichero de Data_Convert
         a = FreeFile()

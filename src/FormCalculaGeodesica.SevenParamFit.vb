@@ -92,15 +92,16 @@ Partial Public Class FormCalculaGeodesica
         Dim pirata As Object
         pirata = 3.141592653589793
 
-        ' Point arrays use indices 1 to 200 and leave index 0 unused, so each file can supply at
-        ' most 200 points.
-        ReDim matORI(200, 3)
-        ReDim matORIini(200, 3)
-        ReDim matORIss(200)
-        ReDim matORIssini(200)
-        ReDim matDESTI(200, 3)
-        ReDim matDESTIini(200, 3)
-        ReDim matDESTIss(200)
+        ' Point arrays use indices from 1 and leave index 0 unused. They take as many rows as the
+        ' longer file has lines, which no count of points read from either file can pass.
+        Dim filas As Integer = Math.Max(IO.File.ReadAllLines(nomOri).Length, IO.File.ReadAllLines(nomDesti).Length)
+        ReDim matORI(filas, 3)
+        ReDim matORIini(filas, 3)
+        ReDim matORIss(filas)
+        ReDim matORIssini(filas)
+        ReDim matDESTI(filas, 3)
+        ReDim matDESTIini(filas, 3)
+        ReDim matDESTIss(filas)
 
         Dim directorio As String = ""
         ' matA and matInv refer to the arrays matuno and inversa3 and do not copy them, so filling

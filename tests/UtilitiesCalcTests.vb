@@ -541,6 +541,52 @@ Public Class UtilitiesCalcTests
     End Sub
 
     ''' <summary>
+    ''' Seven parameters from files (Ficheros tab) of more than 200 common points: 210 WGS84
+    ''' geocentric points and the same points moved by +100, -50, +30 m give a pure translation of
+    ''' 100, 50 and 30 m each way (no rotation, no scale). The results dialog is left without
+    ''' saving a country.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_siete_parametros_con_mas_de_200_puntos()
+        Programa.Arrancar()
+        Dim origen = direccionbase & "/siete_origen.txt", destino = direccionbase & "/siete_destino.txt"
+        Dim puntos = Enumerable.Range(1, 210)
+        File.WriteAllLines(origen, puntos.Select(Function(i) String.Format(Globalization.CultureInfo.InvariantCulture, "P{0} {1:0.000} {2:0.000} {3:0.000}",
+                                                                           i, 4886078.814 + (i Mod 15) * 1000, -256068.54 + (i \ 15) * 1000, 4078049.851 + (i Mod 7) * 500)))
+        File.WriteAllLines(destino, puntos.Select(Function(i) String.Format(Globalization.CultureInfo.InvariantCulture, "P{0} {1:0.000} {2:0.000} {3:0.000}",
+                                                                            i, 4886178.814 + (i Mod 15) * 1000, -256118.54 + (i \ 15) * 1000, 4078079.851 + (i Mod 7) * 500)))
+        Dim traslaciones As String() = Nothing
+        Dim respuestas = Dialogos(Archivo(origen), Paso(Of FormMultiple5)(Sub(d) d.aceptar.PerformClick()),
+                                  Archivo(destino), Paso(Of FormMultiple5)(Sub(d) d.aceptar.PerformClick()),
+                                  Paso(Of FormCalGeo_7param)(Sub(d)
+                                                                 traslaciones = {d.textXde.Text, d.textYde.Text, d.textZde.Text, d.textXa.Text, d.textYa.Text, d.textZa.Text}
+                                                                 d.salir.PerformClick()
+                                                             End Sub),
+                                  Paso(Of Formmsgbox)(Sub(m) m.boton2.PerformClick()))
+        Try
+            Geodesica(Sub(f)
+                          f.TabControl1.SelectedIndex = 1
+                          f.checkDatumArchi.Checked = True
+                          f.ComboPaisArchi.SelectedItem = "Europa"
+                          f.Check7Param.Checked = True
+                          f.combo1Archi.SelectedIndex = 0
+                          f.combo2Archi.SelectedIndex = 0
+                          f.comboModoArchi.SelectedItem = "Global"
+                          Pulsa(f.eligeentra)
+                          Pulsa(f.eligesal)
+                          Pulsa(f.Calcular_7param)
+                          f.Check7Param.Checked = False
+                      End Sub)
+            Assert.NotNull(traslaciones)
+            Assert.Equal({100.0, 50.0, 30.0, 100.0, 50.0, 30.0}, traslaciones.Select(Function(t) Math.Round(Math.Abs(Val(t)), 3)))
+        Finally
+            respuestas.Stop()
+            File.Delete(origen)
+            File.Delete(destino)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Degrees and decimal minutes typed with a decimal comma: the worked example's point,
     ''' 1°43,075295'E 52°39,4542183'N, is still E 651409.903, N 313177.270.
     ''' </summary>
