@@ -456,11 +456,11 @@ tugobernicolas1:
                         zzz = Val(campos(j))
                     End If
 
-                    If campoInDestiCal(j) = "Latitud" Then
+                    If campoInDestiCal(j) = frase34 Then
                         latitud = Val(campos(j))
                         latitud_doble = campos(j)
                     End If
-                    If campoInDestiCal(j) = "Longitud" Then
+                    If campoInDestiCal(j) = frase33 Then
                         longitud = Val(campos(j))
                         longitud_doble = campos(j)
                     End If

@@ -587,6 +587,81 @@ Public Class UtilitiesCalcTests
     End Sub
 
     ''' <summary>
+    ''' In English too, a geodetic destination file is read: 12 points as longitude, latitude and h
+    ''' on WGS84, and the same points moved by +100, -50, +30 m in X, Y, Z given on GRS80 (the
+    ''' ellipsoid of Europa 30/ETRS89), give that translation each way.
+    ''' </summary>
+    <Fact>
+    Public Sub Geodesica_siete_parametros_en_ingles_con_destino_en_geodesicas()
+        Programa.Arrancar()
+        Dim origen = direccionbase & "/siete_origen_gb.txt", destino = direccionbase & "/siete_destino_gb.txt"
+        Dim puntos = Enumerable.Range(1, 12)
+        Dim x = Function(i As Integer) 4886078.814 + (i Mod 4) * 1000
+        Dim y = Function(i As Integer) -256068.54 + (i \ 4) * 1000
+        Dim z = Function(i As Integer) 4078049.851 + (i Mod 3) * 500
+        ' Geocentric to geodetic, iterated, on an ellipsoid of a = 6378137 m and 1/f = inversa.
+        Dim geodesicas As Func(Of Double, Double, Double, Double, String) =
+            Function(gx, gy, gz, inversa)
+                Dim a = 6378137.0, e2 = (2 - 1 / inversa) / inversa
+                Dim p = Math.Sqrt(gx * gx + gy * gy), lat = Math.Atan2(gz, p * (1 - e2)), h = 0.0
+                For k = 1 To 10
+                    Dim n = a / Math.Sqrt(1 - e2 * Math.Sin(lat) ^ 2)
+                    h = p / Math.Cos(lat) - n
+                    lat = Math.Atan2(gz, p * (1 - e2 * n / (n + h)))
+                Next
+                Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0:0.0000000000} {1:0.0000000000} {2:0.0000}", Math.Atan2(gy, gx) * 180 / Math.PI, lat * 180 / Math.PI, h)
+            End Function
+        File.WriteAllLines(origen, puntos.Select(Function(i) "P" & i & " " & geodesicas(x(i), y(i), z(i), 298.257223563)))
+        File.WriteAllLines(destino, puntos.Select(Function(i) "P" & i & " " & geodesicas(x(i) + 100, y(i) - 50, z(i) + 30, 298.257222101)))
+        Dim traslaciones As String() = Nothing
+        Dim respuestas = Dialogos(Archivo(origen), Paso(Of FormMultiple5)(Sub(d) d.aceptar.PerformClick()),
+                                  Archivo(destino), Paso(Of FormMultiple5)(Sub(d) d.aceptar.PerformClick()),
+                                  Paso(Of FormCalGeo_7param)(Sub(d)
+                                                                 traslaciones = {d.textXde.Text, d.textYde.Text, d.textZde.Text, d.textXa.Text, d.textYa.Text, d.textZa.Text}
+                                                                 d.salir.PerformClick()
+                                                             End Sub),
+                                  Paso(Of Formmsgbox)(Sub(m) m.boton2.PerformClick()))
+        ' The language is chosen as a user does, in Configuration.
+        Dim idiomaIngles = Sub(ingles As Boolean)
+                               Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+                                   Sub(m)
+                                       Programa.DesdeMenu(Of FormIdiomaCFG)(m.confidiomaico,
+                                           Sub(d)
+                                               If ingles Then d.opcioningles.Checked = True Else d.opcionespañol.Checked = True
+                                               d.salir.PerformClick()
+                                           End Sub)
+                                       Pulsa(m.retorno)
+                                   End Sub)
+                           End Sub
+        Try
+            idiomaIngles(True)
+            Geodesica(Sub(f)
+                          Assert.Equal("Geodetic", CStr(f.combo1Archi.Items(1)))
+                          f.TabControl1.SelectedIndex = 1
+                          f.checkDatumArchi.Checked = True
+                          f.ComboPaisArchi.SelectedItem = "Europa"
+                          f.ComboDatumArchi.SelectedItem = "30/ETRS89"
+                          f.ComboGeoideArchi.SelectedIndex = 0
+                          f.Check7Param.Checked = True
+                          f.comboModoArchi.SelectedItem = "Global"
+                          f.combo1Archi.SelectedIndex = 1
+                          f.combo2Archi.SelectedIndex = 1
+                          Pulsa(f.eligeentra)
+                          Pulsa(f.eligesal)
+                          Pulsa(f.Calcular_7param)
+                          f.Check7Param.Checked = False
+                      End Sub)
+            Assert.NotNull(traslaciones)
+            Assert.Equal({100.0, 50.0, 30.0, 100.0, 50.0, 30.0}, traslaciones.Select(Function(t) Math.Round(Math.Abs(Val(t)), 2)))
+        Finally
+            idiomaIngles(False)
+            respuestas.Stop()
+            File.Delete(origen)
+            File.Delete(destino)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Degrees and decimal minutes typed with a decimal comma: the worked example's point,
     ''' 1°43,075295'E 52°39,4542183'N, is still E 651409.903, N 313177.270.
     ''' </summary>
