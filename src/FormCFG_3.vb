@@ -812,6 +812,8 @@ Public Class FormCFG_3
 
         If totregistro = -1 Then Exit Sub
 
+        cambios = True
+
         For i As Integer = 0 To totregistro
             If Datagrid1.Item(0, i).Selected Then registroselec = i
         Next i

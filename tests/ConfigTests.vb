@@ -201,6 +201,36 @@ Public Class ConfigTests
     End Sub
 
     ''' <summary>
+    ''' A code deleted from a saved list is unsaved: Salir asks, and Yes saves the list without it.
+    ''' </summary>
+    <Fact>
+    Public Sub Codificacion_borrar_y_salir_pregunta_y_guarda_el_borrado()
+        Programa.Arrancar()
+        File.WriteAllLines(Path.Combine(direccionbase, "codigos_borra.txt"), {"P1,EJES,2,7,BLQ1,", "P2,EJES,2,7,BLQ1,"})
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG_3)(m.confcodificacionico,
+                    Sub(f)
+                        AlAbrir(Of selec_cod)(Sub(s)
+                                                  s.nomASC.Text = direccionbase & "\codigos_borra.txt"
+                                                  s.nomCOD.Text = direccionbase & "\codigos_borra.cod"
+                                                  s.aceptar.PerformClick()
+                                              End Sub)
+                        f.importar.PerformClick()
+                        Pulsa(f.borrar)
+                        ' Yes to the save question, then OK to the notice of the save.
+                        AlAbrir(Of Formmsgbox)(Sub(x)
+                                                   AlAbrir(Of Formmsgbox)(Sub(y) y.boton1.PerformClick())
+                                                   x.boton1.PerformClick()
+                                               End Sub)
+                        Pulsa(f.salir)
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal({"P1"}, File.ReadAllLines(Path.Combine(direccionbase, "codigos_borra.cod")).Skip(2).Select(Function(l) l.Split(","c)(0).Trim()))
+    End Sub
+
+    ''' <summary>
     ''' A list whose last line is blank is imported and opened: the blank line gives no code.
     ''' </summary>
     <Fact>
