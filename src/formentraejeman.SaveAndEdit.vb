@@ -38,7 +38,7 @@ Partial Class formentraejeman
 
             cacho1 = ""
             cacho2 = ""
-            cacho1 = Datagrid1.Item(0, totregistro - 1).Value
+            If totregistro > 0 Then cacho1 = Datagrid1.Item(0, totregistro - 1).Value
             ' Row totregistro is the end point, so totregistro - 1 is the last segment. An
             ' alignment ending in a clothoid offers to close it with a 0.01 element: a straight
             ' after an arc-to-clothoid, or an arc after a straight-to-clothoid.
@@ -282,7 +282,7 @@ Partial Class formentraejeman
 
         cacho1 = ""
         cacho2 = ""
-        cacho1 = Datagrid1.Item(0, totregistro - 1).Value
+        If totregistro > 0 Then cacho1 = Datagrid1.Item(0, totregistro - 1).Value
         If cacho1 = "Clotoide" Then
             If totregistro >= 2 Then
                 cacho2 = Datagrid1.Item(0, totregistro - 2).Value

@@ -155,6 +155,35 @@ Public Class EditorTunnelTests
         Assert.Equal("500.000000", Lineas(fichero)(6)(1))
     End Sub
 
+    ' A plan whose only element is deleted keeps its start point, and is saved as that point alone,
+    ' by Save and by Save As.
+    <Fact>
+    Public Sub EjeConSoloElPuntoInicialSeGuarda()
+        fichero = Path.Combine(carpeta, "eje_ini.mpl")
+        Dim otro = Path.Combine(carpeta, "eje_ini2.mpl")
+        Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+            Sub(f)
+                Pulsa(f.NuevoToolStripMenuItem)
+                f.oppkini.Checked = True
+                f.Textpk.Text = "0" : f.Textx.Text = "1000" : f.Texty.Text = "2000" : f.Textacimut.Text = "50"
+                Pulsa(f.insertar)
+                f.oprecta.Checked = True : f.Textlon.Text = "100" : Pulsa(f.insertar)
+                Pulsa(f.GuardarToolStripMenuItem)
+                f.Datagrid1.CurrentCell = f.Datagrid1(0, 0)
+                Pulsa(f.ToolBorrar)
+                Assert.Equal(1, f.Datagrid1.RowCount)
+                Pulsa(f.GuardarToolStripMenuItem)
+                fichero = otro
+                Pulsa(f.GuardarComoToolStripMenuItem)
+                Pulsa(f.SalirToolStripMenuItem)
+                Assert.False(f.Visible)
+            End Sub))
+        For Each guardado As String()() In {Lineas(Path.Combine(carpeta, "eje_ini.mpl")), Lineas(otro)}
+            Assert.Equal({"p.i", "p.f"}, guardado.Select(Function(c) c(0)).ToArray())
+            Assert.Equal("1000.000000", guardado(1)(2))
+        Next
+    End Sub
+
     ' A plan exported as LandXML under a name with "&" is still XML, with that name.
     <Fact>
     Public Sub EjeExportadoALandxmlConAmpersandEnElNombre()
