@@ -1606,7 +1606,7 @@ sigue1:
         If respuesta = "7" Then Exit Sub
         If respuesta = "6" Then
             sec = carpetaselec.Text & "\" & ListAsign.Text & ".mtu"
-            If sec = "" Then Exit Sub
+            If Trim(ListAsign.Text) = "" Then Exit Sub
             Kill(sec)
             mensaje(frase14, "A", frase0, respuesta)
             ListAsign.Text = ""

@@ -577,6 +577,21 @@ Public Class EditorTunnelTests
         Assert.Equal({"250.000", "300.000", "400.000"}, Lineas(Path.Combine(carpeta, "UNPK.mtu"), 0).Where(Function(c) c.Length = 4).Select(Function(c) c(0)).ToArray())
     End Sub
 
+    ' Eliminar confirmed with no assignment picked deletes nothing, and the assignments stay.
+    <Fact>
+    Public Sub EliminarSinAsignacionElegidaNoBorraNada()
+        File.WriteAllText(Path.Combine(carpeta, "QUEDA.mtu"), "")
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+            Sub(a)
+                Assert.Equal(-1, a.ListAsign.SelectedIndex)
+                Pulsa(a.eliminarAsign)
+                Assert.Equal({"QUEDA"}, a.ListAsign.Items.Cast(Of String)().ToArray())
+                Pulsa(a.salir)
+            End Sub))
+        Assert.True(File.Exists(Path.Combine(carpeta, "QUEDA.mtu")))
+        Assert.Equal({leeretiqueta("Asign_sec", "frase13")}, mensajes.ToArray())
+    End Sub
+
     ' An arc whose end lies farther than its diameter cannot be drawn: the user is told.
     <Fact>
     Public Sub ArcoMasCortoQueSuCuerdaSeAvisa()
