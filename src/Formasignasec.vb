@@ -1608,11 +1608,15 @@ sigue1:
             sec = carpetaselec.Text & "\" & ListAsign.Text & ".mtu"
             If Trim(ListAsign.Text) = "" Then Exit Sub
             Kill(sec)
+            If sec = nomasignatot Then
+                nomasignatot = ""
+                registro = -1
+                cambios = False
+            End If
             mensaje(frase14, "A", frase0, respuesta)
             ListAsign.Text = ""
             actualizar_ListAsign()
-            ' Only grid columns 0 to 2 are blanked. matgrid and registro keep the deleted
-            ' assignment's rows.
+            ' Only grid columns 0 to 2 are blanked. matgrid keeps the deleted assignment's rows.
             For fil = 0 To grid1.RowCount - 1
                 For para = 0 To 2
                     planid = fil

@@ -592,6 +592,26 @@ Public Class EditorTunnelTests
         Assert.Equal({leeretiqueta("Asign_sec", "frase13")}, mensajes.ToArray())
     End Sub
 
+    ' The open assignment, once deleted, is not written back by Guardar.
+    <Fact>
+    Public Sub EliminarLaAsignacionAbiertaNoLaGuardaDeNuevo()
+        File.WriteAllLines(Path.Combine(carpeta, "ARCO.sec"), {"ARCO",
+            "        Punto I    -5.000       0.000     0.000      0.0000     0.000 No"})
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+            Sub(a)
+                nombre = "BORRA"
+                Pulsa(a.nuevoAsign)
+                a.Textpkini.Text = "0" : a.Textpkfin.Text = "100" : a.Combosec.Text = "ARCO"
+                Pulsa(a.Boton1)
+                Pulsa(a.guardar)
+                a.ListAsign.SelectedIndex = a.ListAsign.Items.IndexOf("BORRA")
+                Pulsa(a.eliminarAsign)
+                Pulsa(a.guardar)
+                Pulsa(a.salir)
+            End Sub))
+        Assert.False(File.Exists(Path.Combine(carpeta, "BORRA.mtu")))
+    End Sub
+
     ' An arc whose end lies farther than its diameter cannot be drawn: the user is told.
     <Fact>
     Public Sub ArcoMasCortoQueSuCuerdaSeAvisa()
