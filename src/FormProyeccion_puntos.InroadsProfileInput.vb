@@ -12,7 +12,7 @@ Partial Public Class FormProyeccion_puntos
     Dim punto(15000) As Integer
     Dim coor(1, 15000) As Integer
     Dim j, k, n, arc, nin, c As Integer
-    Dim alzada, entra As Boolean
+    Dim alzada, entra, cierreunico As Boolean
     Dim frase, linea0 As String
     Dim alz As Integer
     Dim frase4, apt As String
@@ -478,6 +478,7 @@ siguexml:
                 ' point, so the alignment has two records. pkendstr and cotaendstr still hold that
                 ' element's values.
                 If j = 4 Then
+                  cierreunico = True
                   Call rutpunto(pkendstr)
                   Call rutpunto(cotaendstr)
                   j = j + 1
@@ -658,12 +659,13 @@ repasapvt:
               pendant = (cota2 - cot01) * 100 / (pke1 - apteclo)
               pendant = Math.Round(pendant, 4)
               p2 = pendant
+              If c = j And cierreunico Then p2 = 0
               FileGet(RegAlzado, elemento, c)
               elemento.apenentra = pendant2
               elemento.apensale = p2
               FilePut(RegAlzado, elemento, c)
             End If
-            If c = j And c <> 4 Then
+            If c = j And c <> 4 And Not cierreunico Then
               FileGet(RegAlzado, elemento, c)
               apteclo = elemento.apk
               cot01 = elemento.acota

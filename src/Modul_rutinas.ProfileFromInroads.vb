@@ -16,7 +16,7 @@ Partial Module Modul_rutinas
         Dim f3, f4, contrec, l1, l5, p, w, codasc, z, u, j, j1, ben1, r1, cad As Integer
         Dim lar, scot, x, y, s, v, v1, vt, vt1, xt, ytot, xt1, ytot1, h1, h2, xv As Double
         Dim rctra, rctre, rctre1, pencur, stot1, rctot, rctot1, rc, rc1, rca, rp1, rpi, rpf, sc, rintram, rfintram As Double
-        Dim cabe As Boolean
+        Dim cabe, cierreunico As Boolean
         On Error GoTo 2
         mens3 = leeretiqueta(etiqindex, "frase0")
         msg1 = leeretiqueta(etiqindex, "frase24")
@@ -497,6 +497,7 @@ Partial Module Modul_rutinas
                             ' end station and elevation, entering with the last leaving grade, so
                             ' the profile has at least two points.
                             If contrec = 4 Then
+                                cierreunico = True
                                 ''''''''' descargar el registro inicial fic xalz
                                 rutpunto(l3)
                                 rutpunto(l4)
@@ -668,20 +669,22 @@ Partial Module Modul_rutinas
                             FileGet(f4, reg_med_alza, z)
                             ' The last record has no following point. Its columna3 and columna2
                             ' give the station and elevation to aim at, so its leaving grade can
-                            ' still be computed.
+                            ' still be computed. The closing record of a single element is the
+                            ' end itself: it leaves with no grade.
                             xt1 = Val(reg_med_alza.columna3)
                             ytot1 = Val(reg_med_alza.columna2)
                         End If
                         pencur = (ytot1 - y) * 100 / (xt1 - x)
                         pencur = Math.Round(pencur, 4)
                         rctre1 = pencur
+                        If z = contrec And cierreunico Then rctre1 = 0
                         FileGet(f4, reg_med_alza, z)
                         reg_med_alza.apenentra = rctre
                         reg_med_alza.apensale = rctre1
                         FilePut(f4, reg_med_alza, z)
                     End If
 
-                    If z = contrec And Not (z = 4) Then
+                    If z = contrec And Not (z = 4) And Not cierreunico Then
                         FileGet(f4, reg_med_alza, z)
                         x = reg_med_alza.apk
                         y = reg_med_alza.acota

@@ -15,7 +15,7 @@ Partial Public Class formconvereje
         Dim cotaprev As Double
         Dim indicelib As Double
         Dim pkfinaltram As Double
-        Dim datoss As Boolean
+        Dim datoss, cierreunico As Boolean
         Dim datosmedidas As Boolean
         Dim tip, canvi, xavis As Boolean
         Dim moviment As Modul_variables.regismedioplanta
@@ -1321,6 +1321,7 @@ Partial Public Class formconvereje
                                 ' read, using that element's end station and elevation. With
                                 ' more elements it is added after the grade pass below.
                                 If total = 4 Then
+                                    cierreunico = True
                                     Call rutpunto(pkendstr)
                                     Call rutpunto(cotaendstr)
                                     total = total + 1
@@ -1521,6 +1522,7 @@ Partial Public Class formconvereje
                             p3 = ((cotactusig - cotactu) * 100) / (pkactusig - pkactu)
                             p3 = Math.Round(p3, 4)
                             pensalida = p3
+                            If i = total And cierreunico Then pensalida = 0
 
                             FileGet(numfichmedio, mivalt, i)
                             mivalt.apenentra = pentrada
@@ -1528,7 +1530,7 @@ Partial Public Class formconvereje
                             FilePut(numfichmedio, mivalt, i)
 
                         End If
-                        If i = total And i <> 4 Then
+                        If i = total And i <> 4 And Not cierreunico Then
 
                             FileGet(numfichmedio, mivalt, i)
                             pkactu = mivalt.apk

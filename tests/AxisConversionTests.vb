@@ -443,6 +443,39 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' A profile of a single grade written to InRoads keeps its two points when read back, in the
+    ''' profile graphic and in the conversion: no point is added at station 0, elevation 0.
+    ''' </summary>
+    <Fact>
+    Public Sub UnAlzadoInroadsDeUnaSolaRasanteSeLeeConSusDosPuntos()
+        Dim ida As String = Carpeta(), vuelta As String = Carpeta(), pks As Double() = Nothing
+        File.WriteAllText(Path.Combine(ida, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(ida, "eje.maz"),
+            "       0.00000    100.0000      0.0000      0.0000       0.000000     2.000000       0.0000     550.0000" & vbCrLf &
+            "     550.00000    111.0000      0.0000      0.0000       2.000000     0.000000     550.0000     550.0000")
+        ' Once converted, the InRoads file is left with its one grade (the closing element of no
+        ' length dropped) and its profile graphic read (the form stays, and with it this handler,
+        ' for the conversion back).
+        Convierte("DATACONVERT", "INROADS", Path.Combine(ida, "eje.mpl"), Path.Combine(ida, "eje.maz"),
+                  antes:=Sub(f) AddHandler f.conversion.Click,
+                                    Sub()
+                                        If pks IsNot Nothing Then Return
+                                        Dim xml As String = Path.Combine(ida, "eje.xml")
+                                        File.WriteAllText(xml, Text.RegularExpressions.Regex.Replace(File.ReadAllText(xml),
+                                            " *<VerticalLine style=""Eje"" length=""0\.000000"".*?</VerticalLine>\r?\n", "", Text.RegularExpressions.RegexOptions.Singleline))
+                                        Pulsa(f.graficalza4)
+                                        Dim g = Application.OpenForms.OfType(Of Formgraficalza)().Single()
+                                        pks = g.ToolComboPK.Items.Cast(Of Double)().ToArray()
+                                        g.SalirToolStripMenuItem.PerformClick()
+                                    End Sub)
+        Assert.Equal(1, Text.RegularExpressions.Regex.Matches(File.ReadAllText(Path.Combine(ida, "eje.xml")), "<VerticalLine ").Count)
+        File.Copy(Path.Combine(ida, "eje.xml"), Path.Combine(vuelta, "eje.xml"))
+        Convierte("INROADS", "DATACONVERT", Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "eje.xml"))
+        Assert.Equal({0.0, 550}, pks)
+        Assert.Equal({0.0, 550}, Numeros(Path.Combine(vuelta, "eje.maz")).Select(Function(c) c(0)))
+    End Sub
+
+    ''' <summary>
     ''' In the section calculator, a file chosen for comparison is not the copy's destination: a
     ''' copy started with no destination chosen leaves that file as it was.
     ''' </summary>
