@@ -1092,11 +1092,11 @@ Public Class FormTransfer
     End Sub
     ''' <summary>
     ''' Counts only direct folders and files, hidden ones included. A blank path (no PC path saved
-    ''' yet) or one containing a dot gives 0.
+    ''' yet), a folder that no longer exists or a path containing a dot gives 0.
     ''' </summary>
     Private Sub rut_comprobarnumficherocarpetas(ByVal rutaraiz2 As String, ByRef n As Integer)
         n = 0
-        If InStr(rutaraiz2, ".", CompareMethod.Text) = 0 And Trim(rutaraiz2) <> "" Then
+        If InStr(rutaraiz2, ".", CompareMethod.Text) = 0 And IO.Directory.Exists(rutaraiz2) Then
             For Each sDirectorio As String In My.Computer.FileSystem.GetDirectories(rutaraiz2)
                 n = n + 1
             Next

@@ -62,13 +62,14 @@ Public Class TransferTests
 
     ''' <summary>
     ''' Opens the transfer as a user does, from the main menu's icon, with the collector connected
-    ''' and no PC folder saved yet (first use: the PC tree starts at the drives). The job runs on
-    ''' the form, which is then left with its Exit button; message boxes get their first button.
+    ''' and the PC folder guardada saved (none by default: first use, the PC tree starts at the
+    ''' drives). The job runs on the form, which is then left with its Exit button; message boxes
+    ''' get their first button.
     ''' </summary>
-    Private Shared Sub Transfiere(ByVal colector As String, ByVal avisos As List(Of String), ByVal trabajo As Action(Of FormTransfer))
+    Private Shared Sub Transfiere(ByVal colector As String, ByVal avisos As List(Of String), ByVal trabajo As Action(Of FormTransfer), Optional ByVal guardada As String = "")
         Environment.SetEnvironmentVariable(Dispositivo, colector)
         Programa.Arrancar()
-        Ultima_carpeta_PC("")
+        Ultima_carpeta_PC(guardada)
         Dim t = Responder(avisos)
         Try
             Programa.DesdeMenu(Of FormTransfer)(Programa.Menu.transferico,
@@ -156,6 +157,26 @@ Public Class TransferTests
         Finally
             Directory.Delete(colector, True)
             Directory.Delete(pc, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Abre_con_la_carpeta_PC_guardada_ya_borrada()
+        Dim colector = Carpeta()
+        Dim borrada = Carpeta("Obra/eje1.txt")
+        Directory.Delete(borrada, True)
+        Dim avisos As New List(Of String)
+        Try
+            Transfiere(colector, avisos,
+                Sub(f)
+                    ' The drives follow the saved folder, and the PC tree starts at the first of them.
+                    Assert.Equal(DriveInfo.GetDrives().Select(Function(u) u.Name), f.Combo2.Items.Cast(Of String).Skip(1))
+                    Assert.Equal(f.Combo2.Items(1), f.TreeView2.Nodes(0).Text)
+                    Assert.NotEmpty(f.TreeView2.Nodes(0).Nodes)
+                End Sub, borrada & Path.DirectorySeparatorChar)
+            Assert.Equal({leeretiqueta("Transfer", "frase1")}, avisos)
+        Finally
+            Directory.Delete(colector, True)
         End Try
     End Sub
 
