@@ -181,6 +181,27 @@ Public Class TransferTests
     End Sub
 
     <Fact>
+    Public Sub Abre_la_carpeta_PC_guardada_bajo_una_carpeta_con_punto()
+        Dim colector = Carpeta()
+        Dim pc = Carpeta(Enumerable.Range(1, 256).Select(Function(i) "obra.2024/Datos/eje" & i & ".txt").Concat({"obra.2024/Datos/Sub/r1.txt"}).ToArray())
+        Dim avisos As New List(Of String)
+        Try
+            Transfiere(colector, avisos,
+                Sub(f)
+                    Dim raiz = f.TreeView2.Nodes(0)
+                    Assert.Equal(257, raiz.Nodes.Count)
+                    raiz.Expand()
+                    Assert.Equal({"r1.txt"}, Nodo(raiz.Nodes, "Sub").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                End Sub, Path.Combine(pc, "obra.2024", "Datos") & Path.DirectorySeparatorChar)
+            ' More than 256 entries in the saved folder: the user is asked before they are loaded.
+            Assert.Equal({"257  " & leeretiqueta("Transfer", "frase12")}, avisos)
+        Finally
+            Directory.Delete(colector, True)
+            Directory.Delete(pc, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Sin_colector_avisa_y_cierra_la_ventana()
         Environment.SetEnvironmentVariable(Dispositivo, Nothing)
         Programa.Arrancar()
