@@ -242,7 +242,7 @@ Public Class FormTransfer
             activar_botones()
             Exit Sub
         End If
-        If InStr(rutbasePC, ".", CompareMethod.Text) = 0 Then
+        If InStr(IO.Path.GetFileName(rutbasePC), ".", CompareMethod.Text) = 0 Then
             sscarpeta = ""
             Call extraer_carpeta(rutbasePC, sscarpeta)
             If myrapi.DeviceFileExists(rutbaseDispo & "\" & sscarpeta) Then

@@ -183,6 +183,7 @@ Public Class TransferTests
     <Fact>
     Public Sub Abre_la_carpeta_PC_guardada_bajo_una_carpeta_con_punto()
         Dim colector = Carpeta()
+        Directory.CreateDirectory(Path.Combine(colector, "Obra"))
         Dim pc = Carpeta(Enumerable.Range(1, 256).Select(Function(i) "obra.2024/Datos/eje" & i & ".txt").Concat({"obra.2024/Datos/Sub/r1.txt"}).ToArray())
         Dim avisos As New List(Of String)
         Try
@@ -192,9 +193,17 @@ Public Class TransferTests
                     Assert.Equal(257, raiz.Nodes.Count)
                     raiz.Expand()
                     Assert.Equal({"r1.txt"}, Nodo(raiz.Nodes, "Sub").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+
+                    ' Its subfolder sent twice to the collector, answering Yes to replace the folder.
+                    f.TreeView1.SelectedNode = Nodo(f.TreeView1.Nodes, "Obra")
+                    f.TreeView2.SelectedNode = Nodo(raiz.Nodes, "Sub")
+                    Pulsa(f.copia_PCdisp)
+                    File.WriteAllText(Path.Combine(colector, "Obra", "Sub", "viejo.txt"), "")
+                    Pulsa(f.copia_PCdisp)
                 End Sub, Path.Combine(pc, "obra.2024", "Datos") & Path.DirectorySeparatorChar)
             ' More than 256 entries in the saved folder: the user is asked before they are loaded.
-            Assert.Equal({"257  " & leeretiqueta("Transfer", "frase12")}, avisos)
+            Assert.Equal({"257  " & leeretiqueta("Transfer", "frase12"), leeretiqueta("Transfer", "frase2")}, avisos)
+            Assert.Equal(Arbol(Path.Combine(pc, "obra.2024", "Datos", "Sub")), Arbol(Path.Combine(colector, "Obra", "Sub")))
         Finally
             Directory.Delete(colector, True)
             Directory.Delete(pc, True)
