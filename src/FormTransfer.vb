@@ -192,7 +192,7 @@ Public Class FormTransfer
         End If
         ' For either a folder or a file source, an existing entry with the same name on the PC is
         ' confirmed first. A reply of 7 leaves everything unchanged.
-        If InStr(rutbaseDispo, ".", CompareMethod.Text) = 0 Then
+        If InStr(Mid(rutbaseDispo, InStrRev(rutbaseDispo, "\") + 1), ".", CompareMethod.Text) = 0 Then
             sscarpeta = ""
             Call extraer_carpeta(rutbaseDispo, sscarpeta)
             If IO.Directory.Exists(rutbasePC & "\" & sscarpeta) Then

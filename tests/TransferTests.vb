@@ -211,6 +211,29 @@ Public Class TransferTests
     End Sub
 
     <Fact>
+    Public Sub Recibe_del_colector_una_carpeta_bajo_una_carpeta_con_punto()
+        Dim colector = Carpeta("Obra.1/Datos/obra1.txt")
+        Dim pc = Carpeta("Datos/obra1.txt")
+        Dim avisos As New List(Of String)
+        Try
+            Transfiere(colector, avisos,
+                Sub(f)
+                    Dim obra = Nodo(f.TreeView1.Nodes, "Obra.1")
+                    obra.Expand()
+                    f.TreeView1.SelectedNode = Nodo(obra.Nodes, "Datos")
+                    f.TreeView2.SelectedNode = CarpetaPC(f, pc)
+                    Pulsa(f.copia_dispPC)
+                End Sub)
+            ' The PC already holds a folder of that name: the user is asked before it is replaced.
+            Assert.Equal({leeretiqueta("Transfer", "frase2")}, avisos)
+            Assert.Equal(File.ReadAllText(Path.Combine(colector, "Obra.1", "Datos", "obra1.txt")), File.ReadAllText(Path.Combine(pc, "Datos", "obra1.txt")))
+        Finally
+            Directory.Delete(colector, True)
+            Directory.Delete(pc, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Sin_colector_avisa_y_cierra_la_ventana()
         Environment.SetEnvironmentVariable(Dispositivo, Nothing)
         Programa.Arrancar()
