@@ -1060,10 +1060,14 @@ Public Class FormTransfer
     ''' <summary>
     ''' vcadena1, vcadena2 and vcadena4 are set before FormSelec_1 opens, and vcadena3 is read after
     ''' it closes. An empty vcadena3 creates nothing. The new folder goes under the PC path in
-    ''' Label2.
+    ''' Label2; a file there is refused with frase4.
     ''' </summary>
     Private Sub nuevacarpeta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nuevacarpeta.Click
         Dim asuntoP As New FormSelec_1
+        If IO.File.Exists(Label2.Text) Then
+            Call mensaje(frase4, "A", frase0, respuesta)
+            Exit Sub
+        End If
         vcadena1 = frase6
         vcadena2 = frase7
         vcadena4 = ""

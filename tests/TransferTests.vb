@@ -234,6 +234,36 @@ Public Class TransferTests
     End Sub
 
     <Fact>
+    Public Sub Nueva_carpeta_con_un_archivo_seleccionado()
+        Dim colector = Carpeta()
+        Dim pc = Carpeta("Obra/eje1.txt")
+        Dim avisos As New List(Of String)
+        Dim nombre As New Timer With {.Interval = 100}
+        AddHandler nombre.Tick, Sub()
+                                    For Each d As Form In Application.OpenForms
+                                        If TypeOf d Is FormSelec_1 AndAlso d.Visible Then
+                                            DirectCast(d, FormSelec_1).textentrada.Text = "Nueva"
+                                            DirectCast(d, FormSelec_1).aceptar.PerformClick()
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        Try
+            Transfiere(colector, avisos,
+                Sub(f)
+                    f.TreeView2.SelectedNode = Nodo(CarpetaPC(f, Path.Combine(pc, "Obra")).Nodes, "eje1.txt")
+                    nombre.Start()
+                    Pulsa(f.nuevacarpeta)
+                    nombre.Stop()
+                End Sub)
+            Assert.Equal({leeretiqueta("Transfer", "frase4")}, avisos)
+        Finally
+            Directory.Delete(colector, True)
+            Directory.Delete(pc, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Sin_colector_avisa_y_cierra_la_ventana()
         Environment.SetEnvironmentVariable(Dispositivo, Nothing)
         Programa.Arrancar()
