@@ -355,8 +355,7 @@ Partial Public Class FormgraficCartografia
                         RUTINA_TEXTO()
                         i = i + 1 : GoTo 10
                     End If 'fondo.texto_cota
-                    Stop
-                    Exit While
+                    i = i + 1
 10:             End While
                 ' Drawing entities are written right after the ENTITIES header, ahead of whatever
                 ' the template holds in that section.

@@ -382,10 +382,9 @@ pasiva:
                         RUTINA_TEXTO()
                         i = i + 1
                     Else
-                        ' Any other ftipo halts at Stop and then ends the loop, so later records
-                        ' are not written.
-                        Stop
-                        Exit Do
+                        ' Any other ftipo (such as circulo) is skipped, so later records are
+                        ' still written.
+                        i = i + 1
                     End If
                 End With
             Loop

@@ -690,6 +690,32 @@ Public Class UtilitiesGraphicsTests
     End Sub
 
     <Fact>
+    Public Sub Grafico_de_cartografia_a_dxf_con_un_circulo_antes_de_una_linea()
+        ' A circle, which the DXF of the graphic does not write, before a line: the line is written.
+        Dim dxf = Fichero("circulo.dxf", "0", "SECTION", "2", "ENTITIES",
+                          "0", "CIRCLE", "8", "ARBOLES", "10", "1000", "20", "1000", "30", "0", "40", "5",
+                          "0", "LINE", "8", "CAMINOS", "10", "1000", "20", "1000", "30", "0", "11", "1100", "21", "1000", "31", "0",
+                          "0", "ENDSEC", "0", "EOF")
+        Dim salida = Path.Combine(Carpeta, "circulo_salida.dxf")
+        If File.Exists(salida) Then File.Delete(salida)
+        Dim textos As New List(Of String)
+        Graficos(Sub(f)
+                     Dim grafico = Cartografia(Of FormgraficCartografia)(f, 0, dxf)
+                     Contestando(textos, AddressOf grafico.ToolDXF.PerformClick,
+                                 otro:=Sub(d)
+                                           Dim nombre = TryCast(d, FormSelec_nom)
+                                           If nombre Is Nothing Then Return
+                                           nombre.nomasc.Text = salida
+                                           nombre.aceptar.PerformClick()
+                                       End Sub)
+                     grafico.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+        Assert.Equal(1, textos.Count)
+        Dim lineas = File.ReadAllLines(salida)
+        Assert.Contains("CAMINOS", lineas.SkipWhile(Function(l) l.Trim() <> "ENTITIES"))
+    End Sub
+
+    <Fact>
     Public Sub Grafico_de_cartografia_kml_de_un_solo_tramo_lista_su_capa()
         ' One segment in a KML whose placemark name is closed on the next line.
         Dim kml = Fichero("tramo.kml", "<kml>", "<Placemark>", "<name>CAMINO", "</name>", "<LineString>", "<coordinates>",
