@@ -56,9 +56,9 @@ lee:
                                 j = InStr(1, linea, "<Name>", vbTextCompare)
                                 If j <> 0 Then
                                     ' 6 is the length of "<Name>"; the value runs up to the next
-                                    ' "<" on the same line.
+                                    ' "<" or the end of the line.
                                     j = j + 6
-                                    Do While Mid(linea, j, 1) <> "<"
+                                    Do While j <= Len(linea) AndAlso Mid(linea, j, 1) <> "<"
                                         cont = cont & Mid(linea, j, 1)
                                         j = j + 1
                                     Loop
@@ -66,7 +66,7 @@ lee:
                                 j = InStr(1, linea, "<Code>", vbTextCompare)
                                 If j <> 0 Then
                                     j = j + 6
-                                    Do While Mid(linea, j, 1) <> "<"
+                                    Do While j <= Len(linea) AndAlso Mid(linea, j, 1) <> "<"
                                         letra = letra & Mid(linea, j, 1)
                                         j = j + 1
                                     Loop
@@ -80,7 +80,7 @@ lee:
                                         j = InStr(1, linea, "<North>", vbTextCompare)
                                         If j <> 0 Then
                                             j = j + 7
-                                            Do While Mid(linea, j, 1) <> "<"
+                                            Do While j <= Len(linea) AndAlso Mid(linea, j, 1) <> "<"
                                                 norte = norte & Mid(linea, j, 1)
                                                 j = j + 1
                                             Loop
@@ -88,7 +88,7 @@ lee:
                                         j = InStr(1, linea, "<East>", vbTextCompare)
                                         If j <> 0 Then
                                             j = j + 6
-                                            Do While Mid(linea, j, 1) <> "<"
+                                            Do While j <= Len(linea) AndAlso Mid(linea, j, 1) <> "<"
                                                 este = este & Mid(linea, j, 1)
                                                 j = j + 1
                                             Loop
@@ -96,7 +96,7 @@ lee:
                                         j = InStr(1, linea, "<Elevation>", vbTextCompare)
                                         If j <> 0 Then
                                             j = j + 11
-                                            Do While Mid(linea, j, 1) <> "<"
+                                            Do While j <= Len(linea) AndAlso Mid(linea, j, 1) <> "<"
                                                 cota = cota & Mid(linea, j, 1)
                                                 j = j + 1
                                             Loop

@@ -931,4 +931,18 @@ Public Class UtilitiesGraphicsTests
                  End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Grafico_de_puntos_jxl_con_un_codigo_cerrado_en_la_linea_siguiente()
+        ' A JobXML point whose code ends on the next line.
+        Dim jxl = Fichero("codigo.jxl", "<?xml version=""1.0""?>", "<JOBFile jobName=""obra"" xsi:schemaLocation=""http://www.trimble.com/schema/JobXML/5_3"">",
+                          "<Reductions>", "<Point>", "<Name>P1</Name>", "<Code>BORDE", "</Code>", "<Grid>", "<North>4474820.5</North>",
+                          "<East>441250.125</East>", "<Elevation>652.31</Elevation>", "</Grid>", "</Point>", "</Reductions>", "</JOBFile>")
+        Graficos(Sub(f)
+                     Dim grafico = GraficoPuntos(f, "JXL (Trimble)", jxl, Nothing)
+                     Assert.Equal({"P1"}, grafico.ToolComboNP.Items.Cast(Of String)())
+                     Assert.Equal("BORDE", grafico.graficgridpunt(1, 4).Value)
+                     grafico.SalirToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
 End Class
