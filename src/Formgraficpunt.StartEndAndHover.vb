@@ -276,6 +276,7 @@ Partial Public Class Formgraficpunt
                 While Mid(lineatxt, posicio, 1) <> " "
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio += 1
+                    If posicio > Len(lineatxt) Then Exit Sub
                 End While
                 'Saltem els espais
                 While Mid(lineatxt, posicio, 1) = " "
@@ -321,6 +322,7 @@ Partial Public Class Formgraficpunt
                 While Mid(lineatxt, posicio, 1) <> " "
                     ystr = ystr & Mid(lineatxt, posicio, 1)
                     posicio += 1
+                    If posicio > Len(lineatxt) Then Exit Sub
                 End While
                 'Saltem els espais
                 While Mid(lineatxt, posicio, 1) = " "
@@ -370,6 +372,7 @@ Partial Public Class Formgraficpunt
                 While Mid(lineatxt, posicio, 1) <> " "
                     yendstr = yendstr & Mid(lineatxt, posicio, 1)
                     posicio += 1
+                    If posicio > Len(lineatxt) Then Exit Sub
                 End While
                 'Saltem els espais
                 While Mid(lineatxt, posicio, 1) = " "
@@ -415,6 +418,7 @@ Partial Public Class Formgraficpunt
                 While Mid(lineatxt, posicio, 1) <> " "
                     yendstr = yendstr & Mid(lineatxt, posicio, 1)
                     posicio += 1
+                    If posicio > Len(lineatxt) Then Exit Sub
                 End While
                 'Saltem els espais
                 While Mid(lineatxt, posicio, 1) = " "
