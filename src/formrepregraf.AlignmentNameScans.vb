@@ -152,6 +152,7 @@ Partial Public Class formrepregraf
 
 1071:
                 contasecc = contasecc + 1
+                If contasecc > UBound(matnomsecc) Then ReDim Preserve matnomsecc(contasecc)
                 matnomsecc(contasecc) = nomsecc
 
             End If
@@ -199,6 +200,7 @@ Partial Public Class formrepregraf
 
 2071:
                     contasecc = contasecc + 1
+                    If contasecc > UBound(matnomsecc) Then ReDim Preserve matnomsecc(contasecc)
                     matnomsecc(contasecc) = nomsecc
 
                 End If
@@ -246,6 +248,7 @@ Partial Public Class formrepregraf
                     Loop
                 End If
                 contaplan = contaplan + 1
+                If contaplan > UBound(matnomplan) Then ReDim Preserve matnomplan(contaplan)
                 matnomplan(contaplan) = nomplan
             End If
 
@@ -280,6 +283,7 @@ Partial Public Class formrepregraf
                     Loop
                 End If
                 contaalza = contaalza + 1
+                If contaalza > UBound(matnomalza) Then ReDim Preserve matnomalza(contaalza)
                 matnomalza(contaalza) = nomalza
             End If
 
@@ -320,6 +324,7 @@ Partial Public Class formrepregraf
                     Next
                 End If
                 contasecc = contasecc + 1
+                If contasecc > UBound(matnomsecc) Then ReDim Preserve matnomsecc(contasecc)
                 matnomsecc(contasecc) = nomsecc
             End If
 87:
@@ -365,6 +370,7 @@ Partial Public Class formrepregraf
                 contaplan = contaplan + 1
                 ' No name is read from these files. A placeholder is stored so the count still
                 ' shows how many horizontal alignments there are.
+                If contaplan > UBound(matnomplan) Then ReDim Preserve matnomplan(contaplan)
                 matnomplan(contaplan) = "--------"
 
             End If
@@ -391,6 +397,7 @@ Partial Public Class formrepregraf
 
                 contaalza = contaalza + 1
                 ' A placeholder stands in for each vertical alignment, which has no name read.
+                If contaalza > UBound(matnomalza) Then ReDim Preserve matnomalza(contaalza)
                 matnomalza(contaalza) = "--------"
 
             End If
@@ -418,6 +425,7 @@ Partial Public Class formrepregraf
                 contasecc = contasecc + 1
                 ' Each <TemplatePositioning> block counts as one cross-section entry under a
                 ' placeholder name.
+                If contasecc > UBound(matnomsecc) Then ReDim Preserve matnomsecc(contasecc)
                 matnomsecc(contasecc) = "--------"
 
             End If

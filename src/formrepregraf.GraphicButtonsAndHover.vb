@@ -528,6 +528,7 @@ Partial Public Class formrepregraf
                     Loop
                 End If
                 contaplan = contaplan + 1
+                If contaplan > UBound(matnomplan) Then ReDim Preserve matnomplan(contaplan)
                 matnomplan(contaplan) = matriunom
             End If
         Loop

@@ -881,6 +881,21 @@ Public Class UtilitiesGraphicsTests
         Assert.Equal({"RAS1", "RAS2"}, rasantes)
     End Sub
 
+    <Fact>
+    Public Sub Grafico_de_inroads_con_41_ejes_y_sus_rasantes()
+        ' An InRoads job of 41 alignments, each with its profile: the scan of the file counts them all.
+        Dim eje = Function(n As Integer) {"<HorizontalAlignment name=""EJE" & n & """>", "<HorizontalElements>", "</HorizontalElements>",
+                                          "</HorizontalAlignment>", "<VerticalAlignment name=""RAS" & n & """>", "</VerticalAlignment>"}
+        Dim xml = Fichero("inroads41.xml", {"<?xml version=""1.0""?>", "<InRoads>"}.Concat(Enumerable.Range(1, 41).SelectMany(eje)).Concat({"</InRoads>"}).ToArray())
+        Graficos(Sub(f)
+                     f.formatoeje.SelectedItem = "INROADS"
+                     nomjobtot = xml
+                     f.nomjob4.Text = "inroads41.xml"
+                     Assert.True(f.graficplan4.Enabled And f.graficalza4.Enabled)
+                     Assert.Equal({41, 41}, {contaplan, contaalza})
+                 End Sub)
+    End Sub
+
     ''' <summary>Opens the point graphic of <paramref name="fichero"/> in <paramref name="formato"/>, answering its dialogs with <paramref name="otro"/>.</summary>
     Private Shared Function GraficoPuntos(f As formrepregraf, formato As String, fichero As String, otro As Action(Of Form)) As formgraficpunto
         f.opcionpuntos.Checked = True
