@@ -285,6 +285,7 @@ otri2:
 
         Next contx
 
+        alist.Clear()
         ' With contp at 4 or less there is at most one record, so no element can be formed.
         If contp <= 4 Then
             mensaje(frase27 & nomplanta.Text, "A", frase0, respuesta)

@@ -639,6 +639,37 @@ Public Class UtilitiesGraphicsTests
                      File.ReadAllLines(salida).Skip(5).Select(Function(l) l.Split(","c)(3)).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub Listado_cartomap_tras_elegir_otra_planta()
+        ' A CARTOMAP plan chosen after another one replaces it: the list follows the second, a
+        ' straight north from (5000,5000), and not the first, a straight east from (1000,1000).
+        Dim primera = Fichero("este.txt", "0+000.000 1000 1000 0 100 100 0 0 0", "0+100.000 1100 1000 0 100 0 0 0 0")
+        Dim segunda = Fichero("norte.txt", "0+000.000 5000 5000 0 0 100 0 0 0", "0+100.000 5000 5100 0 0 0 0 0 0")
+        Dim salida = Path.Combine(Carpeta, "replanteo_cartomap.txt")
+        If File.Exists(salida) Then File.Delete(salida)
+        Utilidad(Of Formlistreplan)(Function(m) m.utillistreplan,
+            Sub(f)
+                f.formatoini.Text = "CARTOMAP"
+                f.Checkplanta.Checked = True
+                For Each planta In {primera, segunda}
+                    Poner(f, "nomorigentot", planta)
+                    f.nomplanta.Text = planta
+                    f.GetType().GetMethod("rut_formato_entrada_planta", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+                Next
+                f.formatofin.Text = "N X Y Z C"
+                f.Checkintervalo.Checked = True
+                f.interpola.Text = "50"
+                f.opcioncomasal.Checked = True
+                Poner(f, "nomgentot", salida)
+                f.nomgen.Text = salida
+                Contestando(New List(Of String), Sub() Pulsa(f.aceptar))
+                Pulsa(f.salir)
+            End Sub)
+        Dim lineas = File.ReadAllLines(salida).Skip(5).Select(Function(l) l.Split(","c)).ToArray()
+        Assert.Equal({5000.0, 5000.0, 5000.0}, lineas.Select(Function(c) Num(c(1))))
+        Assert.Equal({5000.0, 5050.0, 5100.0}, lineas.Select(Function(c) Num(c(2))))
+    End Sub
+
     ' ---------------------------------------------------------------- graphics (formrepregraf)
 
     ''' <summary>Opens the graphics form from its icon, runs trabajo on it and leaves by its exit button.</summary>
