@@ -174,9 +174,10 @@ otri2:
             tipo_m01 = contpr
         Next contx
 
-        ' The For bound is evaluated once, so records added by the insertion below are not
-        ' revisited in this pass.
-        For contx = 4 To contp - 2
+        ' The bound is read again on each pass, so the records that an insertion below pushes
+        ' up are checked too.
+        contx = 4
+        Do While contx <= contp - 2
 
             FileGet(arch, pplanta, contx)
             radio_ant = pplanta.pradio
@@ -215,7 +216,8 @@ otri2:
                 contp = contp + 1
             End If
 
-        Next contx
+            contx = contx + 1
+        Loop
 
         Dim longitud_arcoenu, madrina1, madrina2 As Double
 

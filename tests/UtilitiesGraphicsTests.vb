@@ -670,6 +670,30 @@ Public Class UtilitiesGraphicsTests
         Assert.Equal({5000.0, 5050.0, 5100.0}, lineas.Select(Function(c) Num(c(2))))
     End Sub
 
+    <Fact>
+    Public Sub Listado_cartomap_con_tres_clotoides_entre_rectas()
+        ' Each spiral between two straights (A 100, R 200) is split in two, the first with radius 0
+        ' and the second 0.001 further on with its radius: the third too, the last element before
+        ' the end point's straight.
+        Dim planta = Fichero("tres_clotoides.txt", "0+000.000 1000 1000 0 100 100 0 0 0", "0+100.000 1100 1000 0 100 50 0 200 100",
+                             "0+150.000 1150 1000 0 100 100 0 0 0", "0+250.000 1250 1000 0 100 50 0 200 100",
+                             "0+300.000 1300 1000 0 100 100 0 0 0", "0+400.000 1400 1000 0 100 50 0 200 100",
+                             "0+450.000 1450 1000 0 100 100 0 0 0", "0+550.000 1550 1000 0 100 0 0 0 0")
+        Utilidad(Of Formlistreplan)(Function(m) m.utillistreplan,
+            Sub(f)
+                f.formatoini.Text = "CARTOMAP"
+                f.Checkplanta.Checked = True
+                Poner(f, "nomorigentot", planta)
+                f.nomplanta.Text = planta
+                f.GetType().GetMethod("rut_formato_entrada_planta", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+                Dim eje = DirectCast(Leer(f, "alist"), ArrayList).Cast(Of regismatNXYZC)().ToArray()
+                Assert.Equal({0.0, 100, 100.001, 150, 250, 250.001, 300, 400, 400.001, 450, 550}, eje.Select(Function(a) Math.Round(a.mpunpk, 3)))
+                Assert.Equal({"1", "3", "3", "1", "3", "3", "1", "3", "3", "1", "0"}, eje.Select(Function(a) a.mpuntipo))
+                Assert.Equal({0.0, 0, 200, 0, 0, 200, 0, 0, 200, 0}, eje.Take(10).Select(Function(a) a.mpunradio))
+                Pulsa(f.salir)
+            End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- graphics (formrepregraf)
 
     ''' <summary>Opens the graphics form from its icon, runs trabajo on it and leaves by its exit button.</summary>
