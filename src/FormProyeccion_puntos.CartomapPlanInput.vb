@@ -244,6 +244,7 @@ posterior:
                     FilePut(iq, regplan, cont + 1)
                 End If
             Next cont
+            alist.Clear()
             ' The list is built only when records 4 through lw hold at least two elements.
             If lw > 4 Then
                 toteje = 0

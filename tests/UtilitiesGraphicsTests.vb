@@ -479,6 +479,23 @@ Public Class UtilitiesGraphicsTests
                    End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Proyeccion_cartomap_tras_calcular_con_otra_planta()
+        ' Calculated on a CARTOMAP straight east from (1000,1000), then on the straight of the CLIP
+        ' tests from the same point: the second calculation projects on that straight alone,
+        ' (1026,1007) at chainage 25 and 10 m to its right.
+        Dim este = Fichero("este.txt", "0+000.000 1000 1000 0 100 100 0 0 0", "0+100.000 1100 1000 0 100 0 0 0 0")
+        Dim recta = Fichero("recta_cartomap.txt", "0+000.000 1000 1000 0 59.0334 100 0 0 0", "0+100.000 1080 1060 0 59.0334 0 0 0 0")
+        Dim puntos = Fichero("punto_cruce.txt", "P1 1026 1007 0")
+        Proyeccion(Sub(f)
+                       Calcular(f, "CARTOMAP", este, puntos, New List(Of String))
+                       Calcular(f, "CARTOMAP", recta, puntos, New List(Of String))
+                       Assert.Equal(1, f.Datagrid1.RowCount)
+                       Assert.Equal(25, Num(CStr(f.Datagrid1.Item(4, 0).Value)), 2)
+                       Assert.Equal(10, Num(CStr(f.Datagrid1.Item(5, 0).Value)), 2)
+                   End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- stake-out lists (Formlistreplan)
 
     ''' <summary>
