@@ -157,9 +157,10 @@ posterior:
             Next cont
             ' A spiral lying between two tangents is split in two. Records from it onward shift up
             ' one slot, the first copy gets radius 0, and the second copy keeps its radius with
-            ' its station raised by 0.001 so the two stations stay distinct. The loop bound was
-            ' fixed when the loop began, so records pushed past it are not rescanned.
-            For cont = 4 To lw - 2
+            ' its station raised by 0.001 so the two stations stay distinct. The bound is read
+            ' again on each pass, so records pushed up by a split are checked too.
+            cont = 4
+            Do While cont <= lw - 2
                 FileGet(iq, regplan, cont)
                 radio = regplan.pradio
                 parametro = regplan.pparam
@@ -186,7 +187,8 @@ posterior:
                     lw = lw + 1
                 End If
 
-            Next cont
+                cont = cont + 1
+            Loop
             ' Gives each spiral the radius of the curve it joins. Tangent-spiral-curve takes the
             ' following radius, curve-spiral-tangent the preceding one. Both halves of a split
             ' spiral are type 3 and match no rule here, so they keep 0 and their own radius.

@@ -496,6 +496,22 @@ Public Class UtilitiesGraphicsTests
                    End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Proyeccion_cartomap_con_tres_clotoides_entre_rectas()
+        ' Each spiral between two straights (A 100, R 200) is split in two, the second 0.001
+        ' further on: the third too, the last element before the end point's straight.
+        Dim planta = Fichero("tres_clotoides.txt", "0+000.000 1000 1000 0 100 100 0 0 0", "0+100.000 1100 1000 0 100 50 0 200 100",
+                             "0+150.000 1150 1000 0 100 100 0 0 0", "0+250.000 1250 1000 0 100 50 0 200 100",
+                             "0+300.000 1300 1000 0 100 100 0 0 0", "0+400.000 1400 1000 0 100 50 0 200 100",
+                             "0+450.000 1450 1000 0 100 100 0 0 0", "0+550.000 1550 1000 0 100 0 0 0 0")
+        Dim puntos = Fichero("punto_inicio.txt", "P1 1025 990 0")
+        Proyeccion(Sub(f)
+                       Calcular(f, "CARTOMAP", planta, puntos, New List(Of String))
+                       Dim eje = DirectCast(Leer(f, "alist"), ArrayList).Cast(Of regismatplanta_proyec)().ToArray()
+                       Assert.Equal({0.0, 100, 100.001, 150, 250, 250.001, 300, 400, 400.001, 450, 550}, eje.Select(Function(a) Math.Round(a.propk, 3)))
+                   End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- stake-out lists (Formlistreplan)
 
     ''' <summary>
