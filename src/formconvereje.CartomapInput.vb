@@ -239,6 +239,7 @@ Partial Public Class formconvereje
                     mediointerm.ppk = mediointerm.ppk + 0.001
                     FilePut(numfichmedio, mediointerm, i + 2)
                     medicionesproy = medicionesproy + 1
+                    progreso1.Maximum = medicionesproy
                 End If
             Next
 
