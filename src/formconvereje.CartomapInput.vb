@@ -204,8 +204,10 @@ Partial Public Class formconvereje
             ' A single spiral between two straights is split into two spiral records. The tail
             ' is moved up one record number to open a gap, the first copy gets radius 0, and
             ' the second copy's station is raised by 0.001 so the two do not share a station.
-            ' For bounds are evaluated once, so records added here do not extend this loop.
-            For i = 4 To medicionesproy - 2
+            ' The bound is read again on each pass, so records pushed up by a split are checked
+            ' too.
+            i = 4
+            Do While i <= medicionesproy - 2
                 progreso1.Value = i
                 FileGet(numfichmedio, mediointerm, i)
                 z = mediointerm.pradio
@@ -241,7 +243,8 @@ Partial Public Class formconvereje
                     medicionesproy = medicionesproy + 1
                     progreso1.Maximum = medicionesproy
                 End If
-            Next
+                i = i + 1
+            Loop
 
             For i = 4 To medicionesproy - 2
                 progreso1.Value = i
