@@ -167,7 +167,8 @@ Partial Module Modul_rutinas
         Next c
         'found tramos tectos
 
-        For i = 4 To (nptoMal - 2)
+        i = 4
+        Do While i <= (nptoMal - 2)
             FileGet(chnum, punto1, i)
             direx0 = punto1.pradio
             param0 = punto1.pparam
@@ -183,8 +184,7 @@ Partial Module Modul_rutinas
 
             ' A transition between two straights is split in two. Records from i+1 up are shifted
             ' one place, the first copy gets radius 0, and the second copy's chainage is raised by
-            ' 0.001. The For limit was fixed when the loop began, so records added here are not
-            ' revisited.
+            ' 0.001. The limit is read again on each pass, so records added here are checked too.
             If dorden = 1 And pant1 = 3 And pant2 = 1 Then
                 ' Copies from the top down so no record is overwritten before it has been moved.
                 For j = nptoMal To i + 1 Step -1
@@ -199,7 +199,8 @@ Partial Module Modul_rutinas
                 FilePut(chnum, punto1, i + 2)
                 nptoMal = nptoMal + 1
             End If
-        Next i
+            i = i + 1
+        Loop
 
         For i = 4 To (nptoMal - 2)
             FileGet(chnum, punto1, i)
