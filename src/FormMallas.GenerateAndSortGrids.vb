@@ -528,7 +528,7 @@ Partial Public Class FormMallas
                 Exit Sub
             End If
 
-            If ncol2 = 0 Or nfil2 = 0 Then
+            If ncol2 = 0 Or nfil2 = 0 OrElse total Mod ncol2 <> 0 Then
                 mensaje(frase1, "A", frase0, respuesta)
                 Exit Sub
             End If

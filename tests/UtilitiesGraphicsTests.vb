@@ -233,6 +233,29 @@ Public Class UtilitiesGraphicsTests
         Assert.Equal({"1,-1.000000,-1.000000,0.000", "2,-0.595799,-1.000000,0.000"}, File.ReadAllLines(salida))
     End Sub
 
+    <Fact>
+    Public Sub Malla_ordenada_con_columnas_que_no_dividen_los_puntos()
+        ' Ten values read, 4 columns typed (the rows box then shows 2.5): the grid is not written
+        ' and the rows and columns are asked for again.
+        Dim entrada = Fichero("malla_diez.asc", "1 2 3 4 5", "6 7 8 9 10")
+        Dim salida = Path.Combine(Carpeta, "malla_ordenada.asc")
+        Dim textos As New List(Of String)
+        Mallas(salida, Sub(f)
+                           f.TabControl1.SelectedIndex = 1
+                           f.nomfichorigen.Text = entrada
+                           f.GetType().GetMethod("cargar_matriz_lecturas", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+                           f.textncol2.Text = "4"
+                           f.textnfil2.Text = " 2.5"
+                           f.esquiSI.Checked = True
+                           f.esquisalII.Checked = True
+                           f.opcioncoma2.Checked = True
+                           f.nomfichgenerado.Text = salida
+                           Contestando(textos, Sub() Pulsa(f.generar))
+                           Assert.Equal({Leer(f, "frase1")}, textos.ToArray())
+                       End Sub)
+        Assert.False(File.Exists(salida))
+    End Sub
+
     ' ---------------------------------------------------------------- point projection (FormProyeccion_puntos)
 
     ''' <summary>
