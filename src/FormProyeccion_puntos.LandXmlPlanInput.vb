@@ -80,6 +80,7 @@ lee_unidades:
                             End While
                         End If
                         contaplan = contaplan + 1
+                        If contaplan > UBound(matnomplan) Then ReDim Preserve matnomplan(contaplan)
                         matnomplan(contaplan) = nombre_eje
                     End If
                 Loop

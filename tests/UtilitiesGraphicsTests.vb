@@ -492,6 +492,31 @@ Public Class UtilitiesGraphicsTests
     End Sub
 
     <Fact>
+    Public Sub Proyeccion_landxml_con_41_ejes()
+        ' A LandXML job of 41 alignments: every name is offered and the last one, the quarter
+        ' circle above, is projected on.
+        Dim lineas As New List(Of String) From {"<?xml version=""1.0""?>", "<LandXML version=""1.2"">", "<Alignments name=""Prueba"">"}
+        For k = 1 To 40
+            lineas.AddRange({"<Alignment name=""EJE" & k & """ length=""100"" staStart=""0"">", "<CoordGeom>",
+                "<Line dir=""59.0334"" length=""100"" staStart=""0"">", "<Start>1000 1000</Start>", "<End>1060 1080</End>", "</Line>",
+                "</CoordGeom>", "</Alignment>"})
+        Next
+        lineas.AddRange({"<Alignment name=""EJE41"" length=""157.0796"" staStart=""0"">", "<CoordGeom>",
+            "<Curve rot=""cw"" length=""157.0796"" radius=""100"" dirStart=""0"" dirEnd=""100"" staStart=""0"">",
+            "<Start>1000 1000</Start>", "<Center>1000 1100</Center>", "<End>1100 1100</End>", "</Curve>",
+            "</CoordGeom>", "</Alignment>", "</Alignments>", "</LandXML>"})
+        Dim xml = Fichero("ejes41.xml", lineas.ToArray())
+        Dim puntos = Fichero("puntos_curva.txt", "P1 1016.8508 1034.4415 0")
+        Proyeccion(Sub(f)
+                       Calcular(f, "LANDXML", xml, puntos, New List(Of String), eje:="EJE41")
+                       Assert.Equal(Enumerable.Range(1, 41).Select(Function(k) "EJE" & k), matnomplan.Skip(1).Take(contaplan))
+                       Assert.Equal(1, f.Datagrid1.RowCount)
+                       Assert.Equal(39.27, Num(CStr(f.Datagrid1.Item(4, 0).Value)), 2)
+                       Assert.Equal(10, Num(CStr(f.Datagrid1.Item(5, 0).Value)), 2)
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Proyeccion_sobre_recta_este_oeste()
         ' A straight heading due east (100 g) from (1000,1000): its slope is zero, and a point's
         ' chainage is its X less 1000, its offset 1000 less its Y (right of the axis is south).
