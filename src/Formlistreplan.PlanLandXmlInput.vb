@@ -120,6 +120,7 @@ Partial Public Class Formlistreplan
                 End If
                 contaplan = contaplan + 1
 
+                If contaplan > UBound(matnomplan) Then ReDim Preserve matnomplan(contaplan)
                 matnomplan(contaplan) = lnplanta
 
             End If
