@@ -565,6 +565,8 @@ Partial Public Class formconvereje
                         mrcampo(2) = ""
                         mrcampo(3) = ""
                         mrcampo(4) = ""
+                        mrcampo(5) = ""
+                        mrcampo(6) = ""
                     Else
                         If totregspreruta <> 0 Then
                             trsm.sepk = vcota1
@@ -583,6 +585,8 @@ Partial Public Class formconvereje
                             mrcampo(2) = ""
                             mrcampo(3) = ""
                             mrcampo(4) = ""
+                            mrcampo(5) = ""
+                            mrcampo(6) = ""
                         End If
                     End If
 
@@ -930,6 +934,8 @@ Partial Public Class formconvereje
                         mrcampo(2) = ""
                         mrcampo(3) = ""
                         mrcampo(4) = ""
+                        mrcampo(5) = ""
+                        mrcampo(6) = ""
                     Else
                         If totregspreruta <> 0 Then
                             trsm.sepk = vcota1
@@ -946,6 +952,8 @@ Partial Public Class formconvereje
                             mrcampo(2) = ""
                             mrcampo(3) = ""
                             mrcampo(4) = ""
+                            mrcampo(5) = ""
+                            mrcampo(6) = ""
                         End If
                     End If
 

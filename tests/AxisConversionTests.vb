@@ -430,6 +430,24 @@ Public Class AxisConversionTests
         Assert.Equal(5, File.ReadAllLines(Path.Combine(vuelta, "secc.mse")).Count(Function(l) l.Trim().EndsWith(" 3")))
     End Sub
 
+    ''' <summary>
+    ''' InRoads sections whose edge points carry a code of three words leave with each point's own
+    ''' code: the centre point after an edge takes none of the edge's words.
+    ''' </summary>
+    <Fact>
+    Public Sub LasSeccionesInroadsConCodigosDeTresPalabrasNoLasPrestan()
+        Dim ida As String = Carpeta(), vuelta As String = Carpeta()
+        File.WriteAllText(Path.Combine(ida, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(ida, "eje.maz"), Alzado)
+        File.WriteAllText(Path.Combine(ida, "eje.mse"), Secciones)
+        Convierte("DATACONVERT", "INROADS", Path.Combine(ida, "eje.mpl"), Path.Combine(ida, "eje.maz"), Path.Combine(ida, "eje.mse"))
+        File.Copy(Path.Combine(ida, "eje.xml"), Path.Combine(vuelta, "eje.xml"))
+        File.WriteAllText(Path.Combine(vuelta, "secc.xml"), File.ReadAllText(Path.Combine(ida, "eje.xml")).Replace("C1", "BORDE DE CALZADA"))
+        Convierte("INROADS", "DATACONVERT", "", Path.Combine(vuelta, "eje.xml"), Path.Combine(vuelta, "secc.xml"))
+        Dim filas = File.ReadAllLines(Path.Combine(vuelta, "secc.mse")).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).ToList()
+        Assert.Equal(Enumerable.Range(0, 5).SelectMany(Function(k) {"BORDE DE CALZADA", "C0", "BORDE DE CALZADA"}), filas.Where(Function(c) c.Length > 2 AndAlso c(2) <> "3").Select(Function(c) String.Join(" ", c.Skip(2))))
+    End Sub
+
     ''' <summary>An InRoads plan whose closing arc tags are indented otherwise reads as the same axis.</summary>
     <Fact>
     Public Sub UnArcoInroadsConOtraSangriaSeLeeIgual()
