@@ -276,9 +276,11 @@ Partial Public Class formconvereje
                                 ' spaces. Longer values are not cut.
                                 vcota1sup = Format(vcota1, "####0.0000")
                                 Call rutpunto(vcota1sup)
-                                ' An elevation of 8888 leaves the record out of the file, and 9999
+                                ' An elevation of 8888 leaves the record out of the file (a station
+                                ' with its points, a point also out of its station's count), and 9999
                                 ' is written as "????".
                                 If vcota2 = 8888 Then
+                                    If vnumpat > 0 Then contador1 = contador1 + vnumpat
                                     Continue For
                                 Else
                                     If vcota2 = 9999 Then
@@ -287,7 +289,12 @@ Partial Public Class formconvereje
                                         vcota2sup = Format(vcota2, "####0.0000")
                                         Call rutpunto(vcota2sup)
                                     End If
-                                    vparadasup = Format(vnumpat, "####0")
+                                    numeli = 0
+                                    For contador6 = contador1 + 1 To Math.Min(contador1 + vnumpat, puntero)
+                                        FileGet(numfichmedio, trsm, contador6)
+                                        If trsm.secota = 8888 Then numeli = numeli + 1
+                                    Next
+                                    vparadasup = Format(vnumpat - numeli, "####0")
                                     Call rutpunto(vparadasup)
                                     vdistasup = Format(dista, "##0.0000")
                                     Call rutpunto(vdistasup)
@@ -405,7 +412,16 @@ Partial Public Class formconvereje
                             Else
                                 vcota1sup = Format(vcota1, "####0.0000")
                                 Call rutpunto(vcota1sup)
+                                numeli = 0
+                                contador6 = contador1 + 1
+                                Do While vnumpat <> 0 And contador6 <= puntero
+                                    FileGet(numfichmedio, trsm, contador6)
+                                    If trsm.senumpun <> 0 Then Exit Do
+                                    If trsm.secota = 8888 And trsm.sepk <> -9999 Then numeli = numeli + 1
+                                    contador6 = contador6 + 1
+                                Loop
                                 If vcota2 = 8888 Then
+                                    If vnumpat <> 0 Then contador1 = contador6 - 1
                                     Continue For
                                 Else
                                     If vcota2 = 9999 Then
@@ -414,7 +430,7 @@ Partial Public Class formconvereje
                                         vcota2sup = Format(vcota2, "####0.0000")
                                         Call rutpunto(vcota2sup)
                                     End If
-                                    vparadasup = Format(vnumpat, "####0")
+                                    vparadasup = Format(vnumpat - numeli, "####0")
                                     Call rutpunto(vparadasup)
                                     vdistasup = Format(dista, "##0.0000")
                                     Call rutpunto(vdistasup)
@@ -793,6 +809,7 @@ Partial Public Class formconvereje
                         vcota1sup = Format(vcota1, "####0.0000")
                         Call rutpunto(vcota1sup)
                         If vcota2 = 8888 Then
+                            If vnumpat > 0 Then contador1 = contador1 + vnumpat
                             Continue For
                         Else
                             If vcota2 = 9999 Then
@@ -801,7 +818,12 @@ Partial Public Class formconvereje
                                 vcota2sup = Format(vcota2, "####0.0000")
                                 Call rutpunto(vcota2sup)
                             End If
-                            vparadasup = Format(vnumpat, "####0")
+                            numeli = 0
+                            For contador6 = contador1 + 1 To Math.Min(contador1 + vnumpat, puntero2)
+                                FileGet(numfichsalida, trsm, contador6)
+                                If trsm.secota = 8888 Then numeli = numeli + 1
+                            Next
+                            vparadasup = Format(vnumpat - numeli, "####0")
                             Call rutpunto(vparadasup)
                             vdistasup = Format(dista, "##0.0000")
                             Call rutpunto(vdistasup)
@@ -1110,6 +1132,7 @@ Partial Public Class formconvereje
                         vcota1sup = Format(vcota1, "####0.0000")
                         Call rutpunto(vcota1sup)
                         If vcota2 = 8888 Then
+                            If vnumpat > 0 Then contador1 = contador1 + vnumpat
                             Continue For
                         Else
                             If vcota2 = 9999 Then
@@ -1118,7 +1141,12 @@ Partial Public Class formconvereje
                                 vcota2sup = Format(vcota2, "####0.0000")
                                 Call rutpunto(vcota2sup)
                             End If
-                            vparadasup = Format(vnumpat, "####0")
+                            numeli = 0
+                            For contador6 = contador1 + 1 To Math.Min(contador1 + vnumpat, puntero2)
+                                FileGet(numfichsalida, trsm, contador6)
+                                If trsm.secota = 8888 Then numeli = numeli + 1
+                            Next
+                            vparadasup = Format(vnumpat - numeli, "####0")
                             Call rutpunto(vparadasup)
                             vdistasup = Format(dista, "##0.0000")
                             Call rutpunto(vdistasup)
@@ -1436,6 +1464,7 @@ Partial Public Class formconvereje
                                 vcota1sup = Format(vcota1, "####0.0000")
                                 Call rutpunto(vcota1sup)
                                 If vcota2 = 8888 Then
+                                    If vnumpat > 0 Then contador1 = contador1 + vnumpat
                                     Continue For
                                 Else
                                     If vcota2 = 9999 Then
@@ -1445,7 +1474,12 @@ Partial Public Class formconvereje
                                         Call rutpunto(vcota2sup)
                                     End If
 
-                                    vparadasup = Format(vnumpat, "####0")
+                                    numeli = 0
+                                    For contador6 = contador1 + 1 To Math.Min(contador1 + vnumpat, puntero)
+                                        FileGet(numfichmedio, trsm, contador6)
+                                        If trsm.secota = 8888 Then numeli = numeli + 1
+                                    Next
+                                    vparadasup = Format(vnumpat - numeli, "####0")
                                     Call rutpunto(vparadasup)
 
                                     vdistasup = Format(dista, "##0.0000")
