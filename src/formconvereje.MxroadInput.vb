@@ -977,15 +977,21 @@ ptoimr:             'IMPRIMIMOS EN ASCI
                     dist_en = w0.sedista
                     point(1) = w0.secodig
                     az_log2 = Format(PKINITRAMO, "0.000") : rutpunto(az_log2)
-                    ' 8888 marks a record that is left out of the text file.
-                    If azi111 = 8888 Then Continue For
+                    ' 8888 marks a record that is left out of the text file: a station with its
+                    ' points, a point also out of its station's count.
+                    If azi111 = 8888 Then j2 = j2 + v2 : Continue For
                     If azi111 = 9999 Then
                         PKTERR = "????"
                     Else
                         PKTERR = Format(azi111, "0.0000") : rutpunto(PKTERR)
                     End If
                     distcota = Format(dist_en, "0.000") : rutpunto(distcota)
-                    distancia = Format(v2, "0") : rutpunto(distancia)
+                    aso1 = 0
+                    For jdevj = j2 + 1 To Math.Min(j2 + v2, it)
+                        FileGet(numfichmedio, w0, jdevj)
+                        If w0.secota = 8888 Then aso1 = aso1 + 1
+                    Next
+                    distancia = Format(v2 - aso1, "0") : rutpunto(distancia)
                     pkcorre = Format(diamet_aux, "0.000") : rutpunto(pkcorre)
                     Do While Len(az_log2) < 11
                         az_log2 = " " & az_log2

@@ -712,6 +712,30 @@ Public Class AxisConversionTests
         Assert.Equal({100.0, 100}, filas.Select(Function(c) Val(c(1))))
     End Sub
 
+    ''' <summary>
+    ''' MXROAD sections with a point at elevation 8888, the value the reader leaves out, leave with
+    ''' that point's station counting only the points it keeps, so the next station still reads as
+    ''' one.
+    ''' </summary>
+    <Fact>
+    Public Sub UnPuntoMxroadACota8888SaleDeLaCuentaDeSuSeccion()
+        Dim raiz As String = Carpeta()
+        Dim vertice = Function(campos As String()) String.Join("", campos.Select(Function(c) c.PadLeft(12))).Trim()
+        File.WriteAllLines(Path.Combine(raiz, "eje.alz"), {
+            vertice({"1", "0", "0", "100.000", "0.000", "0.000000", "0.000", "0", "IP"}),
+            vertice({"2", "0", "0", "100.000", "250.000", "0.000000", "0.000", "0", "IP"})})
+        Dim secciones As New List(Of String) From {"1", "2", "3", "4", "5", "6", "7"}
+        For Each estacion As String In {"100.000", "200.000"}
+            secciones.AddRange({"D 0 0 3", "P.K. " & estacion, "1 0 0 99.900 -4.000 C1", "2 0 0 " & If(estacion = "100.000", "8888.000", "100.000") & " 0.000 C0", "3 0 0 99.900 4.000 C1"})
+        Next
+        File.WriteAllLines(Path.Combine(raiz, "eje.sec"), secciones)
+        Convierte("MXROAD", "DATACONVERT", "", Path.Combine(raiz, "eje.alz"), Path.Combine(raiz, "eje.sec"))
+        Dim filas = File.ReadAllLines(Path.Combine(raiz, "eje.mse")).Select(Function(l) l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(c) c.Length = 3)
+        ' A station line ends in its point count, a point line in its code; the section check puts a
+        ' centre point (code C) in the station that lost its own.
+        Assert.Equal({"100 3", "-4 C1", "0 C", "4 C1", "200 3", "-4 C1", "0 C0", "4 C1"}, filas.Select(Function(c) Val(c(0)) & " " & c(2)))
+    End Sub
+
     ''' A plan that opens with an arc, and whose file ends with a blank line, leaves as SPECTRA
     ''' PRECISION FOCUS2 whole: the short straight put in front of it does not push the last
     ''' element out.
