@@ -241,6 +241,7 @@ salta0:
             Dim regi_medioalz As Modul_variables.regismedioalza
             Dim i As Integer
             Dim j As Integer
+            Dim fuera As Integer
             Dim campor(10) As String
             Dim seple, seangulo, sedia, sedist, sepkbuscar, sepal, sepkmin, sepkmax As Double
             Dim k, acota, along, apenentra, apensale, sepkiniram, sepkfinram, pkp, eje, rcv, cij, cota, k2, acota2, sepkiniram2, pkp2 As Double
@@ -488,8 +489,10 @@ salir_hueco:
                             Dim cSepk, cSecota, cSedia, cSedist As String
                             cSepk = Format(seple, "0.000")
                             rutpunto(cSepk)
-                            ' Records marked 8888 produce no output line.
+                            ' Records marked 8888 produce no output line: a station with its
+                            ' points, a point also out of its station's count.
                             If seangulo = 8888 Then
+                                i = i + sedia
                             Else
                                 If seangulo = 9999 Then
                                     cSecota = "????"
@@ -497,7 +500,12 @@ salir_hueco:
                                     cSecota = Format(seangulo, "0.0000")
                                     rutpunto(cSecota)
                                 End If
-                                cSedia = Format(sedia, "0")
+                                fuera = 0
+                                For j = i + 1 To Math.Min(i + sedia, registro)
+                                    FileGet(numfichmedio, regi_mediosecc, j)
+                                    If .secota = 8888 Then fuera = fuera + 1
+                                Next
+                                cSedia = Format(sedia - fuera, "0")
                                 rutpunto(cSedia)
                                 cSedist = Format(sedist, "0.000")
                                 rutpunto(cSedist)

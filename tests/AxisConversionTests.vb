@@ -713,12 +713,12 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
-    ''' MXROAD sections with a point at elevation 8888, the value the reader leaves out, leave with
-    ''' that point's station counting only the points it keeps, so the next station still reads as
-    ''' one.
+    ''' Sections with a point at elevation 8888, the value the readers leave out, leave with that
+    ''' point's station counting only the points it keeps, so the next station still reads as one:
+    ''' from MXROAD to DATACONVERT, and from DATACONVERT to LandXML with every station.
     ''' </summary>
     <Fact>
-    Public Sub UnPuntoMxroadACota8888SaleDeLaCuentaDeSuSeccion()
+    Public Sub UnPuntoDeSeccionACota8888SaleDeLaCuentaDeSuSeccion()
         Dim raiz As String = Carpeta()
         Dim vertice = Function(campos As String()) String.Join("", campos.Select(Function(c) c.PadLeft(12))).Trim()
         File.WriteAllLines(Path.Combine(raiz, "eje.alz"), {
@@ -734,6 +734,14 @@ Public Class AxisConversionTests
         ' A station line ends in its point count, a point line in its code; the section check puts a
         ' centre point (code C) in the station that lost its own.
         Assert.Equal({"100 3", "-4 C1", "0 C", "4 C1", "200 3", "-4 C1", "0 C0", "4 C1"}, filas.Select(Function(c) Val(c(0)) & " " & c(2)))
+
+        Dim dc As String = Carpeta()
+        File.WriteAllText(Path.Combine(dc, "eje.mpl"), Planta)
+        File.WriteAllText(Path.Combine(dc, "eje.maz"), Alzado)
+        File.WriteAllText(Path.Combine(dc, "eje.mse"), AxisConversionTests.Secciones.Replace("100.000 0.000 3" & vbCrLf & "   -4.000 100.000 C1" & vbCrLf & "   0.000 100.100", "100.000 0.000 3" & vbCrLf & "   -4.000 100.000 C1" & vbCrLf & "   0.000 8888.000"))
+        Convierte("DATACONVERT", "LANDXML", Path.Combine(dc, "eje.mpl"), Path.Combine(dc, "eje.maz"), Path.Combine(dc, "eje.mse"))
+        Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.0"
+        Assert.Equal({100.0, 200, 300, 400, 500}, XDocument.Load(Path.Combine(dc, "eje.xml")).Descendants(ns + "CrossSect").Select(Function(c) Val(c.@sta)))
     End Sub
 
     ''' A plan that opens with an arc, and whose file ends with a blank line, leaves as SPECTRA
