@@ -1100,6 +1100,7 @@ final6:
             Dim regismedioalza As regismedioalza
             Dim regismediosecc As regismediosecc
             Dim pk, cota, pk2, cota2, dis1, dis2, tra2, ran, kna2, anchunta2, pnp As Double
+            Dim fuera As Integer
             Dim pkinicio, pkfinal, pk1, cota1, le1, ls1, pkinitram, pkfintram, pendre As Double
             Dim csltp, pendss, y, ypc1, cotasep, pkfintram1, pendent As Double
             Dim parte3, cod2, pacpr, vect, disr, acumulopr, vecpr As String
@@ -1412,8 +1413,9 @@ final8:
                         pacpr = Format(pk2, "0.0000")
                         rutpunto(pacpr)
                         ' 8888 and 9999 act as markers. Any record holding 8888 writes no line,
-                        ' including a point read from the file, and 9999 prints as "????".
-                        If cota2 = 8888 Then GoTo final10
+                        ' including a point read from the file, which also leaves its station's
+                        ' count, and a station goes with its points; 9999 prints as "????".
+                        If cota2 = 8888 Then d = d + pnp : GoTo final10
                         If cota2 = 9999 Then
                             vect = "????"
                         Else
@@ -1422,7 +1424,12 @@ final8:
                         End If
                         disr = Format(dis2, "0.0000")
                         rutpunto(disr)
-                        acumulopr = Format(pnp, "0")
+                        fuera = 0
+                        For d2 = d + 1 To Math.Min(d + pnp, contasecciones)
+                            FileGet(numfichmedio, regismediosecc, d2)
+                            If regismediosecc.secota = 8888 Then fuera = fuera + 1
+                        Next
+                        acumulopr = Format(pnp - fuera, "0")
                         rutpunto(acumulopr)
                         vecpr = Format(dis1, "0.0000")
                         rutpunto(vecpr)
