@@ -43,6 +43,7 @@ Partial Public Class formconvereje
         Dim codinisec, codfinsec, codpos, longil, pknumfich, codilocali, codr, limsecord, aa, xx As Integer
         Dim tipant, tipoant, numerror, numpk, totlista, totord, codfin, varnum As Integer
         Dim totpt As Integer ' puntos de la seccion en curso
+        Dim fuera As Integer
         Dim pkactu, ppkant, pkfin, xactu, yactu, azactu, distan, redondeo, param, longit As Double
         Dim tipo, tipoactu, tiposig As Double
         Dim distanant, distansig, distanactu, paramactu, longitactu As Double
@@ -3178,8 +3179,9 @@ Partial Public Class formconvereje
 
                     pk1 = Format(pkactu, "0.0000")
                     Call rutpunto(pk1)
-                    ' Records with elevation 8888 are left out of the output.
-                    If cotaact = 8888 Then Continue For
+                    ' Records with elevation 8888 are left out of the output: a station with its
+                    ' points, a point also out of its station's count.
+                    If cotaact = 8888 Then i = i + numseccion : Continue For
                     If cotaact = 9999 Then
                         x1 = "????"
                     Else
@@ -3188,7 +3190,12 @@ Partial Public Class formconvereje
                     End If
                     L1 = Format(longac, "0.0000")
                     Call rutpunto(L1)
-                    t1 = Format(numseccion, "0")
+                    fuera = 0
+                    For j = i + 1 To Math.Min(i + numseccion, total)
+                        FileGet(numfichmedio, mivaltr, j)
+                        If mivaltr.secota = 8888 Then fuera = fuera + 1
+                    Next
+                    t1 = Format(numseccion - fuera, "0")
                     Call rutpunto(t1)
                     d1 = Format(distacu, "0.0000")
                     Call rutpunto(d1)
