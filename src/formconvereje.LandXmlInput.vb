@@ -19,6 +19,7 @@ Partial Public Class formconvereje
         Dim tipocordini, nlineas As Integer
         Dim i, j, k, m, cambio, n As Integer
         Dim caracnumreg, caracnumalza, caracnumsecc, contafich2, nreg As Integer
+        Dim fuera As Integer
         Dim saux, codigosep, descerr, cadena, cadenaaux, cadena1, cadena5, cadenaini As String
         Dim nomperfil, separador, separadoralz, separadorsec, nomaux, nomauxaux, modeloaxis, matriario As String
         Dim cadx, cady, cadaz, cadradio, cadparam, cadlons, cadcot, cadkv As String
@@ -1639,7 +1640,9 @@ Partial Public Class formconvereje
                             rutpunto(cadena1)
 
                             ' Records with elevation exactly 8888 are left out of the text
-                            ' file, and 9999 is written as ????.
+                            ' file (a station with its points, a point also out of its station's
+                            ' count), and 9999 is written as ????.
+                            If cota1 = 8888 And nreg > 0 Then i = i + nreg
                             If cota1 = 8888 Then GoTo 4110
 
                             If cota1 = 9999 Then
@@ -1651,7 +1654,12 @@ Partial Public Class formconvereje
 
                             cadlons = Format(dist, "0.000")
                             rutpunto(cadlons)
-                            cadnreg = Format(nreg, "0")
+                            fuera = 0
+                            For j = i + 1 To Math.Min(i + nreg, nlineas)
+                                FileGet(numfichmediosecc, regmediosecc, j)
+                                If regmediosecc.secota = 8888 Then fuera = fuera + 1
+                            Next
+                            cadnreg = Format(nreg - fuera, "0")
                             rutpunto(cadnreg)
                             cadrise = Format(dista, "0.000")
                             rutpunto(cadrise)
