@@ -41,6 +41,7 @@ Partial Public Class formconvereje
         Dim campoalz As String
         Dim numregalz As Integer, codcaralz As Integer
         Dim indsecc As Integer, indaux As Integer
+        Dim fuera As Integer
         Dim camposecc() As String
         Dim caractersecc As String
         Dim codexterior As String, codinterior As String, codigo As String, coddefinicion As String, codnumerico As String
@@ -1887,9 +1888,10 @@ NOCAMBIACODIGO:
 
                     pktxt = Format(pksecc, "0.000")
                     rutpunto(pktxt)
-                    ' Records carrying 8888 are not written. 9999 is written as ???? in the
-                    ' elevation column.
-                    If cotasecc = 8888 Then GoTo SALTACEROS ' no escribe puntos no d medioalz
+                    ' Records carrying 8888 are not written: a station with its points, a point
+                    ' also out of its station's count. 9999 is written as ???? in the elevation
+                    ' column.
+                    If cotasecc = 8888 Then indsecc = indsecc + numpuntos : GoTo SALTACEROS ' no escribe puntos no d medioalz
                     If cotasecc = 9999 Then
                         cotatxt = "????"
                     Else
@@ -1898,7 +1900,12 @@ NOCAMBIACODIGO:
                     End If
                     desptxt = Format(desplaz, "0.000")
                     rutpunto(desptxt)
-                    numtxt = Format(numpuntos, "0")
+                    fuera = 0
+                    For indaux = indsecc + 1 To Math.Min(indsecc + numpuntos, numregsecc)
+                        FileGet(numfichmedio, regseccion, indaux)
+                        If regseccion.secota = 8888 Then fuera = fuera + 1
+                    Next
+                    numtxt = Format(numpuntos - fuera, "0")
                     rutpunto(numtxt)
                     distxt = Format(distancia, "0.000")
                     rutpunto(distxt)
