@@ -875,6 +875,7 @@ lineavacia:
             Dim desnivel1, desnivel2, desnivel3, tangente2 As Double
             Dim contpk As Integer
             Dim contador, contalzado, entro1, largo, contenido, contar, codigo As Integer
+            Dim fuera As Integer
             Dim TamReg, TamRegAlza As Integer
             Dim registrosecc As regismediosecc
             Dim registroalza As regismedioalza
@@ -1484,8 +1485,9 @@ lineacen:
                     cadenacod = registrosecc.secodig
                     cadena1 = Format(valornivel, "0.0000")
                     rutpunto(cadena1)
-                    ' Records marked 8888 are left out of the table.
-                    If rasanteleida = 8888 Then GoTo lineacen1
+                    ' Records marked 8888 are left out of the table: a station with its points, a
+                    ' point also out of its station's count.
+                    If rasanteleida = 8888 Then contador = contador + cod : GoTo lineacen1
                     If rasanteleida = 9999 Then 'este es un trabajo que se queda a medias
                         cadena = "????"
                     Else
@@ -1495,7 +1497,12 @@ lineacen:
                     cadena3 = Format(origen4, "0.0000")
                     rutpunto(cadena3)
 
-                    cadena4 = Format(cod, "0")
+                    fuera = 0
+                    For contalzado = contador + 1 To Math.Min(contador + cod, contpk)
+                        FileGet(numfichmedio, registrosecc, contalzado)
+                        If registrosecc.secota = 8888 Then fuera = fuera + 1
+                    Next
+                    cadena4 = Format(cod - fuera, "0")
                     rutpunto(cadena4)
                     cadena2 = Format(cotaa, "0.0000")
                     rutpunto(cadena2)
