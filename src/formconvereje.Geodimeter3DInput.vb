@@ -1771,6 +1771,7 @@ Partial Public Class formconvereje
 
                 Dim cota12 As String, cotal2 As String, cotaal2 As String
                 Dim varial1 As String, varial2 As String
+                Dim fuera As Integer
 
                 For i = 4 To contareg
                     progreso1.Value = i
@@ -1785,9 +1786,11 @@ Partial Public Class formconvereje
 
                     cota12 = Format(pk, "0.0000")
                     rutpunto(cota12)
-                    ' 8888 prints nothing. 9999 prints "????". Point records of such a station
-                    ' hold 9999 plus or minus their value and are printed as numbers.
+                    ' 8888 prints nothing: a station with its points, a point also out of its
+                    ' station's count. 9999 prints "????". Point records of such a station hold
+                    ' 9999 plus or minus their value and are printed as numbers.
                     If cotaini = 8888 Then
+                        i = i + np
                     Else
                         If cotaini = 9999 Then
                             cotal2 = "????"
@@ -1800,7 +1803,12 @@ Partial Public Class formconvereje
                         cotaal2 = Format(longilocal, "0.0000")
                         rutpunto(cotaal2)
 
-                        varial1 = Format(np, "0")
+                        fuera = 0
+                        For kp = i + 1 To Math.Min(i + np, contareg)
+                            FileGet(numfichmedio, regmediosecc, kp)
+                            If regmediosecc.secota = 8888 Then fuera = fuera + 1
+                        Next
+                        varial1 = Format(np - fuera, "0")
                         rutpunto(varial1)
                         varial2 = Format(dista, "0.0000")
                         rutpunto(varial2)
