@@ -1249,6 +1249,7 @@ Partial Public Class formconvereje
             Dim medios As regismediosecc, mediof As regismedioalza
             Dim cadena(20) As String, distafin As Double, pendfin As Double
             Dim numpunfin As Double
+            Dim fuera As Integer
             Dim casoespe As Boolean
             Dim izda1(40, 1) As Double
             Dim in1 As String, der2(40) As String
@@ -1485,9 +1486,10 @@ Partial Public Class formconvereje
                     temcoo3 = Format(distafin, "0.000")
                     rutpunto(temcoo3)
 
-                    ' Records with elevation 8888 are left out of the listing, and records with
-                    ' 9999 show ???? as the elevation.
-                    If pendfin = 8888 Then GoTo 4110
+                    ' Records with elevation 8888 are left out of the listing (a station with its
+                    ' points, a point also out of its station's count), and records with 9999
+                    ' show ???? as the elevation.
+                    If pendfin = 8888 Then i = i + numpunfin : GoTo 4110
 
                     If pendfin = 9999 Then
                         separa5 = "????"
@@ -1498,7 +1500,12 @@ Partial Public Class formconvereje
 
                     separa4 = Format(pko, "0.000")
                     rutpunto(separa4)
-                    temint = Format(numpunfin, "0")
+                    fuera = 0
+                    For ix = i + 1 To Math.Min(i + numpunfin, totalas)
+                        FileGet(numfichmedio, medios, ix)
+                        If medios.secota = 8888 Then fuera = fuera + 1
+                    Next
+                    temint = Format(numpunfin - fuera, "0")
                     rutpunto(temint)
 
                     temdifp = Format(numpunfin1, "0.000")
