@@ -1481,6 +1481,7 @@ Partial Public Class formconvereje
                 '**GESTION DEL CONTROL DEL SECCIONES'''
                 If (Checkseccion.Checked = True Or Modul_variables.seccioncheck = True) And Trim(nomsecciontot) <> "" Then
                     Dim regismediosec As New Modul_variables.regismediosecc
+                    Dim fuera, jfuera As Integer
                     foca = FreeFile()
                     FileOpen(foca, Modul_variables.direccionbase & "\" & "intermedio2.mse", OpenMode.Input) '<nos sitiutes en el principio del archivo 
                     longc = Len(regismediosec)
@@ -1609,9 +1610,11 @@ Partial Public Class formconvereje
                             '*************************************************************************************
                             linea1 = Format(k1, "####0.000")
                             rutpunto(linea1)
-                            ' A record with secota 8888 writes no line at all. A value of 9999
+                            ' A record with secota 8888 writes no line at all: a station with its
+                            ' points, a point also out of its station's count. A value of 9999
                             ' is written as "????" instead of the number.
                             If kfsc1 = 8888 Then
+                                If numpun > 0 Then contador = contador + numpun
                             Else
                                 If kfsc1 = 9999 Then
                                     zzlinea2 = "????"
@@ -1621,7 +1624,12 @@ Partial Public Class formconvereje
                                 End If
                                 linea9 = Format(dxy, "####0.000")
                                 rutpunto(linea9)
-                                zzlinea3 = Format(numpun, "####0")
+                                fuera = 0
+                                For jfuera = contador + 1 To Math.Min(contador + numpun, numregis)
+                                    FileGet(escri, regismediosec, jfuera)
+                                    If regismediosec.secota = 8888 Then fuera = fuera + 1
+                                Next
+                                zzlinea3 = Format(numpun - fuera, "####0")
                                 rutpunto(zzlinea3)
                                 zzlinea4 = Format(distsec, "##0.000")
                                 rutpunto(zzlinea4)
