@@ -945,8 +945,7 @@ Public Class FormTransfer
     End Sub
     ''' <summary>
     ''' Loads one level of PC entries into an empty node and stores the full path in each Tag.
-    ''' Hidden and read-only entries are not shown, and a path whose last part has a dot is taken
-    ''' as a file and left empty.
+    ''' Hidden and read-only entries are not shown, and a file is left empty.
     ''' </summary>
     Public Sub cargarSubcarpetas_2(ByVal rutaRaiz2 As String, ByVal nodoTree As TreeNode)
         ' A failing statement is skipped, so an unreadable folder leaves the node partly or wholly
@@ -961,7 +960,7 @@ Public Class FormTransfer
         Dim Fichero As System.IO.FileInfo
         nodoNvo = nodoTree
         If nodoTree.Nodes.Count = 0 Then
-            If InStr(IO.Path.GetFileName(rutaRaiz2), ".", CompareMethod.Text) = 0 Then
+            If IO.Directory.Exists(rutaRaiz2) Then
                 For Each sDirectorio As String In My.Computer.FileSystem.GetDirectories(rutaRaiz2)
                     Fichero = My.Computer.FileSystem.GetFileInfo(sDirectorio)
                     atributosCarpeta = Fichero.Attributes
@@ -1096,11 +1095,11 @@ Public Class FormTransfer
     End Sub
     ''' <summary>
     ''' Counts only direct folders and files, hidden ones included. A blank path (no PC path saved
-    ''' yet), a folder that no longer exists or a path whose last part has a dot gives 0.
+    ''' yet), a folder that no longer exists or a file gives 0.
     ''' </summary>
     Private Sub rut_comprobarnumficherocarpetas(ByVal rutaraiz2 As String, ByRef n As Integer)
         n = 0
-        If InStr(IO.Path.GetFileName(rutaraiz2), ".", CompareMethod.Text) = 0 And IO.Directory.Exists(rutaraiz2) Then
+        If IO.Directory.Exists(rutaraiz2) Then
             For Each sDirectorio As String In My.Computer.FileSystem.GetDirectories(rutaraiz2)
                 n = n + 1
             Next

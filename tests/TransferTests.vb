@@ -30,7 +30,6 @@ Public Class TransferTests
     End Function
 
     Private Shared Function Carpeta(ByVal ParamArray ficheros As String()) As String
-        ' No dot in the path: the form takes a name with a dot for a file.
         Dim ruta = Path.Combine(Path.GetTempPath(), "lic" & Guid.NewGuid().ToString("N"))
         For Each fichero In ficheros
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(ruta, fichero)))
@@ -200,6 +199,8 @@ Public Class TransferTests
                     Pulsa(f.copia_PCdisp)
                     File.WriteAllText(Path.Combine(colector, "Obra", "Sub", "viejo.txt"), "")
                     Pulsa(f.copia_PCdisp)
+                    ' Browsed down from the drive, the folder with a dot opens as any other.
+                    Assert.Equal({"Datos"}, CarpetaPC(f, Path.Combine(pc, "obra.2024")).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
                 End Sub, Path.Combine(pc, "obra.2024", "Datos") & Path.DirectorySeparatorChar)
             ' More than 256 entries in the saved folder: the user is asked before they are loaded.
             Assert.Equal({"257  " & leeretiqueta("Transfer", "frase12"), leeretiqueta("Transfer", "frase2")}, avisos)
