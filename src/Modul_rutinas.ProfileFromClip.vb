@@ -530,9 +530,9 @@ Delete2:
 
 errorAlza:
 
-        ' Any run-time error lands here, and only error 9 (subscript out of range, e.g. too many
-        ' fields on a line) is reported. In every case sserror and totinterAlza are left as the
-        ' caller passed them.
+        ' Any run-time error lands here. Error 9 (subscript out of range, e.g. too many fields on
+        ' a line) shows frase24 and leaves sserror and totinterAlza as the caller passed them; any
+        ' other error is returned in sserror with totinterAlza at 0, shown, and sets finalizar.
         erro = Err.Number
         If file > 0 Then FileClose(file)
         If dat > 0 Then FileClose(dat)
@@ -541,6 +541,11 @@ errorAlza:
         If erro = 9 Then
             mensaje(sserror3, "A", sserror1, respuesta)  'mensaje de error 5-5
 
+        Else
+            sserror = Err.Description
+            totinterAlza = 0
+            mensaje(sserror, "A", sserror1, respuesta)
+            finalizar = True
         End If
 
     End Sub

@@ -674,6 +674,65 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' Opens the graphics utility from the main menu's icons as a user does, set to axes in the
+    ''' given format, and runs trabajo on it, the program's messages noted and accepted meanwhile.
+    ''' The format is left at DATACONVERT: it is shared with axis conversion.
+    ''' </summary>
+    Private Shared Sub Graficos(formato As String, trabajo As Action(Of formrepregraf))
+        Dim reloj As New Timer With {.Interval = 200}
+        AddHandler reloj.Tick, Sub()
+                                   Dim m = Application.OpenForms.OfType(Of Formmsgbox)().FirstOrDefault(Function(x) x.Visible)
+                                   If m IsNot Nothing Then mensajes.Add(m.texto.Text) : m.boton1.PerformClick()
+                               End Sub
+        mensajes.Clear()
+        reloj.Start()
+        Try
+            Programa.Arrancar()
+            UtilitiesGraphicsTests.Graficos(
+                Sub(r)
+                    r.opcionejes.Checked = True
+                    r.formatoeje.SelectedItem = formato
+                    Try
+                        trabajo(r)
+                    Finally
+                        r.formatoeje.SelectedItem = "DATACONVERT"
+                    End Try
+                End Sub)
+        Finally
+            reloj.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An empty profile drawn from the graphics utility, by the reader of each format named: the
+    ''' reader reports it and tells the graphic, which gives its notice of a file it cannot draw
+    ''' (the key named).
+    ''' </summary>
+    <Fact>
+    Public Sub UnAlzadoVacioSeAvisaEnSuGrafico()
+        For Each caso As String() In {New String() {"CLIP", "eje.alz", "frase16"}}
+            Dim fichero As String = Path.Combine(Carpeta(), caso(1))
+            File.WriteAllText(fichero, "")
+            ' Not as a failed import in an editor may leave it.
+            finalizar = False
+            Graficos(caso(0),
+                Sub(r)
+                    nomalzado2tot = fichero
+                    r.Checkal.Checked = True
+                    r.nomalzado2.Text = ""
+                    r.nomalzado2.Text = caso(1)
+                    Pulsa(r.graficalza2)
+                    Application.DoEvents()
+                    For Each ventana In Application.OpenForms.OfType(Of Formgraficalza)().ToArray()
+                        Pulsa(ventana.SalirToolStripMenuItem)
+                    Next
+                    Application.DoEvents()
+                End Sub)
+            Assert.Contains(leeretiqueta("grafic_alzado", caso(2)), mensajes)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' An MXROAD plan turning left from a circle of radius 600 through a clothoid of 50 m into one
     ''' of radius 300 leaves as DATACONVERT with that clothoid's parameter, √(50 · 600).
     ''' </summary>
