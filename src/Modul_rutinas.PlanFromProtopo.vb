@@ -601,8 +601,9 @@ NEXR:
         Exit Sub
 
 Err_converplan_de_PROTOPO:
-        ' Only error 9, subscript out of range, shows a message; any other error returns silently.
-        ' Either way sserror and totinterPlan keep their incoming values.
+        ' Error 9, subscript out of range, shows frase24 and leaves sserror and totinterPlan as
+        ' they came; any other error is returned in sserror with totinterPlan at 0, shown, and
+        ' sets finalizar.
         numerr = Err.Number
         If archtemp <> 0 Then FileClose(archtemp)
         If archinter <> 0 Then FileClose(archinter)
@@ -610,6 +611,10 @@ Err_converplan_de_PROTOPO:
             textoerr = "A"
             Call mensaje(ssfrase24, textoerr, ssfrase0, respuesta)
         Else
+            sserror = Err.Description
+            totinterPlan = 0
+            Call mensaje(sserror, "A", ssfrase0, respuesta)
+            finalizar = True
         End If
 
     End Sub

@@ -733,6 +733,29 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' An empty plan drawn from the graphics utility, by the reader of each format named: the
+    ''' reader reports it and the plan graphic closes, instead of staying open with nothing read.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaPlantaVaciaSeAvisaYSuGraficoSeCierra()
+        For Each caso As String() In {New String() {"PROTOPO", "eje.plt"}}
+            Dim fichero As String = Path.Combine(Carpeta(), caso(1))
+            File.WriteAllText(fichero, "")
+            Graficos(caso(0),
+                Sub(r)
+                    nomplanta2tot = fichero
+                    r.Checkpl.Checked = True
+                    r.nomplanta2.Text = ""
+                    r.nomplanta2.Text = caso(1)
+                    Pulsa(r.graficplan2)
+                    Application.DoEvents()
+                End Sub)
+            Assert.Empty(Application.OpenForms.OfType(Of formgraficplan)())
+            Assert.NotEmpty(mensajes)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' An MXROAD plan turning left from a circle of radius 600 through a clothoid of 50 m into one
     ''' of radius 300 leaves as DATACONVERT with that clothoid's parameter, √(50 · 600).
     ''' </summary>
