@@ -358,14 +358,18 @@ error_handler:
 		If nfichero <> 0 Then FileClose(nfichero)
 		If contrec <> 0 Then FileClose(contrec)
 		Select Case kepselect
-			' Error 9 (subscript out of range) is the only one reported to the user. Any other
-			' error leaves silently.
+			' Error 9 (subscript out of range) shows frase24. Any other error is returned in
+			' sserror with totinterPlan at 0, shown, and sets finalizar.
 			Case 9
 				car = "A"
 				resp = respuesta
 				mensaje(frase24, car, frase0, resp)
 				respuesta = resp
 			Case Else
+				sserror = Err.Description
+				totinterPlan = 0
+				mensaje(sserror, "A", frase0, respuesta)
+				finalizar = True
 		End Select
 
 	End Sub

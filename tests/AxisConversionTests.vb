@@ -756,6 +756,71 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' An empty plan imported into the plan editor (its menu opened as in an edition with
+    ''' editors), by the reader of each file type named (its place in the file dialog): the reader
+    ''' reports it instead of leaving the editor as if it had been read.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaPlantaVaciaImportadaEnElEditorSeAvisa()
+        Dim raiz As String = Carpeta(), fichero As String = "", tipo As Integer
+        Programa.Arrancar()
+        ' The folder the user last chose for axes (record 41), where the file dialog opens.
+        Dim reg As New regisconfig, n As Integer = FreeFile()
+        FileOpen(n, direccionbase & "\dataconvert.cfg", OpenMode.Random, OpenAccess.ReadWrite, , Len(reg))
+        FileGet(n, reg, 41) : reg.cs3 = raiz : Microsoft.VisualBasic.FileSystem.FilePut(n, reg, 41)
+        FileClose(n)
+        ' Notices are noted and accepted, questions answered No; the file dialog is given the
+        ' file type and the file.
+        Dim avisos As New List(Of String), reloj As New Timer With {.Interval = 200}
+        AddHandler reloj.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms
+                    If Not f.Visible Then Continue For
+                    If TypeOf f Is Formmsgbox Then
+                        Dim m = DirectCast(f, Formmsgbox)
+                        If m.boton2.Visible Then m.boton2.PerformClick() Else avisos.Add(m.texto.Text) : m.boton1.PerformClick()
+                    ElseIf f.Modal AndAlso f.GetType().FullName.Contains("CommonDialog") Then
+                        For Each c As Control In f.Controls
+                            If c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDownList Then DirectCast(c, ComboBox).SelectedIndex = tipo - 1
+                        Next
+                        For Each c As Control In f.Controls
+                            If c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = fichero
+                        Next
+                        For Each c As Control In f.Controls
+                            If TypeOf c Is Button AndAlso c.Text = "Open" Then DirectCast(c, Button).PerformClick()
+                        Next
+                    Else
+                        Continue For
+                    End If
+                    Exit For
+                Next
+            End Sub
+        reloj.Start()
+        Try
+            For Each caso As String() In {New String() {"8", "eje.txt"}}
+                tipo = CInt(caso(0))
+                fichero = Path.Combine(raiz, caso(1))
+                File.WriteAllText(fichero, "")
+                avisos.Clear()
+                Programa.DesdeMenu(Of Form5iconos)(Sub() Data_Convert.My.MyProject.Forms.Form5iconos.ShowDialog(),
+                    Sub(menu)
+                        Programa.DesdeMenu(Of formentraejeman)(menu.utilediplantaico,
+                            Sub(f)
+                                Pulsa(f.ImportarToolStripMenuItem)
+                                Pulsa(f.SalirToolStripMenuItem)
+                            End Sub)
+                        Pulsa(menu.retorno)
+                    End Sub)
+                Assert.NotEmpty(avisos)
+            Next
+        Finally
+            reloj.Stop()
+            ' The editor leaves finalizar as the failed import set it; a profile graphic would read it.
+            finalizar = False
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' An MXROAD plan turning left from a circle of radius 600 through a clothoid of 50 m into one
     ''' of radius 300 leaves as DATACONVERT with that clothoid's parameter, √(50 · 600).
     ''' </summary>
