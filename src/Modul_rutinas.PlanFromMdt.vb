@@ -404,6 +404,9 @@ err_raise:
         If Number = 9 Then
             actualplan = "A"
             mensaje(titulo, actualplan, Msg, respuesta)
+        Else
+            mensaje(sserror, "A", Msg, respuesta)
+            finalizar = True
         End If
     End Sub
 

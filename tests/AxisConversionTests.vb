@@ -738,7 +738,7 @@ Public Class AxisConversionTests
     ''' </summary>
     <Fact>
     Public Sub UnaPlantaVaciaSeAvisaYSuGraficoSeCierra()
-        For Each caso As String() In {New String() {"PROTOPO", "eje.plt"}}
+        For Each caso As String() In {New String() {"PROTOPO", "eje.plt"}, New String() {"MDT", "eje.eje"}}
             Dim fichero As String = Path.Combine(Carpeta(), caso(1))
             File.WriteAllText(fichero, "")
             Graficos(caso(0),
