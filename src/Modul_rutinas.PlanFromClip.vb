@@ -309,13 +309,15 @@ errores:
         If auxr > 0 Then FileClose(auxr)
         If NinterPlan > 0 Then FileClose(NinterPlan)
         ' Error 9 is VB's subscript-out-of-range, raised here when a line has more than nine
-        ' tokens for datos. Any other error is returned in sserror with totinterPlan set to 0;
-        ' after error 9 totinterPlan and sserror are left unset.
+        ' tokens for datos. Any other error is returned in sserror with totinterPlan set to 0,
+        ' shown, and sets finalizar; after error 9 totinterPlan and sserror are left unset.
         If nrerror = 9 Then
             mensaje(ss, "A", sss, respuesta)
         Else
             totinterPlan = 0
             sserror = Err.Description
+            mensaje(sserror, "A", sss, respuesta)
+            finalizar = True
         End If
 
     End Sub

@@ -738,7 +738,8 @@ Public Class AxisConversionTests
     ''' </summary>
     <Fact>
     Public Sub UnaPlantaVaciaSeAvisaYSuGraficoSeCierra()
-        For Each caso As String() In {New String() {"PROTOPO", "eje.plt"}, New String() {"MDT", "eje.eje"}}
+        For Each caso As String() In {New String() {"PROTOPO", "eje.plt"}, New String() {"MDT", "eje.eje"},
+                                      New String() {"CLIP", "eje.plt"}}
             Dim fichero As String = Path.Combine(Carpeta(), caso(1))
             File.WriteAllText(fichero, "")
             Graficos(caso(0),
