@@ -634,8 +634,9 @@ fuerafor:
         totinterPlan = tpunto
         sserror = ""
         Exit Sub
-' Only error 9, such as more than 30 fields on a line, shows a message. Any error returns without
-' setting totinterPlan or sserror.
+' Error 9, such as more than 30 fields on a line, shows frase24 and returns without setting
+' totinterPlan or sserror. Any other error is returned in sserror with totinterPlan at 0, shown,
+' and sets finalizar.
 errores:
         Dim numError As Integer = Err.Number
         If ffi <> 0 Then FileClose(ffi)
@@ -643,6 +644,10 @@ errores:
         If numError = 9 Then
             Call mensaje(noimportplan, "A", peninterif, respuesta)
         Else
+            sserror = Err.Description
+            totinterPlan = 0
+            Call mensaje(sserror, "A", peninterif, respuesta)
+            finalizar = True
         End If
     End Sub
 
