@@ -300,6 +300,8 @@ Partial Module Modul_rutinas
             Case Else
                 sserror = Err.Description
                 totinterPlan = 0
+                mensaje(sserror, "A", relleno, respuesta)
+                finalizar = True
         End Select
         If chfPlan <> 0 Then FileClose(chfPlan)
         If chnum <> 0 Then FileClose(chnum)

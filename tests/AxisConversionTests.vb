@@ -739,7 +739,8 @@ Public Class AxisConversionTests
     <Fact>
     Public Sub UnaPlantaVaciaSeAvisaYSuGraficoSeCierra()
         For Each caso As String() In {New String() {"PROTOPO", "eje.plt"}, New String() {"MDT", "eje.eje"},
-                                      New String() {"CLIP", "eje.plt"}, New String() {"ISPOL", "eje.ali"}}
+                                      New String() {"CLIP", "eje.plt"}, New String() {"ISPOL", "eje.ali"},
+                                      New String() {"CARTOMAP", "eje.txt"}}
             Dim fichero As String = Path.Combine(Carpeta(), caso(1))
             File.WriteAllText(fichero, "")
             Graficos(caso(0),
