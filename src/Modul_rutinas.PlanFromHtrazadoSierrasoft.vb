@@ -779,13 +779,16 @@ recogido:
 peliclave:
         errores = Err.Number
 
-        ' Only error 9 (for example, a tenth word on a line) shows a message. Any other error
-        ' returns its description in sserror.
+        ' Error 9 (for example, a tenth word on a line) shows frase24. Any other error returns its
+        ' description in sserror with totinterPlan at 0, shows it, and sets finalizar.
         If errores = 9 Then
             tipomensaje = "A"
             mensaje(mensaje2, tipomensaje, mensaje1, respuesta)
         Else
             sserror = Err.Description
+            totinterPlan = 0
+            mensaje(sserror, "A", mensaje1, respuesta)
+            finalizar = True
         End If
         If intere > 0 Then FileClose(intere)
         If canalsalida1 > 0 Then FileClose(canalsalida1)

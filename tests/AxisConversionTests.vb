@@ -740,7 +740,8 @@ Public Class AxisConversionTests
     Public Sub UnaPlantaVaciaSeAvisaYSuGraficoSeCierra()
         For Each caso As String() In {New String() {"PROTOPO", "eje.plt"}, New String() {"MDT", "eje.eje"},
                                       New String() {"CLIP", "eje.plt"}, New String() {"ISPOL", "eje.ali"},
-                                      New String() {"CARTOMAP", "eje.txt"}, New String() {"HTRAZADO", "eje.sal"}}
+                                      New String() {"CARTOMAP", "eje.txt"}, New String() {"HTRAZADO", "eje.sal"},
+                                      New String() {"SIERRASOFT", "eje.gdx"}}
             Dim fichero As String = Path.Combine(Carpeta(), caso(1))
             File.WriteAllText(fichero, "")
             Graficos(caso(0),
