@@ -586,12 +586,16 @@ fallo:
         Dim esperror As Integer = Err.Number
 
         ' Error 9 comes from an index beyond the bounds of xxx, so it is reported as an
-        ' incompatible format.
+        ' incompatible format. Any other error is returned in sserror with totinterPlan at 0,
+        ' shown, and sets finalizar.
         If esperror = 9 Then
             mensaje(Caption, "A", respue, respuesta)
 
         Else
             sserror = Err.Description
+            totinterPlan = 0
+            mensaje(sserror, "A", respue, respuesta)
+            finalizar = True
         End If
         If fichpla <> 0 Then FileClose(fichpla)
         If regist <> 0 Then FileClose(regist)

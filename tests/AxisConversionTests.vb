@@ -741,7 +741,7 @@ Public Class AxisConversionTests
         For Each caso As String() In {New String() {"PROTOPO", "eje.plt"}, New String() {"MDT", "eje.eje"},
                                       New String() {"CLIP", "eje.plt"}, New String() {"ISPOL", "eje.ali"},
                                       New String() {"CARTOMAP", "eje.txt"}, New String() {"HTRAZADO", "eje.sal"},
-                                      New String() {"SIERRASOFT", "eje.gdx"}}
+                                      New String() {"SIERRASOFT", "eje.gdx"}, New String() {"GEODIMETER CU-ROAD 3D", "eje#1"}}
             Dim fichero As String = Path.Combine(Carpeta(), caso(1))
             File.WriteAllText(fichero, "")
             Graficos(caso(0),
