@@ -414,8 +414,12 @@ err_codigo:
         If numFichInter <> 0 Then FileClose(numFichInter)
 
         ' Error 9 is subscript out of range, which here comes from a line with too many fields.
+        ' Any other error is shown with its description and sets finalizar.
         If numError = 9 Then
             mensaje(ser, "A", mensaje1, respuesta)
+        Else
+            mensaje(sserror, "A", mensaje1, respuesta)
+            finalizar = True
         End If
 
     End Sub
