@@ -867,6 +867,10 @@ Partial Module Modul_rutinas
 14464:      Select Case Err.Number
             Case 9
                 mensaje(mens2, "A", mens1, respuesta)
+            Case Else
+                totinterAlza = 0
+                mensaje(Err.Description, "A", mens1, respuesta)
+                finalizar = True
         End Select
         sserror = Err.Description
         If fileno <> 0 Then FileClose(fileno)
