@@ -676,6 +676,7 @@ errcartomap:
             Exit Sub
         End If
         mensaje(sserror, "A", sseP4, respuesta)
+        finalizar = True
     End Sub  ' Fin Subrutina
 
 End Module
