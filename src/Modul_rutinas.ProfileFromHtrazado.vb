@@ -418,12 +418,14 @@ Partial Module Modul_rutinas
         numerror = Err.Number
 
         ' Error 9 is an index out of range, such as a line with more than 12 fields. Other errors
-        ' show no message.
+        ' are shown with their description and set finalizar.
         If numerror = 9 Then
             mensaje(msj1, "A", msjfinalizar, respuesta)
         Else
             sserror = Err.Description
             totinterAlza = 0
+            mensaje(sserror, "A", msjfinalizar, respuesta)
+            finalizar = True
         End If
 
         If indiceTEC <> 0 Then FileClose(indiceTEC)
