@@ -395,10 +395,13 @@ fin1:
         If dat <> 0 Then
             FileClose(dat)
         End If
-        ' Only error 9 shows a message. Any other error leaves without one, with totinterAlza
-        ' at 0 and the error text in sserror.
+        ' Error 9 shows frase24. Any other error is shown with its text, which also goes to sserror
+        ' with totinterAlza at 0, and sets finalizar.
         If numerror = 9 Then
             mensaje(frase24, "A", frase_Renamed, respuesta)
+        Else
+            mensaje(sserror, "A", frase_Renamed, respuesta)
+            finalizar = True
         End If
         Exit Sub
     End Sub
