@@ -477,6 +477,8 @@ error1:
         Else
             sserror = Err.Description
             totinterAlza = 0
+            mensaje(sserror, "A", frase0, respuesta)
+            finalizar = True
         End If
         If ifich <> 0 Then FileClose(ifich)
         If ifichinter <> 0 Then FileClose(ifichinter)
