@@ -726,14 +726,18 @@ AA:     'colocando las pendientes en las longitudes intermedias
         Exit Sub
 Err_Handler:
 
-        ' Error 9 (subscript out of range) is the only one shown to the user. Every error is
-        ' returned in sserror, and totinterAlza is left as the caller passed it.
+        ' Error 9 (subscript out of range) shows frase24 and leaves totinterAlza as the caller
+        ' passed it. Every error is returned in sserror; any other is also shown, with
+        ' totinterAlza at 0, and sets finalizar.
         sserror = Err().Description
         Select Case Err().Number
             Case 9
                 mensaje(coment, "A", a, respuesta)
 
             Case Else
+                totinterAlza = 0
+                mensaje(sserror, "A", a, respuesta)
+                finalizar = True
         End Select
         If fichalz > 0 Then FileClose(fichalz)
         If fichintalz > 0 Then FileClose(fichintalz)

@@ -713,7 +713,8 @@ Public Class AxisConversionTests
         For Each caso As String() In {New String() {"CLIP", "eje.alz", "frase16"}, New String() {"MDT", "eje.ras", "frase18"},
                                       New String() {"ISPOL", "eje.ras", "frase18"}, New String() {"CARTOMAP", "eje.txt", "frase18"},
                                       New String() {"HTRAZADO", "eje.sal", "frase18"}, New String() {"PROTOPO", "eje.per", "frase18"},
-                                      New String() {"SIERRASOFT", "eje.gdx", "frase18"}, New String() {"GEODIMETER CU-ROAD 3D", "eje#2", "frase18"}}
+                                      New String() {"SIERRASOFT", "eje.gdx", "frase18"}, New String() {"GEODIMETER CU-ROAD 3D", "eje#2", "frase18"},
+                                      New String() {"SPECTRA PRECISION FOCUS2", "eje.txt", "frase18"}}
             Dim fichero As String = Path.Combine(Carpeta(), caso(1))
             File.WriteAllText(fichero, "")
             ' Not as a failed import in an editor may leave it.
