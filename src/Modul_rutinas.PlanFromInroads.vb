@@ -107,9 +107,9 @@ Partial Module Modul_rutinas
         Dim EndEasting As String
 
         pi = 3.1415926535
-        ' This handler covers every step, including the label lookups. Only error 9 (subscript out
-        ' of range) shows a message. On any error totinterPlan and sserror keep the values the
-        ' caller passed.
+        ' This handler covers every step, including the label lookups. Error 9 (subscript out of
+        ' range) shows frase24 and keeps the totinterPlan and sserror the caller passed; any other
+        ' error is returned in sserror with totinterPlan at 0, shown, and sets finalizar.
         On Error GoTo error1
 
         frase0 = leeretiqueta("conver_ejes", "frase0")
@@ -708,6 +708,7 @@ Partial Module Modul_rutinas
 error1:
 14464:  res = Err.Number
         If res = 9 Then tramoacp1 = "A" : mensaje(frase24, tramoacp1, frase0, respuesta)
+        If res <> 9 Then sserror = Err.Description : totinterPlan = 0 : mensaje(sserror, "A", frase0, respuesta) : finalizar = True
         If fich1 <> 0 Then FileClose(fich1)
         If fich2 <> 0 Then FileClose(fich2)
         Exit Sub

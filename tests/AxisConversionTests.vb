@@ -804,7 +804,7 @@ Public Class AxisConversionTests
             End Sub
         reloj.Start()
         Try
-            For Each caso As String() In {New String() {"8", "eje.txt"}}
+            For Each caso As String() In {New String() {"8", "eje.txt"}, New String() {"3", "eje.asc"}}
                 tipo = CInt(caso(0))
                 fichero = Path.Combine(raiz, caso(1))
                 File.WriteAllText(fichero, "")
