@@ -306,6 +306,9 @@ closefichalza:
 		If n = 9 Then
 			tipo = "A"
 			mensaje(frasetitu, tipo, tittabla, respuesta)
+		Else
+			mensaje(sserror, "A", tittabla, respuesta)
+			finalizar = True
 		End If
 	End Sub
 

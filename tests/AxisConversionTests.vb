@@ -763,13 +763,13 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
-    ''' An empty plan imported into the plan editor (its menu opened as in an edition with
-    ''' editors), by the reader of each file type named (its place in the file dialog): the reader
-    ''' reports it instead of leaving the editor as if it had been read.
+    ''' Imports an empty file, as the file type given (its place in the file dialog), into the
+    ''' axis editor that editor opens from the editors' menu (opened as in an edition with
+    ''' editors), and leaves; returns the notices the program gave (questions are answered No).
     ''' </summary>
-    <Fact>
-    Public Sub UnaPlantaVaciaImportadaEnElEditorSeAvisa()
-        Dim raiz As String = Carpeta(), fichero As String = "", tipo As Integer
+    Private Shared Function AvisosAlImportarVacio(tipo As Integer, nombre As String, editor As Action(Of Form5iconos)) As List(Of String)
+        Dim raiz As String = Carpeta(), fichero As String = Path.Combine(raiz, nombre)
+        File.WriteAllText(fichero, "")
         Programa.Arrancar()
         ' The folder the user last chose for axes (record 41), where the file dialog opens.
         Dim reg As New regisconfig, n As Integer = FreeFile()
@@ -804,27 +804,51 @@ Public Class AxisConversionTests
             End Sub
         reloj.Start()
         Try
-            For Each caso As String() In {New String() {"8", "eje.txt"}, New String() {"3", "eje.asc"}}
-                tipo = CInt(caso(0))
-                fichero = Path.Combine(raiz, caso(1))
-                File.WriteAllText(fichero, "")
-                avisos.Clear()
-                Programa.DesdeMenu(Of Form5iconos)(Sub() Data_Convert.My.MyProject.Forms.Form5iconos.ShowDialog(),
-                    Sub(menu)
-                        Programa.DesdeMenu(Of formentraejeman)(menu.utilediplantaico,
-                            Sub(f)
-                                Pulsa(f.ImportarToolStripMenuItem)
-                                Pulsa(f.SalirToolStripMenuItem)
-                            End Sub)
-                        Pulsa(menu.retorno)
-                    End Sub)
-                Assert.NotEmpty(avisos)
-            Next
+            Programa.DesdeMenu(Of Form5iconos)(Sub() Data_Convert.My.MyProject.Forms.Form5iconos.ShowDialog(),
+                Sub(menu)
+                    editor(menu)
+                    Pulsa(menu.retorno)
+                End Sub)
         Finally
             reloj.Stop()
             ' The editor leaves finalizar as the failed import set it; a profile graphic would read it.
             finalizar = False
         End Try
+        Return avisos
+    End Function
+
+    ''' <summary>
+    ''' An empty plan imported into the plan editor, by the reader of each file type named (its
+    ''' place in the file dialog): the reader reports it instead of leaving the editor as if it had
+    ''' been read.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaPlantaVaciaImportadaEnElEditorSeAvisa()
+        For Each caso As String() In {New String() {"8", "eje.txt"}, New String() {"3", "eje.asc"}}
+            Assert.NotEmpty(AvisosAlImportarVacio(CInt(caso(0)), caso(1),
+                Sub(menu) Programa.DesdeMenu(Of formentraejeman)(menu.utilediplantaico,
+                    Sub(f)
+                        Pulsa(f.ImportarToolStripMenuItem)
+                        Pulsa(f.SalirToolStripMenuItem)
+                    End Sub)))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' An empty profile imported into the profile editor, by the reader of each file type named
+    ''' (its place in the file dialog): the reader reports it instead of leaving the editor as if it
+    ''' had been read.
+    ''' </summary>
+    <Fact>
+    Public Sub UnAlzadoVacioImportadoEnElEditorSeAvisa()
+        For Each caso As String() In {New String() {"7", "eje.txt"}}
+            Assert.NotEmpty(AvisosAlImportarVacio(CInt(caso(0)), caso(1),
+                Sub(menu) Programa.DesdeMenu(Of formentraalzaman)(menu.utiledialzadoico,
+                    Sub(f)
+                        Pulsa(f.ImportarToolStripMenuItem)
+                        Pulsa(f.SalirToolStripMenuItem)
+                    End Sub)))
+        Next
     End Sub
 
     ''' <summary>
