@@ -182,8 +182,8 @@ Public Class FormTransfer
 
         sscarpeta = ""
         Call extraer_carpeta(rutbasePC, sscarpeta)
-        ' Throughout this form a name with a dot is taken as a file, so a PC target whose last
-        ' part has a dot is refused.
+        ' As on the collector, a target name with a dot is taken as a file, so a PC target whose
+        ' last part has a dot is refused.
         If InStr(sscarpeta, ".", CompareMethod.Text) <> 0 Then
             textmensaje.Text = ""
             Call mensaje(frase4, "A", frase0, respuesta)
