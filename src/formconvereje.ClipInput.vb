@@ -875,7 +875,6 @@ lineavacia:
             Dim desnivel1, desnivel2, desnivel3, tangente2 As Double
             Dim contpk As Integer
             Dim contador, contalzado, entro1, largo, contenido, contar, codigo As Integer
-            Dim fuera As Integer
             Dim TamReg, TamRegAlza As Integer
             Dim registrosecc As regismediosecc
             Dim registroalza As regismedioalza
@@ -1497,12 +1496,7 @@ lineacen:
                     cadena3 = Format(origen4, "0.0000")
                     rutpunto(cadena3)
 
-                    fuera = 0
-                    For contalzado = contador + 1 To Math.Min(contador + cod, contpk)
-                        FileGet(numfichmedio, registrosecc, contalzado)
-                        If registrosecc.secota = 8888 Then fuera = fuera + 1
-                    Next
-                    cadena4 = Format(cod - fuera, "0")
+                    cadena4 = Format(cod - puntos_fuera(numfichmedio, contador, cod, contpk), "0")
                     rutpunto(cadena4)
                     cadena2 = Format(cotaa, "0.0000")
                     rutpunto(cadena2)

@@ -241,7 +241,6 @@ salta0:
             Dim regi_medioalz As Modul_variables.regismedioalza
             Dim i As Integer
             Dim j As Integer
-            Dim fuera As Integer
             Dim campor(10) As String
             Dim seple, seangulo, sedia, sedist, sepkbuscar, sepal, sepkmin, sepkmax As Double
             Dim k, acota, along, apenentra, apensale, sepkiniram, sepkfinram, pkp, eje, rcv, cij, cota, k2, acota2, sepkiniram2, pkp2 As Double
@@ -500,12 +499,7 @@ salir_hueco:
                                     cSecota = Format(seangulo, "0.0000")
                                     rutpunto(cSecota)
                                 End If
-                                fuera = 0
-                                For j = i + 1 To Math.Min(i + sedia, registro)
-                                    FileGet(numfichmedio, regi_mediosecc, j)
-                                    If .secota = 8888 Then fuera = fuera + 1
-                                Next
-                                cSedia = Format(sedia - fuera, "0")
+                                cSedia = Format(sedia - puntos_fuera(numfichmedio, i, sedia, registro), "0")
                                 rutpunto(cSedia)
                                 cSedist = Format(sedist, "0.000")
                                 rutpunto(cSedist)

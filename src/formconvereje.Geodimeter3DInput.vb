@@ -1771,7 +1771,6 @@ Partial Public Class formconvereje
 
                 Dim cota12 As String, cotal2 As String, cotaal2 As String
                 Dim varial1 As String, varial2 As String
-                Dim fuera As Integer
 
                 For i = 4 To contareg
                     progreso1.Value = i
@@ -1803,12 +1802,7 @@ Partial Public Class formconvereje
                         cotaal2 = Format(longilocal, "0.0000")
                         rutpunto(cotaal2)
 
-                        fuera = 0
-                        For kp = i + 1 To Math.Min(i + np, contareg)
-                            FileGet(numfichmedio, regmediosecc, kp)
-                            If regmediosecc.secota = 8888 Then fuera = fuera + 1
-                        Next
-                        varial1 = Format(np - fuera, "0")
+                        varial1 = Format(np - puntos_fuera(numfichmedio, i, np, contareg), "0")
                         rutpunto(varial1)
                         varial2 = Format(dista, "0.0000")
                         rutpunto(varial2)

@@ -16,7 +16,6 @@ Partial Public Class formconvereje
         Dim ito, itom, ftmome, inigeoz, numfictemp, strg, kx, forky, previto, tekuno, ki, ho, vw As Integer
         Dim secc As Boolean
         Dim dis2, ang, angi, al1, co3, cat1, al2, al3, ho2 As Double
-        Dim fuera As Integer
         Dim alf1, alf2, altf1, pk3, altf3, dis1, cat2, cat3, th3, ii1, carv, altv, pk4, altf4, g8 As Double
         Dim cado, cado1, cad1, cad13, cad14, cad15, nombre As String
         Dim inigeop, conta_perx, jj, lon As Integer
@@ -1260,12 +1259,7 @@ Partial Public Class formconvereje
                     End If
                     cad13 = Format(al1, "0.000")
                     Call rutpunto(cad13)
-                    fuera = 0
-                    For ki = kx + 1 To Math.Min(kx + ho2, strg)
-                        FileGet(numfichmedio, fs2, ki)
-                        If fs2.secota = 8888 Then fuera = fuera + 1
-                    Next
-                    cad14 = Format(ho2 - fuera, "0")
+                    cad14 = Format(ho2 - puntos_fuera(numfichmedio, kx, ho2, strg), "0")
                     Call rutpunto(cad14)
 
                     cad15 = Format(nk, "0.000")

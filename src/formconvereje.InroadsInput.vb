@@ -43,7 +43,6 @@ Partial Public Class formconvereje
         Dim codinisec, codfinsec, codpos, longil, pknumfich, codilocali, codr, limsecord, aa, xx As Integer
         Dim tipant, tipoant, numerror, numpk, totlista, totord, codfin, varnum As Integer
         Dim totpt As Integer ' puntos de la seccion en curso
-        Dim fuera As Integer
         Dim pkactu, ppkant, pkfin, xactu, yactu, azactu, distan, redondeo, param, longit As Double
         Dim tipo, tipoactu, tiposig As Double
         Dim distanant, distansig, distanactu, paramactu, longitactu As Double
@@ -3190,12 +3189,7 @@ Partial Public Class formconvereje
                     End If
                     L1 = Format(longac, "0.0000")
                     Call rutpunto(L1)
-                    fuera = 0
-                    For j = i + 1 To Math.Min(i + numseccion, total)
-                        FileGet(numfichmedio, mivaltr, j)
-                        If mivaltr.secota = 8888 Then fuera = fuera + 1
-                    Next
-                    t1 = Format(numseccion - fuera, "0")
+                    t1 = Format(numseccion - puntos_fuera(numfichmedio, i, numseccion, total), "0")
                     Call rutpunto(t1)
                     d1 = Format(distacu, "0.0000")
                     Call rutpunto(d1)

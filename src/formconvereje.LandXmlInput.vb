@@ -19,7 +19,6 @@ Partial Public Class formconvereje
         Dim tipocordini, nlineas As Integer
         Dim i, j, k, m, cambio, n As Integer
         Dim caracnumreg, caracnumalza, caracnumsecc, contafich2, nreg As Integer
-        Dim fuera As Integer
         Dim saux, codigosep, descerr, cadena, cadenaaux, cadena1, cadena5, cadenaini As String
         Dim nomperfil, separador, separadoralz, separadorsec, nomaux, nomauxaux, modeloaxis, matriario As String
         Dim cadx, cady, cadaz, cadradio, cadparam, cadlons, cadcot, cadkv As String
@@ -1654,12 +1653,7 @@ Partial Public Class formconvereje
 
                             cadlons = Format(dist, "0.000")
                             rutpunto(cadlons)
-                            fuera = 0
-                            For j = i + 1 To Math.Min(i + nreg, nlineas)
-                                FileGet(numfichmediosecc, regmediosecc, j)
-                                If regmediosecc.secota = 8888 Then fuera = fuera + 1
-                            Next
-                            cadnreg = Format(nreg - fuera, "0")
+                            cadnreg = Format(nreg - puntos_fuera(numfichmediosecc, i, nreg, nlineas), "0")
                             rutpunto(cadnreg)
                             cadrise = Format(dista, "0.000")
                             rutpunto(cadrise)

@@ -41,7 +41,6 @@ Partial Public Class formconvereje
         Dim campoalz As String
         Dim numregalz As Integer, codcaralz As Integer
         Dim indsecc As Integer, indaux As Integer
-        Dim fuera As Integer
         Dim camposecc() As String
         Dim caractersecc As String
         Dim codexterior As String, codinterior As String, codigo As String, coddefinicion As String, codnumerico As String
@@ -1900,12 +1899,7 @@ NOCAMBIACODIGO:
                     End If
                     desptxt = Format(desplaz, "0.000")
                     rutpunto(desptxt)
-                    fuera = 0
-                    For indaux = indsecc + 1 To Math.Min(indsecc + numpuntos, numregsecc)
-                        FileGet(numfichmedio, regseccion, indaux)
-                        If regseccion.secota = 8888 Then fuera = fuera + 1
-                    Next
-                    numtxt = Format(numpuntos - fuera, "0")
+                    numtxt = Format(numpuntos - puntos_fuera(numfichmedio, indsecc, numpuntos, numregsecc), "0")
                     rutpunto(numtxt)
                     distxt = Format(distancia, "0.000")
                     rutpunto(distxt)

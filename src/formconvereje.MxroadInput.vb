@@ -986,12 +986,7 @@ ptoimr:             'IMPRIMIMOS EN ASCI
                         PKTERR = Format(azi111, "0.0000") : rutpunto(PKTERR)
                     End If
                     distcota = Format(dist_en, "0.000") : rutpunto(distcota)
-                    aso1 = 0
-                    For jdevj = j2 + 1 To Math.Min(j2 + v2, it)
-                        FileGet(numfichmedio, w0, jdevj)
-                        If w0.secota = 8888 Then aso1 = aso1 + 1
-                    Next
-                    distancia = Format(v2 - aso1, "0") : rutpunto(distancia)
+                    distancia = Format(v2 - puntos_fuera(numfichmedio, j2, v2, it), "0") : rutpunto(distancia)
                     pkcorre = Format(diamet_aux, "0.000") : rutpunto(pkcorre)
                     Do While Len(az_log2) < 11
                         az_log2 = " " & az_log2

@@ -1481,7 +1481,6 @@ Partial Public Class formconvereje
                 '**GESTION DEL CONTROL DEL SECCIONES'''
                 If (Checkseccion.Checked = True Or Modul_variables.seccioncheck = True) And Trim(nomsecciontot) <> "" Then
                     Dim regismediosec As New Modul_variables.regismediosecc
-                    Dim fuera, jfuera As Integer
                     foca = FreeFile()
                     FileOpen(foca, Modul_variables.direccionbase & "\" & "intermedio2.mse", OpenMode.Input) '<nos sitiutes en el principio del archivo 
                     longc = Len(regismediosec)
@@ -1624,12 +1623,7 @@ Partial Public Class formconvereje
                                 End If
                                 linea9 = Format(dxy, "####0.000")
                                 rutpunto(linea9)
-                                fuera = 0
-                                For jfuera = contador + 1 To Math.Min(contador + numpun, numregis)
-                                    FileGet(escri, regismediosec, jfuera)
-                                    If regismediosec.secota = 8888 Then fuera = fuera + 1
-                                Next
-                                zzlinea3 = Format(numpun - fuera, "####0")
+                                zzlinea3 = Format(numpun - puntos_fuera(escri, contador, numpun, numregis), "####0")
                                 rutpunto(zzlinea3)
                                 zzlinea4 = Format(distsec, "##0.000")
                                 rutpunto(zzlinea4)

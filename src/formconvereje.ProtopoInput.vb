@@ -1100,7 +1100,6 @@ final6:
             Dim regismedioalza As regismedioalza
             Dim regismediosecc As regismediosecc
             Dim pk, cota, pk2, cota2, dis1, dis2, tra2, ran, kna2, anchunta2, pnp As Double
-            Dim fuera As Integer
             Dim pkinicio, pkfinal, pk1, cota1, le1, ls1, pkinitram, pkfintram, pendre As Double
             Dim csltp, pendss, y, ypc1, cotasep, pkfintram1, pendent As Double
             Dim parte3, cod2, pacpr, vect, disr, acumulopr, vecpr As String
@@ -1424,12 +1423,7 @@ final8:
                         End If
                         disr = Format(dis2, "0.0000")
                         rutpunto(disr)
-                        fuera = 0
-                        For d2 = d + 1 To Math.Min(d + pnp, contasecciones)
-                            FileGet(numfichmedio, regismediosecc, d2)
-                            If regismediosecc.secota = 8888 Then fuera = fuera + 1
-                        Next
-                        acumulopr = Format(pnp - fuera, "0")
+                        acumulopr = Format(pnp - puntos_fuera(numfichmedio, d, pnp, contasecciones), "0")
                         rutpunto(acumulopr)
                         vecpr = Format(dis1, "0.0000")
                         rutpunto(vecpr)

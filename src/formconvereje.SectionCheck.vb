@@ -289,12 +289,7 @@ Partial Public Class formconvereje
                                         vcota2sup = Format(vcota2, "####0.0000")
                                         Call rutpunto(vcota2sup)
                                     End If
-                                    numeli = 0
-                                    For contador6 = contador1 + 1 To Math.Min(contador1 + vnumpat, puntero)
-                                        FileGet(numfichmedio, trsm, contador6)
-                                        If trsm.secota = 8888 Then numeli = numeli + 1
-                                    Next
-                                    vparadasup = Format(vnumpat - numeli, "####0")
+                                    vparadasup = Format(vnumpat - puntos_fuera(numfichmedio, contador1, vnumpat, puntero), "####0")
                                     Call rutpunto(vparadasup)
                                     vdistasup = Format(dista, "##0.0000")
                                     Call rutpunto(vdistasup)
@@ -818,12 +813,7 @@ Partial Public Class formconvereje
                                 vcota2sup = Format(vcota2, "####0.0000")
                                 Call rutpunto(vcota2sup)
                             End If
-                            numeli = 0
-                            For contador6 = contador1 + 1 To Math.Min(contador1 + vnumpat, puntero2)
-                                FileGet(numfichsalida, trsm, contador6)
-                                If trsm.secota = 8888 Then numeli = numeli + 1
-                            Next
-                            vparadasup = Format(vnumpat - numeli, "####0")
+                            vparadasup = Format(vnumpat - puntos_fuera(numfichsalida, contador1, vnumpat, puntero2), "####0")
                             Call rutpunto(vparadasup)
                             vdistasup = Format(dista, "##0.0000")
                             Call rutpunto(vdistasup)
@@ -1141,12 +1131,7 @@ Partial Public Class formconvereje
                                 vcota2sup = Format(vcota2, "####0.0000")
                                 Call rutpunto(vcota2sup)
                             End If
-                            numeli = 0
-                            For contador6 = contador1 + 1 To Math.Min(contador1 + vnumpat, puntero2)
-                                FileGet(numfichsalida, trsm, contador6)
-                                If trsm.secota = 8888 Then numeli = numeli + 1
-                            Next
-                            vparadasup = Format(vnumpat - numeli, "####0")
+                            vparadasup = Format(vnumpat - puntos_fuera(numfichsalida, contador1, vnumpat, puntero2), "####0")
                             Call rutpunto(vparadasup)
                             vdistasup = Format(dista, "##0.0000")
                             Call rutpunto(vdistasup)
@@ -1474,12 +1459,7 @@ Partial Public Class formconvereje
                                         Call rutpunto(vcota2sup)
                                     End If
 
-                                    numeli = 0
-                                    For contador6 = contador1 + 1 To Math.Min(contador1 + vnumpat, puntero)
-                                        FileGet(numfichmedio, trsm, contador6)
-                                        If trsm.secota = 8888 Then numeli = numeli + 1
-                                    Next
-                                    vparadasup = Format(vnumpat - numeli, "####0")
+                                    vparadasup = Format(vnumpat - puntos_fuera(numfichmedio, contador1, vnumpat, puntero), "####0")
                                     Call rutpunto(vparadasup)
 
                                     vdistasup = Format(dista, "##0.0000")
@@ -1555,5 +1535,19 @@ fin_verificar:
         finalizar = True
 
     End Sub
+
+    ''' <summary>
+    ''' Counts the point records of a station that carry the elevation 8888, which leaves them out
+    ''' of a rewritten file: the numpuntos records after the station's record estacion in the
+    ''' sections work file fich, up to its last record ultimo.
+    ''' </summary>
+    Private Function puntos_fuera(ByVal fich As Integer, ByVal estacion As Integer, ByVal numpuntos As Integer, ByVal ultimo As Integer) As Integer
+        Dim punto As New regismediosecc
+        Dim j As Integer
+        For j = estacion + 1 To Math.Min(estacion + numpuntos, ultimo)
+            FileGet(fich, punto, j)
+            If punto.secota = 8888 Then puntos_fuera = puntos_fuera + 1
+        Next
+    End Function
 
 End Class

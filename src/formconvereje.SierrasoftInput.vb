@@ -1249,7 +1249,6 @@ Partial Public Class formconvereje
             Dim medios As regismediosecc, mediof As regismedioalza
             Dim cadena(20) As String, distafin As Double, pendfin As Double
             Dim numpunfin As Double
-            Dim fuera As Integer
             Dim casoespe As Boolean
             Dim izda1(40, 1) As Double
             Dim in1 As String, der2(40) As String
@@ -1500,12 +1499,7 @@ Partial Public Class formconvereje
 
                     separa4 = Format(pko, "0.000")
                     rutpunto(separa4)
-                    fuera = 0
-                    For ix = i + 1 To Math.Min(i + numpunfin, totalas)
-                        FileGet(numfichmedio, medios, ix)
-                        If medios.secota = 8888 Then fuera = fuera + 1
-                    Next
-                    temint = Format(numpunfin - fuera, "0")
+                    temint = Format(numpunfin - puntos_fuera(numfichmedio, i, numpunfin, totalas), "0")
                     rutpunto(temint)
 
                     temdifp = Format(numpunfin1, "0.000")

@@ -26,7 +26,6 @@ Partial Public Class formconvereje
         Dim longcuad, longcuad0, longdesp As Double
         Dim av10new, av1pen, av2pen, pendentra, pendsale As Double
         Dim nupu As Integer
-        Dim fuera, jfuera As Integer
         Dim flag1, flag, flag16, flagalza As Boolean
         Dim nomplan, nomalza, nomsecc As String
         Dim sea, codigo, lin, tstr, dcodps As String
@@ -949,12 +948,7 @@ salfin:
                                 ddd2 = Format(cota0, "0.0000") : Call rutpunto(ddd2)
                             End If
                             ddd8 = Format(longcuad0, "0.000") : Call rutpunto(ddd8)
-                            fuera = 0
-                            For jfuera = nnpk + 1 To Math.Min(nnpk + nupu, irenglon)
-                                FileGet(numfichmedio, regmediosecc, jfuera)
-                                If regmediosecc.secota = 8888 Then fuera = fuera + 1
-                            Next
-                            ddd14 = Format(nupu - fuera, "0") : Call rutpunto(ddd14)
+                            ddd14 = Format(nupu - puntos_fuera(numfichmedio, nnpk, nupu, irenglon), "0") : Call rutpunto(ddd14)
                             ddd15 = Format(dista, "0.000") : Call rutpunto(ddd15)
 4100:                       Do While Len(ddd1) < 11
                                 ddd1 = " " & ddd1
