@@ -192,9 +192,9 @@ Public Class FormTransfer
         End If
         ' For either a folder or a file source, an existing entry with the same name on the PC is
         ' confirmed first. A reply of 7 leaves everything unchanged.
-        If InStr(Mid(rutbaseDispo, InStrRev(rutbaseDispo, "\") + 1), ".", CompareMethod.Text) = 0 Then
-            sscarpeta = ""
-            Call extraer_carpeta(rutbaseDispo, sscarpeta)
+        sscarpeta = ""
+        Call extraer_carpeta(rutbaseDispo, sscarpeta)
+        If InStr(sscarpeta, ".", CompareMethod.Text) = 0 Then
             If IO.Directory.Exists(rutbasePC & "\" & sscarpeta) Then
                 Call mensaje(frase2, "SN", frase0, respuesta)
                 If respuesta = 7 Then
@@ -204,8 +204,6 @@ Public Class FormTransfer
                 End If
             End If
         Else
-            sscarpeta = ""
-            Call extraer_carpeta(rutbaseDispo, sscarpeta)
             If IO.File.Exists(rutbasePC & "\" & sscarpeta) Then
                 Call mensaje(frase3, "SN", frase0, respuesta)
                 If respuesta = 7 Then
@@ -242,9 +240,9 @@ Public Class FormTransfer
             activar_botones()
             Exit Sub
         End If
-        If InStr(IO.Path.GetFileName(rutbasePC), ".", CompareMethod.Text) = 0 Then
-            sscarpeta = ""
-            Call extraer_carpeta(rutbasePC, sscarpeta)
+        sscarpeta = ""
+        Call extraer_carpeta(rutbasePC, sscarpeta)
+        If InStr(sscarpeta, ".", CompareMethod.Text) = 0 Then
             If myrapi.DeviceFileExists(rutbaseDispo & "\" & sscarpeta) Then
                 Call mensaje(frase2, "SN", frase0, respuesta)
                 If respuesta = 7 Then
@@ -261,8 +259,6 @@ Public Class FormTransfer
                 End If
             End If
         Else
-            sscarpeta = ""
-            Call extraer_carpeta(rutbasePC, sscarpeta)
             If myrapi.DeviceFileExists(rutbaseDispo & "\" & sscarpeta) Then
                 Call mensaje(frase3, "SN", frase0, respuesta)
                 If respuesta = 7 Then
