@@ -909,6 +909,50 @@ Public Class EditorTunnelTests
             End Sub))
     End Sub
 
+    ' An empty plan imported by the reader of each file type named (its place in the file dialog):
+    ' the reader reports it instead of leaving the editor as if it had been read.
+    <Fact>
+    Public Sub UnaPlantaVaciaImportadaEnElEditorSeAvisa()
+        responderNo = True
+        Try
+            For Each caso In {Tuple.Create(8, "eje.txt"), Tuple.Create(3, "eje.asc")}
+                filtro = caso.Item1
+                fichero = Path.Combine(carpeta, caso.Item2)
+                File.WriteAllText(fichero, "")
+                Editores(Sub(m) Programa.DesdeMenu(Of formentraejeman)(m.utilediplantaico,
+                    Sub(f)
+                        mensajes.Clear()
+                        Pulsa(f.ImportarToolStripMenuItem)
+                        Assert.NotEmpty(mensajes)
+                        Pulsa(f.SalirToolStripMenuItem)
+                    End Sub))
+            Next
+        Finally
+            ' The editor leaves finalizar as the failed import set it; a profile graphic would read it.
+            finalizar = False
+        End Try
+    End Sub
+
+    ' The same with an empty profile imported into the profile editor.
+    <Fact>
+    Public Sub UnAlzadoVacioImportadoEnElEditorSeAvisa()
+        responderNo = True
+        filtro = 7
+        fichero = Path.Combine(carpeta, "eje.txt")
+        File.WriteAllText(fichero, "")
+        Try
+            Editores(Sub(m) Programa.DesdeMenu(Of formentraalzaman)(m.utiledialzadoico,
+                Sub(f)
+                    mensajes.Clear()
+                    Pulsa(f.ImportarToolStripMenuItem)
+                    Assert.NotEmpty(mensajes)
+                    Pulsa(f.SalirToolStripMenuItem)
+                End Sub))
+        Finally
+            finalizar = False
+        End Try
+    End Sub
+
     ' A deletion after an undo: what was undone leaves the undo history, so undoing back from the
     ' deletion stops at the first point, and the profile goes on from it.
     <Fact>
