@@ -716,10 +716,9 @@ Public Class FormTransfer
                 ' ends in one. "C:\" plus "Data" gives "C:\\Data", which is reduced here to
                 ' "C:\Data".
                 rut_quitadobleseparador(p_nodeParent.FullPath, mascarpetas)
-                ' Dir without an attribute argument matches ordinary files only. An empty result
-                ' therefore comes from a file node and also from a folder whose entries are all
-                ' subfolders.
-                farc = Dir(Trim(mascarpetas) & "\*.*")
+                ' Dir with the folder attribute matches subfolders as well as ordinary files. An
+                ' empty result therefore comes from a file node or from an empty folder.
+                farc = Dir(Trim(mascarpetas) & "\*.*", FileAttribute.Directory)
                 If farc <> "" Then
                     If InStr(p_nodeParent.Text, ".", CompareMethod.Text) = 0 Then
                         For Each sDirectorio As String In My.Computer.FileSystem.GetDirectories(mascarpetas)
@@ -787,7 +786,7 @@ Public Class FormTransfer
             Try
                 mascarpetas = ""
                 rut_quitadobleseparador(p_nodeParent.FullPath, mascarpetas)
-                farc = Dir(Trim(mascarpetas) & "\*.*")
+                farc = Dir(Trim(mascarpetas) & "\*.*", FileAttribute.Directory)
                 ' The same empty result here is shown to the user with the folder name, and
                 ' nothing is copied.
                 If farc = "" Then

@@ -160,6 +160,27 @@ Public Class TransferTests
     End Sub
 
     <Fact>
+    Public Sub Envia_al_colector_una_carpeta_que_solo_tiene_subcarpetas()
+        Dim colector = Carpeta()
+        Directory.CreateDirectory(Path.Combine(colector, "Obra"))
+        Dim pc = Carpeta("Envio/Sub/Sub2/r1.txt")
+        Dim avisos As New List(Of String)
+        Try
+            Transfiere(colector, avisos,
+                Sub(f)
+                    f.TreeView1.SelectedNode = Nodo(f.TreeView1.Nodes, "Obra")
+                    f.TreeView2.SelectedNode = Nodo(CarpetaPC(f, pc).Nodes, "Envio")
+                    Pulsa(f.copia_PCdisp)
+                End Sub)
+            Assert.Empty(avisos)
+            Assert.Equal(Arbol(pc), Arbol(Path.Combine(colector, "Obra")))
+        Finally
+            Directory.Delete(colector, True)
+            Directory.Delete(pc, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Abre_con_la_carpeta_PC_guardada_ya_borrada()
         Dim colector = Carpeta()
         Dim borrada = Carpeta("Obra/eje1.txt")
