@@ -183,8 +183,8 @@ Public Class FormTransfer
         sscarpeta = ""
         Call extraer_carpeta(rutbasePC, sscarpeta)
         ' As on the collector, a target name with a dot is taken as a file, so a PC target whose
-        ' last part has a dot is refused.
-        If InStr(sscarpeta, ".", CompareMethod.Text) <> 0 Then
+        ' last part has a dot is refused, as is a copy with no collector entry selected.
+        If InStr(sscarpeta, ".", CompareMethod.Text) <> 0 Or TreeView1.SelectedNode Is Nothing Then
             textmensaje.Text = ""
             Call mensaje(frase4, "A", frase0, respuesta)
             activar_botones()

@@ -181,6 +181,26 @@ Public Class TransferTests
     End Sub
 
     <Fact>
+    Public Sub Con_el_colector_vacio_no_hay_carpeta_suya_seleccionada()
+        Dim colector = Carpeta()
+        Dim pc = Carpeta("Envio/r1.txt")
+        Dim avisos As New List(Of String)
+        Try
+            Transfiere(colector, avisos,
+                Sub(f)
+                    Assert.Null(f.TreeView1.SelectedNode)
+                    f.TreeView2.SelectedNode = CarpetaPC(f, pc)
+                    ' Nothing to bring from the collector.
+                    Pulsa(f.copia_dispPC)
+                End Sub)
+            Assert.Equal({leeretiqueta("Transfer", "frase4")}, avisos)
+        Finally
+            Directory.Delete(colector, True)
+            Directory.Delete(pc, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Abre_con_la_carpeta_PC_guardada_ya_borrada()
         Dim colector = Carpeta()
         Dim borrada = Carpeta("Obra/eje1.txt")
