@@ -271,6 +271,14 @@ Public Class FormTransfer
 
         rutbase_treeview = TreeView2.SelectedNode
         Call EnumerateChildren_copiacarpetasPCdisp(rutbase_treeview)
+        ' With no device node selected (an empty device) the copy goes to the device path in
+        ' Label1, the root at first, so the whole device listing is reloaded.
+        If TreeView1.SelectedNode Is Nothing Then
+            Call LoadTreeView()
+            activar_botones()
+            textmensaje.Text = frase9
+            Exit Sub
+        End If
         ' Children are removed from the last index down, so each removal leaves the indices still
         ' to visit in place. The node is then reloaded from the device.
         TreeView1.SelectedNode.Collapse()

@@ -185,15 +185,23 @@ Public Class TransferTests
         Dim colector = Carpeta()
         Dim pc = Carpeta("Envio/r1.txt")
         Dim avisos As New List(Of String)
+        Dim destino = ""
         Try
             Transfiere(colector, avisos,
                 Sub(f)
                     Assert.Null(f.TreeView1.SelectedNode)
+                    ' The collector's path shown: its root "\" at first, else kept from the last opening.
+                    destino = (colector & f.Label1.Text.Replace("\"c, Path.DirectorySeparatorChar)).TrimEnd(Path.DirectorySeparatorChar)
                     f.TreeView2.SelectedNode = CarpetaPC(f, pc)
                     ' Nothing to bring from the collector.
                     Pulsa(f.copia_dispPC)
+                    ' A PC folder sent goes to that path, and the collector's tree then lists what it holds.
+                    f.TreeView2.SelectedNode = Nodo(f.TreeView2.SelectedNode.Nodes, "Envio")
+                    Pulsa(f.copia_PCdisp)
+                    Assert.Equal(Directory.GetFileSystemEntries(colector).Select(Function(e) Path.GetFileName(e)), f.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
                 End Sub)
             Assert.Equal({leeretiqueta("Transfer", "frase4")}, avisos)
+            Assert.Equal(Arbol(pc), Arbol(destino))
         Finally
             Directory.Delete(colector, True)
             Directory.Delete(pc, True)
