@@ -366,6 +366,11 @@ L3:             'lectura de caracteres
         If Trim(vcadena3) <> "" Then
             ' Output mode creates the file, or empties an existing one with this name.
             aux2 = carpetaselec.Text & "\" & Trim(vcadena3) & ".rot"
+            ' An existing one is emptied only if the user agrees.
+            If Dir(aux2) <> "" Then
+                mensaje(leeretiqueta("Mallas", "frase8"), "SN", frase0, respuesta)
+                If respuesta = 7 Then Return
+            End If
             reg = FreeFile()
             FileOpen(reg, aux2, OpenMode.Output)
 

@@ -1533,6 +1533,11 @@ sigue1:
         If Trim(vcadena3) = "" Then Exit Sub
         If Trim(vcadena3) <> "" Then
             sec = carpetaselec.Text & "\" & Trim(vcadena3) & ".mtu"
+            ' An existing assignment with the same name is emptied only if the user agrees.
+            If Dir(sec) <> "" Then
+                mensaje(leeretiqueta("Mallas", "frase8"), "SN", frase0, respuesta)
+                If respuesta = 7 Then Exit Sub
+            End If
             fic = FreeFile()
             ' Output mode creates the file, or empties an existing assignment with the same name.
             FileOpen(fic, sec, OpenMode.Output, OpenAccess.Default, OpenShare.Default, -1)

@@ -612,6 +612,22 @@ Public Class EditorTunnelTests
         Assert.False(File.Exists(Path.Combine(carpeta, "BORRA.mtu")))
     End Sub
 
+    ' A new assignment, of sections or of rotations, named like an existing one: the user is asked,
+    ' and answering No keeps the existing one as it was.
+    <Fact>
+    Public Sub NuevaAsignacionConNombreExistenteNoLaVacia()
+        File.WriteAllText(Path.Combine(carpeta, "HAY.mtu"), "datos")
+        File.WriteAllText(Path.Combine(carpeta, "HAY.rot"), "datos")
+        nombre = "HAY"
+        responderNo = True
+        Tuneles(Sub(m)
+                    Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico, Sub(a) Pulsa(a.nuevoAsign))
+                    Programa.DesdeMenu(Of FormasignaRot)(m.tunelrotacionesico, Sub(r) Pulsa(r.nuevoAsign))
+                End Sub)
+        Assert.Equal({"datos", "datos"}, {File.ReadAllText(Path.Combine(carpeta, "HAY.mtu")), File.ReadAllText(Path.Combine(carpeta, "HAY.rot"))})
+        Assert.Equal({leeretiqueta("Mallas", "frase8"), leeretiqueta("Mallas", "frase8")}, mensajes.ToArray())
+    End Sub
+
     ' An arc whose end lies farther than its diameter cannot be drawn: the user is told.
     <Fact>
     Public Sub ArcoMasCortoQueSuCuerdaSeAvisa()
