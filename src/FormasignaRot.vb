@@ -420,6 +420,11 @@ L3:             'lectura de caracteres
             mensaje(frase12, "A", frase0, respuesta)
             Return
         End If
+        ' An existing file with the new name is overwritten only if the user agrees.
+        If Dir(carpetaselec.Text & "\" & aux4 & ".rot") <> "" Then
+            mensaje(leeretiqueta("Mallas", "frase8"), "SN", frase0, respuesta)
+            If respuesta = 7 Then Return
+        End If
 
         aux2 = carpetaselec.Text & "\" & ListAsign.Text & ".rot"
         reg1 = FreeFile()
@@ -435,7 +440,7 @@ L3:             'lectura de caracteres
         End Try
 
         ' Renaming is a line-by-line copy to the new name followed by deleting the old file. Both
-        ' files are closed before Kill. An existing file with the new name is overwritten.
+        ' files are closed before Kill.
         Do While EOF(reg1) = False
             aux1 = LineInput(reg1)
             PrintLine(reg2, aux1)

@@ -612,20 +612,32 @@ Public Class EditorTunnelTests
         Assert.False(File.Exists(Path.Combine(carpeta, "BORRA.mtu")))
     End Sub
 
-    ' A new assignment, of sections or of rotations, named like an existing one: the user is asked,
-    ' and answering No keeps the existing one as it was.
+    ' A new assignment, of sections or of rotations, or another one renamed, named like an existing
+    ' one: the user is asked, and answering No keeps the existing one as it was.
     <Fact>
     Public Sub NuevaAsignacionConNombreExistenteNoLaVacia()
-        File.WriteAllText(Path.Combine(carpeta, "HAY.mtu"), "datos")
-        File.WriteAllText(Path.Combine(carpeta, "HAY.rot"), "datos")
+        For Each ext In {".mtu", ".rot"}
+            File.WriteAllText(Path.Combine(carpeta, "HAY" & ext), "datos")
+            File.WriteAllText(Path.Combine(carpeta, "OTRA" & ext), "")
+        Next
         nombre = "HAY"
         responderNo = True
         Tuneles(Sub(m)
-                    Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico, Sub(a) Pulsa(a.nuevoAsign))
-                    Programa.DesdeMenu(Of FormasignaRot)(m.tunelrotacionesico, Sub(r) Pulsa(r.nuevoAsign))
+                    Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+                        Sub(a)
+                            Pulsa(a.nuevoAsign)
+                            a.ListAsign.SelectedIndex = a.ListAsign.Items.IndexOf("OTRA")
+                            Pulsa(a.renomAsign)
+                        End Sub)
+                    Programa.DesdeMenu(Of FormasignaRot)(m.tunelrotacionesico,
+                        Sub(r)
+                            Pulsa(r.nuevoAsign)
+                            r.ListAsign.SelectedIndex = r.ListAsign.Items.IndexOf("OTRA")
+                            Pulsa(r.renomAsign)
+                        End Sub)
                 End Sub)
         Assert.Equal({"datos", "datos"}, {File.ReadAllText(Path.Combine(carpeta, "HAY.mtu")), File.ReadAllText(Path.Combine(carpeta, "HAY.rot"))})
-        Assert.Equal({leeretiqueta("Mallas", "frase8"), leeretiqueta("Mallas", "frase8")}, mensajes.ToArray())
+        Assert.Equal(Enumerable.Repeat(leeretiqueta("Mallas", "frase8"), 4), mensajes)
     End Sub
 
     ' An arc whose end lies farther than its diameter cannot be drawn: the user is told.
