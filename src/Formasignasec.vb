@@ -984,13 +984,14 @@ deni:
                         matfilas(totmedio, 5) = v_backv1
                         matfilas(totmedio, 6) = v_backv2
                         matfilas(totmedio, 7) = v_coltuneplan
-                        ' After a matching heading, lines are read here up to end of file. This
-                        ' loop does not stop at an empty line.
+                        ' After a matching heading, lines are read here up to end of file or an
+                        ' empty line.
                         While Not EOF(vfc)
                             valor = LineInput(vfc)
                             c = c + 1
                             lon = Len(valor)
                             If c = 1 Then Continue While
+                            If lon = 0 Then Exit While
                             pos = 1 : corfic = 0 : car = ""
                             Do        ' Parse at comma.
                                 del1 = Mid(valor, pos, 1)

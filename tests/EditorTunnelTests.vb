@@ -612,6 +612,31 @@ Public Class EditorTunnelTests
         Assert.False(File.Exists(Path.Combine(carpeta, "BORRA.mtu")))
     End Sub
 
+    ' A layered section, whose file ends in an empty line, given with a layer to a range after one
+    ' of a flat section: the assignment is saved.
+    <Fact>
+    Public Sub SeccionesDeAmbosFormatosSeGuardan()
+        File.WriteAllLines(Path.Combine(carpeta, "ARCO.sec"), {"ARCO",
+            "        Punto I    -5.000       0.000     0.000      0.0000     0.000 SI",
+            "        Arc CA      0.000       3.000     0.000    200.0000     0.000 SI"})
+        File.WriteAllLines(Path.Combine(carpeta, "CAPAS.sec"), {"CAPAS_V2", "      [A]         1",
+            "        Punto I    -5.000       0.000     0.000      0.0000     0.000 No", ""})
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+            Sub(a)
+                nombre = "AMBOS"
+                Pulsa(a.nuevoAsign)
+                a.Textpkini.Text = "0" : a.Textpkfin.Text = "0" : a.Combosec.Text = "ARCO"
+                Pulsa(a.Boton1)
+                a.Textpkini.Text = "100" : a.Textpkfin.Text = "100" : a.Combosec.Text = "CAPAS"
+                a.ChecklistCap.SetItemChecked(0, True)
+                Pulsa(a.Boton1)
+                Pulsa(a.guardar)
+                Pulsa(a.salir)
+            End Sub))
+        Dim l = Lineas(Path.Combine(carpeta, "AMBOS.mtu"), 0)
+        Assert.Equal({"100.000", "[A]", "Punto"}, l.Skip(3).Select(Function(c) c(0)).ToArray())
+    End Sub
+
     ' A new assignment, of sections or of rotations, or another one renamed, named like an existing
     ' one: the user is asked, and answering No keeps the existing one as it was.
     <Fact>
