@@ -902,6 +902,9 @@ amos:
             lon = Len(valor)
             If c = 1 Then Continue Do
             If lon = 0 Then Exit Do
+            For corfic = 1 To 10
+                dt(corfic) = ""
+            Next
             pos = 1 : corfic = 0 : car = ""
             Do Until pos > lon        ' Parse at comma.
                 del1 = Mid(valor, pos, 1)
@@ -992,6 +995,9 @@ deni:
                             lon = Len(valor)
                             If c = 1 Then Continue While
                             If lon = 0 Then Exit While
+                            For corfic = 1 To 10
+                                dt(corfic) = ""
+                            Next
                             pos = 1 : corfic = 0 : car = ""
                             Do        ' Parse at comma.
                                 del1 = Mid(valor, pos, 1)

@@ -613,12 +613,13 @@ Public Class EditorTunnelTests
     End Sub
 
     ' A layered section, whose file ends in an empty line, given with a layer to a range after one
-    ' of a flat section: the assignment is saved.
+    ' of a flat section: the assignment is saved, and a line of fewer fields than the one before it
+    ' without the other's values.
     <Fact>
     Public Sub SeccionesDeAmbosFormatosSeGuardan()
         File.WriteAllLines(Path.Combine(carpeta, "ARCO.sec"), {"ARCO",
             "        Punto I    -5.000       0.000     0.000      0.0000     0.000 SI",
-            "        Arc CA      0.000       3.000     0.000    200.0000     0.000 SI"})
+            "        Arc CA      0.000       3.000     0.000    200.0000     0.000"})
         File.WriteAllLines(Path.Combine(carpeta, "CAPAS.sec"), {"CAPAS_V2", "      [A]         1",
             "        Punto I    -5.000       0.000     0.000      0.0000     0.000 No", ""})
         Tuneles(Sub(m) Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
@@ -635,6 +636,7 @@ Public Class EditorTunnelTests
             End Sub))
         Dim l = Lineas(Path.Combine(carpeta, "AMBOS.mtu"), 0)
         Assert.Equal({"100.000", "[A]", "Punto"}, l.Skip(3).Select(Function(c) c(0)).ToArray())
+        Assert.DoesNotContain("SI", l(2))
     End Sub
 
     ' A new assignment, of sections or of rotations, or another one renamed, named like an existing
