@@ -283,9 +283,9 @@ deni:
     Private Sub actualizar_combo()
         Dim pathname, aux As String
         pathname = Dir(Trim(carpetaselec.Text & "\*.sec"), FileAttribute.Normal)
-        ' When the folder has no .sec files, the combo is left as it was.
+        ' When the folder has no .sec files, the combo is emptied.
         If pathname = "" Then
-
+            Combosec.Items.Clear()
         Else
             Combosec.Items.Clear()
             ' "None" is always the first entry and means no template.

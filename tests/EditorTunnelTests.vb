@@ -65,7 +65,7 @@ Public Class EditorTunnelTests
                     If c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = fichero
                 Next
                 For Each c As Control In f.Controls
-                    If TypeOf c Is Button AndAlso (c.Text = "Save" Or c.Text = "Open") Then DirectCast(c, Button).PerformClick()
+                    If TypeOf c Is Button AndAlso (c.Text = "Save" Or c.Text = "Open" Or c.Text = "OK") Then DirectCast(c, Button).PerformClick()
                 Next
             Else
                 Continue For
@@ -637,6 +637,23 @@ Public Class EditorTunnelTests
         Dim l = Lineas(Path.Combine(carpeta, "AMBOS.mtu"), 0)
         Assert.Equal({"100.000", "[A]", "Punto"}, l.Skip(3).Select(Function(c) c(0)).ToArray())
         Assert.DoesNotContain("SI", l(2))
+    End Sub
+
+    ' A folder with no sections chosen: the section list is emptied, and no section of the folder
+    ' before is offered.
+    <Fact>
+    Public Sub CarpetaSinSeccionesVaciaLaLista()
+        File.WriteAllLines(Path.Combine(carpeta, "ARCO.sec"), {"ARCO"})
+        Dim vacia = Directory.CreateDirectory(Path.Combine(carpeta, "vacia")).FullName
+        Tuneles(Sub(m) Programa.DesdeMenu(Of Formasignasec)(m.tunelasignacionesico,
+            Sub(a)
+                Assert.Equal({"None", "ARCO"}, a.Combosec.Items.Cast(Of String)().ToArray())
+                direccionplantillas = vacia
+                Pulsa(a.eligecarpeta)
+                Assert.Equal(vacia, a.carpetaselec.Text)
+                Assert.Empty(a.Combosec.Items)
+                Pulsa(a.salir)
+            End Sub))
     End Sub
 
     ' A new assignment, of sections or of rotations, or another one renamed, named like an existing
