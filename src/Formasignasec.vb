@@ -1675,7 +1675,9 @@ sigue1:
             lon = Len(valor)
             If c = 1 Then
                 ' A first line ending in "_V2" marks a Ver 2 template. This sets the form-wide Ver
-                ' that Boton1 uses to validate rows.
+                ' that Boton1 uses to validate rows. A line under three characters is padded first,
+                ' as the sections form does.
+                If Len(valor) < 3 Then valor = valor + "   "
                 If Mid(valor, Len(valor) - 2, 3) = "_V2" Then
                     Ver = 2
                 Else

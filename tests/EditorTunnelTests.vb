@@ -613,11 +613,11 @@ Public Class EditorTunnelTests
     End Sub
 
     ' A layered section, whose file ends in an empty line, given with a layer to a range after one
-    ' of a flat section: the assignment is saved, and a line of fewer fields than the one before it
-    ' without the other's values.
+    ' of a flat section of a two-letter name: the assignment is saved, and a line of fewer fields
+    ' than the one before it without the other's values.
     <Fact>
     Public Sub SeccionesDeAmbosFormatosSeGuardan()
-        File.WriteAllLines(Path.Combine(carpeta, "ARCO.sec"), {"ARCO",
+        File.WriteAllLines(Path.Combine(carpeta, "S1.sec"), {"S1",
             "        Punto I    -5.000       0.000     0.000      0.0000     0.000 SI",
             "        Arc CA      0.000       3.000     0.000    200.0000     0.000"})
         File.WriteAllLines(Path.Combine(carpeta, "CAPAS.sec"), {"CAPAS_V2", "      [A]         1",
@@ -626,7 +626,7 @@ Public Class EditorTunnelTests
             Sub(a)
                 nombre = "AMBOS"
                 Pulsa(a.nuevoAsign)
-                a.Textpkini.Text = "0" : a.Textpkfin.Text = "0" : a.Combosec.Text = "ARCO"
+                a.Textpkini.Text = "0" : a.Textpkfin.Text = "0" : a.Combosec.Text = "S1"
                 Pulsa(a.Boton1)
                 a.Textpkini.Text = "100" : a.Textpkfin.Text = "100" : a.Combosec.Text = "CAPAS"
                 a.ChecklistCap.SetItemChecked(0, True)
