@@ -309,6 +309,11 @@ Partial Public Class Formsecctunel
                 ' "opcionTA" appends "_V2" to the label on the file's single line, so "A1" is
                 ' written as "A1_V2". Any other option writes the name alone.
                 If vcadena1 = "opcionTA" Then extra = "_V2"
+                ' An existing section with the same name is emptied only if the user agrees.
+                If Dir(archi) <> "" Then
+                    mensaje(leeretiqueta("Mallas", "frase8"), "SN", frase0, respuesta)
+                    If respuesta = 7 Then Exit Sub
+                End If
                 numfichasc = FreeFile()
                 ' Output mode creates the file, or empties an existing one with the same name.
                 FileOpen(numfichasc, archi, OpenMode.Output)

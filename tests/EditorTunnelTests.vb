@@ -656,11 +656,11 @@ Public Class EditorTunnelTests
             End Sub))
     End Sub
 
-    ' A new assignment, of sections or of rotations, or another one renamed, named like an existing
-    ' one: the user is asked, and answering No keeps the existing one as it was.
+    ' A new assignment, of sections or of rotations, another one renamed, or a new section, named
+    ' like an existing one: the user is asked, and answering No keeps the existing one as it was.
     <Fact>
     Public Sub NuevaAsignacionConNombreExistenteNoLaVacia()
-        For Each ext In {".mtu", ".rot"}
+        For Each ext In {".mtu", ".rot", ".sec"}
             File.WriteAllText(Path.Combine(carpeta, "HAY" & ext), "datos")
             File.WriteAllText(Path.Combine(carpeta, "OTRA" & ext), "")
         Next
@@ -679,9 +679,10 @@ Public Class EditorTunnelTests
                             r.ListAsign.SelectedIndex = r.ListAsign.Items.IndexOf("OTRA")
                             Pulsa(r.renomAsign)
                         End Sub)
+                    Programa.DesdeMenu(Of Formsecctunel)(m.tunelseccionesico, Sub(s) Pulsa(s.nuevoSec))
                 End Sub)
-        Assert.Equal({"datos", "datos"}, {File.ReadAllText(Path.Combine(carpeta, "HAY.mtu")), File.ReadAllText(Path.Combine(carpeta, "HAY.rot"))})
-        Assert.Equal(Enumerable.Repeat(leeretiqueta("Mallas", "frase8"), 4), mensajes)
+        Assert.Equal({"datos", "datos", "datos"}, {".mtu", ".rot", ".sec"}.Select(Function(x) File.ReadAllText(Path.Combine(carpeta, "HAY" & x))))
+        Assert.Equal(Enumerable.Repeat(leeretiqueta("Mallas", "frase8"), 5), mensajes)
     End Sub
 
     ' An arc whose end lies farther than its diameter cannot be drawn: the user is told.
