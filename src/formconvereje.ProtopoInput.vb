@@ -286,6 +286,8 @@ inicllegi:
                     lon = Len(linea)
                     If contalineas = 1 And Not Mid(linea, 1, 4) = "*PLT" Then
                         mensaje(frase9, "A", frase0, respuesta)
+                        finalizar = True
+                        FileClose(numfichasc, numfichasc2, numfichmedio)
                         Exit Sub
                     End If
                     If contalineas = 1 And Mid(linea, 1, 4) = "*PLT" Then GoTo final3

@@ -674,6 +674,25 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' A PROTOPO plan whose first line lacks its header is reported and nothing is converted: no
+    ''' end-of-conversion message, no file written beside it, and the file read is not left open.
+    ''' </summary>
+    <Fact>
+    Public Sub UnFicheroSinCabeceraODeUnPuntoSeAvisaYNoQuedaAbierto()
+        Dim punto As String = "0.000 1000.000000 2000.000000 50.0000000000 0.000 0.000"
+        For Each caso As String() In {New String() {"PROTOPO", "eje.plt", "EJE PLANTA" & vbCrLf & punto}}
+            Dim raiz As String = Carpeta(), fichero As String = Path.Combine(raiz, caso(1)), planta As Boolean = Not {"eje.per", "eje.alz"}.Contains(caso(1))
+            File.WriteAllText(fichero, caso(2))
+            mensajes.Clear()
+            Convierte(caso(0), "DATACONVERT", If(planta, fichero, ""), If(planta, "", fichero), antes:=Sub(f) f.Checkalzado.Checked = Not planta)
+            Assert.NotEmpty(mensajes)
+            Assert.DoesNotContain(leeretiqueta("conver_ejes", "frase100"), mensajes)
+            Assert.Equal({fichero}, Directory.GetFiles(raiz))
+            File.Open(fichero, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Opens the graphics utility from the main menu's icons as a user does, set to axes in the
     ''' given format, and runs trabajo on it, the program's messages noted and accepted meanwhile.
     ''' The format is left at DATACONVERT: it is shared with axis conversion.
