@@ -74,6 +74,7 @@ Partial Public Class formconvereje
                 ' the whole procedure ends without running the later steps.
                 If contcaract = 1 And Mid(leer, 1, 4) <> "*PLT" Then
                     mensaje(frase9, "A", frase0, respuesta)
+                    finalizar = True
                     FileClose(numfichasc)
                     FileClose(numfichasc2)
                     FileClose(numfichmedio)
