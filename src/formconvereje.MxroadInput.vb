@@ -296,7 +296,7 @@ Partial Public Class formconvereje
                 FilePut(numfichmedio, Rec0, j2)
             Next
             ' At least two data records (records 4 and 5) are needed, otherwise processing stops.
-            If it <= 4 Then mensaje(frase29 & nomplanta.Text, "A", frase0, respuesta) : finalizar = True : Exit Sub
+            If it <= 4 Then mensaje(frase29 & nomplanta.Text, "A", frase0, respuesta) : finalizar = True : FileClose(numfichasc, numfichasc2, numfichmedio) : Exit Sub
             If Not it <= 4 Then
                 verplanta2.Enabled = True
                 graficplan2.Enabled = True

@@ -528,6 +528,7 @@ final3:
             If c <= 4 Then
                 mensaje(frase29 & nomplanta.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc, numfichasc2, numfichmedio)
                 Exit Sub
 
             Else
