@@ -686,7 +686,7 @@ ptoimr:             'IMPRIMIMOS EN ASCI
                     End If
                 End If
             Next
-            If it <= 4 Then mensaje(frase29 & nomalzado.Text, "A", frase0, respuesta) : finalizar = True : Exit Sub
+            If it <= 4 Then mensaje(frase29 & nomalzado.Text, "A", frase0, respuesta) : finalizar = True : FileClose(numfichasc, numfichasc2, numfichmedio) : Exit Sub
             If it > 4 Then
                 If it > 3 Then
                     progreso1.Minimum = 4

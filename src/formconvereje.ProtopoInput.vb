@@ -993,6 +993,7 @@ final6:
             If contapuntos <= 4 Then
                 mensaje(frase29 & nomalzado.Text, "A", frase0, respuesta)
                 finalizar = True
+                FileClose(numfichasc, numfichasc2, numfichmedio)
                 Exit Sub
             Else
 

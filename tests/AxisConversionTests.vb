@@ -674,16 +674,18 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
-    ''' A plan whose first line lacks its header (PROTOPO, CLIP), and a plan of one point (PROTOPO,
-    ''' MXROAD), is reported and nothing is converted: no end-of-conversion message, no file written
-    ''' beside it, and the file read is not left open.
+    ''' A plan whose first line lacks its header (PROTOPO, CLIP), and a plan or profile of one point
+    ''' (PROTOPO, MXROAD), is reported and nothing is converted: no end-of-conversion message, no
+    ''' file written beside it, and the file read is not left open.
     ''' </summary>
     <Fact>
     Public Sub UnFicheroSinCabeceraODeUnPuntoSeAvisaYNoQuedaAbierto()
         Dim punto As String = "0.000 1000.000000 2000.000000 50.0000000000 0.000 0.000"
         For Each caso As String() In {New String() {"PROTOPO", "eje.plt", "EJE PLANTA" & vbCrLf & punto}, New String() {"CLIP", "eje.plt", "EJE PLANTA" & vbCrLf & punto},
                                       New String() {"PROTOPO", "eje.plt", "*PLT1" & vbCrLf & "EJE PLANTA" & vbCrLf & punto},
-                                      New String() {"MXROAD", "eje.txt", "10 1000.000000 2000.000000 1.000 0.000 50.0000000000 0.000 0 0 ST 0"}}
+                                      New String() {"MXROAD", "eje.txt", "10 1000.000000 2000.000000 1.000 0.000 50.0000000000 0.000 0 0 ST 0"},
+                                      New String() {"PROTOPO", "eje.per", "1 0.000 100.000 0.000 0.000 0.000"},
+                                      New String() {"MXROAD", "eje.alz", String.Join("", {"1", "0", "0", "100.000", "0.000", "0.000000", "0.000", "0", "IP"}.Select(Function(c) c.PadLeft(12))).Trim()}}
             Dim raiz As String = Carpeta(), fichero As String = Path.Combine(raiz, caso(1)), planta As Boolean = Not {"eje.per", "eje.alz"}.Contains(caso(1))
             File.WriteAllText(fichero, caso(2))
             mensajes.Clear()
