@@ -412,7 +412,10 @@ ptoimr:             'IMPRIMIMOS EN ASCI
             proceso.Text = frase13
             proceso.BackColor = colorfase1
             Do
-3055:           textpost = Trim(LineInput(numfichasc))
+3055:           For jj1 = 1 To 20
+                    linea1(jj1) = ""
+                Next
+                textpost = Trim(LineInput(numfichasc))
                 jj2 = jj2 + 1
                 a1 = Len(textpost)
                 If Trim(textpost) = "" Or Len(textpost) = 0 Then Continue Do

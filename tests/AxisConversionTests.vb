@@ -826,6 +826,23 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
+    ''' An MXROAD profile line without a vertex code, after a vertex coded VX, does not take that
+    ''' code: no vertical curve is made of the two, and every vertex leaves as it was read.
+    ''' </summary>
+    <Fact>
+    Public Sub UnVerticeMxroadSinCodigoNoTomaElDelAnterior()
+        Dim raiz As String = Carpeta()
+        Dim vertice = Function(campos As String()) String.Join("", campos.Select(Function(c) c.PadLeft(14))).Trim()
+        File.WriteAllLines(Path.Combine(raiz, "eje.alz"), {
+            vertice({"1", "0", "0", "100.000", "0.000", "0.030000", "0.000", "0", "IP"}),
+            vertice({"2", "0", "0", "103.000", "100.000", "-0.010000", "0.000", "0", "VX"}),
+            vertice({"3", "0", "0", "102.000", "200.000", "0.020000", "0.000", "0"}),
+            vertice({"4", "0", "0", "104.000", "300.000", "0.000000", "0.000", "0", "IP"})})
+        Convierte("MXROAD", "DATACONVERT", "", Path.Combine(raiz, "eje.alz"))
+        Assert.Equal({0.0, 100, 200, 300}, Numeros(Path.Combine(raiz, "eje.maz")).Select(Function(c) c(0)))
+    End Sub
+
+    ''' <summary>
     ''' Sections with a point at elevation 8888, the value the readers leave out, leave with that
     ''' point's station counting only the points it keeps, so the next station still reads as one:
     ''' from MXROAD to DATACONVERT, and from DATACONVERT to LandXML with every station.
