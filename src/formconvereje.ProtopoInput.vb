@@ -301,6 +301,11 @@ inicllegi:
                     kk = 1
                     pas1 = 0
                     cadenatext2 = ""
+                    d = 1
+                    Do
+                        crp(d) = ""
+                        d = d + 1
+                    Loop Until d > 6
                     Do
                         'se comprueba cada caracter hasta encontrar una espacio " " o una "" 
                         'o una "," para detectar el inicio de la linia del punto
@@ -709,6 +714,11 @@ final3:
                         pas1 = 1
                         pas3 = 0
                         cadenatext2 = ""
+                        d = 1
+                        Do
+                            crp(d) = ""
+                            d = d + 1
+                        Loop Until d > 8
                         Do
                             'se comprueba cada caracter hasta encontrar una espacio " " o una "" 
                             'o una "," para detectar el inicio del dato
@@ -758,8 +768,8 @@ final6:
                         Loop Until d > 8
                         ' Field 2 is stored as apk, 3 as acota, 4 as apenentra, 5 as alongi and 6
                         ' as akv. Fields 6 and 7 are also kept as text in columna1 and columna2,
-                        ' and field 1 is not stored. As in the plan, crp is not cleared between
-                        ' lines.
+                        ' and field 1 is not stored. As in the plan, crp is cleared before each
+                        ' line, so missing fields are empty.
                         contapuntos = contapuntos + 1
                         regismedioalza.apk = Val(crp(2))
                         regismedioalza.acota = Val(crp(3))

@@ -300,7 +300,8 @@ Public Class AxisConversionTests
     ''' <summary>
     ''' A PROTOPO .plt plan whose clothoid lines carry no radius, with a clothoid between arcs that
     ''' turn opposite ways (R 200, then R -300): that clothoid takes the radius of the arc whose
-    ''' A²/R is its length (A 100 over 33.333 m: R -300).
+    ''' A²/R is its length (A 100 over 33.333 m: R -300). The closing straight's line, written
+    ''' without radius and parameter, takes none from the arc's line before it.
     ''' </summary>
     <Fact>
     Public Sub UnaClotoideProtopoEntreArcosDeSignoContrarioTomaElRadioDeSuLongitud()
@@ -312,7 +313,7 @@ Public Class AxisConversionTests
             "230.000 1178.675518 2139.847217 83.4225380493 200.000 0.000",
             "263.333333 1210.716269 2149.023088 79.8857615361 0.000 100.000",
             "323.333333 1265.508724 2173.226453 67.1533660888 -300.000 0.000",
-            "413.333333 1343.792757 2217.629270 67.1533660888 0.000 0.000"})
+            "413.333333 1343.792757 2217.629270 67.1533660888"})
         Convierte("PROTOPO", "DATACONVERT", Path.Combine(raiz, "eje.plt"), "", antes:=Sub(f) f.Checkalzado.Checked = False)
         Dim lineas = File.ReadAllLines(Path.Combine(raiz, "eje.mpl")).Skip(2).ToList()
         Assert.Equal({"rec", "clo", "cir", "clo", "cir", "rec", "p.f"}, lineas.Select(Function(l) l.Substring(0, 3)))
@@ -580,6 +581,23 @@ Public Class AxisConversionTests
         File.WriteAllText(Path.Combine(corta, "eje.ras"), alzado)
         For Each sub1 As String In {entera, corta}
             Convierte("MDT", "DATACONVERT", "", Path.Combine(sub1, "eje.ras"))
+        Next
+        Assert.Equal(3, Numeros(Path.Combine(corta, "eje.maz")).Count)
+        Assert.Equal(File.ReadAllLines(Path.Combine(entera, "eje.maz")), File.ReadAllLines(Path.Combine(corta, "eje.maz")))
+    End Sub
+
+    ''' <summary>
+    ''' A PROTOPO profile whose last vertex is written without length and kv reads as the same
+    ''' profile: that vertex does not take them from the line before it.
+    ''' </summary>
+    <Fact>
+    Public Sub UnVerticeProtopoSinLongitudNiKvNoLosTomaDelAnterior()
+        Dim entera As String = Carpeta(), corta As String = Carpeta()
+        Dim alzado As String = "1 0.000 100.000 2.000000 0.000 0.000" & vbCrLf & "2 150.000 103.000 2.000000 60.000 -2400.000" & vbCrLf & "3 550.000 101.000 -0.500000"
+        File.WriteAllText(Path.Combine(entera, "eje.dat"), alzado & " 0.000 0.000")
+        File.WriteAllText(Path.Combine(corta, "eje.dat"), alzado)
+        For Each sub1 As String In {entera, corta}
+            Convierte("PROTOPO", "DATACONVERT", "", Path.Combine(sub1, "eje.dat"))
         Next
         Assert.Equal(3, Numeros(Path.Combine(corta, "eje.maz")).Count)
         Assert.Equal(File.ReadAllLines(Path.Combine(entera, "eje.maz")), File.ReadAllLines(Path.Combine(corta, "eje.maz")))
