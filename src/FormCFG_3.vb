@@ -558,7 +558,8 @@ Public Class FormCFG_3
         Dim reglon As String
         Dim cont, numfichecod As Integer
 
-        ' Errors do not stop this method; execution continues at the next statement.
+        ' Errors do not stop this method, but for the code file's opening, checked below;
+        ' execution continues at the next statement.
         On Error Resume Next
 
         ' guardar indicador I i F en el reg1
@@ -580,7 +581,14 @@ Public Class FormCFG_3
 
         ' Abrir fichero de codigos para salvarlo
         numfichecod = FreeFile()
+        Err.Clear()
         FileOpen(numfichecod, nomfichcodtot, OpenMode.Output)
+        ' A code file that cannot be opened for writing (read-only or locked) is reported, and
+        ' nothing is saved: cambios stays set.
+        If Err.Number <> 0 Then
+            mensaje(Err.Description, "A", frase0, respuesta)
+            Exit Sub
+        End If
 
         ' The two header lines are required, because abrir_fichero_codigo skips the first two
         ' lines of any code file it reads.

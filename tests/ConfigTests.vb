@@ -285,6 +285,48 @@ Public Class ConfigTests
         Assert.Equal(1, preguntas)
     End Sub
 
+    ''' <summary>
+    ''' A code file that cannot be written (held by another program) is not reported as saved,
+    ''' and the list stays unsaved: Salir still asks.
+    ''' </summary>
+    <Fact>
+    Public Sub Codificacion_guardar_sin_poder_escribir_avisa_y_no_da_por_guardado()
+        Programa.Arrancar()
+        Dim destino As String = Path.Combine(direccionbase, "codigos_bloqueo.cod")
+        File.WriteAllLines(Path.Combine(direccionbase, "codigos_bloqueo.txt"), {"P1,EJES,2,7,BLQ1,"})
+        Dim textos As New List(Of String)
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG_3)(m.confcodificacionico,
+                    Sub(f)
+                        AlAbrir(Of selec_cod)(Sub(s)
+                                                  s.nomASC.Text = direccionbase & "\codigos_bloqueo.txt"
+                                                  s.nomCOD.Text = destino
+                                                  s.aceptar.PerformClick()
+                                              End Sub)
+                        f.importar.PerformClick()
+                        f.Textcodigo.Text = "TAL"
+                        Pulsa(f.insertar)
+                        Using bloqueo As New FileStream(destino, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                            AlAbrir(Of Formmsgbox)(Sub(x)
+                                                       textos.Add(x.texto.Text)
+                                                       x.boton1.PerformClick()
+                                                   End Sub)
+                            Pulsa(f.guardar)
+                        End Using
+                        ' No to the save question.
+                        AlAbrir(Of Formmsgbox)(Sub(x)
+                                                   textos.Add(x.texto.Text)
+                                                   x.boton2.PerformClick()
+                                               End Sub)
+                        Pulsa(f.salir)
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal(2, textos.Count)
+        Assert.DoesNotContain(leeretiqueta("CFG_3", "frase13"), textos)
+    End Sub
+
     <Fact>
     Public Sub Idioma_ingles_cambia_los_textos_de_los_formularios()
         Dim textos As String() = Nothing
