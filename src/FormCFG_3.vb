@@ -36,8 +36,8 @@ Public Class FormCFG_3
     ''' </summary>
     Dim cambios As Boolean
     ''' <summary>
-    ''' True between editar and the next insertar or cancelar. While it is set, insertar rewrites
-    ''' the selected record instead of appending one.
+    ''' True between editar and the next insertar, cancelar or cerrar. While it is set, insertar
+    ''' rewrites the selected record instead of appending one.
     ''' </summary>
     Dim modoeditar As Boolean
 
@@ -1016,6 +1016,7 @@ Public Class FormCFG_3
         nomcod.Text = ""
         insertar.Text = frase1
         Grupo2.Text = frase2
+        modoeditar = False
 
         ' Cleared here, because the code file is closed and llenar_grid does not run.
         Datagrid1.RowCount = 0

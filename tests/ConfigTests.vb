@@ -327,6 +327,43 @@ Public Class ConfigTests
         Assert.DoesNotContain(leeretiqueta("CFG_3", "frase13"), textos)
     End Sub
 
+    ''' <summary>
+    ''' Cerrar during an edit ends it: a code inserted in the list opened next is appended.
+    ''' </summary>
+    <Fact>
+    Public Sub Codificacion_cerrar_durante_una_edicion_la_termina()
+        Programa.Arrancar()
+        File.WriteAllLines(Path.Combine(direccionbase, "codigos_edita.txt"), {"P1,EJES,2,7,BLQ1,"})
+        File.WriteAllLines(Path.Combine(direccionbase, "codigos_otra.txt"), {"Q1,EJES,2,7,BLQ1,", "Q2,EJES,2,7,BLQ1,"})
+        Dim filas As String() = Nothing
+        Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
+            Sub(m)
+                Programa.DesdeMenu(Of FormCFG_3)(m.confcodificacionico,
+                    Sub(f)
+                        For Each nombre In {"codigos_edita", "codigos_otra"}
+                            AlAbrir(Of selec_cod)(Sub(s)
+                                                      s.nomASC.Text = direccionbase & "\" & nombre & ".txt"
+                                                      s.nomCOD.Text = direccionbase & "\" & nombre & ".cod"
+                                                      s.aceptar.PerformClick()
+                                                  End Sub)
+                            f.importar.PerformClick()
+                            If nombre = "codigos_edita" Then
+                                Pulsa(f.editar)
+                                Pulsa(f.cerrar)
+                            End If
+                        Next
+                        f.Textcodigo.Text = "TAL"
+                        f.Textcapa.Text = "TALUD"
+                        Pulsa(f.insertar)
+                        filas = Enumerable.Range(0, f.Datagrid1.RowCount).Select(Function(i) CStr(f.Datagrid1.Item(0, i).Value)).ToArray()
+                        AlAbrir(Of Formmsgbox)(Sub(x) x.boton2.PerformClick())
+                        Pulsa(f.salir)
+                    End Sub)
+                Pulsa(m.retorno)
+            End Sub)
+        Assert.Equal({"Q1", "Q2", "TAL"}, filas)
+    End Sub
+
     <Fact>
     Public Sub Idioma_ingles_cambia_los_textos_de_los_formularios()
         Dim textos As String() = Nothing
