@@ -690,7 +690,14 @@ Public Class FormCFG_3
 
         ' Abrir fichero de codigos para salvarlo
         numfichecod = FreeFile()
-        FileOpen(numfichecod, nomfichcodtot, OpenMode.Output)
+        Try
+            FileOpen(numfichecod, nomfichcodtot, OpenMode.Output)
+        Catch ex As Exception
+            ' As in guardar, a code file that cannot be opened for writing (read-only or locked) is
+            ' reported, and nothing is saved: cambios stays set.
+            mensaje(ex.Message, "A", frase0, respuesta)
+            Exit Sub
+        End Try
 
         registro = frase7
         PrintLine(numfichecod, registro)

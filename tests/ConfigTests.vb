@@ -287,7 +287,7 @@ Public Class ConfigTests
 
     ''' <summary>
     ''' A code file that cannot be written (held by another program) is not reported as saved,
-    ''' and the list stays unsaved: Salir still asks.
+    ''' neither by Guardar nor by Guardar como, and the list stays unsaved: Salir still asks.
     ''' </summary>
     <Fact>
     Public Sub Codificacion_guardar_sin_poder_escribir_avisa_y_no_da_por_guardado()
@@ -295,6 +295,20 @@ Public Class ConfigTests
         Dim destino As String = Path.Combine(direccionbase, "codigos_bloqueo.cod")
         File.WriteAllLines(Path.Combine(direccionbase, "codigos_bloqueo.txt"), {"P1,EJES,2,7,BLQ1,"})
         Dim textos As New List(Of String)
+        ' The save dialog gets the same file.
+        Dim reloj As New Timer With {.Interval = 100}
+        AddHandler reloj.Tick, Sub()
+                                   For Each w As Form In Application.OpenForms
+                                       If Not w.Visible OrElse Not w.GetType().FullName.Contains("CommonDialog") Then Continue For
+                                       For Each c As Control In w.Controls
+                                           If c.GetType() Is GetType(ComboBox) AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = destino
+                                       Next
+                                       For Each c As Control In w.Controls
+                                           If TypeOf c Is Button AndAlso c.Text = "Save" Then DirectCast(c, Button).PerformClick()
+                                       Next
+                                       Exit For
+                                   Next
+                               End Sub
         Programa.DesdeMenu(Of Form4iconos)(Programa.Menu.configuracionico,
             Sub(m)
                 Programa.DesdeMenu(Of FormCFG_3)(m.confcodificacionico,
@@ -307,12 +321,18 @@ Public Class ConfigTests
                         f.importar.PerformClick()
                         f.Textcodigo.Text = "TAL"
                         Pulsa(f.insertar)
+                        ' Mono's question on replacing a file is not among the open forms: the dialog asks none.
+                        f.dialogoguarda.OverwritePrompt = False
                         Using bloqueo As New FileStream(destino, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
-                            AlAbrir(Of Formmsgbox)(Sub(x)
-                                                       textos.Add(x.texto.Text)
-                                                       x.boton1.PerformClick()
-                                                   End Sub)
-                            Pulsa(f.guardar)
+                            For Each boton In {f.guardar, f.guardarcomo}
+                                AlAbrir(Of Formmsgbox)(Sub(x)
+                                                           textos.Add(x.texto.Text)
+                                                           x.boton1.PerformClick()
+                                                       End Sub)
+                                reloj.Start()
+                                Pulsa(boton)
+                                reloj.Stop()
+                            Next
                         End Using
                         ' No to the save question.
                         AlAbrir(Of Formmsgbox)(Sub(x)
@@ -323,7 +343,7 @@ Public Class ConfigTests
                     End Sub)
                 Pulsa(m.retorno)
             End Sub)
-        Assert.Equal(2, textos.Count)
+        Assert.Equal(3, textos.Count)
         Assert.DoesNotContain(leeretiqueta("CFG_3", "frase13"), textos)
     End Sub
 
