@@ -570,37 +570,22 @@ Public Class AxisConversionTests
     End Sub
 
     ''' <summary>
-    ''' An MDT profile whose last vertex is written without kv and length reads as the same
-    ''' profile: that vertex does not take them from the line before it.
+    ''' An MDT or PROTOPO profile whose last vertex is written without kv and length reads as the
+    ''' same profile: that vertex does not take them from the line before it.
     ''' </summary>
     <Fact>
-    Public Sub UnVerticeMdtSinKvNiLongitudNoLosTomaDelAnterior()
-        Dim entera As String = Carpeta(), corta As String = Carpeta()
-        Dim alzado As String = "0.000 100.000 0.000 0.000 0.000" & vbCrLf & "150.000 103.000 -2000.000 60.000 0.000" & vbCrLf & "550.000 111.000"
-        File.WriteAllText(Path.Combine(entera, "eje.ras"), alzado & " 0.000 0.000 0.000")
-        File.WriteAllText(Path.Combine(corta, "eje.ras"), alzado)
-        For Each sub1 As String In {entera, corta}
-            Convierte("MDT", "DATACONVERT", "", Path.Combine(sub1, "eje.ras"))
+    Public Sub UnVerticeSinKvNiLongitudNoLosTomaDelAnterior()
+        For Each caso As String() In {({"MDT", "ras", "0.000 100.000 0.000 0.000 0.000" & vbCrLf & "150.000 103.000 -2000.000 60.000 0.000" & vbCrLf & "550.000 111.000", " 0.000 0.000 0.000"}),
+                                      ({"PROTOPO", "dat", "1 0.000 100.000 2.000000 0.000 0.000" & vbCrLf & "2 150.000 103.000 2.000000 60.000 -2400.000" & vbCrLf & "3 550.000 101.000 -0.500000", " 0.000 0.000"})}
+            Dim entera As String = Carpeta(), corta As String = Carpeta()
+            File.WriteAllText(Path.Combine(entera, "eje." & caso(1)), caso(2) & caso(3))
+            File.WriteAllText(Path.Combine(corta, "eje." & caso(1)), caso(2))
+            For Each sub1 As String In {entera, corta}
+                Convierte(caso(0), "DATACONVERT", "", Path.Combine(sub1, "eje." & caso(1)))
+            Next
+            Assert.Equal(3, Numeros(Path.Combine(corta, "eje.maz")).Count)
+            Assert.Equal(File.ReadAllLines(Path.Combine(entera, "eje.maz")), File.ReadAllLines(Path.Combine(corta, "eje.maz")))
         Next
-        Assert.Equal(3, Numeros(Path.Combine(corta, "eje.maz")).Count)
-        Assert.Equal(File.ReadAllLines(Path.Combine(entera, "eje.maz")), File.ReadAllLines(Path.Combine(corta, "eje.maz")))
-    End Sub
-
-    ''' <summary>
-    ''' A PROTOPO profile whose last vertex is written without length and kv reads as the same
-    ''' profile: that vertex does not take them from the line before it.
-    ''' </summary>
-    <Fact>
-    Public Sub UnVerticeProtopoSinLongitudNiKvNoLosTomaDelAnterior()
-        Dim entera As String = Carpeta(), corta As String = Carpeta()
-        Dim alzado As String = "1 0.000 100.000 2.000000 0.000 0.000" & vbCrLf & "2 150.000 103.000 2.000000 60.000 -2400.000" & vbCrLf & "3 550.000 101.000 -0.500000"
-        File.WriteAllText(Path.Combine(entera, "eje.dat"), alzado & " 0.000 0.000")
-        File.WriteAllText(Path.Combine(corta, "eje.dat"), alzado)
-        For Each sub1 As String In {entera, corta}
-            Convierte("PROTOPO", "DATACONVERT", "", Path.Combine(sub1, "eje.dat"))
-        Next
-        Assert.Equal(3, Numeros(Path.Combine(corta, "eje.maz")).Count)
-        Assert.Equal(File.ReadAllLines(Path.Combine(entera, "eje.maz")), File.ReadAllLines(Path.Combine(corta, "eje.maz")))
     End Sub
 
     ''' Sections with an empty line between two of them leave as LandXML all five, one CrossSect
