@@ -420,8 +420,9 @@ L3:             'lectura de caracteres
             mensaje(frase12, "A", frase0, respuesta)
             Return
         End If
+        aux3 = carpetaselec.Text & "\" & aux4 & ".rot"
         ' An existing file with the new name is overwritten only if the user agrees.
-        If Dir(carpetaselec.Text & "\" & aux4 & ".rot") <> "" Then
+        If Dir(aux3) <> "" Then
             mensaje(leeretiqueta("Mallas", "frase8"), "SN", frase0, respuesta)
             If respuesta = 7 Then Return
         End If
@@ -430,7 +431,6 @@ L3:             'lectura de caracteres
         reg1 = FreeFile()
         FileOpen(reg1, aux2, OpenMode.Input)
 
-        aux3 = carpetaselec.Text & "\" & aux4 & ".rot"
         reg2 = FreeFile()
         Try
             FileOpen(reg2, aux3, OpenMode.Output)

@@ -1586,15 +1586,15 @@ sigue1:
             mensaje(frase12, "A", frase0, respuesta)
             Exit Sub
         End If
+        nomficnew = carpetaselec.Text & "\" & nomcapanew & ".mtu"
         ' An existing assignment with the new name is overwritten only if the user agrees.
-        If Dir(carpetaselec.Text & "\" & nomcapanew & ".mtu") <> "" Then
+        If Dir(nomficnew) <> "" Then
             mensaje(leeretiqueta("Mallas", "frase8"), "SN", frase0, respuesta)
             If respuesta = 7 Then Exit Sub
         End If
         nomcapaactual = carpetaselec.Text & "\" & ListAsign.Text & ".mtu"
         car = FreeFile()
         FileOpen(car, nomcapaactual, OpenMode.Input) ' Open file.
-        nomficnew = carpetaselec.Text & "\" & nomcapanew & ".mtu"
         car1 = FreeFile()
         FileOpen(car1, nomficnew, OpenMode.Output) ' Open file.
         Do Until EOF(car)
